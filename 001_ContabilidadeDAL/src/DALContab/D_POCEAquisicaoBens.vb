@@ -1,0 +1,685 @@
+Imports System
+Imports System.Web
+Imports System.Xml.Serialization
+Imports SubSonic
+Imports System.Collections.Generic
+Namespace DALContab
+''' <summary>
+''' Strongly-typed collection for the D_POCEAquisicaoBens class.
+''' </summary>
+<Serializable()> _
+Public Class D_POCEAquisicaoBensCollection
+    Inherits ActiveList(Of D_POCEAquisicaoBens, D_POCEAquisicaoBensCollection)
+
+    Public Function Filter() As D_POCEAquisicaoBensCollection
+        ' Walks from the end so that removing an item never shifts an index still to be visited.
+        For i As Integer = Me.Count - 1 To 0 Step -1
+            Dim item As D_POCEAquisicaoBens = Me(i)
+            For Each Where As Where In Me.wheres
+                Dim remove As Boolean = False
+                ' The condition's column name is used as the property name, which works because
+                ' every string in Columns matches a property of the same name.
+                Dim p As System.Reflection.PropertyInfo = item.GetType().GetProperty(Where.ColumnName)
+
+                If p.CanRead Then
+                    Dim val As Object = p.GetValue(item, Nothing)
+                    Select Case Where.Comparison
+                        Case SubSonic.Comparison.Equals
+                            ' Boxed Integer.Equals is true only for an Integer of the same value,
+                            ' so a Long or String parameter never matches. Null columns read as 0
+                            ' or 1900-01-01 through their properties, so a condition on those
+                            ' values keeps null rows.
+                            If Not val.Equals(Where.ParameterValue) Then
+                                remove = True
+                            End If
+                        ' Any comparison other than Equals is ignored here and never removes an
+                        ' item.
+                        Case Else
+                            Exit Select
+                    End Select
+                End If
+                If remove Then
+                    Me.Remove(item)
+                    ' One failed condition is enough to drop the item; the remaining conditions
+                    ' are not checked.
+                    Exit For
+                End If
+            Next
+        Next
+        Return Me
+    End Function
+
+
+End Class
+
+''' <summary>
+''' This is an ActiveRecord class which wraps the D_POCEAquisicaoBens table.
+''' </summary>
+<Serializable()> _
+Partial Public Class D_POCEAquisicaoBens
+    Inherits ActiveRecord(Of D_POCEAquisicaoBens)
+
+#Region "Constructors"
+    Public Sub New()
+        ' The schema must exist before defaults are applied or the row state is set, since both
+        ' work from its columns.
+        Me.SetSQLProps()
+        InitSetDefaults()
+        ' Marks the record as new so that Save inserts a row.
+        MarkNew()
+    End Sub
+
+
+    Public Sub New(useDatabaseDefaults As Boolean)
+        Me.SetSQLProps()
+        If useDatabaseDefaults Then
+            ' Database defaults are applied only when asked for; otherwise no defaults are set at
+            ' all.
+            ForceDefaults()
+        End If
+        MarkNew()
+    End Sub
+
+    Private Sub InitSetDefaults()
+		SetDefaults()
+	End Sub
+
+    Public Sub New(keyID As Object)
+        Me.SetSQLProps()
+        InitSetDefaults()
+        ' There is no MarkNew here; the record's state is left to the key lookup.
+        LoadByKey(keyID)
+    End Sub
+
+    Public Sub New(columnName As String, columnValue As Object)
+        Me.SetSQLProps()
+        InitSetDefaults()
+        LoadByParam(columnName, columnValue)
+    End Sub
+
+#End Region
+
+#Region "Schema and Query Accessor"
+
+    Protected Shared Sub SetSQLProps()
+        GetTableSchema()
+    End Sub
+
+    Public Shared ReadOnly Property Schema() As TableSchema.Table
+        Get
+            ' Builds the schema lazily, so shared accessors such as CreatedQuery and the column
+            ' properties work before any instance exists.
+            If BaseSchema Is Nothing Then
+                SetSQLProps()
+            End If
+            Return BaseSchema
+        End Get
+    End Property
+
+    Private Shared Sub GetTableSchema()
+
+        ' The schema is built only once. Later calls reuse BaseSchema and the copy registered with
+        ' the provider.
+        If IsSchemaInitialized = False Then
+
+            Dim schema As New TableSchema.Table("D_POCEAquisicaoBens", TableType.Table, DataService.GetInstance("SubSonicProviderContabilidade"))
+            schema.Columns = New TableSchema.TableColumnCollection()
+            schema.SchemaName = "dbo"
+
+            Dim colvarPK_POCEAquisicaoBens As New TableSchema.TableColumn(schema)
+            colvarPK_POCEAquisicaoBens.ColumnName = "PK_POCEAquisicaoBens"
+            colvarPK_POCEAquisicaoBens.DataType = DbType.Int32
+            colvarPK_POCEAquisicaoBens.MaxLength = 0
+            ' The key is generated by the database, so Insert never sets it.
+            colvarPK_POCEAquisicaoBens.AutoIncrement = True
+            colvarPK_POCEAquisicaoBens.IsNullable = False
+            colvarPK_POCEAquisicaoBens.IsPrimaryKey = True
+            colvarPK_POCEAquisicaoBens.IsForeignKey = False
+            colvarPK_POCEAquisicaoBens.IsReadOnly = False
+
+            schema.Columns.Add(colvarPK_POCEAquisicaoBens)
+
+            Dim colvarAno As New TableSchema.TableColumn(schema)
+            colvarAno.ColumnName = "Ano"
+            colvarAno.DataType = DbType.Int32
+            colvarAno.MaxLength = 0
+            colvarAno.AutoIncrement = False
+            colvarAno.IsNullable = True
+            colvarAno.IsPrimaryKey = False
+            colvarAno.IsForeignKey = False
+            colvarAno.IsReadOnly = False
+
+            schema.Columns.Add(colvarAno)
+
+            Dim colvarMes As New TableSchema.TableColumn(schema)
+            colvarMes.ColumnName = "Mes"
+            colvarMes.DataType = DbType.Int32
+            colvarMes.MaxLength = 0
+            colvarMes.AutoIncrement = False
+            colvarMes.IsNullable = True
+            colvarMes.IsPrimaryKey = False
+            colvarMes.IsForeignKey = False
+            colvarMes.IsReadOnly = False
+
+            schema.Columns.Add(colvarMes)
+
+            Dim colvarFK_Escola As New TableSchema.TableColumn(schema)
+            colvarFK_Escola.ColumnName = "FK_Escola"
+            colvarFK_Escola.DataType = DbType.Int32
+            colvarFK_Escola.MaxLength = 0
+            colvarFK_Escola.AutoIncrement = False
+            colvarFK_Escola.IsNullable = True
+            colvarFK_Escola.IsPrimaryKey = False
+            colvarFK_Escola.IsForeignKey = False
+            colvarFK_Escola.IsReadOnly = False
+
+            schema.Columns.Add(colvarFK_Escola)
+
+            Dim colvarCreatedOn As New TableSchema.TableColumn(schema)
+            colvarCreatedOn.ColumnName = "CreatedOn"
+            colvarCreatedOn.DataType = DbType.DateTime
+            colvarCreatedOn.MaxLength = 0
+            colvarCreatedOn.AutoIncrement = False
+            colvarCreatedOn.IsNullable = True
+            colvarCreatedOn.IsPrimaryKey = False
+            colvarCreatedOn.IsForeignKey = False
+            colvarCreatedOn.IsReadOnly = False
+
+            schema.Columns.Add(colvarCreatedOn)
+
+            Dim colvarCreatedBy As New TableSchema.TableColumn(schema)
+            colvarCreatedBy.ColumnName = "CreatedBy"
+            colvarCreatedBy.DataType = DbType.AnsiString
+            ' Matches the 250-character limit of the AnsiString audit columns; the same applies to
+            ' ModifiedBy and DeletedBy.
+            colvarCreatedBy.MaxLength = 250
+            colvarCreatedBy.AutoIncrement = False
+            colvarCreatedBy.IsNullable = True
+            colvarCreatedBy.IsPrimaryKey = False
+            colvarCreatedBy.IsForeignKey = False
+            colvarCreatedBy.IsReadOnly = False
+
+            schema.Columns.Add(colvarCreatedBy)
+
+            Dim colvarModifiedOn As New TableSchema.TableColumn(schema)
+            colvarModifiedOn.ColumnName = "ModifiedOn"
+            colvarModifiedOn.DataType = DbType.DateTime
+            colvarModifiedOn.MaxLength = 0
+            colvarModifiedOn.AutoIncrement = False
+            colvarModifiedOn.IsNullable = True
+            colvarModifiedOn.IsPrimaryKey = False
+            colvarModifiedOn.IsForeignKey = False
+            colvarModifiedOn.IsReadOnly = False
+
+            schema.Columns.Add(colvarModifiedOn)
+
+            Dim colvarModifiedBy As New TableSchema.TableColumn(schema)
+            colvarModifiedBy.ColumnName = "ModifiedBy"
+            colvarModifiedBy.DataType = DbType.AnsiString
+            colvarModifiedBy.MaxLength = 250
+            colvarModifiedBy.AutoIncrement = False
+            colvarModifiedBy.IsNullable = True
+            colvarModifiedBy.IsPrimaryKey = False
+            colvarModifiedBy.IsForeignKey = False
+            colvarModifiedBy.IsReadOnly = False
+
+            schema.Columns.Add(colvarModifiedBy)
+
+            Dim colvarDeletedOn As New TableSchema.TableColumn(schema)
+            colvarDeletedOn.ColumnName = "DeletedOn"
+            colvarDeletedOn.DataType = DbType.DateTime
+            colvarDeletedOn.MaxLength = 0
+            colvarDeletedOn.AutoIncrement = False
+            colvarDeletedOn.IsNullable = True
+            colvarDeletedOn.IsPrimaryKey = False
+            colvarDeletedOn.IsForeignKey = False
+            colvarDeletedOn.IsReadOnly = False
+
+            schema.Columns.Add(colvarDeletedOn)
+
+            Dim colvarDeletedBy As New TableSchema.TableColumn(schema)
+            colvarDeletedBy.ColumnName = "DeletedBy"
+            colvarDeletedBy.DataType = DbType.AnsiString
+            colvarDeletedBy.MaxLength = 250
+            colvarDeletedBy.AutoIncrement = False
+            colvarDeletedBy.IsNullable = True
+            colvarDeletedBy.IsPrimaryKey = False
+            colvarDeletedBy.IsForeignKey = False
+            colvarDeletedBy.IsReadOnly = False
+
+            schema.Columns.Add(colvarDeletedBy)
+
+            ' BaseSchema is assigned before provider registration. Queries that look the table up
+            ' by name through the provider need the second step.
+            BaseSchema = schema
+            'add this schema to the provider
+            'so we can query it later
+            DataService.Providers("SubSonicProviderContabilidade").AddSchema("D_POCEAquisicaoBens", schema)
+        End If
+    End Sub
+
+#End Region
+
+#Region "Query Accessor"
+    Public Shared Function CreateQuery() As Query
+        Return New Query(Schema)
+    End Function
+#End Region
+
+#Region "Props"
+
+    <XmlAttribute("PK_POCEAquisicaoBens")> _
+    Public Property PK_POCEAquisicaoBens As Integer
+        Get
+            Return GetColumnValue(Of Integer)(Columns.PK_POCEAquisicaoBens)
+        End Get
+        Set(value As Integer)
+            SetColumnValue(Columns.PK_POCEAquisicaoBens, value)
+        End Set
+    End Property
+
+    <XmlAttribute("Ano")> _
+    Public Property Ano As Integer
+        Get
+            ' A null column reads as 0, so 0 cannot be told apart from null here; use AnoHasValue
+            ' for that.
+            Dim ret = GetColumnValue(Of Nullable(Of Integer))(Columns.Ano)
+            If ret Is Nothing Then Return 0
+            Return ret
+        End Get
+        Set(value As Integer)
+            SetColumnValue(Columns.Ano, value)
+        End Set
+    End Property
+    <XmlIgnore()> _
+    Public Property AnoHasValue As Boolean
+        Get
+            If GetColumnValue(Of Nullable(Of Integer))(Columns.Ano) Is Nothing Then
+                Return False
+            Else
+                Return True
+            End If
+        End Get
+        Set(value As Boolean)
+            Dim TempField As Nullable(Of Integer) = GetColumnValue(Of Nullable(Of Integer))(Columns.Ano)
+            If Not value Then
+                ' Setting false clears the column to null. Setting true writes 0 only when the
+                ' column is null and keeps any existing value.
+                SetColumnValue(Columns.Ano, Nothing)
+            ElseIf value And TempField Is Nothing Then
+                SetColumnValue(Columns.Ano, 0)
+            End If
+        End Set
+    End Property
+
+
+    <XmlAttribute("Mes")> _
+    Public Property Mes As Integer
+        Get
+            ' A null column reads as 0; use MesHasValue to tell it apart from a stored 0.
+            Dim ret = GetColumnValue(Of Nullable(Of Integer))(Columns.Mes)
+            If ret Is Nothing Then Return 0
+            Return ret
+        End Get
+        Set(value As Integer)
+            SetColumnValue(Columns.Mes, value)
+        End Set
+    End Property
+    <XmlIgnore()> _
+    Public Property MesHasValue As Boolean
+        Get
+            If GetColumnValue(Of Nullable(Of Integer))(Columns.Mes) Is Nothing Then
+                Return False
+            Else
+                Return True
+            End If
+        End Get
+        Set(value As Boolean)
+            Dim TempField As Nullable(Of Integer) = GetColumnValue(Of Nullable(Of Integer))(Columns.Mes)
+            If Not value Then
+                ' False clears to null; true fills in 0 only when the column is null.
+                SetColumnValue(Columns.Mes, Nothing)
+            ElseIf value And TempField Is Nothing Then
+                SetColumnValue(Columns.Mes, 0)
+            End If
+        End Set
+    End Property
+
+
+    <XmlAttribute("FK_Escola")> _
+    Public Property FK_Escola As Integer
+        Get
+            ' A null column reads as 0; use FK_EscolaHasValue to tell it apart from a stored 0.
+            Dim ret = GetColumnValue(Of Nullable(Of Integer))(Columns.FK_Escola)
+            If ret Is Nothing Then Return 0
+            Return ret
+        End Get
+        Set(value As Integer)
+            SetColumnValue(Columns.FK_Escola, value)
+        End Set
+    End Property
+    <XmlIgnore()> _
+    Public Property FK_EscolaHasValue As Boolean
+        Get
+            If GetColumnValue(Of Nullable(Of Integer))(Columns.FK_Escola) Is Nothing Then
+                Return False
+            Else
+                Return True
+            End If
+        End Get
+        Set(value As Boolean)
+            Dim TempField As Nullable(Of Integer) = GetColumnValue(Of Nullable(Of Integer))(Columns.FK_Escola)
+            If Not value Then
+                ' False clears to null; true fills in 0 only when the column is null.
+                SetColumnValue(Columns.FK_Escola, Nothing)
+            ElseIf value And TempField Is Nothing Then
+                SetColumnValue(Columns.FK_Escola, 0)
+            End If
+        End Set
+    End Property
+
+
+    <XmlAttribute("CreatedOn")> _
+    Public Property CreatedOn As DateTime
+        Get
+            Dim ret = GetColumnValue(Of Nullable(Of DateTime))(Columns.CreatedOn)
+            If ret Is Nothing Then
+                ' A null column reads as 1900-01-01, so that date cannot be told apart from null;
+                ' use CreatedOnHasValue.
+                Return New DateTime(1900, 1, 1)
+            Else
+                Return ret
+            End If
+        End Get
+        Set(value As DateTime)
+            SetColumnValue(Columns.CreatedOn, value)
+        End Set
+    End Property
+    <XmlIgnore()> _
+    Public Property CreatedOnHasValue As Boolean
+        Get
+            If GetColumnValue(Of Nullable(Of DateTime))(Columns.CreatedOn) Is Nothing Then
+                Return False
+            Else
+                Return True
+            End If
+        End Get
+        Set(value As Boolean)
+            Dim TempField As Nullable(Of DateTime) = GetColumnValue(Of Nullable(Of DateTime))(Columns.CreatedOn)
+            If Not value Then
+                ' False clears to null. True writes 1900-01-01 only when the column is null, so a
+                ' call with true on a null column still reads back as 1900-01-01.
+                SetColumnValue(Columns.CreatedOn, Nothing)
+            ElseIf value And TempField Is Nothing Then
+                SetColumnValue(Columns.CreatedOn, New DateTime(1900, 1, 1))
+            End If
+        End Set
+    End Property
+
+
+    <XmlAttribute("CreatedBy")> _
+    Public Property CreatedBy As String
+        Get
+            Return GetColumnValue(Of String)(Columns.CreatedBy)
+        End Get
+        Set(value As String)
+            SetColumnValue(Columns.CreatedBy, value)
+        End Set
+    End Property
+
+
+    <XmlAttribute("ModifiedOn")> _
+    Public Property ModifiedOn As DateTime
+        Get
+            Dim ret = GetColumnValue(Of Nullable(Of DateTime))(Columns.ModifiedOn)
+            If ret Is Nothing Then
+                ' A null column reads as 1900-01-01; use ModifiedOnHasValue to tell it apart.
+                Return New DateTime(1900, 1, 1)
+            Else
+                Return ret
+            End If
+        End Get
+        Set(value As DateTime)
+            SetColumnValue(Columns.ModifiedOn, value)
+        End Set
+    End Property
+    <XmlIgnore()> _
+    Public Property ModifiedOnHasValue As Boolean
+        Get
+            If GetColumnValue(Of Nullable(Of DateTime))(Columns.ModifiedOn) Is Nothing Then
+                Return False
+            Else
+                Return True
+            End If
+        End Get
+        Set(value As Boolean)
+            Dim TempField As Nullable(Of DateTime) = GetColumnValue(Of Nullable(Of DateTime))(Columns.ModifiedOn)
+            If Not value Then
+                ' False clears to null; true fills in 1900-01-01 only when the column is null.
+                SetColumnValue(Columns.ModifiedOn, Nothing)
+            ElseIf value And TempField Is Nothing Then
+                SetColumnValue(Columns.ModifiedOn, New DateTime(1900, 1, 1))
+            End If
+        End Set
+    End Property
+
+
+    <XmlAttribute("ModifiedBy")> _
+    Public Property ModifiedBy As String
+        Get
+            Return GetColumnValue(Of String)(Columns.ModifiedBy)
+        End Get
+        Set(value As String)
+            SetColumnValue(Columns.ModifiedBy, value)
+        End Set
+    End Property
+
+
+    <XmlAttribute("DeletedOn")> _
+    Public Property DeletedOn As DateTime
+        Get
+            Dim ret = GetColumnValue(Of Nullable(Of DateTime))(Columns.DeletedOn)
+            If ret Is Nothing Then
+                ' A null column reads as 1900-01-01; use DeletedOnHasValue to tell it apart.
+                Return New DateTime(1900, 1, 1)
+            Else
+                Return ret
+            End If
+        End Get
+        Set(value As DateTime)
+            SetColumnValue(Columns.DeletedOn, value)
+        End Set
+    End Property
+    <XmlIgnore()> _
+    Public Property DeletedOnHasValue As Boolean
+        Get
+            If GetColumnValue(Of Nullable(Of DateTime))(Columns.DeletedOn) Is Nothing Then
+                Return False
+            Else
+                Return True
+            End If
+        End Get
+        Set(value As Boolean)
+            Dim TempField As Nullable(Of DateTime) = GetColumnValue(Of Nullable(Of DateTime))(Columns.DeletedOn)
+            If Not value Then
+                ' False clears to null; true fills in 1900-01-01 only when the column is null.
+                SetColumnValue(Columns.DeletedOn, Nothing)
+            ElseIf value And TempField Is Nothing Then
+                SetColumnValue(Columns.DeletedOn, New DateTime(1900, 1, 1))
+            End If
+        End Set
+    End Property
+
+
+    <XmlAttribute("DeletedBy")> _
+    Public Property DeletedBy As String
+        Get
+            Return GetColumnValue(Of String)(Columns.DeletedBy)
+        End Get
+        Set(value As String)
+            SetColumnValue(Columns.DeletedBy, value)
+        End Set
+    End Property
+
+#End Region
+
+
+#Region "Inserts and Updates"
+    ''' <summary>
+    ''' Each argument goes through a non-nullable setter, so Ano, Mes, FK_Escola and the three dates
+    ''' are never stored as null by this method.
+    ''' </summary>
+    Public Shared Sub Insert(varAno As Integer, varMes As Integer, varFK_Escola As Integer, varCreatedOn As DateTime, varCreatedBy As String, varModifiedOn As DateTime, varModifiedBy As String, varDeletedOn As DateTime, varDeletedBy As String)
+        Dim item As New D_POCEAquisicaoBens()
+
+        item.Ano = varAno
+
+        item.Mes = varMes
+
+        item.FK_Escola = varFK_Escola
+
+        item.CreatedOn = varCreatedOn
+
+        item.CreatedBy = varCreatedBy
+
+        item.ModifiedOn = varModifiedOn
+
+        item.ModifiedBy = varModifiedBy
+
+        item.DeletedOn = varDeletedOn
+
+        item.DeletedBy = varDeletedBy
+
+        ' Outside a web request, the saving user is taken from the thread principal.
+        If HttpContext.Current IsNot Nothing Then
+            item.Save(HttpContext.Current.User.Identity.Name)
+        Else
+            item.Save(Threading.Thread.CurrentPrincipal.Identity.Name)
+        End If
+    End Sub
+
+    Public Shared Sub Update(varPK_POCEAquisicaoBens As Integer, varAno As Integer, varMes As Integer, varFK_Escola As Integer, varCreatedOn As DateTime, varCreatedBy As String, varModifiedOn As DateTime, varModifiedBy As String, varDeletedOn As DateTime, varDeletedBy As String)
+        Dim item As New D_POCEAquisicaoBens()
+
+        item.PK_POCEAquisicaoBens = varPK_POCEAquisicaoBens
+
+        item.Ano = varAno
+
+        item.Mes = varMes
+
+        item.FK_Escola = varFK_Escola
+
+        item.CreatedOn = varCreatedOn
+
+        item.CreatedBy = varCreatedBy
+
+        item.ModifiedOn = varModifiedOn
+
+        item.ModifiedBy = varModifiedBy
+
+        item.DeletedOn = varDeletedOn
+
+        item.DeletedBy = varDeletedBy
+
+        ' The instance is built without loading the row, so IsNew is cleared by hand to make Save
+        ' update the given key instead of inserting. Every stored value comes from these
+        ' arguments, including the creation fields.
+        item.IsNew = False
+        If HttpContext.Current IsNot Nothing Then
+            item.Save(HttpContext.Current.User.Identity.Name)
+        Else
+            item.Save(Threading.Thread.CurrentPrincipal.Identity.Name)
+        End If
+    End Sub
+
+#End Region
+
+#Region "Columns Struct"
+
+
+    Public Shared ReadOnly Property PK_POCEAquisicaoBensColumn As TableSchema.TableColumn
+        Get
+            ' These indexes follow the order of the Add calls in GetTableSchema, so reordering
+            ' those calls silently remaps every column accessor.
+            Return Schema.Columns(0)
+        End Get
+    End Property
+
+
+    Public Shared ReadOnly Property AnoColumn As TableSchema.TableColumn
+        Get
+            Return Schema.Columns(1)
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property MesColumn As TableSchema.TableColumn
+        Get
+            Return Schema.Columns(2)
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property FK_EscolaColumn As TableSchema.TableColumn
+        Get
+            Return Schema.Columns(3)
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property CreatedOnColumn As TableSchema.TableColumn
+        Get
+            Return Schema.Columns(4)
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property CreatedByColumn As TableSchema.TableColumn
+        Get
+            Return Schema.Columns(5)
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property ModifiedOnColumn As TableSchema.TableColumn
+        Get
+            Return Schema.Columns(6)
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property ModifiedByColumn As TableSchema.TableColumn
+        Get
+            Return Schema.Columns(7)
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property DeletedOnColumn As TableSchema.TableColumn
+        Get
+            Return Schema.Columns(8)
+        End Get
+    End Property
+
+    Public Shared ReadOnly Property DeletedByColumn As TableSchema.TableColumn
+        Get
+            Return Schema.Columns(9)
+        End Get
+    End Property
+
+
+    Public Structure Columns
+        ''' <summary>
+        ''' A Visual Basic structure must declare at least one instance member, and every other
+        ''' member here is Shared.
+        ''' </summary>
+        Dim x As Integer
+        Public Shared PK_POCEAquisicaoBens As String = "PK_POCEAquisicaoBens"
+        Public Shared Ano As String = "Ano"
+        Public Shared Mes As String = "Mes"
+        Public Shared FK_Escola As String = "FK_Escola"
+        Public Shared CreatedOn As String = "CreatedOn"
+        Public Shared CreatedBy As String = "CreatedBy"
+        Public Shared ModifiedOn As String = "ModifiedOn"
+        Public Shared ModifiedBy As String = "ModifiedBy"
+        Public Shared DeletedOn As String = "DeletedOn"
+        Public Shared DeletedBy As String = "DeletedBy"
+    End Structure
+
+#End Region
+
+End Class
+End Namespace

@@ -1,0 +1,3 @@
+Partial Public Class MapeadorPOC_Oficial
+
+End Class

@@ -1,0 +1,10 @@
+namespace MilaLia.Reporting {
+    public class ReportResult {
+        public string Status { get; set; }
+        public byte[] Content { get; set; }
+        /// <summary>
+        /// True when there is no content, so null or zero-length bytes count as success.
+        /// </summary>
+        public bool Success { get { return this.Content == null || this.Content.Length == 0; } }
+    }
+}
