@@ -1,10 +1,10 @@
 Imports System.Text
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
-Imports GalmelioServices.GLOBAL_
+Imports InovarServices.GLOBAL_
 Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioServices.DALDTOs
+Imports InovarServices.DALDTOs
 
 Class Cont_2012465
     Inherits AtualizacaoHelper
@@ -148,7 +148,7 @@ Class Cont_2012465
 
         If LstSqls.Count > 0 Then
 
-            Dim UtilService As New GalmelioServices.GLOBAL_.UtilService
+            Dim UtilService As New DAL.UtilService
 
             ' Statements go out in groups made by GetSplittedList with 200 as the size argument,
             ' joined by line breaks, with one database call per group.
@@ -293,7 +293,7 @@ Class Cont_2012465
         Try
 
             Dim FornecedorASEService As New FornecedoresService
-            Dim DFornecedoresASE As Dictionary(Of Integer, GalmelioServices.DALDTOs.DTOFornecedor) = FornecedorASEService.GetDicionarioFornecedores(1, False)
+            Dim DFornecedoresASE As Dictionary(Of Integer, InovarServices.DALDTOs.DTOFornecedor) = FornecedorASEService.GetDicionarioFornecedores(1, False)
 
             Dim FornecedorService As New FornecedorService
 
@@ -303,7 +303,7 @@ Class Cont_2012465
                     Continue For
                 End If
 
-                Dim FornecedorASE As GalmelioServices.DALDTOs.DTOFornecedor = DFornecedoresASE(id)
+                Dim FornecedorASE As InovarServices.DALDTOs.DTOFornecedor = DFornecedoresASE(id)
 
 
                 ' A company supplier already linked to this ASE id is used only when its NIF
@@ -398,7 +398,7 @@ Class Cont_2012466
         Next
 
 
-        Dim UtilService As New GalmelioServices.GLOBAL_.UtilService
+        Dim UtilService As New DAL.UtilService
 
 
         ' Updates go out in groups made by GetSplittedList with 300 as the size argument.

@@ -23,7 +23,7 @@ Friend Class Cont_2012146
         sql = sql & "D_FonteFinanciamento ON G_GuiaCompRec.FK_FonteFinanciamento = D_FonteFinanciamento.PK_FonteFinanciamento INNER JOIN "
         sql = sql & "M_FolhaCofre ON M_FolhaCofreGuia.FK_FolhaCofre = M_FolhaCofre.PK_FolhaCofre "
         sql = sql & "WHERE (M_FolhaCofreGuia.GuiaCompRec <> 0) AND (D_FonteFinanciamento.NumFonteFinanciamento IN (119, 123019, 129019)) AND (M_FolhaCofre.AnoEconomico = 2016) "
-        Dim viraFolhaCofre As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+        Dim viraFolhaCofre As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
         For Each dr As DataRow In viraFolhaCofre.Rows
             Dim pkFolhaCofre As Integer
             Dim pkViraFolhaCofre As Integer
@@ -40,7 +40,7 @@ Friend Class Cont_2012146
             ' Dots are stripped before comparing, so '121.11', '12.111' and '12111' all match. The
             ' ';' separators become commas, e.g. 15;15;22 becomes 15,15,22.
             sql = sql & "AND (REPLACE(M_LancamentoPOC.ContaPOC, '.', '') = '12111') AND (M_LancamentoPOC.FK_FolhaCofre IN (" & Replace(listaDados.ToCsv, ";", ",") & ")) "
-            SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+            MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
         End If
     End Sub
 

@@ -18,7 +18,7 @@ Friend Class Cont_2012147
         Dim sql As String
         Dim anos As DataTable
         sql = "SELECT AnoEconomico FROM D_ReceitasEstado WHERE (AnoEconomico >= 2016) GROUP BY AnoEconomico"
-        anos = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+        anos = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
         For Each dr As DataRow In anos.Rows
             Dim ano As Integer = DataRows.Try(dr, "AnoEconomico", 0)
             ' The three UPDATEs go to the database as one batch, separated by semicolons.
@@ -27,7 +27,7 @@ Friend Class Cont_2012147
             sql = sql & "UPDATE E_OrcamentoReceitaValores SET Rubrica = '15.01.01.02.10' WHERE (Rubrica = '15.01.01.01.10') AND "
             ' Budget value rows are picked by year through their parent E_OrcamentoReceita row.
             sql = sql & "(FK_OrcamentoReceita IN (SELECT PK_OrcamentoReceita FROM E_OrcamentoReceita WHERE (AnoEconomico = " & ano & "))) "
-            SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+            MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
         Next
     End Sub
 

@@ -18,7 +18,7 @@ Friend Class Cont_2012149
         Dim sql As String
         Dim anos As DataTable
         sql = "SELECT DISTINCT AnoEconomico FROM D_FonteFinanciamento WHERE AnoEconomico >= 2016 "
-        anos = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+        anos = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
         For Each dr As DataRow In anos.Rows
             Dim ano As Integer = DataRows.Try(dr, "AnoEconomico", 0)
             ' A year read as 0 is skipped, so no source or items are created for it.

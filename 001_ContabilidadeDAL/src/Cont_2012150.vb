@@ -16,7 +16,7 @@ Friend Class Cont_2012150
         ' value, not just the prefix.
         sql = "UPDATE M_LancamentoPOC SET ContaPOC = REPLACE(ContaPOC, '252.91','252.72199'), ModifiedON = GETDATE(), ModifiedBY = 'Atualizacao 2012.150'" _
               & " WHERE (ContaPOC LIKE '252.91#%') AND (CodigoTipoLancamento  IN ('GUIASPAUTPAG', 'FCGUIASPES')) "
-        SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+        MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
 
 
         ' Four accounts are passed to UpdateContasPOC_Ativo_NAtivo with this step's version

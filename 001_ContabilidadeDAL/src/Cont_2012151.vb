@@ -22,7 +22,7 @@ Friend Class Cont_2012151
             ' In LIKE, '_' matches any single character, so at least one character must come
             ' before the sector.
             sql = "SELECT PK_LancamentoPOC, ContaPOC FROM M_LancamentoPOC WHERE (ContaPOC LIKE '%_" & setor & "') AND (AnoEconomico = 2016) AND (CodigoTipoLancamento = 'RDFAUT')"
-            dt = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+            dt = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
             For Each dr As DataRow In dt.Rows
                 Dim pkPoc As Integer = DataRows.Try(dr, "PK_LancamentoPOC", 0)
                 Dim contaPoc As String = DataRows.Try(dr, "ContaPOC", "")
@@ -72,7 +72,7 @@ Friend Class Cont_2012151
                 Dim sqlFinal As String
                 sqlFinal = "UPDATE M_LancamentoPOC SET ContaPOC = '" & novaContaPoc & "', ModifiedON = GETDATE(), ModifiedBY = 'Atualizacao 2012.151'" _
                               & " WHERE (PK_LancamentoPOC = " & pkPoc & ") "
-                SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sqlFinal, SQL.EmptyParam)
+                MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sqlFinal, MilaLia.Core.SQL.EmptyParam)
             Next
         Next
     End Sub

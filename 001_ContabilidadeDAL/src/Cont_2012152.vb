@@ -22,12 +22,12 @@ Friend Class Cont_2012152
             sql &= "CREATE NONCLUSTERED INDEX [Index_LancamentosPOC] "
             sql &= "ON [dbo].[M_LancamentoPOC] ([FK_Escola],[AnoEconomico])"
             sql &= "INCLUDE([ContaPOC], [ValorDebito], [ValorCredito], [FK_FolhaCofre])"
-            SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+            MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
             sql = "IF NOT EXISTS (SELECT name FROM sysindexes "
             sql &= "WHERE name = 'Index_LancamentosPOC2') "
             sql &= "CREATE NONCLUSTERED INDEX [Index_LancamentosPOC2] "
             sql &= "ON [dbo].[M_LancamentoPOC] ([AnulacaoDePK_LancamentoPOC])"
-            SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+            MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
         Catch ex As Exception
 
         End Try

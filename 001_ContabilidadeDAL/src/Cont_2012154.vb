@@ -24,7 +24,7 @@ Friend Class Cont_2012154
             sql = "UPDATE M_LancamentoPOC SET ContaPOC = '" & novaConta & "', ModifiedOn = GETDATE(), ModifiedBy = 'Atualização 2012.154' " _
                   & "WHERE (ContaPOC = '" & contaUpadate & "')" _
                   & " AND (AnoEconomico = 2016)"
-            SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+            MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
         Next
     End Sub
 

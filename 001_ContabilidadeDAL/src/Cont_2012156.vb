@@ -18,7 +18,7 @@ Friend Class Cont_2012156
         sql = "UPDATE D_POCEFundosDisponiveis SET ValorJaneiro=0,ValorFevereiro=0,ValorMarco=0,ValorAbril=0,ValorMaio=0,"
         sql &= "ValorJunho=0,ValorJulho=0,ValorAgosto=0,ValorSetembro=0,ValorOutubro=0,ValorNovembro=0,ValorDezembro=0,Total=0,ModifiedOn=GETDATE(),ModifiedBy='Atualização Inovar' "
         sql &= "WHERE CodigoTipo IN (60,70,73)"
-        SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+        MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
     End Sub
 
     Public ReadOnly Property CreatedOn As DateTime Implements IUpdateBD.CreatedOn

@@ -29,7 +29,7 @@ Class Cont_2012317
         ' {0} is the ModifiedBy placeholder, filled with _LogVersao so changed rows show which
         ' update made them.
         sql = sql.FormatWith(_LogVersao)
-        SQL.X(SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+        MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
 
         ' Rounds to two decimals, e.g. 12.345 becomes 12.35. There is no check for a change, so
         ' every matching SASE-linked row gets a new ModifiedOn on each run.
@@ -37,7 +37,7 @@ Class Cont_2012317
         sql += "ModifiedOn=GETDATE(),ModifiedBy='{0}' "
         sql += "WHERE AnoEconomico = 2017 And FK_Escola = 1 AND FK_BalancoValorSASE>0 "
         sql = sql.FormatWith(_LogVersao)
-        SQL.X(SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+        MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
 
         ' Any exception from the sector step is discarded, so CorrigeContaSNC_ADM_SAD still runs.
         Try
@@ -64,7 +64,7 @@ Class Cont_2012317
         sql += "'Aux. Econ. (Material Escolar) - 3º Ciclo Escalão C',"
         sql += "'Aux. Econ. (Material Escolar) - Ens. Sec. Escalão C')"
         sql = sql.FormatWith(_LogVersao)
-        SQL.X(SubsonicProviderHelpers.InovarAse, sql, SQL.EmptyParam)
+        MilaLia.Core.SQL.X(SubsonicProviderHelpers.InovarAse, sql, MilaLia.Core.SQL.EmptyParam)
 
         sql = "UPDATE E_Sector "
         sql += "SET SectorActivo=0,ModifiedOn=GETDATE(),ModifiedBy='{0}' "
@@ -73,7 +73,7 @@ Class Cont_2012317
         sql += "'Aux. Econ. (Material Escolar) - 3º Ciclo Escalão C',"
         sql += "'Aux. Econ. (Material Escolar) - Ens. Sec. Escalão C')"
         sql = sql.FormatWith(_LogVersao)
-        SQL.X(SubsonicProviderHelpers.InovarAse, sql, SQL.EmptyParam)
+        MilaLia.Core.SQL.X(SubsonicProviderHelpers.InovarAse, sql, MilaLia.Core.SQL.EmptyParam)
     End Sub
 
     ''' <summary>
@@ -93,7 +93,7 @@ Class Cont_2012317
         sql += "UPDATE M_LancamentoPOC SET ContaPOC = '2452132#111_000_SADGNR_ND', ModifiedOn = GETDATE(), ModifiedBy = '" + _LogVersao + "' WHERE (AnoEconomico = 2018) AND (ContaPOC = '2452232#111_000_SADGNR_ND'); "
         sql += "UPDATE M_LancamentoPOC SET ContaPOC = '2452132#243_000_SADGNR_ND', ModifiedOn = GETDATE(), ModifiedBy = '" + _LogVersao + "' WHERE (AnoEconomico = 2018) AND (ContaPOC = '2452232#243_000_SADGNR_ND') "
 
-        SQL.X(SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+        MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
     End Sub
 
 

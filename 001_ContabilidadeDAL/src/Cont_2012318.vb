@@ -44,7 +44,7 @@ Class Cont_2012318
         sql += "(E_OrcamentoReceitaValores.FK_ReceitaEstado > 0) AND (M_LancamentoPOC.ContaPOC LIKE '%#243_000_08.02.09.01.10') "
 
         ' All four statements are sent together as one batch.
-        SQL.X(SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+        MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
 
 
     End Sub

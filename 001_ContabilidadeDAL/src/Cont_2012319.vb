@@ -39,7 +39,7 @@ Class Cont_2012319
         ' Picks 2018 payroll payment postings still on account 12211 that are linked to a payroll.
         sql += "WHERE (ContaPOC = '12211') AND (AnoEconomico = 2018) AND (FK_FolhaVencimentos <> 0) AND (CodigoTipoLancamento = 'FCPAGFOLHASV') "
 
-        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sql, SQL.EmptyParam)
+        Dim dt As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
 
         For Each linha As DataRow In dt.Rows
 
@@ -55,7 +55,7 @@ Class Cont_2012319
 
             ' The payroll data is read on the Pessoal connection, so this runs one query per
             ' posting rather than a join.
-            Dim dtPessoal As DataTable = SQL.Q(SubsonicProviderHelpers.Pessoal, SqlPessoal, SQL.EmptyParam)
+            Dim dtPessoal As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Pessoal, SqlPessoal, MilaLia.Core.SQL.EmptyParam)
 
             ' Only payrolls funded by source 243 move to 12214. Others stay on 12211. A missing
             ' row or a zero key is skipped.
@@ -63,7 +63,7 @@ Class Cont_2012319
                 If (dtPessoal.Rows(0).Try("PK_FolhasVencimentos", 0) <> 0) Then
                     ' Updates the single posting by its key.
                     Dim sqlUpd As String = "UPDATE M_LancamentoPOC SET ContaPOC = '12214', ModifiedOn = GETDATE(), ModifiedBy = '" + _LogVersao + "' WHERE (PK_LancamentoPOC = " & pkLancamento & ")"
-                    SQL.X(SubsonicProviderHelpers.Contabilidade, sqlUpd, SQL.EmptyParam)
+                    MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, sqlUpd, MilaLia.Core.SQL.EmptyParam)
                 End If
             End If
         Next

@@ -30,7 +30,7 @@ Friend Class Cont_2012460
         ' If there are no duplicates, nothing is deleted.
         If dt.Rows.Count > 0 Then
             Dim LPKs As List(Of Integer) = dt.ColumnAsList(Of Integer)("PkRemover")
-            Dim LServ As New InovarServices.GLOBAL_.UtilService
+            Dim LServ As New DAL.UtilService
             ' Each sublist becomes one DELETE ... IN statement, so the size passed here bounds the
             ' length of each IN list.
             Dim LListaSplit As List(Of List(Of Integer)) = LServ.GetSplittedList(LPKs, 500)

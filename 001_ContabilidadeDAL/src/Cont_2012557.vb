@@ -10,7 +10,7 @@ Imports MilaLia.Core.Extensions.Data
 ''' </summary>
 Friend Class Cont_2012557
     Inherits AtualizacaoHelper
-    Implements InovarDal.IUpdateBD
+    Implements IUpdateBD
 
     Dim _LogVersao As String
 

@@ -5,7 +5,7 @@ Imports MilaLia.Core
 
 Friend Class Cont_2012559
     Inherits AtualizacaoHelper
-    Implements InovarDal.IUpdateBD
+    Implements IUpdateBD
 
     Dim _LogVersao As String
 

@@ -6,7 +6,7 @@ Imports MilaLia.Core.Extensions
 
 Friend Class Cont_2012560
     Inherits AtualizacaoHelper
-    Implements InovarDal.IUpdateBD
+    Implements IUpdateBD
 
     Dim _LogVersao As String
 

@@ -6,7 +6,7 @@ Imports ContabilidadeDAL.DAL
 
 Friend Class Cont_2012563
     Inherits AtualizacaoHelper
-    Implements InovarDal.IUpdateBD
+    Implements IUpdateBD
 
     Dim _LogVersao As String
 

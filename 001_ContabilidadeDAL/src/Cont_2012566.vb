@@ -11,7 +11,7 @@ Imports MilaLia.Core.Extensions.Data
 ''' </summary>
 Friend Class Cont_2012566
     Inherits AtualizacaoHelper
-    Implements InovarDal.IUpdateBD
+    Implements IUpdateBD
 
     Dim _LogVersao As String
 

@@ -39,7 +39,7 @@ Class Cont_2012573
         ' No linked suppliers means no statements to send.
         If Not lstUPDATES.Count > 0 Then Exit Sub
 
-        Dim utilClass As New GalmelioServices.GLOBAL_.UtilService
+        Dim utilClass As New DAL.UtilService
 
         ' Statements are grouped with a size of 500. Each group is sent as one newline-joined
         ' batch, so 1,200 updates need three calls instead of 1,200.

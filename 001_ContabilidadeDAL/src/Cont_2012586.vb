@@ -1,8 +1,8 @@
 Imports Contabilidade_EN
 Imports ContabilidadeDAL.DAL
 Imports MilaLia.Core
-Imports GalmelioRecorrenteDAL.BD
-Imports GalmelioDal
+Imports InovarRecorrenteDAL.BD
+Imports InovarDal
 
 ''' <summary>
 ''' Update step 2012.586: renames classification 02.01.20M.

@@ -1,8 +1,8 @@
 Imports Contabilidade_EN
 Imports ContabilidadeDAL.DAL
 Imports MilaLia.Core
-Imports GalmelioRecorrenteDAL.BD
-Imports GalmelioDal
+Imports InovarRecorrenteDAL.BD
+Imports InovarDal
 
 Class Cont_2012587
     Inherits ContabilidadeDAL.AtualizacaoHelper

@@ -1,7 +1,7 @@
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALIMAGENS
 Imports ContabilidadeDAL.SubSonicHelper
-Imports GalmelioDal.DALIDENT
+Imports InovarDal.DALIDENT
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Extensions.Collections

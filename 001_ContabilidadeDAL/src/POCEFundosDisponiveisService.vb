@@ -1206,7 +1206,7 @@ Public Class POCEFundosDisponiveisService
                 ' The payment filter is split into two FindAll calls because VB's And does not
                 ' short-circuit. CDateMinha therefore only sees rows whose Data_Pagamento already
                 ' passed IsDate.
-                Dim ListaFFgrPagos = ListaComPagamento.FindAll(Function(x) IsDate(x.Data_Pagamento) And x.Numero_FonteFinanc = ListaFF(i)).FindAll(Function(x) InovarServices.GLOBAL_.UtilService.CDateMinha(x.Data_Pagamento).Month = Mes)
+                Dim ListaFFgrPagos = ListaComPagamento.FindAll(Function(x) IsDate(x.Data_Pagamento) And x.Numero_FonteFinanc = ListaFF(i)).FindAll(Function(x) DAL.UtilService.CDateMinha(x.Data_Pagamento).Month = Mes)
                 Dim TotalPago = ListaFFgrPagos.Sum(Function(x) x.Valor_TotalComIva)
 
                 ' Unpaid at the end of Mes means committed in or before Mes and either never paid

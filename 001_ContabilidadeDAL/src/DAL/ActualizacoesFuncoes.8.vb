@@ -6,7 +6,7 @@ Imports System.Text.RegularExpressions
 Imports ServiceStack
 Imports ServiceStack.Text
 Imports ServiceStack.DataAnnotations
-Imports GalmelioRecorrenteDAL.DAL
+Imports InovarRecorrenteDAL.DAL
 Imports MilaLia
 Imports MilaLia.Core.SQL
 Imports MilaLia.Core

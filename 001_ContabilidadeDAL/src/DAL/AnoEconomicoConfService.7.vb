@@ -6,7 +6,7 @@ Imports ContabilidadeDAL.DAL.TesourariaService
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports System.Data.SqlClient
-Imports GalmelioDal
+Imports InovarDal
 Imports ContabilidadeDAL.DALDTOs.DTORelatorios
 
 Namespace DAL

@@ -2,14 +2,14 @@ Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports ContabilidadeDAL.SubSonicHelper
 Imports ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers
-Imports Galmelio.PortalBaseModels.Enums
-Imports GalmelioDal.Extensions
+Imports Inovar.PortalBaseModels.Enums
+Imports InovarDal.Extensions
 Imports TribunalContasModels.ContabilidadeModels
 Imports ContabilidadeDAL.DAL.ContabilidadeJoinsSelects
-Imports Galmelio.PortalBaseModels
+Imports Inovar.PortalBaseModels
 Imports System.Text
 Imports ContabilidadeDAL.DAL.AnoEconomicoConfService
-Imports Galmelio.PortalBaseModels.Extensions
+Imports Inovar.PortalBaseModels.Extensions
 
 Namespace DAL
 

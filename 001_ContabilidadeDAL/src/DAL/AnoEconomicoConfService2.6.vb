@@ -108,7 +108,7 @@ Namespace DAL
     ''' </summary>
     Public Sub CreateSetoresDisponiveisAnoEconomico(ByVal anoEconomico As Integer, ByVal utilizadorLog As String)
       Try
-        Dim auxSrv As New GalmelioServices.SASE.AuxiliosGalmelioService
+        Dim auxSrv As New InovarServices.SASE.AuxiliosInovarService
         ' This creates the year's availability rows first, so the UPDATEs below have rows to act
         ' on.
         auxSrv.CreateSetoresDisponiveisAnoEconomico(anoEconomico)

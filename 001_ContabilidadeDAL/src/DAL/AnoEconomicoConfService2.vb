@@ -1,6 +1,6 @@
 Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.SubSonicHelper
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 

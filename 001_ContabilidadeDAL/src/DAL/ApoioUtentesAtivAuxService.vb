@@ -3,7 +3,7 @@ Imports System.Linq
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers
-Imports GalmelioDal.DALIDENT
+Imports InovarDal.DALIDENT
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.SQL

@@ -1,11 +1,11 @@
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal.Framework
+Imports InovarDal.Framework
 Imports GalmelioDataFramework.Framework
 Imports GalmelioDataFramework.GalmelioDTO
 Imports GalmelioDTO
 
 
-Imports GalmelioServices.Framework
+Imports InovarServices.Framework
 
 Namespace DAL
     Partial Public Class AuxilioArredondamentosService

@@ -1,8 +1,8 @@
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioServices
-Imports GalmelioDal
+Imports InovarServices
+Imports InovarDal
 
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab

@@ -1,18 +1,18 @@
 Imports ContabilidadeDAL.EnumTipoLancContasPoc
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
-Imports Galmelio.PortalBaseModels
+Imports Inovar.PortalBaseModels
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioServices
-Imports GalmelioServices.DALDTOsSASE
+Imports InovarServices
+Imports InovarServices.DALDTOsSASE
 Imports System.Data.SqlClient
-Imports Galmelio.PortalBaseModels.ScriptsInicializacao
+Imports Inovar.PortalBaseModels.ScriptsInicializacao
 Imports System.ServiceModel
 Imports i9.Services
-Imports GalmelioServices.DALDTOS
+Imports InovarServices.DALDTOS
 Imports Identity.Integration.BusinessLayer
 Imports Identity.Integration.Resources
-Imports GalmelioServices.GLOBAL_
+Imports InovarServices.GLOBAL_
 Imports i9.Services.Model
 Imports System.Collections.Generic
 
@@ -82,7 +82,7 @@ Namespace DAL
             Return listaErros
         End Function
 
-        Public Function CorrigeLancamentosPagamentoDocsFolhaCofreSASE(Ano As Integer, IdEscola As Integer, FkTipoPagamento As Integer, Doc As GalmelioServices.DALDTOsSASE.DTOEncargo, Dia As Date, NumLancamentosAnular As List(Of Integer), UtilizadorLOG As String) As List(Of String)
+        Public Function CorrigeLancamentosPagamentoDocsFolhaCofreSASE(Ano As Integer, IdEscola As Integer, FkTipoPagamento As Integer, Doc As InovarServices.DALDTOsSASE.DTOEncargo, Dia As Date, NumLancamentosAnular As List(Of Integer), UtilizadorLOG As String) As List(Of String)
 
             ' From 2018 on, this does nothing and returns an empty error list.
             If Ano >= 2018 Then Return New List(Of String)

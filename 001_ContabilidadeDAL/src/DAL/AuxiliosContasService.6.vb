@@ -2,12 +2,12 @@ Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DAL.Models
 Imports ContabilidadeDAL.DAL.Models.ContasCorrentes
 Imports ContabilidadeDAL.EntidadesPOCP
-Imports GalmelioDal.Models.Views
+Imports InovarDal.Models.Views
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Queries
-Imports GalmelioServices.GLOBAL_
+Imports InovarServices.GLOBAL_
 Imports Db = ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers
 
 Namespace DAL
@@ -37,7 +37,7 @@ Namespace DAL
 
             Dim UtilServ As New UtilService()
 
-            Dim serviceGlobal As New GalmelioServices.GLOBAL_.UtilService
+            Dim serviceGlobal As New DAL.UtilService
             Dim listOfListNumerosLancamento As List(Of List(Of Integer))
             listOfListNumerosLancamento = serviceGlobal.GetSplittedList(ListNumerosLancamento, 2000)
 

@@ -6,12 +6,12 @@ Imports ContabilidadeDAL.res
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
-Imports GalmelioServices
-Imports GalmelioServices.DALDTOsContab
-Imports GalmelioServices.DALDTOsEnsinoBasico
-Imports GalmelioServices.GestalTESAge
-Imports GalmelioServices.GLOBAL_
-Imports GalmelioServices.SASE
+Imports InovarServices
+Imports InovarServices.DALDTOsContab
+Imports InovarServices.DALDTOsEnsinoBasico
+Imports InovarServices.GestalTESAge
+Imports InovarServices.GLOBAL_
+Imports InovarServices.SASE
 Imports SubSonic
 
 Namespace DAL
@@ -73,7 +73,7 @@ Namespace DAL
                 Dim dadosEscola As DTODadosEscola = escolaService.GetValoresDTODadosEscola(1, UtilizadorLOG)
 
                 Dim Service As New EmailService
-                Dim config As New GalmelioDal.DALENSINOBASICO.Configuracao(1)
+                Dim config As New InovarDal.DALENSINOBASICO.Configuracao(1)
 
                 Dim Subject As String = "Contabilidade: alerta de contas inativas de saldos iniciais em 2020"
                 Dim Copia As String = Nothing

@@ -10,8 +10,8 @@ Imports System.Linq.Dynamic
 Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DALContab.Functions
 Imports TribunalContasModels.Mapas
-Imports Galmelio.PortalBaseModels
-Imports Galmelio.PortalBaseModels.Base
+Imports Inovar.PortalBaseModels
+Imports Inovar.PortalBaseModels.Base
 Imports IgefeLIB
 Imports TribunalContasModels
 Imports System.Web
@@ -233,10 +233,10 @@ Namespace DAL
                 ' School details are always read for id 1, whatever school the messages came from.
                 Dim DTOEscola As DTODadosEscola = ServEscola.GetValoresDTODadosEscola(1, UtilizadorLOG)
 
-                Dim emailService As New GalmelioServices.GLOBAL_.EmailService
+                Dim emailService As New InovarServices.GLOBAL_.EmailService
 
                 ' SMTP settings come from the configuration record with id 1.
-                Dim Configuracao As New GalmelioDal.DALENSINOBASICO.Configuracao(1)
+                Dim Configuracao As New InovarDal.DALENSINOBASICO.Configuracao(1)
                 Dim Assunto As String = "Lançamentos RN com o tipo de fólio errado na conta do ano " & AnoEconomico
                 Dim anexosArray As String = Nothing
 
@@ -306,9 +306,9 @@ Namespace DAL
                 Dim ServEscola As New EscolaService
                 Dim DTOEscola As DTODadosEscola = ServEscola.GetValoresDTODadosEscola(1, UtilizadorLOG)
 
-                Dim emailService As New GalmelioServices.GLOBAL_.EmailService
+                Dim emailService As New InovarServices.GLOBAL_.EmailService
 
-                Dim Configuracao As New GalmelioDal.DALENSINOBASICO.Configuracao(1)
+                Dim Configuracao As New InovarDal.DALENSINOBASICO.Configuracao(1)
                 ' The subject shows the cut-off date zero-padded, as in "05-03-2021".
                 Dim Assunto As String = "Depreciações que foram gravadas no ano " & AnoEconomico & " no dia superior a " & DataGravacaoAlteracao.To_ddmmyyyy_ZeroPadded
                 Dim anexosArray As String = Nothing
@@ -379,9 +379,9 @@ Namespace DAL
                     Dim ServEscola As New EscolaService
                     Dim DTOEscola As DTODadosEscola = ServEscola.GetValoresDTODadosEscola(1, UtilizadorLOG)
 
-                    Dim emailService As New GalmelioServices.GLOBAL_.EmailService
+                    Dim emailService As New InovarServices.GLOBAL_.EmailService
 
-                    Dim Configuracao As New GalmelioDal.DALENSINOBASICO.Configuracao(1)
+                    Dim Configuracao As New InovarDal.DALENSINOBASICO.Configuracao(1)
                     Dim Assunto As String = "Lançamentos que foram gravados em 2020 com a classificação 04.03.014230"
                     Dim anexosArray As String = Nothing
 

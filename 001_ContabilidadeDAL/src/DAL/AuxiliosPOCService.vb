@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
-Imports GalmelioDal.DALPESSOAL
+Imports InovarDal.DALPESSOAL
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
 
@@ -288,16 +288,16 @@ Namespace DAL
 
             Dim LEncargosSASE As DataTable = New DataTable
             If UsaAse Then
-                Dim Sql As String = GalmelioDal.DALSASE.DB.Select(GalmelioDal.DALSASE.Encargo.Pk_EncargoColumn.QualifiedName,
-                    GalmelioDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName,
-                    GalmelioDal.DALSASE.Encargo.Fk_ClEconomicaColumn.QualifiedName & " AS FKClassif ",
-                    GalmelioDal.DALSASE.Encargo.ClEconomicaColumn.QualifiedName & " AS Classif",
-                    GalmelioDal.DALSASE.Encargo.FfColumn.QualifiedName,
-                    GalmelioDal.DALSASE.Encargo.AtividadeColumn.QualifiedName).From(GalmelioDal.DALSASE.Encargo.Schema) _
+                Dim Sql As String = InovarDal.DALSASE.DB.Select(InovarDal.DALSASE.Encargo.Pk_EncargoColumn.QualifiedName,
+                    InovarDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName,
+                    InovarDal.DALSASE.Encargo.Fk_ClEconomicaColumn.QualifiedName & " AS FKClassif ",
+                    InovarDal.DALSASE.Encargo.ClEconomicaColumn.QualifiedName & " AS Classif",
+                    InovarDal.DALSASE.Encargo.FfColumn.QualifiedName,
+                    InovarDal.DALSASE.Encargo.AtividadeColumn.QualifiedName).From(InovarDal.DALSASE.Encargo.Schema) _
                     .BuildSqlStatement()
-                Sql += "WHERE (" & GalmelioDal.DALSASE.Encargo.Columns.Fk_Escola & " = @IDEscola) AND (" & GalmelioDal.DALSASE.Encargo.Columns.AnoEconomico & " = @AnoEconomico) AND (" & GalmelioDal.DALSASE.Encargo.Columns.DataAutorizacaoPagam & " IS NOT NULL ) AND (ISNULL(" & GalmelioDal.DALSASE.Encargo.Columns.ExtraOrcamental & ",0) = 0) "
-                Sql += "AND (" & GalmelioDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName & " <> 0) AND (" & GalmelioDal.DALSASE.Encargo.ValorTotalComIvaColumn.QualifiedName & " > 0) "
-                Sql += "ORDER BY " & GalmelioDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName & " "
+                Sql += "WHERE (" & InovarDal.DALSASE.Encargo.Columns.Fk_Escola & " = @IDEscola) AND (" & InovarDal.DALSASE.Encargo.Columns.AnoEconomico & " = @AnoEconomico) AND (" & InovarDal.DALSASE.Encargo.Columns.DataAutorizacaoPagam & " IS NOT NULL ) AND (ISNULL(" & InovarDal.DALSASE.Encargo.Columns.ExtraOrcamental & ",0) = 0) "
+                Sql += "AND (" & InovarDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName & " <> 0) AND (" & InovarDal.DALSASE.Encargo.ValorTotalComIvaColumn.QualifiedName & " > 0) "
+                Sql += "ORDER BY " & InovarDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName & " "
 
                 LEncargosSASE = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, Sql, MilaLia.Core.SQL.Parameter(Of Integer)("IDEscola", IDEscola), MilaLia.Core.SQL.Parameter(Of Integer)("AnoEconomico", AnoEconomico))
             End If
@@ -468,13 +468,13 @@ Namespace DAL
                     '###############################################
                     '# Processa ASE
                     '###############################################
-                    Dim Sql As String = "SELECT " & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.Pk_RelacaoNecessidadeProdutoColumn.QualifiedName & ", " & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.ValorTotalComIvaColumn.QualifiedName & " "
-                    Sql += "FROM " & GalmelioDal.DALSASE.Tables.RelacaoNecessidadesProduto & " "
-                    Sql += "WHERE (" & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.Fk_RelacaoNecessidadeColumn.QualifiedName & " = @FKRel) "
+                    Dim Sql As String = "SELECT " & InovarDal.DALSASE.RelacaoNecessidadesProduto.Pk_RelacaoNecessidadeProdutoColumn.QualifiedName & ", " & InovarDal.DALSASE.RelacaoNecessidadesProduto.ValorTotalComIvaColumn.QualifiedName & " "
+                    Sql += "FROM " & InovarDal.DALSASE.Tables.RelacaoNecessidadesProduto & " "
+                    Sql += "WHERE (" & InovarDal.DALSASE.RelacaoNecessidadesProduto.Fk_RelacaoNecessidadeColumn.QualifiedName & " = @FKRel) "
                     ' The whole difference goes onto the line with the largest total, and smaller
                     ' lines are never touched. A 150.00 line with a -0.02 difference becomes
                     ' 149.98.
-                    Sql += "ORDER BY " & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.ValorTotalComIvaColumn.QualifiedName & " DESC"
+                    Sql += "ORDER BY " & InovarDal.DALSASE.RelacaoNecessidadesProduto.ValorTotalComIvaColumn.QualifiedName & " DESC"
                     Dim Tabelaaux As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, Sql, MilaLia.Core.SQL.Parameter(Of Integer)("FKRel", PKRel))
                     If Tabelaaux.Rows.Count > 0 Then
                         '###############################################
@@ -482,7 +482,7 @@ Namespace DAL
                         '###############################################
 
                         Dim PKLn As Integer = Tabelaaux.Rows(0).Try(Of Integer)("Pk_RelacaoNecessidadeProduto", 0)
-                        Dim Ln As New GalmelioDal.DALSASE.RelacaoNecessidadesProduto(PKLn)
+                        Dim Ln As New InovarDal.DALSASE.RelacaoNecessidadesProduto(PKLn)
                         If Not Ln.IsNew Then
 
                             ' The old value and the difference are logged before the line is
@@ -600,15 +600,15 @@ Namespace DAL
             ' SASE lists are processed only when ASE is in use, even if keys were given.
             If LstPksSASE.Count > 0 And UsaASE Then
 
-                Dim Sql As String = GalmelioDal.DALSASE.DB.Select().From(GalmelioDal.DALSASE.RelacaoNecessidade.Schema).BuildSqlStatement()
-                Sql += "WHERE " & GalmelioDal.DALSASE.RelacaoNecessidade.Columns.Pk_RelacaoNecessidade & " IN " & UtilService.BuildIN(LstPksSASE, "") & " "
-                Sql += "AND ISNULL(" & GalmelioDal.DALSASE.RelacaoNecessidade.Columns.DataCabimentacao & ",'')<>'' "
+                Dim Sql As String = InovarDal.DALSASE.DB.Select().From(InovarDal.DALSASE.RelacaoNecessidade.Schema).BuildSqlStatement()
+                Sql += "WHERE " & InovarDal.DALSASE.RelacaoNecessidade.Columns.Pk_RelacaoNecessidade & " IN " & UtilService.BuildIN(LstPksSASE, "") & " "
+                Sql += "AND ISNULL(" & InovarDal.DALSASE.RelacaoNecessidade.Columns.DataCabimentacao & ",'')<>'' "
 
                 Dim L As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, Sql, MilaLia.Core.SQL.EmptyParam)
                 For Each ln As DataRow In L.Rows
 
-                    Dim DataCab As DateTime = ln.Try(Of DateTime)(GalmelioDal.DALSASE.RelacaoNecessidade.Columns.DataCabimentacao, Nothing)
-                    Dim NR As Integer = ln.Try(Of Integer)(GalmelioDal.DALSASE.RelacaoNecessidade.Columns.Numero, 0)
+                    Dim DataCab As DateTime = ln.Try(Of DateTime)(InovarDal.DALSASE.RelacaoNecessidade.Columns.DataCabimentacao, Nothing)
+                    Dim NR As Integer = ln.Try(Of Integer)(InovarDal.DALSASE.RelacaoNecessidade.Columns.Numero, 0)
                     Dim MsgErro As String = "Não foi possivel corrigir a Rel. Nec. Nº{0}".FormatWith(NR)
 
                     If DataCab = Nothing Then
@@ -616,13 +616,13 @@ Namespace DAL
                         Continue For
                     End If
 
-                    Dim PK As Integer = ln.Try(Of Integer)(GalmelioDal.DALSASE.RelacaoNecessidade.Columns.Pk_RelacaoNecessidade, 0)
+                    Dim PK As Integer = ln.Try(Of Integer)(InovarDal.DALSASE.RelacaoNecessidade.Columns.Pk_RelacaoNecessidade, 0)
                     If PK = 0 Then
                         L_Erros.Add(MsgErro)
                         Continue For
                     End If
 
-                    Dim Rel As New GalmelioDal.DALSASE.RelacaoNecessidade(PK)
+                    Dim Rel As New InovarDal.DALSASE.RelacaoNecessidade(PK)
                     If Rel.IsNew Then
                         L_Erros.Add(MsgErro)
                         Continue For
@@ -639,9 +639,9 @@ Namespace DAL
                     RelSasePoc.DataAutorizacao = DataCab
                     RelSasePoc.Save(Left(UtilizadorLOG, 50))
 
-                    Dim UpdateSql As String = "UPDATE " & GalmelioDal.DALSASE.Tables.RelacaoNecessidadesProduto & " SET " & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.Columns.ModifiedOn & "=GETDATE(), " & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.Columns.ModifiedBy & "=@UtilizadorLOG, "
-                    UpdateSql += GalmelioDal.DALSASE.RelacaoNecessidadesProduto.Columns.Autorizacao & "=1 WHERE " & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.Columns.Cabimento & "=1 "
-                    UpdateSql += "AND " & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.Columns.Fk_RelacaoNecessidade & "=@Pk"
+                    Dim UpdateSql As String = "UPDATE " & InovarDal.DALSASE.Tables.RelacaoNecessidadesProduto & " SET " & InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.ModifiedOn & "=GETDATE(), " & InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.ModifiedBy & "=@UtilizadorLOG, "
+                    UpdateSql += InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.Autorizacao & "=1 WHERE " & InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.Cabimento & "=1 "
+                    UpdateSql += "AND " & InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.Fk_RelacaoNecessidade & "=@Pk"
 
                     MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, UpdateSql, MilaLia.Core.SQL.Parameter(Of String)("UtilizadorLOG", Left(UtilizadorLOG, 50)), MilaLia.Core.SQL.Parameter(Of Integer)("Pk", PK))
 

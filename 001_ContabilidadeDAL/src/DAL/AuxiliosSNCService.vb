@@ -3,8 +3,8 @@ Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Extensions.Collections
-Imports GalmelioServices
-Imports GalmelioDal
+Imports InovarServices
+Imports InovarDal
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper
 Namespace DAL

@@ -1,4 +1,4 @@
-Imports GalmelioDal
+Imports InovarDal
 Imports ContabilidadeDAL.DALContab
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
@@ -170,9 +170,9 @@ Namespace DAL
                 Dim NRDF As Integer = CInt(Trim(strNumRDF))
 
                 Dim strSql As String
-                strSql = "SELECT DISTINCT " & GalmelioDal.DALSASE.Encargo.Pk_EncargoColumn.QualifiedName & ", " & GalmelioDal.DALSASE.Encargo.Fk_FolhaCofreMovimentoColumn.QualifiedName & ", " & GalmelioDal.DALSASE.Encargo.DataPagamentoColumn.QualifiedName & " "
-                strSql &= "FROM " & GalmelioDal.DALSASE.Tables.Encargo & " "
-                strSql &= "WHERE (" & GalmelioDal.DALSASE.Encargo.Fk_EscolaColumn.QualifiedName & " = @IDEscola) AND (" & GalmelioDal.DALSASE.Encargo.AnoEconomicoColumn.QualifiedName & " = @Ano) AND (" & GalmelioDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName & " = @NumRDF) "
+                strSql = "SELECT DISTINCT " & InovarDal.DALSASE.Encargo.Pk_EncargoColumn.QualifiedName & ", " & InovarDal.DALSASE.Encargo.Fk_FolhaCofreMovimentoColumn.QualifiedName & ", " & InovarDal.DALSASE.Encargo.DataPagamentoColumn.QualifiedName & " "
+                strSql &= "FROM " & InovarDal.DALSASE.Tables.Encargo & " "
+                strSql &= "WHERE (" & InovarDal.DALSASE.Encargo.Fk_EscolaColumn.QualifiedName & " = @IDEscola) AND (" & InovarDal.DALSASE.Encargo.AnoEconomicoColumn.QualifiedName & " = @Ano) AND (" & InovarDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName & " = @NumRDF) "
                 ' DISTINCT can still return several commitments for one RDF. Only the first row is
                 ' undone.
                 Dim EncargoASE As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, strSql, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", Ano), SQL.Parameter("NumRDF", NRDF))
@@ -192,9 +192,9 @@ Namespace DAL
                 Call USVC.SaveRegistoLOG(Ano, "AUXILIO APAGAR PAGAMENTO RDF ASE", "Apagou PKEncargoAse:" & PkEncargo & ", NumRDF:" & NRDF & ", FKFolhaCofreMovimento:" & FKFolhaCofreMov & ", DataPagamento:" & DataPagamento.To_ddmmyyyy_ZeroPadded, Nothing, UtilizadorLOG)
 
                 Dim NumDocFCAse As Integer = 0
-                strSql = "SELECT " & GalmelioDal.DALSASE.FolhaCofreMovimento.NumDocColumn.QualifiedName & " "
-                strSql &= "FROM " & GalmelioDal.DALSASE.Tables.FolhaCofreMovimento & " "
-                strSql &= "WHERE (" & GalmelioDal.DALSASE.FolhaCofreMovimento.Pk_FolhaCofreMovimentoColumn.QualifiedName & " = @FKFolhaCofreMov) "
+                strSql = "SELECT " & InovarDal.DALSASE.FolhaCofreMovimento.NumDocColumn.QualifiedName & " "
+                strSql &= "FROM " & InovarDal.DALSASE.Tables.FolhaCofreMovimento & " "
+                strSql &= "WHERE (" & InovarDal.DALSASE.FolhaCofreMovimento.Pk_FolhaCofreMovimentoColumn.QualifiedName & " = @FKFolhaCofreMov) "
                 Dim TabFCMov As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, strSql, SQL.Parameter("FKFolhaCofreMov", FKFolhaCofreMov))
                 ' NumDoc stays 0 when the movement row is not found, which skips the search for
                 ' matching sheets further down.
@@ -202,13 +202,13 @@ Namespace DAL
 
                 Dim strUpdate As String
                 'Retira o pagamento do compromisso e os movimentos das Folhas de Cofre da BD ASE
-                strUpdate = "UPDATE " & GalmelioDal.DALSASE.Tables.Encargo & " SET " & GalmelioDal.DALSASE.Encargo.Columns.Fk_FolhaCofreMovimento & " = 0, " & GalmelioDal.DALSASE.Encargo.Columns.DataPagamento & " = NULL, ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG " &
-                    "WHERE (" & GalmelioDal.DALSASE.Encargo.Columns.Pk_Encargo & " = @PKEncAse) "
+                strUpdate = "UPDATE " & InovarDal.DALSASE.Tables.Encargo & " SET " & InovarDal.DALSASE.Encargo.Columns.Fk_FolhaCofreMovimento & " = 0, " & InovarDal.DALSASE.Encargo.Columns.DataPagamento & " = NULL, ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG " &
+                    "WHERE (" & InovarDal.DALSASE.Encargo.Columns.Pk_Encargo & " = @PKEncAse) "
                 SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, strUpdate, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKEncAse", PkEncargo))
                 ' The "> 0" condition keeps this from flipping an already negated movement back to
                 ' positive on a second run.
-                strUpdate = "UPDATE " & GalmelioDal.DALSASE.Tables.FolhaCofreMovimento & " SET " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " = -1 * " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " , " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & " = -1 * " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & ", " &
-                    GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & " = -1 * " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & ", ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (" & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Pk_FolhaCofreMovimento & " = " & FKFolhaCofreMov & ") AND (" & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " > 0) "
+                strUpdate = "UPDATE " & InovarDal.DALSASE.Tables.FolhaCofreMovimento & " SET " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " , " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & ", " &
+                    InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & ", ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (" & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Pk_FolhaCofreMovimento & " = " & FKFolhaCofreMov & ") AND (" & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " > 0) "
                 SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, strUpdate, SQL.Parameter("UtilizadorLOG", UtilizadorLOG))
 
                 'Anula os registos de folhas cofre ASE da BD do Contabilidade associados ao RDF
@@ -258,8 +258,8 @@ Namespace DAL
                                 If FolhaContab.IsNew Then
 
                                     'Retira os movimentos da Folha de Cofre ASE
-                                    strUpdate = "UPDATE " & GalmelioDal.DALSASE.Tables.FolhaCofreMovimento & " SET " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " = -1 * " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " , " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & " = -1 * " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & ", " &
-                                        GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & " = -1 * " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & ", ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (" & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Pk_FolhaCofreMovimento & " = @PKFCAse) AND (" & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " > 0) "
+                                    strUpdate = "UPDATE " & InovarDal.DALSASE.Tables.FolhaCofreMovimento & " SET " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " , " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & ", " &
+                                        InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & ", ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (" & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Pk_FolhaCofreMovimento & " = @PKFCAse) AND (" & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " > 0) "
                                     SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, strUpdate, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKFCAse", PKFCAse))
 
                                     Dim DFolhaCofreMovimentoASE As New D_RegistoFolhaCofreMovimentoASE(PKRegistoFolhaCofreMovimentoASEContab)
@@ -308,8 +308,8 @@ Namespace DAL
                 If MFC.IsNew Then
 
                     'Retira movimentos das folhas de cofre na BD do ASE
-                    strSql2 = "UPDATE " & GalmelioDal.DALSASE.Tables.FolhaCofreMovimento & " SET " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " = -1 * " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " , " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & " = -1 * " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & ", " &
-                        GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & " = -1 * " & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & ", ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (" & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Pk_FolhaCofreMovimento & " = @FKFCAse) AND (" & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " > 0) "
+                    strSql2 = "UPDATE " & InovarDal.DALSASE.Tables.FolhaCofreMovimento & " SET " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " , " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & ", " &
+                        InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_Sector & ", ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (" & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Pk_FolhaCofreMovimento & " = @FKFCAse) AND (" & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " > 0) "
                     ' Same negation as in the loop. The "> 0" condition makes repeated runs
                     ' harmless to movements already detached.
                     SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, strSql2, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("FKFCAse", FKFCMovASE))

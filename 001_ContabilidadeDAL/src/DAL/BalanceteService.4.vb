@@ -2,9 +2,9 @@ Imports System.Data.SqlClient
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioServices.DALDTOs
-Imports GalmelioServices.DALDTOsPESSOAL
-Imports GalmelioDal
+Imports InovarServices.DALDTOs
+Imports InovarServices.DALDTOsPESSOAL
+Imports InovarDal
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper
 Namespace DAL
@@ -23,7 +23,7 @@ Partial Public Class BalanceteService
             lst.Add(CType(m & mes, Integer))
         Next
 
-        Dim folh_venc As New GalmelioServices.Pessoal.UtilVencimentosFolhas()
+        Dim folh_venc As New InovarServices.Pessoal.UtilVencimentosFolhas()
         Dim vlrsPessoal As Double = 0
         For Each Lm As Integer In lst
             Dim Folha As DTOFolhaVencimentos = folh_venc.DaDadosFolhaVencimentos(idEscola, anoEconomico, Lm, ff, True, False, False, True)
@@ -209,7 +209,7 @@ Partial Public Class BalanceteService
     End Function
 
     Private Function GetTextoAta_AltObrigatoriaPosRemuneratorio(ByVal IdEscola As Integer, ByVal AnoEconomico As Integer, ByVal Mes As Integer) As String
-        Dim prgcService As New GalmelioServices.Pessoal.ProgressaoCarreiraService()
+        Dim prgcService As New InovarServices.Pessoal.ProgressaoCarreiraService()
         Dim nao As List(Of DTOPessoalProgressaoCarreira) = prgcService.GetFuncionariosParaProgressao(IdEscola, AnoEconomico)
 
         ' DISTINCT gives one row per employee even when several progression rubrics match.

@@ -1,7 +1,7 @@
 Imports System.Linq
 Imports Microsoft.VisualBasic.CompilerServices
 Imports System.Data.SqlClient
-Imports GalmelioServices
+Imports InovarServices
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DadosProvisorios
@@ -239,22 +239,22 @@ Partial Public Class BalanceteServiceNew
         End If
     End Sub
 
-    Public Function AuxGetListaRubricasFolhasVenc(ByVal DictFolhas As Dictionary(Of String, List(Of GalmelioServices.DALDTOs.DTOFolhaVencimentosDescricao)), ByVal FF As String) As List(Of GalmelioServices.DALDTOs.DTOFolhaVencimentosDescricao)
+    Public Function AuxGetListaRubricasFolhasVenc(ByVal DictFolhas As Dictionary(Of String, List(Of InovarServices.DALDTOs.DTOFolhaVencimentosDescricao)), ByVal FF As String) As List(Of InovarServices.DALDTOs.DTOFolhaVencimentosDescricao)
         If DictFolhas.ContainsKey(FF) Then
             Return DictFolhas(FF)
         Else
             ' A missing key returns a new empty list that is not stored, so items the caller adds
             ' to it do not reach the dictionary.
-            Return New List(Of GalmelioServices.DALDTOs.DTOFolhaVencimentosDescricao)
+            Return New List(Of InovarServices.DALDTOs.DTOFolhaVencimentosDescricao)
         End If
     End Function
 
-    Public Function AuxGetListaRubricasRequicaoVenc(ByVal DictReq As Dictionary(Of String, List(Of GalmelioServices.DALDTOs.DTORequisicaoFundosRubrica)), ByVal FF As String) As List(Of GalmelioServices.DALDTOs.DTORequisicaoFundosRubrica)
+    Public Function AuxGetListaRubricasRequicaoVenc(ByVal DictReq As Dictionary(Of String, List(Of DALDTOs.DTORequisicaoFundosRubrica)), ByVal FF As String) As List(Of DALDTOs.DTORequisicaoFundosRubrica)
         If DictReq.ContainsKey(FF) Then
             Return DictReq(FF)
         Else
             ' Same as above: the empty list is not stored in the dictionary.
-            Return New List(Of GalmelioServices.DALDTOs.DTORequisicaoFundosRubrica)
+            Return New List(Of DALDTOs.DTORequisicaoFundosRubrica)
         End If
     End Function
 

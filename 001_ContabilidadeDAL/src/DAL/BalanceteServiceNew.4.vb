@@ -57,10 +57,10 @@ Namespace DAL
 
             Dim Folhas_111 As New List(Of DTOFolhaVencimentosDescricao)
             Dim Folhas_123 As New List(Of DTOFolhaVencimentosDescricao)
-            Dim Requisicoes_111 As New List(Of InovarServices.DALDTOs.DTORequisicaoFundosRubrica)
-            Dim Requisicoes_123 As New List(Of InovarServices.DALDTOs.DTORequisicaoFundosRubrica)
+            Dim Requisicoes_111 As New List(Of DALDTOs.DTORequisicaoFundosRubrica)
+            Dim Requisicoes_123 As New List(Of DALDTOs.DTORequisicaoFundosRubrica)
             Dim FolhasVenc_AnoAnterior As New Dictionary(Of String, List(Of DTOFolhaVencimentosDescricao))
-            Dim RequisicoesVenc_AnoAnterior As New Dictionary(Of String, List(Of InovarServices.DALDTOs.DTORequisicaoFundosRubrica))
+            Dim RequisicoesVenc_AnoAnterior As New Dictionary(Of String, List(Of DALDTOs.DTORequisicaoFundosRubrica))
             Dim FK_FF111 As Integer = TabelasService.GetPKFonteFinanciamentoPeloNumero(Ano, FFService.GetFF_111(Ano, ""))
             Dim FK_FF096 As Integer = TabelasService.GetPKFonteFinanciamentoPeloNumero(Ano, FFService.GetFF_111(Ano, "096"))
             Dim FK_FF243 As Integer = TabelasService.GetPKFonteFinanciamentoPeloNumero(Ano, FFService.GetFF_243(Ano, ""))
@@ -155,18 +155,18 @@ Namespace DAL
                     For i As Integer = 0 To RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Count - 1
                         If AnoKey = FFService.GetFF_111(Ano, "") Then
                             '111
-                            Dim ReqPagas_111 As List(Of InovarServices.DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), FFService.GetFF_111(Ano, ""), True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").ToList
+                            Dim ReqPagas_111 As List(Of DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), FFService.GetFF_111(Ano, ""), True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").ToList
                             ' The removal filters depend on Ano, so the same request can keep
                             ' different rubrics in different years.
                             ReqPagas_111.RemoveAll(Function(x) FiltroRequisicao_111_RemoveRubricas(Ano, x))
                             Requisicoes_111.AddRange(ReqPagas_111)
                         ElseIf AnoKey = FFService.GetFF_243(Ano, "") Then
-                            Dim ReqPagas_123 As List(Of InovarServices.DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), FFService.GetFF_243(Ano, ""), True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").ToList
+                            Dim ReqPagas_123 As List(Of DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), FFService.GetFF_243(Ano, ""), True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").ToList
                             ReqPagas_123.RemoveAll(Function(x) FiltroRequisicao_123_RemoveRubricas(Ano, x))
                             Requisicoes_123.AddRange(ReqPagas_123)
                         Else '123
                             If Ano >= 2021 Then
-                                Dim Req123Extra As List(Of InovarServices.DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), AnoKey, True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").ToList
+                                Dim Req123Extra As List(Of DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), AnoKey, True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").ToList
                                 ' Rubrics with PK 0 are dropped before the extra-personnel filter
                                 ' and before the reformatting.
                                 Req123Extra.RemoveAll(Function(x) x.PK_RequisicaoFundos_Rubrica = 0)
@@ -281,7 +281,7 @@ Namespace DAL
             Dim Despesa_POrFF As New Dictionary(Of String, Double)
             Dim Transitar_POrFF As New Dictionary(Of String, Double)
             Dim ListaFolhasVencimento_123Extra As List(Of DTOFolhaVencimentosDescricao)
-            Dim ListaRequisicoesVencimento_123Extra As List(Of InovarServices.DALDTOs.DTORequisicaoFundosRubrica)
+            Dim ListaRequisicoesVencimento_123Extra As List(Of DALDTOs.DTORequisicaoFundosRubrica)
             'rubricas gerais
             For Each Linha2017 As DTOBalancete In BalanceteAnterior
 
@@ -493,7 +493,7 @@ Namespace DAL
                         Dim ListaFolhasVencimento_AnoAnterior As List(Of DTOFolhaVencimentosDescricao) = AuxGetListaRubricasFolhasVenc(FolhasVenc_AnoAnterior, Linha2017.Nome_FonteFinanc)
                         ' Per-fund lists of sheets and requests from other fund keys. They feed
                         ' the 123 extra insertions below.
-                        Dim ListaRequisicoesVencimento_AnoAnterior As List(Of InovarServices.DALDTOs.DTORequisicaoFundosRubrica) = AuxGetListaRubricasRequicaoVenc(RequisicoesVenc_AnoAnterior, Linha2017.Nome_FonteFinanc)
+                        Dim ListaRequisicoesVencimento_AnoAnterior As List(Of DALDTOs.DTORequisicaoFundosRubrica) = AuxGetListaRubricasRequicaoVenc(RequisicoesVenc_AnoAnterior, Linha2017.Nome_FonteFinanc)
 
                         'temos de ver as rubricas para ir buscar da pré-escrita e tem de passar rubrica dot, para ver em GetValores Guias os valores de dezembro com ano anterior.        
                         'nos primeiros meses do ano há rubricas que estão em ano trasacto e não em ano corrente

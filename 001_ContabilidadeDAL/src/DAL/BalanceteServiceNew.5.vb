@@ -1,7 +1,7 @@
-Imports GalmelioDal
+Imports InovarDal
 Imports System.Data.SqlClient
-Imports GalmelioServices.DALDTOs
-Imports GalmelioServices.DALDTOsPESSOAL
+Imports InovarServices.DALDTOs
+Imports InovarServices.DALDTOsPESSOAL
 Imports System.Linq
 Imports ContabilidadeDAL.DALDTOs
 

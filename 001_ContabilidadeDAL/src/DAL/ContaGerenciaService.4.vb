@@ -3,9 +3,9 @@ Imports SubSonic
 Imports Galmelio.MVC.GalmelioMessages
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
-Imports GalmelioDAL
+Imports InovarDAL
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioServices
+Imports InovarServices
 
 Namespace DAL
     Partial Public Class ContaGerenciaService

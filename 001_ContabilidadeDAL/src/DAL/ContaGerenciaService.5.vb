@@ -6,7 +6,7 @@ Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
 Imports System.Text.RegularExpressions
 Imports System.Data.SqlClient
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core.Extensions.Data
 
 Namespace DAL

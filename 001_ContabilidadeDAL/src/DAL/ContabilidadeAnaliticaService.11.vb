@@ -5,7 +5,7 @@ Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Collections
 Imports MilaLia.Core.Extensions.Data
 Imports i9.Services
-Imports GalmelioServices
+Imports InovarServices
 Imports SubSonic
 Imports System.Web
 
@@ -22,7 +22,7 @@ Namespace DAL
             Dim Dic As New Dictionary(Of Integer, List(Of Tuple(Of String, Double, String)))
             If ListIdsLancamentosPOC.Count = 0 Then Return Dic
 
-            Dim US As New GalmelioServices.GLOBAL_.UtilService
+            Dim US As New DAL.UtilService
 
             ' Each id must fall in exactly one batch, so its totals are complete within that batch
             ' and its rows are added only once.

@@ -87,7 +87,7 @@ Partial Public Class ContabilidadeAnaliticaService
         Dim LookupAmort As ILookup(Of Integer, DTOLancamentoContaPOC) = Lista.ToLookup(Function(x) x._FKAmortizacoes)
 
         If ListNumAmort.Count > 0 Then
-            Dim gc As New InovarServices.GLOBAL_.UtilService
+            Dim gc As New DAL.UtilService
             ' Ids are queried in batches of at most 2000, so one statement never carries more than
             ' 2000 ids in its IN list.
             For Each Lst As List(Of Integer) In gc.GetSplittedList(Of Integer)(ListNumAmort, 2000)

@@ -1,13 +1,13 @@
-Imports GalmelioServices
+Imports InovarServices
 Imports ContabilidadeDAL.AnaliseDAL.XMLCSVGer
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALDTOs.AuxiliaresCalculos
 Imports TribunalContasModels
 Imports ContabilidadeDAL.AnaliseDAL
-Imports GalmelioServices.DALDTOs
+Imports InovarServices.DALDTOs
 Imports MilaLia.Core.Utils.FieldCalculation
 Imports ContabilidadeDAL.DTOsAnalitica
-Imports GalmelioServices.Pessoal
+Imports InovarServices.Pessoal
 
 
 Namespace DAL

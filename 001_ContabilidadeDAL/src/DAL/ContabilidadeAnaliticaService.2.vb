@@ -2,11 +2,11 @@ Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
-Imports GalmelioDAL
+Imports InovarDAL
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioServices
-Imports GalmelioServices.GLOBAL_
+Imports InovarServices
+Imports InovarServices.GLOBAL_
 Imports SubSonic
 
 Namespace DAL
@@ -67,7 +67,7 @@ Partial Public Class ContabilidadeAnaliticaService
         If DcFkCargaHorariaTurmas.Count = 0 Then Return
 
         Dim LstIdsCargaHorariaValores = DcFkCargaHorariaTurmas.Keys.ToList
-        Dim _UtilService As New GalmelioServices.GLOBAL_.UtilService
+        Dim _UtilService As New DAL.UtilService
         ' Ids go into IN lists in chunks of 1000 so no single statement carries more than 1000
         ' ids.
         Dim LstIdsCargaHorariaValoresSpl = _UtilService.GetSplittedList(LstIdsCargaHorariaValores, 1000)

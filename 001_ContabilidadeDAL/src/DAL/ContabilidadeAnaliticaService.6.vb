@@ -21,7 +21,7 @@ Imports MilaLia.Core.Shared
 Imports MilaLia.Core.Models
 Imports ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers
 Imports ContabilidadeDAL.Modelos
-Imports GalmelioServices.Pessoal.Cargos
+Imports InovarServices.Pessoal.Cargos
 Imports ContabilidadeDAL.DALDTOs.Mapas
 Imports ContabilidadeDAL.DALDTOs.DTOsExportacoesPOCE
 
@@ -29,7 +29,6 @@ Namespace DAL
 
 
     Partial Public Class ContabilidadeAnaliticaService
-        Inherits RelatorioService
 #Region "Carga Horaria"
 
         ''' <summary>
@@ -38,7 +37,7 @@ Namespace DAL
         ''' <param name="AnoEconomico"></param>
         ''' <returns></returns>
         Public Function DevDcHorasCargosFuncionario(ByVal AnoLetivo As Integer, ByVal Mes As Integer, ByVal AnoEconomico As Integer) As Dictionary(Of String, List(Of DTOCargaHoraria.Linha))
-            Dim ServicoPessoal = New GalmelioServices.Pessoal.PessoalService
+            Dim ServicoPessoal = New InovarServices.Pessoal.PessoalService
             Dim Dic_HorasxFuncionario As New Dictionary(Of String, List(Of DTOCargaHoraria.Linha))
             Dim Dic_IdCargoIdPessoal_LancamentoTpXLinhas As New Dictionary(Of String, List(Of DTOLancamentoTipo.Linha))
             Dim Dic_PlanoAnalitico As New Dictionary(Of String, DTOPlanoAnalitico)

@@ -318,7 +318,7 @@ Namespace DAL
                 Exit Sub
             End If
             Dim L As List(Of Integer) = DcFkAnaliticaTurmas.Keys.ToList()
-            Dim UtilSv As New InovarServices.GLOBAL_.UtilService
+            Dim UtilSv As New DAL.UtilService
             ' Deletes run in groups of at most 1000 ids, which keeps each IN list bounded.
             Dim LstSplit As List(Of List(Of Integer)) = UtilSv.GetSplittedList(Of Integer)(L, 1000)
             Dim sqlDelete As String

@@ -5,7 +5,7 @@ Imports System.Text
 Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
-Imports GalmelioDal.DALENSINOBASICO
+Imports InovarDal.DALENSINOBASICO
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
@@ -191,7 +191,7 @@ Namespace DAL
                 Dim EscoServ As New DAL.EscolaService
                 Dim DadosEscola As DTODadosEscola = EscoServ.GetValoresDTODadosEscola(1, UtilizadorLOG)
 
-                Dim Email As New GalmelioServices.GLOBAL_.EmailService
+                Dim Email As New InovarServices.GLOBAL_.EmailService
 
                 Dim Config As New Configuracao(1)
 

@@ -151,7 +151,7 @@ Public Class ContasEncerramentoOrcamentalService2020
 			' uses AnoEconomico.
 			NovosLancamentosAno = ServLancCompromisso.CreateLancamentoPOC_Encargos(DataLancamento.Year, IdEscola, IdEncargo, FkFolio, FkClassificacao, ClassifEconomica, DataLancamento, FkFornecedor, FKPessoalFornecedor, FKAlunoFornecedor, Nothing, Valor, DescricaoLanc, Valor, Conta3_4_6)
 		Else
-			Dim ForServ As New GalmelioServices.SASE.FornecedoresService
+			Dim ForServ As New InovarServices.SASE.FornecedoresService
 			Dim FornASE = ForServ.GetDadosFornecedor(FkFornecedor)
 
 			NovosLancamentosAno = ServLancCompromisso.CreateLancamentoPOC_Encargos_SASE(DataLancamento.Year, IdEscola, IdEncargo, ClassifEconomica, DataLancamento, FF, Atividade, DescricaoLanc, Valor, FkSetor, FornASE.NIF_Fornecedor, FkClassificacao, Conta3_4_6)
@@ -196,7 +196,7 @@ Public Class ContasEncerramentoOrcamentalService2020
 		If RegistoASE = False Then
 			NovosLancamentosAno = ServLancCompromisso.CreateLancamentoPOC_Encargos_IRS(AnoEconomico, IdEscola, IdEncargo, FkFolio, ClassifEconomica, Valor, DataLancamento, FkFornecedor, FKPessoalFornecedor, FKAlunoFornecedor, Nothing, ValorTributavel, ValorRetencao, DescricaoLanc, FkClassificacao, RetencaoDividas, Conta3_4_6, "")
 		Else
-			Dim ForServ As New GalmelioServices.SASE.FornecedoresService
+			Dim ForServ As New InovarServices.SASE.FornecedoresService
 			Dim FornASE = ForServ.GetDadosFornecedor(FkFornecedor)
 			NovosLancamentosAno = ServLancCompromisso.CreateLancamentoPOC_Encargos_IRS_ASE(AnoEconomico, IdEscola, IdEncargo, FF, ClassifEconomica, Valor, DataLancamento, FornASE.NIF_Fornecedor, FkSetor, Atividade, DescricaoLanc, FkClassificacao, RetencaoDividas, Conta3_4_6, ValorRetencao, "")
 		End If
@@ -222,13 +222,13 @@ Public Class ContasEncerramentoOrcamentalService2020
 	''' <summary>
 	''' Only one of Enc and EncASE is read, chosen by RegistoASE, so the other may be Nothing.
 	''' </summary>
-	Public Function ProcessaLancamentosAberturaCompromisso(ByVal IdEscola As Integer, ByVal Enc As DALDTOs.DTOEncargo, ByVal EncASE As GalmelioServices.DALDTOsSASE.DTOEncargo, ByVal IdEncNovoRegisto As Integer, ByVal DataLancamento As Date, ByVal RegistoASE As Boolean, ByVal ComObrigacao As Boolean, ByVal DescricaoLanc As String, ByVal Conta As String) As List(Of DALDTOs.DTOLancamentoContaPOC)
+	Public Function ProcessaLancamentosAberturaCompromisso(ByVal IdEscola As Integer, ByVal Enc As DALDTOs.DTOEncargo, ByVal EncASE As InovarServices.DALDTOsSASE.DTOEncargo, ByVal IdEncNovoRegisto As Integer, ByVal DataLancamento As Date, ByVal RegistoASE As Boolean, ByVal ComObrigacao As Boolean, ByVal DescricaoLanc As String, ByVal Conta As String) As List(Of DALDTOs.DTOLancamentoContaPOC)
 
 		Dim NovosLancamentos As List(Of DALDTOs.DTOLancamentoContaPOC) = New List(Of DALDTOs.DTOLancamentoContaPOC)
 		Dim ServLancCompromisso As New SNCCompromissoService
 
 		If RegistoASE = True Then
-			Dim ForServ As New GalmelioServices.SASE.FornecedoresService
+			Dim ForServ As New InovarServices.SASE.FornecedoresService
 			Dim FornASE = ForServ.GetDadosFornecedor(EncASE.FK_Fornecedor)
 
 			NovosLancamentos = ServLancCompromisso.CreateLancamentoPOC_Encargos_SASE(DataLancamento.Year, IdEscola, IdEncNovoRegisto, EncASE.ClEconomica, DataLancamento, EncASE.FF, EncASE.Atividade, DescricaoLanc, EncASE.Valor_TotalComIva, EncASE.FK_Setor, FornASE.NIF_Fornecedor, EncASE.FKClEconomica, Conta)

@@ -1,7 +1,7 @@
 Imports ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers
-Imports GalmelioServices.GLOBAL_
+Imports InovarServices.GLOBAL_
 Imports SubSonic
-Imports GalmelioDal
+Imports InovarDal
 Imports ContabilidadeDAL.SubSonicHelper
 Imports ContabilidadeDAL.DAL.SNCPOC_.UtilsSNC
 Imports ContabilidadeDAL.DALDTOs
@@ -26,20 +26,20 @@ Partial Public Class ContasService
         ' ending in a later year still reads only this table.
         Dim T As TabMLancPoc = GetTableNameLancamentosPOC(DataInicio.Year)
         Dim sqlQuery As String = "select " & T._NomeTabela & ".* "
-        sqlQuery &= "FROM " & T._NomeTabela & " inner join " + SubSonicHelper.DataBaseName.SubsonicProviderHelpers.GalmelioAse + ".dbo." & GalmelioDal.DALSASE.Tables.RelacaoNecessidade & " AS R on " + T._NomeTabelaPCampos + "FK_RelacaoNecessidadeSASE = r." & GalmelioDal.DALSASE.RelacaoNecessidade.Columns.Pk_RelacaoNecessidade & " "
+        sqlQuery &= "FROM " & T._NomeTabela & " inner join " + SubSonicHelper.DataBaseName.SubsonicProviderHelpers.GalmelioAse + ".dbo." & InovarDal.DALSASE.Tables.RelacaoNecessidade & " AS R on " + T._NomeTabelaPCampos + "FK_RelacaoNecessidadeSASE = r." & InovarDal.DALSASE.RelacaoNecessidade.Columns.Pk_RelacaoNecessidade & " "
         sqlQuery &= "WHERE (" & T._NomeTabelaPCampos & "FK_Escola = @FKEscola) and ((" & T._NomeTabelaPCampos & "ValorDebito <> 0) OR (" & T._NomeTabelaPCampos & "ValorCredito <> 0)) and (" & T._NomeTabelaPCampos & "AnoEconomico = " & DataInicio.Year & ") "
-        sqlQuery &= "AND (" & us.SQLIsBetween("R." & GalmelioDal.DALSASE.RelacaoNecessidade.Columns.DataRelacao, DataInicio.Date, DataFim.Date) & ") "
+        sqlQuery &= "AND (" & us.SQLIsBetween("R." & InovarDal.DALSASE.RelacaoNecessidade.Columns.DataRelacao, DataInicio.Date, DataFim.Date) & ") "
 
         Dim sql1 As String = "select " & T._NomeTabela & ".* "
-        sql1 &= "FROM " & T._NomeTabela & " inner join " + SubSonicHelper.DataBaseName.SubsonicProviderHelpers.GalmelioAse + ".dbo." & GalmelioDal.DALSASE.Tables.Encargo & " AS E on " + T._NomeTabelaPCampos + "FK_EncargoSASE = E." & GalmelioDal.DALSASE.Encargo.Columns.Pk_Encargo & " "
+        sql1 &= "FROM " & T._NomeTabela & " inner join " + SubSonicHelper.DataBaseName.SubsonicProviderHelpers.GalmelioAse + ".dbo." & InovarDal.DALSASE.Tables.Encargo & " AS E on " + T._NomeTabelaPCampos + "FK_EncargoSASE = E." & InovarDal.DALSASE.Encargo.Columns.Pk_Encargo & " "
         sql1 &= "WHERE (" & T._NomeTabelaPCampos & "FK_Escola = @FKEscola) and ((" & T._NomeTabelaPCampos & "ValorDebito <> 0) OR (" & T._NomeTabelaPCampos & "ValorCredito <> 0))  and (" & T._NomeTabelaPCampos & "AnoEconomico = " & DataInicio.Year & ") "
-        sql1 &= "AND (" & us.SQLIsBetween("E." & GalmelioDal.DALSASE.Encargo.Columns.DataDeCompromisso, DataInicio.Date, DataFim.Date) & ") "
+        sql1 &= "AND (" & us.SQLIsBetween("E." & InovarDal.DALSASE.Encargo.Columns.DataDeCompromisso, DataInicio.Date, DataFim.Date) & ") "
 
         Dim sql2 As String = "select " & T._NomeTabela & ".* "
-        sql2 &= "FROM " & T._NomeTabela & " inner join " + SubSonicHelper.DataBaseName.SubsonicProviderHelpers.GalmelioAse + ".dbo." & GalmelioDal.DALSASE.Tables.FolhaCofreMovimento & " AS FCM on " & T._NomeTabelaPCampos & "FK_FolhaCofreSASE = FCM." & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Pk_FolhaCofreMovimento & " "
-        sql2 &= "inner join " + SubSonicHelper.DataBaseName.SubsonicProviderHelpers.GalmelioAse + ".dbo." & GalmelioDal.DALSASE.Tables.FolhaCofrePrincipal & " AS FCP on fcp." & GalmelioDal.DALSASE.FolhaCofrePrincipal.Columns.Pk_FolhaCofrePrincipal & " = fcm." & GalmelioDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & " "
+        sql2 &= "FROM " & T._NomeTabela & " inner join " + SubSonicHelper.DataBaseName.SubsonicProviderHelpers.GalmelioAse + ".dbo." & InovarDal.DALSASE.Tables.FolhaCofreMovimento & " AS FCM on " & T._NomeTabelaPCampos & "FK_FolhaCofreSASE = FCM." & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Pk_FolhaCofreMovimento & " "
+        sql2 &= "inner join " + SubSonicHelper.DataBaseName.SubsonicProviderHelpers.GalmelioAse + ".dbo." & InovarDal.DALSASE.Tables.FolhaCofrePrincipal & " AS FCP on fcp." & InovarDal.DALSASE.FolhaCofrePrincipal.Columns.Pk_FolhaCofrePrincipal & " = fcm." & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & " "
         sql2 &= "WHERE (" & T._NomeTabelaPCampos & "FK_Escola = @FKEscola) and ((" & T._NomeTabelaPCampos & "ValorDebito <> 0) OR (" & T._NomeTabelaPCampos & "ValorCredito <> 0))  and (" & T._NomeTabelaPCampos & "AnoEconomico = " & DataInicio.Year & ") "
-        sql2 &= "AND (" & us.SQLIsBetween("FCP." & GalmelioDal.DALSASE.FolhaCofrePrincipal.Columns.Data, DataInicio.Date, DataFim.Date) & ") "
+        sql2 &= "AND (" & us.SQLIsBetween("FCP." & InovarDal.DALSASE.FolhaCofrePrincipal.Columns.Data, DataInicio.Date, DataFim.Date) & ") "
 
         Dim sql3 As String = DALContab.DB.Select(T._NomeTabela + ".* ").From(T._NomeTabela).BuildSqlStatement
         sql3 &= "WHERE (" & T._NomeTabelaPCampos & "FK_Escola = @FKEscola)  and ((" & T._NomeTabelaPCampos & "ValorDebito <> 0) OR (" & T._NomeTabelaPCampos & "ValorCredito <> 0))  AND (" & us.SQLIsBetween("DataLancamento", DataInicio.Date, DataFim.Date) & ") "

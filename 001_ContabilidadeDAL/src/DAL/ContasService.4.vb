@@ -5,7 +5,6 @@ Imports MilaLia.Core.Extensions.Data
 
 Namespace DAL
 Partial Public Class ContasService
-    Inherits DALContab
 
 
     Function GetLancamentoContaPOC(FKEscola As Integer, LPKS As List(Of Integer), CampoPesquisa As String, AnoEconomico As Integer) As List(Of DALDTOs.DTOLancamentoContaPOC)

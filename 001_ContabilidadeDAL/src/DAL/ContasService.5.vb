@@ -1,5 +1,5 @@
 Imports ContabilidadeDAL.DALDTOs
-Imports Galmelio.MoreLinq
+Imports Inovar.MoreLinq
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.[Shared]

@@ -2,12 +2,12 @@ Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioServices
-Imports GalmelioServices.Pessoal
-Imports GalmelioServices.GLOBAL_
+Imports InovarServices
+Imports InovarServices.Pessoal
+Imports InovarServices.GLOBAL_
 
 Namespace DAL
     Partial Public Class ContasService
@@ -90,12 +90,12 @@ Namespace DAL
                 Select Case Fornecedor.CodigoInterno
                     Case -2
                         'PESSOAL
-                        Dim Pessoal As New GalmelioDal.DALPESSOAL.Pessoal(fkPessoal)
+                        Dim Pessoal As New InovarDal.DALPESSOAL.Pessoal(fkPessoal)
                         If Pessoal.CfHasValue Then Return Pessoal.Cf
                         Return ""
                     Case -1
                         'Aluno
-                        Dim Aluno As New GalmelioDal.DALIDENT.IdentAluno(fkAluno)
+                        Dim Aluno As New InovarDal.DALIDENT.IdentAluno(fkAluno)
                         If Aluno.NFiscalHasValue Then Return Aluno.NFiscal
                         Return ""
                 End Select
@@ -115,12 +115,12 @@ Namespace DAL
                 Select Case Fornecedor.CodigoInterno
                     Case -2
                         'PESSOAL
-                        Dim Pessoal As New GalmelioDal.DALPESSOAL.Pessoal(fkPessoal)
+                        Dim Pessoal As New InovarDal.DALPESSOAL.Pessoal(fkPessoal)
                         If String.IsNullOrEmpty(Pessoal.Nome) = False Then Return Pessoal.Nome
                         Return ""
                     Case -1
                         'Aluno
-                        Dim Aluno As New GalmelioDal.DALIDENT.IdentAluno(fkAluno)
+                        Dim Aluno As New InovarDal.DALIDENT.IdentAluno(fkAluno)
                         If String.IsNullOrEmpty(Aluno.Nome) = False Then Return Aluno.Nome
                         Return ""
                 End Select
@@ -138,9 +138,9 @@ Namespace DAL
             Dim dFornecedores As New Dictionary(Of String, DTOFornecedor)
             If TemProgramaASE Then
                 Dim svcFornecedoresASE As New FornecedoresService
-                Dim Fornecedores As List(Of GalmelioServices.DALDTOs.DTOFornecedor) = svcFornecedoresASE.GetListaFornecedores(IDEscola, False, "")
+                Dim Fornecedores As List(Of InovarServices.DALDTOs.DTOFornecedor) = svcFornecedoresASE.GetListaFornecedores(IDEscola, False, "")
                 ' ToDictionary throws if the ASE list repeats a PK_Fornecedor.
-                Dim dFornecedoresASE As Dictionary(Of Int32, GalmelioServices.DALDTOs.DTOFornecedor) = Fornecedores.ToDictionary(Function(x) x.PK_Fornecedor, Function(y) y)
+                Dim dFornecedoresASE As Dictionary(Of Int32, InovarServices.DALDTOs.DTOFornecedor) = Fornecedores.ToDictionary(Function(x) x.PK_Fornecedor, Function(y) y)
                 For Each k As Integer In dFornecedoresASE.Keys
                     Dim Fornecedor = dFornecedoresASE.Item(k)
                     If dFornecedores.ContainsKey(Fornecedor.NIF_Fornecedor) = False Then
@@ -176,13 +176,13 @@ Namespace DAL
                 End If
             Next
 
-            DT = GalmelioDal.DALIDENT.DB.Select(GalmelioDal.DALIDENT.IdentAluno.Columns.NFiscal, GalmelioDal.DALIDENT.IdentAluno.Columns.Nome).From(GalmelioDal.DALIDENT.IdentAluno.Schema).Where(GalmelioDal.DALIDENT.IdentAluno.Columns.NFiscal).IsNotEqualTo(0).ExecuteDataSet.Tables(0)
+            DT = InovarDal.DALIDENT.DB.Select(InovarDal.DALIDENT.IdentAluno.Columns.NFiscal, InovarDal.DALIDENT.IdentAluno.Columns.Nome).From(InovarDal.DALIDENT.IdentAluno.Schema).Where(InovarDal.DALIDENT.IdentAluno.Columns.NFiscal).IsNotEqualTo(0).ExecuteDataSet.Tables(0)
             For Each DR As DataRow In DT.Rows
-                Dim NFiscal As Integer = DataRows.Try(Of Integer)(DR, GalmelioDal.DALIDENT.IdentAluno.Columns.NFiscal, 0)
+                Dim NFiscal As Integer = DataRows.Try(Of Integer)(DR, InovarDal.DALIDENT.IdentAluno.Columns.NFiscal, 0)
                 ' NFiscal 0 is filtered in SQL and again here, since a null read through Try comes
                 ' back as 0.
                 If NFiscal = 0 Then Continue For
-                Dim Nome As String = DataRows.Try(Of String)(DR, GalmelioDal.DALIDENT.IdentAluno.Columns.Nome, "")
+                Dim Nome As String = DataRows.Try(Of String)(DR, InovarDal.DALIDENT.IdentAluno.Columns.Nome, "")
                 ' The integer NFiscal becomes a string key, for example 123456789 becomes
                 ' "123456789". It only matches a staff NIF written with exactly the same digits.
                 If dFornecedores.ContainsKey(NFiscal) = False Then

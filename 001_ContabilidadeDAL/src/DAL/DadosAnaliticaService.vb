@@ -10,7 +10,7 @@ Imports SubSonic
 Imports galnevex.Services
 Imports System.Threading.Thread
 Imports TribunalContasModels
-Imports GalmelioServices.GLOBAL_
+Imports InovarServices.GLOBAL_
 Imports Xceed.Words.NET
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions

@@ -4,7 +4,7 @@ Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALModels
 Imports ContabilidadeDAL.DAL.Reports
-Imports GalmelioDal.GalmelioDAL.UtilsDAL
+Imports InovarDal.InovarDAL.UtilsDAL
 Imports TribunalContasModels.Ano2018
 Imports ContabilidadeDAL.DAL.ReconciliacaoBancariaService
 Imports ContabilidadeDAL.DALModels.TiposDeConta

@@ -3,11 +3,11 @@ Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 
 Imports System.Transactions
-Imports GalmelioDal.DALSASE
+Imports InovarDal.DALSASE
 
-Imports GalmelioServices
-Imports GalmelioRecorrenteDAL.DALCOM
-Imports GalmelioProfissionalDAL.DALT
+Imports InovarServices
+Imports InovarRecorrenteDAL.DALCOM
+Imports InovarProfissionalDAL.DALT
 Imports Galmelio.MoveDocumentos.Objetos
 Imports ContabilidadeDAL.BRCOM
 

@@ -1,6 +1,6 @@
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
-Imports GalmelioServices
+Imports InovarServices
 Imports Galmelio.Util
 Imports IgefeLIB
 Imports SubSonic
@@ -193,7 +193,7 @@ Namespace DAL
         ''' Saves a charge from the social-support module as an accounting charge with key 0. It
         ''' returns whatever SaveEncargo returns.
         ''' </summary>
-        Public Function GravaEncargoSASEContabilidade(dtoEnc As GalmelioServices.DALDTOsSASE.DTOEncargo, IdEscola As Integer, AnoEconomico As Integer, LogUtilizadorIP As String) As Integer
+        Public Function GravaEncargoSASEContabilidade(dtoEnc As InovarServices.DALDTOsSASE.DTOEncargo, IdEscola As Integer, AnoEconomico As Integer, LogUtilizadorIP As String) As Integer
             ' The supplier key is passed negated. The social-support charge's own key and the
             ' whole source DTO travel along in the new charge.
             Dim NovoEncargo As New ContabilidadeDAL.DALDTOs.DTOEncargo(0, dtoEnc.NumeroCompromisso, dtoEnc.DataCompromisso, dtoEnc.Numero_Requisicao, dtoEnc.Codigo_Requisicao, dtoEnc.Numero_RDF, dtoEnc.Codigo_Requisicao, dtoEnc.Data_Requisicao, dtoEnc.Data_RDF,

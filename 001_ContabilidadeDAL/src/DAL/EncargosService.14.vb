@@ -2,7 +2,7 @@ Imports System.Data.SqlClient
 Imports IgefeLIB.CriptoLib
 Imports SubSonic
 
-Imports GalmelioDAL
+Imports InovarDAL
 Imports System.Linq
 Imports ContabilidadeDAL.ContDAL
 Imports ContabilidadeDAL.DALContab

@@ -32,7 +32,7 @@ Partial Public Class EncargosService
             End If
         End If
 
-        Dim _UtilService As New GLOBAL_.UtilService
+        Dim _UtilService As New DAL.UtilService
         Dim _ContasService As New ContasService
         Dim _AnoEconomicoConfService As New AnoEconomicoConfService()
         Dim _ContasRelNecessidadesService As New ContasRelNecessidadesService

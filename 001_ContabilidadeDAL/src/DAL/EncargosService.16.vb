@@ -4,8 +4,8 @@ Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DAL
-Imports GalmelioServices.SASE
-Imports GalmelioDal
+Imports InovarServices.SASE
+Imports InovarDal
 
 
 Namespace DAL
@@ -66,7 +66,7 @@ Partial Public Class EncargosService
         'só se tem ASE vai buscar lá
         If TemAse Then
 
-            Dim ObjSetoresService As New GalmelioServices.SASE.SetoresService
+            Dim ObjSetoresService As New InovarServices.SASE.SetoresService
 
             Dim LEncargosASE = LEncargos.FindAll(Function(x) x.FKEncargoSASE > 0)
 
@@ -137,11 +137,11 @@ Partial Public Class EncargosService
         If Not TemAse Then Return LSubsidiosConcedidos
 
 
-        Dim ObjEncargosServiceAse As New GalmelioServices.SASE.EncargosService
+        Dim ObjEncargosServiceAse As New InovarServices.SASE.EncargosService
         Dim LEncargos = ObjEncargosServiceAse.GetEncargos(1, AnoEconomico)
 
         'vê se tem o rdf, só tras estes, pois são todas as despesas que não pessoal
-        Dim LEncargosComRDF As List(Of GalmelioServices.DALDTOsSASE.DTOEncargo)
+        Dim LEncargosComRDF As List(Of InovarServices.DALDTOsSASE.DTOEncargo)
 
         LEncargosComRDF = LEncargos.FindAll(Function(x) x.Numero_RDF > 0 And x.Data_Pagamento.Length = 10)
 
@@ -149,7 +149,7 @@ Partial Public Class EncargosService
         LEncargosComRDF = LEncargosComRDF.FindAll(Function(x) IsNumeric(Left(x.ClEconomica, 2)))
 
         'com setoresservice, vou buscar todos os setores com o grupo A, são esses que interessam
-        Dim ObjSetoresService As New GalmelioServices.SASE.SetoresService
+        Dim ObjSetoresService As New InovarServices.SASE.SetoresService
 
         Dim LSetoresComGrupoA As List(Of Integer) = ObjSetoresService.GetIDSectoresPeloGrupo("A")
         'só tras setores com Grupo A

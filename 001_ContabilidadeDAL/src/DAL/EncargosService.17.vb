@@ -233,7 +233,7 @@ Partial Public Class EncargosService
         Dim listaSegmentada As New List(Of List(Of Integer))
         If lstIdsEnc.Count > 2000 Then
             'necessário, para nao exceder o limite do IN no SQL
-            Dim s As New InovarServices.GLOBAL_.UtilService
+            Dim s As New DAL.UtilService
             listaSegmentada = s.GetSplittedList(lstIdsEnc, 2000)
         Else
             listaSegmentada.Add(lstIdsEnc)

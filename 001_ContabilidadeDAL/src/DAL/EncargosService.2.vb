@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioServices
+Imports InovarServices
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Extensions.Collections.Lists
 

@@ -6,7 +6,7 @@ Imports System.Runtime.CompilerServices
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
 Imports TribunalContasModels
-Imports Galmelio.GalmelioRecorrenteDAL
+Imports Galmelio.InovarRecorrenteDAL
 
 Namespace DAL
 Partial Public Class EncargosService

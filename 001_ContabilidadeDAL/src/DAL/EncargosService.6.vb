@@ -1,6 +1,6 @@
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
-Imports GalmelioRecorrenteDAL
+Imports InovarRecorrenteDAL
 Imports MilaLia.Core.Extensions.Data
 
 Namespace DAL

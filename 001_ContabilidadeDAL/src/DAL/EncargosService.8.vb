@@ -1,6 +1,6 @@
 Imports System.Runtime.CompilerServices
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal.GalmelioDb
+Imports InovarDal.GalmelioDb
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports Subsonic

@@ -3,7 +3,7 @@ Imports ContabilidadeDAL.DALDTOs
 Imports System.Runtime.CompilerServices
 
 Imports i9.Services.Base
-Imports GalmelioServices.DALDTOsSASE
+Imports InovarServices.DALDTOsSASE
 Imports MilaLia.Core.Extensions
 Imports ContabilidadeDAL.DALDTOs.AberturaEncerramento
 Imports MilaLia.Core.Shared

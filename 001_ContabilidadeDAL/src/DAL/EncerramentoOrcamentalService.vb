@@ -1,10 +1,10 @@
-Imports GalmelioServices
+Imports InovarServices
 Imports MilaLia.Core.SQL
 Imports SubSonic
 Imports MilaLia.Core.Extensions.Data
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.SubSonicHelper
-Imports GalmelioServices.DALDTOsSASE
+Imports InovarServices.DALDTOsSASE
 
 Namespace DAL
 
@@ -328,7 +328,7 @@ Namespace DAL
             End If
 
             If ListEncargoSASE.Count > 0 Then
-                Dim serSASE As New GalmelioServices.SASE.EncargosService
+                Dim serSASE As New InovarServices.SASE.EncargosService
                 Dim EncargosSelecionadosSASE As List(Of DTOEncargo) = serSASE.GetEncargo(IdEscola, ListEncargoSASE)
 
                 For Each dto As DTOEncargo In EncargosSelecionadosSASE

@@ -1,11 +1,11 @@
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal
-Imports GalmelioDal.DALIDENT
+Imports InovarDal
+Imports InovarDal.DALIDENT
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioServices
-Imports GalmelioServices.DALDTOs
-Imports GalmelioServices.SASE
+Imports InovarServices
+Imports InovarServices.DALDTOs
+Imports InovarServices.SASE
 Imports SubSonic
 
 Namespace DAL

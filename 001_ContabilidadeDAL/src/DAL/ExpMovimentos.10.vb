@@ -5,7 +5,7 @@ Imports ContabilidadeDAL.DAL.SNC_Conversores
 Imports ContabilidadeDAL.DAL.Utils
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data

@@ -1,7 +1,7 @@
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.EXP_POCE
-Imports GalmelioDal.DALSASE
+Imports InovarDal.DALSASE
 Imports MilaLia.Core.Extensions
 
 Namespace DAL

@@ -1,10 +1,10 @@
 Imports ContabilidadeDAL.DAL
-Imports Galmelio.MOD.ProcessosAssincronos
+Imports Inovar.MOD.ProcessosAssincronos
 Imports IgefeLib
 Imports ContabilidadeDAL.EXP
 Imports System.Enum
 Imports ContabilidadeDAL.DAL.PlanosOrcContasDALC.DTOSaldoContaPOC
-Imports Galmelio.MOD
+Imports Inovar.MOD
 Imports ContabilidadeDAL.DALDTOs
 
 Namespace DAL

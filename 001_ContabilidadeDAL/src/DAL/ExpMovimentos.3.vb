@@ -1,7 +1,7 @@
 Imports SubSonic
 Imports System.Data.SqlClient
-Imports GalmelioDal
-Imports GalmelioDal.DALSASE
+Imports InovarDal
+Imports InovarDal.DALSASE
 Imports MilaLia.Core.Extensions
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.EXP_POCE

@@ -190,7 +190,7 @@ Namespace DAL
                     Dim _FC As New M_FolhaCofre(FKFolhaCofre)
                     _NumDocFC = _FC.NumeroDocumento
                 ElseIf FKFolhaCofreASE <> 0 Then
-                    Dim FCM As New GalmelioDal.DALSASE.FolhaCofreMovimento(FKFolhaCofreASE)
+                    Dim FCM As New InovarDal.DALSASE.FolhaCofreMovimento(FKFolhaCofreASE)
                     _NumDocFC = FCM.NumDoc
                 End If
 

@@ -1,11 +1,11 @@
-Imports GalmelioDal.DAL
+Imports InovarDal.DAL
 Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.EXP_POCE
 Imports ContabilidadeDAL.DALDocPag
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
-Imports GalmelioDal
-Imports GalmelioDal.DALPESSOAL
+Imports InovarDal
+Imports InovarDal.DALPESSOAL
 
 Namespace DAL
     Partial Public Class ExpMovimentos

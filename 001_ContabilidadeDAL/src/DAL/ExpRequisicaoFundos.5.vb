@@ -9,8 +9,8 @@ Partial Public Class ExpRequisicaoFundos
     ''' funding source FF. Current-year totals go to CodRub01, prior-year totals to CodRub02.
     ''' Amounts that round to 0 add no line.
     ''' </summary>
-    Private Sub FillLinhasRubricasEntidade(Ano As Integer, Mes As Integer, Atividade As Integer, Docente As Boolean, PKPessoal As Integer, LFichADSE As List(Of GalmelioServices.DALDTOs.DTOLinhaFicheiroADSE),
-                                           LFichCGA As List(Of GalmelioServices.DALDTOs.DTOLinhaFicheiroCGA), LFichSS As List(Of GalmelioServices.DALDTOs.DTOLinhaFicheiroSS),
+    Private Sub FillLinhasRubricasEntidade(Ano As Integer, Mes As Integer, Atividade As Integer, Docente As Boolean, PKPessoal As Integer, LFichADSE As List(Of InovarServices.DALDTOs.DTOLinhaFicheiroADSE),
+                                           LFichCGA As List(Of InovarServices.DALDTOs.DTOLinhaFicheiroCGA), LFichSS As List(Of InovarServices.DALDTOs.DTOLinhaFicheiroSS),
                                            LRub As List(Of EXP_POCE.JS_DetalheReqFundosPessoal.DReqLinha), FF As String)
         Dim CodRub01 As String = ""
         Dim CodRub02 As String = ""
@@ -28,7 +28,7 @@ Partial Public Class ExpRequisicaoFundos
             CodRub01 = "010305A0AB" 'cga
             CodRub02 = "010305A0F9" 'cga
         End If
-        For Each Lin3 As GalmelioServices.DALDTOs.DTOLinhaFicheiroCGA In LFichCGA.Where(Function(x) x.PKPessoal = PKPessoal)
+        For Each Lin3 As InovarServices.DALDTOs.DTOLinhaFicheiroCGA In LFichCGA.Where(Function(x) x.PKPessoal = PKPessoal)
             ' Only years before Ano count as prior; a later effect year is treated as current.
             If CDateMinha(Lin3.Data_Efeito).Year < Ano Then
                 ' Contains is a substring match, so a line whose source field holds several codes
@@ -88,7 +88,7 @@ Partial Public Class ExpRequisicaoFundos
             CodRub02 = "010301A0B9" 'adse
         End If
 
-        For Each Lin3 As GalmelioServices.DALDTOs.DTOLinhaFicheiroADSE In LFichADSE.Where(Function(x) x.PKPessoal = PKPessoal)
+        For Each Lin3 As InovarServices.DALDTOs.DTOLinhaFicheiroADSE In LFichADSE.Where(Function(x) x.PKPessoal = PKPessoal)
             ' The year is read from the first four characters of AnoMes_Reporte; a non-numeric
             ' prefix makes CInt throw.
             If CInt(Mid(Lin3.AnoMes_Reporte, 1, 4)) < Ano Then
@@ -141,7 +141,7 @@ Partial Public Class ExpRequisicaoFundos
             CodRub01 = "010305A0BB" 'ss adse
             CodRub02 = "010305A0E9" 'ss adse
         End If
-        For Each Lin3 As GalmelioServices.DALDTOs.DTOLinhaFicheiroSS In LFichSS.Where(Function(x) x.PKPessoal = PKPessoal)
+        For Each Lin3 As InovarServices.DALDTOs.DTOLinhaFicheiroSS In LFichSS.Where(Function(x) x.PKPessoal = PKPessoal)
             ' Skipping empty references must come before the Mid/CInt below, which would throw on
             ' an empty string.
             If Lin3.AnoMes_Referencia = "" Then Continue For

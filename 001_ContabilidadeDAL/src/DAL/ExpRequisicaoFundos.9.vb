@@ -1,12 +1,12 @@
 Imports System.Data.SqlClient
 Imports System.Data.SqlTypes
-Imports GalmelioDal
+Imports InovarDal
 Imports SubSonic
 Imports SubSonic.Utilities
 
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioServices.DALDTOs
-Imports Galmelio.PortalBaseModels
+Imports InovarServices.DALDTOs
+Imports Inovar.PortalBaseModels
 Imports MilaLia.Core.Models
 Imports GalmelioService = galnevex.Services
 

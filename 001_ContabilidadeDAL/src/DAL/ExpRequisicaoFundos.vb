@@ -8,7 +8,7 @@ Imports RestSharp
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALAuxiliar
-Imports GalmelioDal.Models
+Imports InovarDal.Models
 
 Namespace DAL
 Partial Public Class ExpRequisicaoFundos

@@ -2,7 +2,7 @@ Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALGIF
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 

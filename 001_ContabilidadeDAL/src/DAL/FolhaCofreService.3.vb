@@ -1,8 +1,8 @@
 Imports System.Web
 Imports Componentes.Utils
 Imports ContabilidadeDAL.DALContab
-Imports GalmelioDal
-Imports GalmelioDal.DALPESSOAL
+Imports InovarDal
+Imports InovarDal.DALPESSOAL
 
 Namespace DAL
     Partial Public Class FolhaCofreService

@@ -1,6 +1,6 @@
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDAL
-Imports GalmelioDAL.DALGalmelio
+Imports InovarDAL
+Imports InovarDAL.DALGalmelio
 Imports SubSonic
 Imports MilaLia.Core
 Imports System.Linq

@@ -97,7 +97,7 @@ Namespace DAL
 
             If LPKsContabilidade.Count = 0 Then Return dcIdFC
 
-            Dim svc As New InovarServices.GLOBAL_.UtilService
+            Dim svc As New DAL.UtilService
 
             ' Ids are queried in chunks of 600 so each IN list stays bounded. Results from all
             ' chunks are merged into one dictionary.

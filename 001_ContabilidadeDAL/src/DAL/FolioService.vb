@@ -42,11 +42,11 @@ Public Class FolioService
         'Verifica se existem Compromissos/Relações de Necessidades associadas (ASE)
         Try
             ' Loading by column value gives IsNew = False when at least one row has this folio.
-            Dim check1 As New GalmelioDal.DALSASE.Encargo(GalmelioDal.DALSASE.Encargo.Columns.Fk_Folio, IDFolio)
+            Dim check1 As New InovarDal.DALSASE.Encargo(InovarDal.DALSASE.Encargo.Columns.Fk_Folio, IDFolio)
             If check1.IsNew = False Then
                 Return Tuple.Create(False, "Existem compromissos associados (ASE)")
             End If
-            Dim check2 As New GalmelioDal.DALSASE.RelacaoNecessidade(GalmelioDal.DALSASE.RelacaoNecessidade.Columns.Fk_Folio, IDFolio)
+            Dim check2 As New InovarDal.DALSASE.RelacaoNecessidade(InovarDal.DALSASE.RelacaoNecessidade.Columns.Fk_Folio, IDFolio)
             If check2.IsNew = False Then
                 Return Tuple.Create(False, "Existem relações de necessidades associadas (ASE)")
             End If

@@ -11,7 +11,7 @@ Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALIMAGENS
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal
+Imports InovarDal
 
 #End Region
 
@@ -146,9 +146,9 @@ Namespace DAL
             End If
             ' The SASE record is always sent as type "F". NISS is trimmed and cut to 20
             ' characters.
-            Dim FornSase As GalmelioServices.DALDTOs.DTOFornecedor = New GalmelioServices.DALDTOs.DTOFornecedor(FKFornecedorSASE, "F", DTO.Fornecedor_Activo, DTO.Nome_Fornecedor, DTO.NIF_Fornecedor, DTO.Morada_Fornecedor, DTO.FK_CodigoPostal, DTO.CodigoPostal_CP4, DTO.CodigoPostal_CP3, DTO.CodigoPostal_Localidade, DTO.NIB_Fornecedor, DTO.Numero_Telemovel, DTO.Numero_Telefone, DTO.Numero_Fax, DTO.Email_Fornecedor, DTO.Validade_SS, DTO.Validade_Financas, DTO.Observacoes_Fornecedor, Left(Trim(DTO.NISS_Fornecedor), 20), DTO._IBAN, DTO._BICSWIFT, PesPK, DTO.Codigo_Fornecedor)
+            Dim FornSase As InovarServices.DALDTOs.DTOFornecedor = New InovarServices.DALDTOs.DTOFornecedor(FKFornecedorSASE, "F", DTO.Fornecedor_Activo, DTO.Nome_Fornecedor, DTO.NIF_Fornecedor, DTO.Morada_Fornecedor, DTO.FK_CodigoPostal, DTO.CodigoPostal_CP4, DTO.CodigoPostal_CP3, DTO.CodigoPostal_Localidade, DTO.NIB_Fornecedor, DTO.Numero_Telemovel, DTO.Numero_Telefone, DTO.Numero_Fax, DTO.Email_Fornecedor, DTO.Validade_SS, DTO.Validade_Financas, DTO.Observacoes_Fornecedor, Left(Trim(DTO.NISS_Fornecedor), 20), DTO._IBAN, DTO._BICSWIFT, PesPK, DTO.Codigo_Fornecedor)
             '-------------------
-            Dim SaseServ As GalmelioServices.GLOBAL_.FornecedoresService = New GalmelioServices.GLOBAL_.FornecedoresService
+            Dim SaseServ As InovarServices.GLOBAL_.FornecedoresService = New InovarServices.GLOBAL_.FornecedoresService
             ' The log user is prefixed "CONT.-" and capped at 50 characters, so only the first 44
             ' characters of the user are kept.
             Dim NewDTOF = SaseServ.SaveFornecedor(FornSase, IDEscola, Left("CONT.-" & UtilizadorLOG, 50), True)
@@ -266,10 +266,10 @@ Namespace DAL
                     lFKSase2 = fk.Select(Function(x) x._FKFornecedorSASE).Distinct.ToList
                 End If
 
-                Dim SrvSase = New GalmelioServices.GLOBAL_.FornecedoresService()
+                Dim SrvSase = New InovarServices.GLOBAL_.FornecedoresService()
                 ' The SASE list uses the same SoAtivos flag and type "F". Inactive SASE suppliers
                 ' appear only when inactive accounting ones are asked for.
-                Dim LisASE As List(Of GalmelioServices.DALDTOs.DTOFornecedor) = SrvSase.GetFornecedores(IDEscola, SoAtivos, "F")
+                Dim LisASE As List(Of InovarServices.DALDTOs.DTOFornecedor) = SrvSase.GetFornecedores(IDEscola, SoAtivos, "F")
                 '------------------------------
                 For Each Item In LisASE
                     ' SASE suppliers not linked from any accounting row are added with the SASE PK
@@ -536,9 +536,9 @@ Namespace DAL
         ''' <param name="IDFornecedorSase"></param>
         ''' <returns></returns>
         ''' <remarks></remarks>
-        Public Function GetDadosFornecedorSase(IDFornecedorSase As Integer) As GalmelioServices.DALDTOs.DTOFornecedor
+        Public Function GetDadosFornecedorSase(IDFornecedorSase As Integer) As InovarServices.DALDTOs.DTOFornecedor
             Dim dt As New DataSet
-            Dim r As GalmelioServices.DALDTOs.DTOFornecedor = Nothing
+            Dim r As InovarServices.DALDTOs.DTOFornecedor = Nothing
             ' A key of 0 returns Nothing, so callers must handle Nothing.
             If IDFornecedorSase = 0 Then Return r
             ' This finds the accounting supplier linked to this SASE key.
@@ -547,8 +547,8 @@ Namespace DAL
             If dt.Tables(0).Rows.Count = 0 Then
 
                 ' With no linked accounting row, the data comes straight from the SASE service.
-                Dim SASEService = New GalmelioServices.SASE.FornecedoresService()
-                Dim DTOF As GalmelioServices.DALDTOs.DTOFornecedor = SASEService.GetDadosFornecedor(IDFornecedorSase, 0)
+                Dim SASEService = New InovarServices.SASE.FornecedoresService()
+                Dim DTOF As InovarServices.DALDTOs.DTOFornecedor = SASEService.GetDadosFornecedor(IDFornecedorSase, 0)
                 Return DTOF
             Else
                 ''''''-------------Obtem Localidade--------------------
@@ -574,9 +574,9 @@ Namespace DAL
                     ' The DTO is built from accounting data but carries the SASE key as PK and 0
                     ' as the student link. This DTO type takes NISS after Observacoes and has no
                     ' internal code.
-                    r = New GalmelioServices.DALDTOs.DTOFornecedor(IDFornecedorSase, Rc.Try(Of String)("TipoFornecedor", ""), Rc.Try(Of Boolean)("Activo", False), Rc.Try(Of String)("Nome", ""), Rc.Try(Of String)("NIF", ""), Rc.Try(Of String)("Morada", ""), Rc.Try("FK_CodigoPostal", 0), Codigo, CP3, Loc, Rc.Try(Of String)("NIB", ""), Rc.Try(Of String)("Telemovel", ""), Rc.Try(Of String)("Telefone", ""), Rc.Try(Of String)("Fax", ""), Rc.Try(Of String)("Email", ""), ValSS, ValFin, Rc.Try(Of String)("Observacoes", ""), NISS, IBAN, SWIFT_BIC, 0, CodF)
+                    r = New InovarServices.DALDTOs.DTOFornecedor(IDFornecedorSase, Rc.Try(Of String)("TipoFornecedor", ""), Rc.Try(Of Boolean)("Activo", False), Rc.Try(Of String)("Nome", ""), Rc.Try(Of String)("NIF", ""), Rc.Try(Of String)("Morada", ""), Rc.Try("FK_CodigoPostal", 0), Codigo, CP3, Loc, Rc.Try(Of String)("NIB", ""), Rc.Try(Of String)("Telemovel", ""), Rc.Try(Of String)("Telefone", ""), Rc.Try(Of String)("Fax", ""), Rc.Try(Of String)("Email", ""), ValSS, ValFin, Rc.Try(Of String)("Observacoes", ""), NISS, IBAN, SWIFT_BIC, 0, CodF)
                 Next
-                If r Is Nothing Then r = New GalmelioServices.DALDTOs.DTOFornecedor(0, "", True, "", "", "", 0, "", "", "", "", "", "", "", "", "", "", "", "", "", "", 0, "")
+                If r Is Nothing Then r = New InovarServices.DALDTOs.DTOFornecedor(0, "", True, "", "", "", 0, "", "", "", "", "", "", "", "", "", "", "", "", "", "", 0, "")
                 Return r
             End If
 
@@ -934,7 +934,7 @@ Namespace DAL
             ' The checks run in this order: the linked SASE supplier must be deletable, then there
             ' must be no product link, then no encargo. Any failure returns False.
             If Not myF.IsNew AndAlso myF.Fk_FornecedorSASEHasValue AndAlso myF.Fk_FornecedorSASE > 0 Then
-                Dim SrvASE = New GalmelioServices.GLOBAL_.FornecedoresService()
+                Dim SrvASE = New InovarServices.GLOBAL_.FornecedoresService()
                 If Not SrvASE.CheckPodeApagarFornecedor(myF.Fk_FornecedorSASE) Then Return False
             End If
             '------------------------------
@@ -1005,7 +1005,7 @@ Namespace DAL
         Public Sub DeleteFornecedorSase(IDFornecedor As Integer, Utilizador As String, EnderecoIP As String)
             ' The log user gets the same "CONT.-" prefix and 50-character cap as in
             ' SaveFornecedorNoSase.
-            Dim svi = New GalmelioServices.GLOBAL_.FornecedoresService()
+            Dim svi = New InovarServices.GLOBAL_.FornecedoresService()
             svi.DeleteFornecedor(IDFornecedor, Left("CONT.-" & Utilizador, 50), EnderecoIP)
         End Sub
 
@@ -1264,7 +1264,7 @@ Namespace DAL
             End If
             If F.Fk_FornecedorSASE = 0 Then
                 'Devemos verificar se existe um fornecedor no SASE que tem o mesmo Nif do que tenho aqui, se tiver e so atualizar fornecedor aqui PKSase com esse Pk e proceder 
-                Dim SrvFornSase As New GalmelioServices.GLOBAL_.FornecedoresService
+                Dim SrvFornSase As New InovarServices.GLOBAL_.FornecedoresService
                 For Each itm As DTOFornecedor In LseriaDeconverter
                     ' The SASE supplier is looked up by the merged item's NIF with school id 1,
                     ' and is created from that item's data when missing. Each pass overwrites the
@@ -1298,10 +1298,10 @@ Namespace DAL
                 If it.PK_Fornecedor = IDFornecedorFinal Or it.PK_Fornecedor = 0 Then Continue For
                 Dim str As String = ""
                 'Prod-Fornecedor
-                str = "UPDATE " & GalmelioDal.DALSASE.Tables.ProdutoFornecedor & " SET " & GalmelioDal.DALSASE.ProdutoFornecedor.Columns.Fk_Fornecedor & " = @IDFornecedorFinal WHERE (" & GalmelioDal.DALSASE.ProdutoFornecedor.Columns.Fk_Fornecedor & " = " & it.PK_Fornecedor & ")"
+                str = "UPDATE " & InovarDal.DALSASE.Tables.ProdutoFornecedor & " SET " & InovarDal.DALSASE.ProdutoFornecedor.Columns.Fk_Fornecedor & " = @IDFornecedorFinal WHERE (" & InovarDal.DALSASE.ProdutoFornecedor.Columns.Fk_Fornecedor & " = " & it.PK_Fornecedor & ")"
                 X(SubsonicProviderHelpers.GalmelioAse, str, Parameter(Of Integer)("IDFornecedorFinal", IDFornecedorFinal))
                 'Encargo
-                str = "UPDATE " & GalmelioDal.DALSASE.Tables.Encargo & " SET " & GalmelioDal.DALSASE.Encargo.Columns.Fk_Fornecedor & " = @IDFornecedorFinal WHERE (" & GalmelioDal.DALSASE.Encargo.Columns.Fk_Fornecedor & " = " & it.PK_Fornecedor & ")"
+                str = "UPDATE " & InovarDal.DALSASE.Tables.Encargo & " SET " & InovarDal.DALSASE.Encargo.Columns.Fk_Fornecedor & " = @IDFornecedorFinal WHERE (" & InovarDal.DALSASE.Encargo.Columns.Fk_Fornecedor & " = " & it.PK_Fornecedor & ")"
                 X(SubsonicProviderHelpers.GalmelioAse, str, Parameter(Of Integer)("IDFornecedorFinal", IDFornecedorFinal))
                 DeleteFornecedorSase(it.PK_Fornecedor, Utilizador, "Auxilio Juntar Fornecedores") 'Apaga fornecedor da ase
                 u.SaveRegistoLOG(Date.Now.Year, "UNIFICAR FORNECEDORES ASE", "Mudou " & it.PK_Fornecedor & " para " & IDFornecedorFinal & "", Nothing, Utilizador)
@@ -1424,13 +1424,13 @@ Namespace DAL
                 If L_PKASE.Count > 0 Then
                     ' The SELECT is built by SubSonic and the WHERE is appended as text with the
                     ' key list inline.
-                    Dim StrSqlASE As String = GalmelioDal.DALSASE.DB.Select(GalmelioDal.DALSASE.Encargo.Columns.Pk_Encargo, GalmelioDal.DALSASE.Encargo.Columns.NumeroFatura).From(GalmelioDal.DALSASE.Encargo.Schema).BuildSqlStatement
-                    StrSqlASE &= "WHERE " & GalmelioDal.DALSASE.Encargo.Columns.Pk_Encargo & " IN " & UtilService.BuildIN(L_PKASE, "")
+                    Dim StrSqlASE As String = InovarDal.DALSASE.DB.Select(InovarDal.DALSASE.Encargo.Columns.Pk_Encargo, InovarDal.DALSASE.Encargo.Columns.NumeroFatura).From(InovarDal.DALSASE.Encargo.Schema).BuildSqlStatement
+                    StrSqlASE &= "WHERE " & InovarDal.DALSASE.Encargo.Columns.Pk_Encargo & " IN " & UtilService.BuildIN(L_PKASE, "")
 
                     Dim dta As DataTable = Q(SubsonicProviderHelpers.GalmelioAse, StrSqlASE, EmptyParam)
                     For Each rw As DataRow In dta.Rows
-                        Dim PKF As Integer = rw.Try(GalmelioDal.DALSASE.Encargo.Columns.Pk_Encargo, 0)
-                        Dim NF As String = rw.Try(Of String)(GalmelioDal.DALSASE.Encargo.Columns.NumeroFatura, "")
+                        Dim PKF As Integer = rw.Try(InovarDal.DALSASE.Encargo.Columns.Pk_Encargo, 0)
+                        Dim NF As String = rw.Try(Of String)(InovarDal.DALSASE.Encargo.Columns.NumeroFatura, "")
                         '------------------------------
                         FaturasCheckASE(PKF) = NF
                     Next
@@ -1714,7 +1714,7 @@ Namespace DAL
                 End If
             Next
             If LASE.Count > 0 Then
-                Dim DicASE = (New GalmelioServices.GLOBAL_.FornecedoresService).DaDicIdNomeFornecedor(LASE)
+                Dim DicASE = (New InovarServices.GLOBAL_.FornecedoresService).DaDicIdNomeFornecedor(LASE)
                 For Each KeySase In DicASE.Keys
                     ' SASE names are stored back under the negative key, so both kinds share one
                     ' dictionary without colliding.
@@ -1738,7 +1738,7 @@ Namespace DAL
             ' Keys are added in the order ASE, accounting, staff, students, and the first entry
             ' for a key wins.
             If TemProgramaASE Then
-                Dim SSASE = New GalmelioServices.GLOBAL_.FornecedoresService
+                Dim SSASE = New InovarServices.GLOBAL_.FornecedoresService
                 ' ToDictionary throws if the ASE list repeats a PK.
                 Dim dicASE = SSASE.GetListaFornecedores(IDEscola, False, "").ToDictionary(Function(x) x.PK_Fornecedor, Function(y) y)
                 For Each PKF In dicASE.Keys
@@ -1768,9 +1768,9 @@ Namespace DAL
             Next
             '-----------------------------------------------------------------------------
             ''V- Apanha Fornecedores do Programa Novo de Gestao de Encargos e Reais ''
-            Dim SrvsPessoal As New GalmelioServices.Pessoal.PessoalService
+            Dim SrvsPessoal As New InovarServices.Pessoal.PessoalService
             ' Staff with NIF "0" are left out.
-            Dim LPessoal As List(Of GalmelioServices.DALDTOs.DTOListaPessoal) = SrvsPessoal.DaListaPessoal(0).FindAll(Function(x) x.NIF_Funcionario <> "0")
+            Dim LPessoal As List(Of InovarServices.DALDTOs.DTOListaPessoal) = SrvsPessoal.DaListaPessoal(0).FindAll(Function(x) x.NIF_Funcionario <> "0")
             For Each Pess In LPessoal
                 If Not Dicfinal.ContainsKey(Pess.NIF_Funcionario) Then
                     Dim Unico = New DTOFornecedor.DadosTipo(Pess.PK_Pessoal, Pess.Nome, Pess.NIF_Funcionario, DTOFornecedor.TipoFornecedor.Pessoal)

@@ -1,4 +1,4 @@
-Imports GalmelioDAL
+Imports InovarDAL
 Imports System.Data
 Imports System.Data.SqlClient
 Imports MilaLia.Core.Utils

@@ -7,7 +7,7 @@ Imports System.Text
 Imports System.Text.Encoding
 Imports System.Linq
 Imports MilaLia.Core.Resources
-Imports GalmelioServices
+Imports InovarServices
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports ContabilidadeDAL.DALDTOs
@@ -25,7 +25,7 @@ Imports MilaLia.Core.Extensions.Object
 Imports ContabilidadeDAL.DALContab.DBCONFIG
 Imports MilaLia.Core.Material
 Imports TribunalContasModels
-Imports GalmelioServices.DALDTOs
+Imports InovarServices.DALDTOs
 Imports ContabilidadeDAL.Helpers.NaoClassificado
 Imports MilaLia.Core.Utils.Lists
 Namespace DAL

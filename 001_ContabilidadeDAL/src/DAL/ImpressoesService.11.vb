@@ -2,8 +2,8 @@ Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper
-Imports GalmelioDal
-Imports GalmelioDal.DALSASE
+Imports InovarDal
+Imports InovarDal.DALSASE
 Imports SubSonic
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core

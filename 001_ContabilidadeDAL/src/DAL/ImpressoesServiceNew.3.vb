@@ -1,17 +1,17 @@
-Imports GalmelioServices.GalmelioService
-Imports GalmelioServices
-Imports GalmelioServices.Pessoal
-Imports GalmelioServices.DALDTOs
+Imports InovarServices.GalmelioService
+Imports InovarServices
+Imports InovarServices.Pessoal
+Imports InovarServices.DALDTOs
 Imports ContabilidadeDAL.DAL.UtilService
 Imports MilaLia.Core.Enums
 Imports SubSonic
 Imports SubSonic.Extensions
-Imports GalmelioDal
-Imports GalmelioDal.DALPESSOAL
-Imports GalmelioDal.PessoalIntegration
-Imports GalmelioServices.GalmelioServicePessoal
+Imports InovarDal
+Imports InovarDal.DALPESSOAL
+Imports InovarDal.PessoalIntegration
+Imports InovarServices.GalmelioServicePessoal
 Imports MilaLia.Core.Extensions
-Imports GalmelioServices.GalmelioService.TabelasService
+Imports InovarServices.GalmelioService.TabelasService
 Imports ContabilidadeDAL.DAL.NT
 
 Namespace DAL

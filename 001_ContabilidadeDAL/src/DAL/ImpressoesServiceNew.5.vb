@@ -1,5 +1,5 @@
 Imports System.Text.RegularExpressions
-Imports subsonic = SubSonic.Sugar
+Imports SubSonic.Sugar
 Imports ICSharpCode.SharpZipLib.Zip
 Imports ContabilidadeDAL.ContabDTOs
 Imports ICSharpCode.SharpZipLib.Core

@@ -1,17 +1,17 @@
-Imports GalmelioServices
+Imports InovarServices
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Extensions.Collections
 Imports VI = ContabilidadeDAL.DALContab.D_POCELancamentoTipo
 Imports VIL = ContabilidadeDAL.DALContab.D_POCELancamentoTipo_Linha
 Imports CL = ContabilidadeDAL.DALContab.M_CargoLancamentoTipo
-Imports P = GalmelioDal.DALPESSOAL.Pessoal
-Imports PC = GalmelioDal.DALPESSOAL.PessoalCargo
-Imports Cs = GalmelioDal.DALPESSOAL.Me_CargoSituacao_Pd
+Imports P = InovarDal.DALPESSOAL.Pessoal
+Imports PC = InovarDal.DALPESSOAL.PessoalCargo
+Imports Cs = InovarDal.DALPESSOAL.Me_CargoSituacao_Pd
 
 
 
@@ -199,7 +199,7 @@ Namespace DAL
         ''' </summary>
         Public Shared Function GetCargosLancamentosTipo(anoLetivo As Integer) As List(Of DTOCargoPessoalLancamentoTipo)
             Dim res As List(Of DTOCargoPessoalLancamentoTipo) = New List(Of DTOCargoPessoalLancamentoTipo)
-            Dim _cs As GalmelioServices.Pessoal.CargosService = New GalmelioServices.Pessoal.CargosService()
+            Dim _cs As InovarServices.Pessoal.CargosService = New InovarServices.Pessoal.CargosService()
             Dim ListaCargos = _cs.GetListaCargosSituacaoDocente(anoLetivo, True) 'cargos com designação na escola
             ' Returning here also keeps the IN clause below from being built from an empty list.
             If ListaCargos.Count = 0 Then Return res

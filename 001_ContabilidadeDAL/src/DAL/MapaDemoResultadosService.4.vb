@@ -4,11 +4,11 @@ Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.SubSonicHelper
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports System.Web
-Imports GalmelioServices
+Imports InovarServices
 
 
 Namespace DAL

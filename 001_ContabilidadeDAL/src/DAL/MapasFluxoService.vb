@@ -1,7 +1,7 @@
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal
-Imports GalmelioDal.DALPESSOAL
+Imports InovarDal
+Imports InovarDal.DALPESSOAL
 Imports System.Web
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data

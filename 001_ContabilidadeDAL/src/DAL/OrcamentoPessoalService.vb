@@ -5,8 +5,8 @@ Imports MilaLia.Core.Shared
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Extensions.xml
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal
-Imports GalmelioDal.DALPESSOAL
+Imports InovarDal
+Imports InovarDal.DALPESSOAL
 
 Namespace DAL
 

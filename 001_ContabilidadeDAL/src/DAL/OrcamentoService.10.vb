@@ -2,7 +2,7 @@ Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.DALDTOs
 Imports System.Web.ApplicationServices
 Imports ContabilidadeDAL.DAL.TaskService
-Imports GalmelioDal
+Imports InovarDal
 
 Namespace DAL
 Partial Public Class OrcamentoService

@@ -2,7 +2,7 @@ Imports System.Web
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports galnevex.DTOs
-Imports GalmelioDal.DALPESSOAL
+Imports InovarDal.DALPESSOAL
 Imports Milalia.Core
 Imports Milalia.Core.Shared
 Imports Milalia.Core.Extensions.Data

@@ -1,6 +1,6 @@
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal.DALPESSOAL
-Imports GalmelioServices.Pessoal
+Imports InovarDal.DALPESSOAL
+Imports InovarServices.Pessoal
 Imports ContabilidadeDAL.DAL.DOCS
 Imports System.Data.SqlClient
 

@@ -1,12 +1,12 @@
 Imports ContabilidadeModels
 Imports TribunalContasModels
-Imports Galmelio.PortalBaseModels
+Imports Inovar.PortalBaseModels
 Imports System.Data.SqlClient
 Imports MilaLia.Core
 Imports RestSharp
-Imports GalmelioDal.DALPESSOAL
+Imports InovarDal.DALPESSOAL
 Imports ContabilidadeDAL.UtilsDAL
-Imports GalmelioServices.Pessoal
+Imports InovarServices.Pessoal
 Imports TABELAS_CONTABILIDADE
 
 Namespace DAL

@@ -6,10 +6,10 @@ Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core
 Imports System.Xml.Serialization
 Imports System.IO
-Imports Galmelio.PortalBaseModels
-Imports Galmelio.PortalBaseModels.ServiceReferencePortalBase
+Imports Inovar.PortalBaseModels
+Imports Inovar.PortalBaseModels.ServiceReferencePortalBase
 Imports RestSharp
-Imports DALSASE = GalmelioDal.DALSASE
+Imports DALSASE = InovarDal.DALSASE
 
 Namespace DAL
 ''' <summary>
@@ -284,10 +284,10 @@ Public Class PortalBaseService
     Private Function GetDicFornecedores(ByVal IdEscola As Integer, ByVal RegistoDoASE As Boolean) As Dictionary(Of Integer, DTOFornecedor)
         Dim Dic As New Dictionary(Of Integer, DTOFornecedor)
         If RegistoDoASE = True Then
-            Dim Serv As New GalmelioServices.GLOBAL_.FornecedoresService
-            Dim DicFornecASE As Dictionary(Of Integer, GalmelioServices.DALDTOs.DTOFornecedor) = Serv.GetDicionarioFornecedores(IdEscola, False)
+            Dim Serv As New InovarServices.GLOBAL_.FornecedoresService
+            Dim DicFornecASE As Dictionary(Of Integer, InovarServices.DALDTOs.DTOFornecedor) = Serv.GetDicionarioFornecedores(IdEscola, False)
             For Each key As Integer In DicFornecASE.Keys
-                Dim Fornec As GalmelioServices.DALDTOs.DTOFornecedor = DicFornecASE(key)
+                Dim Fornec As InovarServices.DALDTOs.DTOFornecedor = DicFornecASE(key)
                 '--> Obter os fornecedores
                 Dic.Add(Fornec.PK_Fornecedor, New DTOFornecedor(Fornec.PK_Fornecedor, Fornec.Tipo_Fornecedor, Fornec.Fornecedor_Activo, Fornec.Nome_Fornecedor, Fornec.NIF_Fornecedor, Fornec.NISS_Fornecedor, Fornec.Morada_Fornecedor, Fornec.FK_CodigoPostal, Fornec.CodigoPostal_CP4, Fornec.CodigoPostal_CP3, Fornec.CodigoPostal_Localidade, Fornec.NIB_Fornecedor, Fornec.Numero_Telemovel, Fornec.Numero_Telefone, Fornec.Numero_Fax, Fornec.Email_Fornecedor, Fornec.Validade_SS, Fornec.Validade_Financas, Fornec.Observacoes_Fornecedor, 0, "", Fornec.IBAN, Fornec.SWIFT_BIC, Fornec.PK_Fornecedor))
             Next
@@ -436,7 +436,7 @@ Public Class PortalBaseService
         request.RequestFormat = DataFormat.Json
         client.Authenticator = New RestSharp.Authenticators.HttpBasicAuthenticator("123456789", "xxxxxx")
         '--> enviar para a api
-        Dim sf As String = ServiceStack.Text.JsonSerializer.SerializeToString(Of Galmelio.PortalBaseModels.MotivoAlteracao)(New Galmelio.PortalBaseModels.MotivoAlteracao(Dados.PBase, MotivoAlteracao, APIkey))
+        Dim sf As String = ServiceStack.Text.JsonSerializer.SerializeToString(Of Inovar.PortalBaseModels.MotivoAlteracao)(New Inovar.PortalBaseModels.MotivoAlteracao(Dados.PBase, MotivoAlteracao, APIkey))
         request.AddParameter("application/json", sf, ParameterType.RequestBody)
         Dim response = client.Execute(Of APIResponse(Of String))(request)
         If response.StatusCode <> Net.HttpStatusCode.OK Then
@@ -665,10 +665,10 @@ Public Class PortalBaseService
         Dim request = New RestRequest("api/PortalBase/xml/Validar", Method.POST)
         request.RequestFormat = DataFormat.Json
         client.Authenticator = New RestSharp.Authenticators.HttpBasicAuthenticator("123456789", "xxxxxx")
-        Dim PrecisoAutenticar As New Galmelio.PortalBaseModels.DadosXml With {.Xml = Xml}
-        Dim sf As String = ServiceStack.Text.JsonSerializer.SerializeToString(Of Galmelio.PortalBaseModels.DadosXml)(PrecisoAutenticar)
+        Dim PrecisoAutenticar As New Inovar.PortalBaseModels.DadosXml With {.Xml = Xml}
+        Dim sf As String = ServiceStack.Text.JsonSerializer.SerializeToString(Of Inovar.PortalBaseModels.DadosXml)(PrecisoAutenticar)
         request.AddParameter("application/json", sf, ParameterType.RequestBody)
-        Dim response = client.Execute(Of Galmelio.PortalBaseModels.APIResponse(Of List(Of String)))(request)
+        Dim response = client.Execute(Of Inovar.PortalBaseModels.APIResponse(Of List(Of String)))(request)
         ' A status other than OK becomes a single error line, so CreateXML treats it as a failed
         ' validation.
         If response.StatusCode <> Net.HttpStatusCode.OK Then

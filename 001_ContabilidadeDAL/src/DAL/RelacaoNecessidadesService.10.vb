@@ -1,12 +1,12 @@
-Imports GalmelioServices.DALDTOsSASE
-Imports GalmelioDal
+Imports InovarServices.DALDTOsSASE
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 
 Namespace DAL
 Partial Public Class RelacaoNecessidadesService
 
-    Public Sub CloseRelacaoNecessidadesPeloCompromissoASE(ByVal AnoEconomico As Integer, ByVal IDEscola As Integer, ByVal Ldto As List(Of GalmelioServices.DALDTOsSASE.DTOEncargoProduto), ByVal DataMov As Date, ByVal UtilizadorLOG As String)
+    Public Sub CloseRelacaoNecessidadesPeloCompromissoASE(ByVal AnoEconomico As Integer, ByVal IDEscola As Integer, ByVal Ldto As List(Of InovarServices.DALDTOsSASE.DTOEncargoProduto), ByVal DataMov As Date, ByVal UtilizadorLOG As String)
 
         ' The log user is cut to 50 characters, prefix included. "ERNC - " takes 7, leaving 43 for
         ' UtilizadorLOG.
@@ -143,7 +143,7 @@ Partial Public Class RelacaoNecessidadesService
         Next
     End Sub
 
-    Public Sub UpdateRelacaoNecessidadesPeloCompromissoASE_AcertoIva(ByVal AnoEconomico As Integer, ByVal IDEscola As Integer, ByVal Ldto As List(Of ContabilidadeDAL.DALDTOs.DTOEncargoProdutoParaIVA), ByVal LProd As List(Of GalmelioServices.DALDTOsSASE.DTOEncargoProduto), ByVal UtilizadorLOG As String)
+    Public Sub UpdateRelacaoNecessidadesPeloCompromissoASE_AcertoIva(ByVal AnoEconomico As Integer, ByVal IDEscola As Integer, ByVal Ldto As List(Of ContabilidadeDAL.DALDTOs.DTOEncargoProdutoParaIVA), ByVal LProd As List(Of InovarServices.DALDTOsSASE.DTOEncargoProduto), ByVal UtilizadorLOG As String)
 
         ' "RCMASE - " takes 9 of the 50 characters, leaving 41 for the user.
         Dim UtilizadorOperacao As String = Mid("RCMASE - " & UtilizadorLOG, 1, 50)
@@ -180,7 +180,7 @@ Partial Public Class RelacaoNecessidadesService
 
 
     End Sub
-    Public Sub ZerarAcertoIVA_ASE(ByVal Ldto As List(Of ContabilidadeDAL.DALDTOs.DTOEncargoProdutoParaIVA), ByVal LProd As List(Of GalmelioServices.DALDTOsSASE.DTOEncargoProduto), ByVal UtilizadorLOG As String)
+    Public Sub ZerarAcertoIVA_ASE(ByVal Ldto As List(Of ContabilidadeDAL.DALDTOs.DTOEncargoProdutoParaIVA), ByVal LProd As List(Of InovarServices.DALDTOsSASE.DTOEncargoProduto), ByVal UtilizadorLOG As String)
 
         Dim UtilizadorOperacao As String = Left("ZERAR-" & UtilizadorLOG, 50)
 

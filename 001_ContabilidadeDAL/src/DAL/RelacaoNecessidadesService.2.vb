@@ -1,4 +1,4 @@
-Imports GalmelioDal
+Imports InovarDal
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
 Imports MilaLia.Core

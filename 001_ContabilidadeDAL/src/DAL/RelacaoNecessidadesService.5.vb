@@ -1,10 +1,10 @@
 Option Strict Off
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal.DALSASE
+Imports InovarDal.DALSASE
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioServices.DALDTOsSASE
+Imports InovarServices.DALDTOsSASE
 Imports SubSonic
 Imports TribunalContasModels
 
@@ -242,7 +242,7 @@ Partial Public Class RelacaoNecessidadesService
         relNec.checkLancamentoPOC_RelNecessidadesSaldoNegativo(IdEscola, Ano, PKRelacaoNecessidades, DataLancamento, L, LOG, LogUtilizadorIP)
 
     End Sub
-    Public Sub UpdateValorFinalRelacaoNecessValor_PeloSaldo_SASE(L As List(Of DTORelacaoNecessidadesProdutos), IdEscola As Integer, DtoRel As DTORelacaoNecessidades, Ano As Integer, DataLancamento As Date, LogUtilizadorIP As String)
+    Public Sub UpdateValorFinalRelacaoNecessValor_PeloSaldo_SASE(L As List(Of DTORelacaoNecessidadesProdutos), IdEscola As Integer, DtoRel As InovarServices.DALDTOsSASE.DTORelacaoNecessidades, Ano As Integer, DataLancamento As Date, LogUtilizadorIP As String)
         Dim u As New UtilService
         For Each item In L.Where(Function(x) x.SaldoFinal < 0)
             Dim rel As New RelacaoNecessidadesProduto(item.PK_RElacaoNecessidadeProduto)
@@ -332,7 +332,7 @@ Partial Public Class RelacaoNecessidadesService
 
         ' This reads from the SASE database. The filter below uses the column name constants, so
         ' the query must return columns under those same names.
-        Dim dt As DataTable = GalmelioDal.DALSASE.DB.Select("DISTINCT " & EncargoProduto.Columns.Fk_Encargo, RelacaoNecessidadesProduto.Columns.Fk_RelacaoNecessidade) _
+        Dim dt As DataTable = InovarDal.DALSASE.DB.Select("DISTINCT " & EncargoProduto.Columns.Fk_Encargo, RelacaoNecessidadesProduto.Columns.Fk_RelacaoNecessidade) _
                                                     .From(RelacaoNecessidadesProduto.Schema) _
                                                     .InnerJoin(EncargoProdutoRelNecessidadesProduto.Fk_RelacaoNecessidadesValorColumn, RelacaoNecessidadesProduto.Pk_RelacaoNecessidadeProdutoColumn) _
                                                     .InnerJoin(EncargoProduto.Pk_EncargoProdutoColumn, EncargoProdutoRelNecessidadesProduto.Fk_EncargoProdutoColumn) _

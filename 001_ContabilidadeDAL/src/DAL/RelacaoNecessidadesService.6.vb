@@ -1,5 +1,5 @@
 Imports System.Data
-Imports GalmelioDAL
+Imports InovarDAL
 Imports ContabilidadeDAL.DALDTOs
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data

@@ -84,14 +84,14 @@ Partial Public Class RelacaoNecessidadesService
     ''' <param name="FkRelacaoNecessidade"></param>
     ''' <param name="AnoEconomico"></param>
     ''' <returns></returns>
-    Public Function GetCabimentoSASE(FkRelacaoNecessidade As Integer, AnoEconomico As Integer) As InovarServices.DALDTOsSASE.DTODadosCabimento
+    Public Function GetCabimentoSASE(FkRelacaoNecessidade As Integer, AnoEconomico As Integer) As DALDTOs.DTODadosCabimento
         Dim serv As New ContabilidadeDAL.DAL.RelacaoNecessidadesService()
         ' The SASE needs-list key is passed in the second argument, with 0 for the accounting key.
         Dim DALCabimento As ContabilidadeDAL.DALDTOs.DTODadosCabimento = serv.GetCabimento(0, FkRelacaoNecessidade, AnoEconomico)
 
         ' The accounting result is copied field by field into the SASE DTO type expected by
         ' callers of this method.
-        Dim resultado As New InovarServices.DALDTOsSASE.DTODadosCabimento(DALCabimento.PkCabimento, DALCabimento.FkRelacaoNecessidades, DALCabimento.FkRelacaoNecessidadesSASE, DALCabimento.AnoEconomico, DALCabimento.NumeroCabimento)
+        Dim resultado As New DALDTOs.DTODadosCabimento(DALCabimento.PkCabimento, DALCabimento.FkRelacaoNecessidades, DALCabimento.FkRelacaoNecessidadesSASE, DALCabimento.AnoEconomico, DALCabimento.NumeroCabimento)
         Return resultado
 
     End Function
@@ -201,7 +201,7 @@ Partial Public Class RelacaoNecessidadesService
             ' A missing commitment date falls back to 1900-01-01.
             Dim DataCabimento As DateTime = Row.Try(Of DateTime)(RelacaoNecessidade.Columns.DataCabimentacao, New DateTime(1900, 1, 1))
 
-            Dim Dados As InovarServices.DALDTOsSASE.DTODadosCabimento = Me.GetCabimentoSASE(PK_RelNec, AnoEconomico)
+            Dim Dados As DALDTOs.DTODadosCabimento = Me.GetCabimentoSASE(PK_RelNec, AnoEconomico)
             Dim valor As Integer = Dados.NumeroCabimento
 
             If Resultado.Exists(Function(x) x.Item2 = valor) Then

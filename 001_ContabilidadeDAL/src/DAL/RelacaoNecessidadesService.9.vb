@@ -1,7 +1,7 @@
 Imports System.Data.SqlClient
 Imports SubSonic
-Imports GalmelioDal.DalSase
-Imports GalmelioDal
+Imports InovarDal.DalSase
+Imports InovarDal
 
 Imports MilaLia.Core.Extensions.Data
 
@@ -9,7 +9,7 @@ Imports System.Collections.Generic
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports System.Linq
-Imports GalmelioServices
+Imports InovarServices
 Imports ContabilidadeDAL.DALGalmelio
 
 Namespace DAL
@@ -318,10 +318,10 @@ Partial Public Class RelacaoNecessidadesService
             Entity.Numero = NumeroRelacao
             Entity.Codigo = DataRows.Try(Of String)(Row, RelacaoNecessidade.Columns.Codigo, "")
             Entity.Fk_Requisitante = DataRows.Try(Of Integer)(Row, RelacaoNecessidade.Columns.Fk_Requisitante, 0)
-            Entity.DataRelacao = GLOBAL_.UtilService.CDateMinha("01-01-" & AnoNovo).Date
+            Entity.DataRelacao = DAL.UtilService.CDateMinha("01-01-" & AnoNovo).Date
 
             If Row(RelacaoNecessidade.Columns.DataEconomato) IsNot DBNull.Value Then
-                Entity.DataEconomato = GLOBAL_.UtilService.CDateMinha("01-01-" & AnoNovo).Date
+                Entity.DataEconomato = DAL.UtilService.CDateMinha("01-01-" & AnoNovo).Date
             End If
 
             Entity.ObservacoesRelacao = DataRows.Try(Of String)(Row, RelacaoNecessidade.Columns.ObservacoesRelacao, "")
@@ -329,11 +329,11 @@ Partial Public Class RelacaoNecessidadesService
             Entity.ObservacoesCabimentacao = DataRows.Try(Of String)(Row, RelacaoNecessidade.Columns.ObservacoesCabimentacao, "")
 
             If Row(RelacaoNecessidade.Columns.DataCabimentacao) IsNot DBNull.Value Then
-                Entity.DataCabimentacao = GLOBAL_.UtilService.CDateMinha("01-01-" & AnoNovo).Date
+                Entity.DataCabimentacao = DAL.UtilService.CDateMinha("01-01-" & AnoNovo).Date
             End If
 
             If Row(RelacaoNecessidade.Columns.DataAutorizacao) IsNot DBNull.Value Then
-                Entity.DataAutorizacao = GLOBAL_.UtilService.CDateMinha("01-01-" & AnoNovo).Date
+                Entity.DataAutorizacao = DAL.UtilService.CDateMinha("01-01-" & AnoNovo).Date
             End If
 
             Entity.ObservacoesAutorizacao = DataRows.Try(Of String)(Row, RelacaoNecessidade.Columns.ObservacoesAutorizacao, "")

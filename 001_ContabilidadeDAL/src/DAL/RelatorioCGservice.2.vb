@@ -1,7 +1,7 @@
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DTO
 Imports MilaLia.Core.Extensions
-Imports GalmelioServices.GLOBAL_
+Imports InovarServices.GLOBAL_
 Imports TribunalContasModels
 Imports Xceed.Words.NET
 
@@ -218,21 +218,21 @@ Partial Public Class RelatorioCGservice
 #End Region
 
     Private Sub PreencheEscola(ByVal d As DocX, ByVal idEscola As Integer)
-        Dim servEsc As New GalmelioServices.GLOBAL_.EscolaService
+        Dim servEsc As New InovarServices.GLOBAL_.EscolaService
         ' The same service instance is reused below to fetch each school's teaching levels.
-        Dim lstEscolas As List(Of GalmelioServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo) = servEsc.DaListaEscolaAgrupamento(idEscola, True)
+        Dim lstEscolas As List(Of InovarServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo) = servEsc.DaListaEscolaAgrupamento(idEscola, True)
 
         'dividir as escolas que depenem de um agrupamento daquelas que sao autonomas
-        Dim lstEscolasAgrup As List(Of GalmelioServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo) = lstEscolas.FindAll(Function(x) x.CodigoEscolaMISI.StartsWith("1"))
+        Dim lstEscolasAgrup As List(Of InovarServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo) = lstEscolas.FindAll(Function(x) x.CodigoEscolaMISI.StartsWith("1"))
         ' The split rests only on the first character of CodigoEscolaMISI. A school whose code is
         ' Nothing makes StartsWith throw, so every school returned must carry a code.
-        Dim lstEscolasNaoAgrup As List(Of GalmelioServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo) = lstEscolas.FindAll(Function(x) Not x.CodigoEscolaMISI.StartsWith("1"))
+        Dim lstEscolasNaoAgrup As List(Of InovarServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo) = lstEscolas.FindAll(Function(x) Not x.CodigoEscolaMISI.StartsWith("1"))
 
         Dim lstText As New List(Of String)
         If lstEscolasAgrup.Count > 0 Then
             'calcular as escolas que fazem parte do agrupamento
             lstText.Add("De seguida são apresentadas as escolas e ofertas formativas oferecidas por cada escola que não faz parte do Agrupamento.")
-            For Each esc As GalmelioServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo In lstEscolasAgrup
+            For Each esc As InovarServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo In lstEscolasAgrup
                 'adiciona a oferta formativa
                 lstText.Add("")
                 lstText.Add(StringExt.FormatWith("A escola {0} com o código {1} promove as seguintes ofertas formativas:", esc.NomeEscola, esc.CodigoEscolaMISI))
@@ -255,7 +255,7 @@ Partial Public Class RelatorioCGservice
         lstText = New List(Of String)
         If lstEscolasNaoAgrup.Count > 0 Then
             lstText.Add("De seguida são apresentadas as escolas e ofertas formativas oferecidas por cada escola que faz parte do Agrupamento.")
-            For Each esc As GalmelioServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo In lstEscolasNaoAgrup
+            For Each esc As InovarServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo In lstEscolasNaoAgrup
                 ' Não é adicionado o nome e o codigo da escola.
                 'adiciona a oferta formativa
                 lstText.Add("")

@@ -1,10 +1,10 @@
 Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDAL.DAL
+Imports InovarDAL.DAL
 Imports SubSonic
 Imports System.IO
 Imports Xceed.Words.NET
-Imports GalmelioServices
+Imports InovarServices
 
 Namespace DAL
 Partial Public Class RelatorioCGservice

@@ -1,7 +1,7 @@
 Imports Xceed.Words.NET
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioDal.DALPESSOAL
+Imports InovarDal.DALPESSOAL
 
 Namespace DAL
 Partial Public Class RelatorioCGservice

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Extensions.Collections

@@ -2,7 +2,7 @@ Imports SubSonic
 Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.linq.v1
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data

@@ -1,4 +1,4 @@
-Imports GalmelioDal
+Imports InovarDal
 Imports SubSonic
 Imports ContabilidadeDAL.DALContab
 

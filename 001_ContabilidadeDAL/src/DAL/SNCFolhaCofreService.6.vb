@@ -1,11 +1,11 @@
 Imports ContabilidadeDAL.DALContab
 Imports System.Data.SqlClient
-Imports GalmelioDal
+Imports InovarDal
 Imports ContabilidadeDAL.DALDTOs
 Imports MilaLia.Core
 Imports ContabilidadeDAL.DALContab.ContabDB
 Imports TribunalContasModels
-Imports GalmelioServices.My.Resources
+Imports InovarServices.My.Resources
 
 Namespace DAL
 Partial Public Class SNCFolhaCofreService

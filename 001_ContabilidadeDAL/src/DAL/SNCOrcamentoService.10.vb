@@ -1,8 +1,8 @@
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core.Web.Mvc
 Imports IgfpDAL
-Imports GalmelioServices
+Imports InovarServices
 
 Namespace DAL
 Partial Public Class SNCOrcamentoService

@@ -1,4 +1,4 @@
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Extensions.Collections

@@ -178,17 +178,17 @@ Namespace DAL
 
 #Region "MapaPagamentos"
 
-        Private Function GetFFEnumPagamentos() As Dictionary(Of String, TribunalContasDtos.Pagamentos.c1002485)
+        Private Function GetFFEnumPagamentos() As Dictionary(Of String, TribunalContasDtos.Ano2017.Pagamentos.c1002485)
 
 
-            Dim dic As New Dictionary(Of String, TribunalContasDtos.Pagamentos.c1002485)
+            Dim dic As New Dictionary(Of String, TribunalContasDtos.Ano2017.Pagamentos.c1002485)
 
             ' An enum can list the same value under more than one name. GetName returns a single
             ' name for it, so ContainsKey skips the repeat. Item111 becomes key "111".
-            For Each value As Object In [Enum].GetValues(GetType(TribunalContasDtos.Pagamentos.c1002485))
+            For Each value As Object In [Enum].GetValues(GetType(TribunalContasDtos.Ano2017.Pagamentos.c1002485))
                 Dim valorInteiro As Integer = CInt(value)
-                Dim valorEnum As TribunalContasDtos.Pagamentos.c1002485 = CType(value, TribunalContasDtos.Pagamentos.c1002485)
-                Dim key As String = ([Enum].GetName(GetType(TribunalContasDtos.Pagamentos.c1002485), valorInteiro)).Replace("Item", "")
+                Dim valorEnum As TribunalContasDtos.Ano2017.Pagamentos.c1002485 = CType(value, TribunalContasDtos.Ano2017.Pagamentos.c1002485)
+                Dim key As String = ([Enum].GetName(GetType(TribunalContasDtos.Ano2017.Pagamentos.c1002485), valorInteiro)).Replace("Item", "")
                 If Not dic.ContainsKey(key) Then
                     dic.Add(key, valorEnum)
                 End If
@@ -198,14 +198,14 @@ Namespace DAL
 
         End Function
 
-        Private Function GetClassfEnumPagamentos() As Dictionary(Of String, TribunalContasDtos.Pagamentos.c1484)
-            Dim dic As New Dictionary(Of String, TribunalContasDtos.Pagamentos.c1484)
+        Private Function GetClassfEnumPagamentos() As Dictionary(Of String, TribunalContasDtos.Ano2017.Pagamentos.c1484)
+            Dim dic As New Dictionary(Of String, TribunalContasDtos.Ano2017.Pagamentos.c1484)
 
 
-            For Each value As Object In [Enum].GetValues(GetType(TribunalContasDtos.Pagamentos.c1484))
+            For Each value As Object In [Enum].GetValues(GetType(TribunalContasDtos.Ano2017.Pagamentos.c1484))
                 Dim valorInteiro As Integer = CInt(value)
-                Dim valorEnum As TribunalContasDtos.Pagamentos.c1484 = CType(value, TribunalContasDtos.Pagamentos.c1484)
-                Dim key As String = ([Enum].GetName(GetType(TribunalContasDtos.Pagamentos.c1484), valorInteiro)).Replace("Item", "")
+                Dim valorEnum As TribunalContasDtos.Ano2017.Pagamentos.c1484 = CType(value, TribunalContasDtos.Ano2017.Pagamentos.c1484)
+                Dim key As String = ([Enum].GetName(GetType(TribunalContasDtos.Ano2017.Pagamentos.c1484), valorInteiro)).Replace("Item", "")
                 If Not dic.ContainsKey(key) Then
                     dic.Add(key, valorEnum)
                 End If
@@ -228,7 +228,7 @@ Namespace DAL
             Dim lstFF As List(Of String) = (From x In DadosFilter Select Left(x.FF, 3)).Distinct().ToList()
 
             If Pagamentos = True Then
-                Dim FF As Dictionary(Of String, TribunalContasDtos.Pagamentos.c1002485) = GetFFEnumPagamentos()
+                Dim FF As Dictionary(Of String, TribunalContasDtos.Ano2017.Pagamentos.c1002485) = GetFFEnumPagamentos()
                 Dim lstffMapa As List(Of String) = (From x In FF Select x.Key).ToList()
 
                 Return lstFF.Except(lstffMapa).ToList()

@@ -1,9 +1,9 @@
 Imports System.Web
-Imports GalmelioDal.Dal
-Imports Galmelio.PortalBaseModels
+Imports InovarDal.Dal
+Imports Inovar.PortalBaseModels
 Imports TribunalContasModels
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioServices
+Imports InovarServices
 
 Namespace DAL
 Partial Public Class TribunalContasService

@@ -1,6 +1,6 @@
 Imports ContabilidadeDAL.DAL
 Imports System.Web
-Imports GalmelioServices
+Imports InovarServices
 Imports IgefeLIB
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs

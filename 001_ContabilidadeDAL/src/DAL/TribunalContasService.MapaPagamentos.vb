@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Xml
 Imports System.Xml.Serialization
-Imports ContabilidadeDAL.TribunalContasDtos.Pagamentos
+Imports ContabilidadeDAL.TribunalContasDtos.Ano2017.Pagamentos
 Imports ContabilidadeDAL.DALDTOs
 
 Namespace DAL

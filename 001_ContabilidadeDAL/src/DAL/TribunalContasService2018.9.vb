@@ -1,4 +1,4 @@
-Imports GalmelioDal
+Imports InovarDal
 Imports System.Data.SqlClient
 Imports System.Xml.Serialization
 Imports TribunalContasModels.Ano2018

@@ -265,7 +265,7 @@ Public Class UtilService
         Morada = ds.Rows(0).Try(DALPESSOAL.Pessoal.MoradaColumn.PropertyName, "")
 
         If Cod_Post > 0 Then
-            Dim DadosCp As DTOCodigoPostal = New InovarServices.GLOBAL_.UtilService().DaDadosCodigoPostal(Cod_Post)
+            Dim DadosCp As DTOCodigoPostal = New DAL.UtilService().DaDadosCodigoPostal(Cod_Post)
             If DadosCp.Localidade <> "" Then
                 If Trim(Morada) = "" Then
                     Morada = DadosCp.CP4 & "-" & DadosCp.CP3 & " " & DadosCp.Localidade
@@ -2138,9 +2138,9 @@ TryAgain:
         Dim rsIdent As New DALIDENT.IdentAluno(IdAluno)
         Return rsIdent.NFiscal
     End Function
-    Public Function GetDtoAlunoFornecedor(IdAluno As Integer) As DTOFornecedor
+    Public Function GetDtoAlunoFornecedor(IdAluno As Integer) As DALDTOs.DTOFornecedor
         Dim rsAluno As New DALIDENT.IdentAluno(IdAluno)
-        Return New DTOFornecedor(0, "A", True, rsAluno.Nome, rsAluno.NFiscal.ToString, rsAluno.Residencia,
+        Return New DALDTOs.DTOFornecedor(0, "A", True, rsAluno.Nome, rsAluno.NFiscal.ToString, rsAluno.Residencia,
                                rsAluno.Id_Codigo_Postal, "", "", "", rsAluno.Nib, rsAluno.Telemovel, rsAluno.TELEFONE1, rsAluno.Fax,
                                rsAluno.Email, "", "", "", rsAluno.SubsidioNumero, rsAluno.Iban, rsAluno.Swift_Bic, rsAluno.Pk_IdentAluno, "")
 
@@ -2350,7 +2350,7 @@ TryAgain:
         Return wordDocument
 
     End Function
-    Public Shared Function DaLogotiposRelatoriosASE_Byte(ByVal Escola As Integer) As DTOLogotiposRelatoriosByte
+    Public Shared Function DaLogotiposRelatoriosASE_Byte(ByVal Escola As Integer) As DALDTOs.DTOLogotiposRelatoriosByte
         Dim Svc As New EnsinoBasico.ImagensService
         Return Svc.DaLogotiposRelatoriosByte(Escola)
     End Function

@@ -3,7 +3,7 @@ Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
 Imports i9.Services.MembershipProvider
 Imports System.Web.Security
-Imports GalmelioServices
+Imports InovarServices
 Imports ContabilidadeDAL.DAL.DALController
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
@@ -266,7 +266,7 @@ Public Class UtilizadoresService
             Dim associouPerfilSaseAoUtilizador As Boolean = AssociaPerfilRequisitanteUtilizadorAplicacaoSase(IDUtilizador)
             If Not associouPerfilSaseAoUtilizador Then Return
 
-            Dim _Req As New GalmelioDal.DALSASE.Requisitante(GalmelioDal.DALSASE.Requisitante.Columns.Fk_Utilizador, IDUtilizador)
+            Dim _Req As New InovarDal.DALSASE.Requisitante(InovarDal.DALSASE.Requisitante.Columns.Fk_Utilizador, IDUtilizador)
 
             If _Req.IsNew Then
                 ' USER AINDA NÃO É REQUISITANTE
@@ -304,7 +304,7 @@ Public Class UtilizadoresService
 
         If lstPerfisUtilizador.Count = 0 Then Return False
 
-        Dim servicoUtilizadores As New GalmelioServices.SASE.UtilizadoresService
+        Dim servicoUtilizadores As New InovarServices.SASE.UtilizadoresService
         Dim idAplicacao As Integer = servicoUtilizadores.DaIDAplicacao("GalmelioSase")
 
         If idAplicacao = 0 Then Return False

@@ -1,7 +1,7 @@
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.EXP_POCE
 Imports ContabilidadeDAL.SubSonicHelper
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 

@@ -1,9 +1,9 @@
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioServices.GLOBAL_
+Imports InovarServices.GLOBAL_
 
 Namespace DAL
     ''' <summary>
@@ -541,14 +541,14 @@ Namespace DAL
             Dim dictAno_AA_Rubricas_Pessoal = GetDictAno_AA_RubricasPessoal()
 
             ' Retroactive rubrics and one abono type are left out of the personnel list.
-            Dim dt As DataTable = GalmelioDal.DALPESSOAL.DB.Select(GalmelioDal.DALPESSOAL.TabelaRubrica.Columns.ClassificacaoEconomica, GalmelioDal.DALPESSOAL.TabelaRubrica.Columns.Designacao) _
-                .From(GalmelioDal.DALPESSOAL.TabelaRubrica.Schema) _
-                .Where(GalmelioDal.DALPESSOAL.TabelaRubrica.Columns.Retroactivo).IsEqualTo(0) _
-                .And(GalmelioDal.DALPESSOAL.TabelaRubrica.Columns.TipoAbono).IsNotEqualTo(42) _
+            Dim dt As DataTable = InovarDal.DALPESSOAL.DB.Select(InovarDal.DALPESSOAL.TabelaRubrica.Columns.ClassificacaoEconomica, InovarDal.DALPESSOAL.TabelaRubrica.Columns.Designacao) _
+                .From(InovarDal.DALPESSOAL.TabelaRubrica.Schema) _
+                .Where(InovarDal.DALPESSOAL.TabelaRubrica.Columns.Retroactivo).IsEqualTo(0) _
+                .And(InovarDal.DALPESSOAL.TabelaRubrica.Columns.TipoAbono).IsNotEqualTo(42) _
                 .ExecuteDataSet().Tables(0)
 
             For Each dr As DataRow In dt.Rows
-                Dim classification As String = dr.Try(Of String)(GalmelioDal.DALPESSOAL.TabelaRubrica.Columns.ClassificacaoEconomica, "")
+                Dim classification As String = dr.Try(Of String)(InovarDal.DALPESSOAL.TabelaRubrica.Columns.ClassificacaoEconomica, "")
                 If classification = "" Then
                     Continue For
                 End If
@@ -560,7 +560,7 @@ Namespace DAL
                     classification = classification.Insert(5, ".")
                 End If
 
-                Dim designacao As String = dr.Try(Of String)(GalmelioDal.DALPESSOAL.TabelaRubrica.Columns.Designacao, "")
+                Dim designacao As String = dr.Try(Of String)(InovarDal.DALPESSOAL.TabelaRubrica.Columns.Designacao, "")
                 Dim classifAA As String = ""
 
                 If dictAno_AA_Rubricas_Pessoal.ContainsKey(classification) Then
@@ -727,7 +727,7 @@ Namespace DAL
 
             Dim lconttmp As List(Of DTOContas) = serviceC.CarregaContasNoPlano(idEscola, ano, {"0", "1", "2", "3", "4", "5", "6", "7", "8"}.ToList, True, False, True)
 
-            Dim utilService As New GalmelioServices.GLOBAL_.UtilService
+            Dim utilService As New DAL.UtilService
             Dim lconttmpSplit As List(Of List(Of DTOContas)) = utilService.GetSplittedList(lconttmp, 10000)
 
             ' The progress maximum is reset to the chunk count plus one, so the final report after

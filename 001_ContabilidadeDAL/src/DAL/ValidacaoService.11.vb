@@ -1,7 +1,7 @@
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.SubSonicHelper
-Imports GalmelioDal.DALPESSOAL
+Imports InovarDal.DALPESSOAL
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Extensions.Collections
@@ -33,9 +33,9 @@ Namespace DAL
                   FolhasVencimento.Columns.FonteFinanciamento & ", " &
                   "SUM(" & FolhasVencimentosDescricao.ValorFolhaColumn.QualifiedName & ") AS Valor "
             SQL &= "FROM " &
-                  GalmelioDal.DALPESSOAL.Tables.FolhasVencimento & " INNER JOIN "
+                  InovarDal.DALPESSOAL.Tables.FolhasVencimento & " INNER JOIN "
 
-            SQL &= " " & GalmelioDal.DALPESSOAL.Tables.FolhasVencimentosDescricao & " ON " & FolhasVencimento.Pk_FolhasVencimentosColumn.QualifiedName & " = " & FolhasVencimentosDescricao.Fk_FolhaVencimentosColumn.QualifiedName & " "
+            SQL &= " " & InovarDal.DALPESSOAL.Tables.FolhasVencimentosDescricao & " ON " & FolhasVencimento.Pk_FolhasVencimentosColumn.QualifiedName & " = " & FolhasVencimentosDescricao.Fk_FolhaVencimentosColumn.QualifiedName & " "
 
             ' A range of exactly 1 January to 31 December of DataInicio's year filters by Ano. Any
             ' other range goes through the date built below.

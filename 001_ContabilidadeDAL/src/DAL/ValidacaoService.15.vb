@@ -2,15 +2,15 @@ Imports ContabilidadeDAL.DALDTO
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper
 Imports galnevex.ModelosComuns.DTO
-Imports GalmelioDal
+Imports InovarDal
 Imports GalmelioModels
-Imports GalmelioProfissionalDAL.DAL_Profissional
+Imports InovarProfissionalDAL.DAL_Profissional
 Imports MilaLia.Core
 Imports MilaLia.Core.DTO
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Export
-Imports GalmelioRecorrenteDAL
+Imports InovarRecorrenteDAL
 Imports Galmelio.Garmetec.DTO
 Imports GalmelioUpdater.API
 Imports System.IO.Compression
@@ -138,16 +138,16 @@ Partial Public Class ValidacaoService
             Dim dtComproAse As New DataTable
             If UsaAse Then
                 'Obter compromissos válidos
-                vSql = GalmelioDal.DALSASE.DB.Select(GalmelioDal.DALSASE.Encargo.Pk_EncargoColumn.QualifiedName,
-                                                GalmelioDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName,
-                                                GalmelioDal.DALSASE.Encargo.NumeroDeCompromissoColumn.QualifiedName,
-                                                GalmelioDal.DALSASE.Encargo.ExtraOrcamentalColumn.QualifiedName,
-                                                GalmelioDal.DALSASE.EncargoProduto.NotaCreditoColumn.QualifiedName,
-                                                GalmelioDal.DALSASE.Encargo.ValorTotalComIvaColumn.QualifiedName) _
-                                        .From(GalmelioDal.DALSASE.Encargo.Schema) _
-                                        .LeftOuterJoin(GalmelioDal.DALSASE.EncargoProduto.Fk_EncargoColumn, GalmelioDal.DALSASE.Encargo.Pk_EncargoColumn) _
+                vSql = InovarDal.DALSASE.DB.Select(InovarDal.DALSASE.Encargo.Pk_EncargoColumn.QualifiedName,
+                                                InovarDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName,
+                                                InovarDal.DALSASE.Encargo.NumeroDeCompromissoColumn.QualifiedName,
+                                                InovarDal.DALSASE.Encargo.ExtraOrcamentalColumn.QualifiedName,
+                                                InovarDal.DALSASE.EncargoProduto.NotaCreditoColumn.QualifiedName,
+                                                InovarDal.DALSASE.Encargo.ValorTotalComIvaColumn.QualifiedName) _
+                                        .From(InovarDal.DALSASE.Encargo.Schema) _
+                                        .LeftOuterJoin(InovarDal.DALSASE.EncargoProduto.Fk_EncargoColumn, InovarDal.DALSASE.Encargo.Pk_EncargoColumn) _
                                         .BuildSqlStatement()
-                vSql &= "WHERE (" & GalmelioDal.DALSASE.Encargo.Columns.Pk_Encargo & " IN " & UtilService.BuildIN(lPKsCompromissosASE) & ") AND (" & GalmelioDal.DALSASE.Encargo.ExtraOrcamentalColumn.QualifiedName & " = 0) AND ISNULL(" & GalmelioDal.DALSASE.Encargo.Fk_EncargoEstornadoColumn.QualifiedName & ",0)=0 "
+                vSql &= "WHERE (" & InovarDal.DALSASE.Encargo.Columns.Pk_Encargo & " IN " & UtilService.BuildIN(lPKsCompromissosASE) & ") AND (" & InovarDal.DALSASE.Encargo.ExtraOrcamentalColumn.QualifiedName & " = 0) AND ISNULL(" & InovarDal.DALSASE.Encargo.Fk_EncargoEstornadoColumn.QualifiedName & ",0)=0 "
                 dtComproAse = SQL.Q(ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, vSql, SQL.EmptyParam)
                 dtComproAse.UnNullify()
             End If
@@ -257,19 +257,19 @@ Partial Public Class ValidacaoService
         Dim dtSase As New DataTable
         ' With UsaAse False, dtSase stays an empty table and the SASE loop adds nothing.
         If UsaAse Then
-            Dim vSqlSase As String = GalmelioDal.DALSASE.DB.Select(GalmelioDal.DALSASE.RelacaoNecessidade.Pk_RelacaoNecessidadeColumn.QualifiedName,
-                                                             GalmelioDal.DALSASE.RelacaoNecessidade.NumeroColumn.QualifiedName,
-                                                             " SUM(" & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.ValorTotalComIvaColumn.QualifiedName & ") AS Total ") _
-                                                    .From(GalmelioDal.DALSASE.RelacaoNecessidade.Schema) _
-                                                    .InnerJoin(GalmelioDal.DALSASE.RelacaoNecessidadesProduto.Fk_RelacaoNecessidadeColumn, GalmelioDal.DALSASE.RelacaoNecessidade.Pk_RelacaoNecessidadeColumn) _
+            Dim vSqlSase As String = InovarDal.DALSASE.DB.Select(InovarDal.DALSASE.RelacaoNecessidade.Pk_RelacaoNecessidadeColumn.QualifiedName,
+                                                             InovarDal.DALSASE.RelacaoNecessidade.NumeroColumn.QualifiedName,
+                                                             " SUM(" & InovarDal.DALSASE.RelacaoNecessidadesProduto.ValorTotalComIvaColumn.QualifiedName & ") AS Total ") _
+                                                    .From(InovarDal.DALSASE.RelacaoNecessidade.Schema) _
+                                                    .InnerJoin(InovarDal.DALSASE.RelacaoNecessidadesProduto.Fk_RelacaoNecessidadeColumn, InovarDal.DALSASE.RelacaoNecessidade.Pk_RelacaoNecessidadeColumn) _
                                                     .BuildSqlStatement()
 
-            vSqlSase &= "WHERE (" & GalmelioDal.DALSASE.RelacaoNecessidade.Columns.Fk_Escola & " = @IdEscola) AND (" & GalmelioDal.DALSASE.RelacaoNecessidade.Columns.AnoEconomico & " = @AnoEconomico) AND (" & GalmelioDal.DALSASE.RelacaoNecessidade.Columns.Numero & " > 0 ) "
+            vSqlSase &= "WHERE (" & InovarDal.DALSASE.RelacaoNecessidade.Columns.Fk_Escola & " = @IdEscola) AND (" & InovarDal.DALSASE.RelacaoNecessidade.Columns.AnoEconomico & " = @AnoEconomico) AND (" & InovarDal.DALSASE.RelacaoNecessidade.Columns.Numero & " > 0 ) "
             ' ISNULL makes a NULL authorisation count as not authorised.
-            vSqlSase &= "AND (ISNULL(" & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.Columns.Autorizacao & ", 0) <> 0 ) AND (" & GalmelioDal.DALSASE.RelacaoNecessidade.Columns.DataAutorizacao & " IS NOT NULL )  AND (" & GalmelioDal.DALSASE.RelacaoNecessidadesProduto.Columns.ValorTotalComIva & " <> 0) "
+            vSqlSase &= "AND (ISNULL(" & InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.Autorizacao & ", 0) <> 0 ) AND (" & InovarDal.DALSASE.RelacaoNecessidade.Columns.DataAutorizacao & " IS NOT NULL )  AND (" & InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.ValorTotalComIva & " <> 0) "
             ' The GROUP BY must list every non-aggregated column selected above.
-            vSqlSase &= "GROUP BY " & GalmelioDal.DALSASE.RelacaoNecessidade.Pk_RelacaoNecessidadeColumn.QualifiedName & ", " & GalmelioDal.DALSASE.RelacaoNecessidade.NumeroColumn.QualifiedName & " "
-            vSqlSase &= "ORDER BY " & GalmelioDal.DALSASE.RelacaoNecessidade.NumeroColumn.QualifiedName & " "
+            vSqlSase &= "GROUP BY " & InovarDal.DALSASE.RelacaoNecessidade.Pk_RelacaoNecessidadeColumn.QualifiedName & ", " & InovarDal.DALSASE.RelacaoNecessidade.NumeroColumn.QualifiedName & " "
+            vSqlSase &= "ORDER BY " & InovarDal.DALSASE.RelacaoNecessidade.NumeroColumn.QualifiedName & " "
 
             dtSase = SQL.Q(ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, vSqlSase, SQL.Parameter("IdEscola", IdEscola), SQL.Parameter("AnoEconomico", AnoEconomico))
         End If

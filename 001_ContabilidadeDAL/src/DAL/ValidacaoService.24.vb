@@ -1,9 +1,9 @@
 Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal
-Imports GalmelioDal.DALPESSOAL
-Imports GalmelioDal.DALSASE
+Imports InovarDal
+Imports InovarDal.DALPESSOAL
+Imports InovarDal.DALSASE
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data

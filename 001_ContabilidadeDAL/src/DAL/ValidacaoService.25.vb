@@ -1,6 +1,6 @@
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
-Imports GalmelioDal.NovoSIIGO
+Imports InovarDal.NovoSIIGO
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data

@@ -1,5 +1,5 @@
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioServices
+Imports InovarServices
 
 Namespace DAL
     Partial Public Class ValidacaoService

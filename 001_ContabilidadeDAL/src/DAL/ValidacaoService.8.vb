@@ -1,6 +1,6 @@
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
-Imports DALSASE = GalmelioDal.DALSASE
+Imports DALSASE = InovarDal.DALSASE
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data

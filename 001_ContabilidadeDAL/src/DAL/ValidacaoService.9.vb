@@ -7,9 +7,9 @@ Imports ContabilidadeDAL.DAL.UtilsSNCService
 Imports ContabilidadeDAL.SubSonicHelper
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
 Imports Galmelio.PortalBase.Utils
-Imports GalmelioDal
-Imports GalmelioDal.DALUtils
-Imports GalmelioDal.DALSASE
+Imports InovarDal
+Imports InovarDal.DALUtils
+Imports InovarDal.DALSASE
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data

@@ -1,5 +1,5 @@
 Imports System.Web
-Imports GalmelioDal
+Imports InovarDal
 Imports SubSonic
 Imports SubSonic.Constants
 Imports System.Data.SqlClient
@@ -133,8 +133,8 @@ Namespace DAL
 
             ' Without ASE the SASE RDF numbers are not loaded, so SASE messages show RDF number 0.
             If (allIdEncSase1.Count > 0 And TemASE) Then
-                Dim service As New GalmelioServices.SASE.EncargosService
-                Dim lista As List(Of GalmelioServices.DALDTOsSASE.DTOEncargo) = service.GetEncargo(IdEscola, allIdEncSase1)
+                Dim service As New InovarServices.SASE.EncargosService
+                Dim lista As List(Of InovarServices.DALDTOsSASE.DTOEncargo) = service.GetEncargo(IdEscola, allIdEncSase1)
                 dictEncToRDFSase = lista.ToDictionary(Function(x) x.PK_Encargo, Function(y) y.Numero_RDF)
             End If
 

@@ -3,7 +3,7 @@ Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Extensions.StringExt
 Imports System.Data.SqlClient
-Imports GalmelioDal
+Imports InovarDal
 Imports ContabilidadeDAL.DALDTOs
 
 Namespace DAL

@@ -1,7 +1,7 @@
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core.SQL
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data

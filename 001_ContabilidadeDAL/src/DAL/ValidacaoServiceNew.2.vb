@@ -2,7 +2,7 @@ Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions
-Imports GalmelioDal
+Imports InovarDal
 Imports SubSonic
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
 

@@ -1,6 +1,6 @@
 Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core
 Imports System.Data.SqlClient

@@ -1,14 +1,14 @@
 Imports System.Data.Common
-Imports GalmelioServices.DAL
-Imports GalmelioServices.Pessoal
+Imports InovarServices.DAL
+Imports InovarServices.Pessoal
 Imports ICSharpCode.SharpZipLib.Zip
 Imports System.Data.OleDb
 Imports Galmelio.Produtos.Profissional.DAL
 Imports Galmelio.Produtos.Profissional.DALDTOs
 Imports Galmelio.Produtos.Recorrente.DAL
-Imports GalmelioServices.DALDTOs
+Imports InovarServices.DALDTOs
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioRecorrenteDAL
+Imports InovarRecorrenteDAL
 
 Namespace DAL
     Partial Public Class ValidadorService

@@ -2,10 +2,10 @@ Option Compare Text
 
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.SubSonicHelper
-Imports GalmelioServices
-Imports GalmelioServices.Pessoal
-Imports GalmelioServices.DALDTOs
-Imports GalmelioDal
+Imports InovarServices
+Imports InovarServices.Pessoal
+Imports InovarServices.DALDTOs
+Imports InovarDal
 Imports MilaLia.Core.Extensions.Data
 Imports SubSonic
 Imports ContabilidadeDAL.DALDTOs
@@ -190,7 +190,7 @@ Partial Public Class ValidadorService
 
         'Lista com as Folhas POSTAS no Mês
         Dim MesesRefVenct As List(Of Integer) = VencimentosServ.GetMesesFolhasPagasNoMes(IDEscola, AnoCivil, Mes)
-        Dim UtilFF As New GalmelioServices.Pessoal.UtilVencimentosFolhas
+        Dim UtilFF As New InovarServices.Pessoal.UtilVencimentosFolhas
         Dim ListaDescricao As New List(Of DTOFolhaVencimentosDescricao)
         Dim DictDescricao As New Dictionary(Of Integer, List(Of DTOFolhaVencimentosDescricao))
         Dim dicFolhasAuxCof As New Dictionary(Of Integer, Integer)

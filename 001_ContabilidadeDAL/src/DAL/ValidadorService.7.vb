@@ -5,9 +5,9 @@ Imports ContabilidadeDAL.SubSonicHelper
 Imports MilaLia.Core.SQL
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioServices
-Imports GalmelioServices.DALDTOs
-Imports GalmelioServices.Pessoal
+Imports InovarServices
+Imports InovarServices.DALDTOs
+Imports InovarServices.Pessoal
 Imports DT = MilaLia.Core.Extensions.Data.DataRows
 
 Namespace DAL

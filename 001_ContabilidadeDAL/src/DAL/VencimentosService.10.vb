@@ -1,10 +1,10 @@
 Imports System.Data.SqlClient
 Imports System.Text.RegularExpressions
 Imports ContabilidadeDAL.DALContab
-Imports GalmelioServices.Pessoal
+Imports InovarServices.Pessoal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
-Imports GalmelioDal
+Imports InovarDal
 
 Namespace DAL
     Partial Public Class VencimentosService
@@ -139,7 +139,7 @@ Namespace DAL
 
             ' The deductions are computed against this same sheet, and each sheet line is matched
             ' to its deduction through PK_FolhaVencDescricao.
-            Dim Folha As GalmelioServices.DALDTOs.DTOFolhaVencimentos = u.DaDadosFolhaVencimentos(IDEscola, Ano, Mes, FF, True, False, False, True)
+            Dim Folha As InovarServices.DALDTOs.DTOFolhaVencimentos = u.DaDadosFolhaVencimentos(IDEscola, Ano, Mes, FF, True, False, False, True)
             Dim DescontosFolha = u.CalculaFolhasVencimentosDescontos(IDEscola, Ano, Mes, FF, False, False, False, Folha)
 
             For Each rub In Folha.FolhaVenc_Descricao

@@ -1,9 +1,9 @@
 Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.SubSonicHelper
-Imports GalmelioDal.DALESC
-Imports GalmelioDal.DALEscola
-Imports GalmelioDal.DALPESSOAL
+Imports InovarDal.DALESC
+Imports InovarDal.DALEscola
+Imports InovarDal.DALPESSOAL
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 Imports SubSonic

@@ -1,5 +1,5 @@
 Imports ContabilidadeDAL.DALContab
-Imports GalmelioDal
+Imports InovarDal
 Imports MilaLia.Core.Extensions.Data
 
 Namespace DAL

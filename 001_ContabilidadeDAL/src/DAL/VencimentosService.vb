@@ -3,8 +3,8 @@ Imports ContabilidadeDAL.SubSonicHelper.ConnString
 Imports Contabilidade.Core.Enumerations
 Imports GalmelioGeral
 Imports ContabilidadeDAL.DAL
-Imports GalmelioDal.DALPESSOAL
-Imports GalmelioServices.Pessoal
+Imports InovarDal.DALPESSOAL
+Imports InovarServices.Pessoal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
 
@@ -17,7 +17,7 @@ Namespace DAL
         ''' </summary>
         Public Function UseProgramaGalmelioPessoal() As Boolean
             Try
-                Dim cae = New GalmelioDal.DALPESSOAL.Cae(1)
+                Dim cae = New InovarDal.DALPESSOAL.Cae(1)
                 Return True
             Catch ex As Exception
                 Return False
@@ -35,8 +35,8 @@ Namespace DAL
             Ano = UtilService.GetAnoCivilCorreto(Ano)
 
             strSql = "SELECT " & Vencimento.MesColumn.QualifiedName & ", SUM(" & VencimentosDescontosIR.DescontoPensoesColumn.QualifiedName & ") AS Total "
-            strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
-            strSql = strSql & GalmelioDal.DALPESSOAL.Tables.VencimentosDescontosIR & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIR.Fk_VencimentoColumn.QualifiedName & " "
+            strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
+            strSql = strSql & InovarDal.DALPESSOAL.Tables.VencimentosDescontosIR & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIR.Fk_VencimentoColumn.QualifiedName & " "
             ' Only rows with Fk_Escola = 1 are counted. The same filter is repeated in every
             ' salary query in this class.
             strSql = strSql & "WHERE (" & Vencimento.Fk_EscolaColumn.QualifiedName & " = 1) AND (" & Vencimento.AnoColumn.QualifiedName & " = @Ano) "
@@ -50,8 +50,8 @@ Namespace DAL
             ' A second source of pension deductions from the supplementary table. Its per-month
             ' totals are added to the first query's totals, not kept apart.
             strSql = "SELECT " & Vencimento.MesColumn.QualifiedName & ", SUM(" & VencimentosDescontosIRSSupl.ValorDescontoPensoesColumn.QualifiedName & ") AS Total "
-            strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
-            strSql = strSql & GalmelioDal.DALPESSOAL.Tables.VencimentosDescontosIRSSupl & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIRSSupl.Fk_VencimentoColumn.QualifiedName & " "
+            strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
+            strSql = strSql & InovarDal.DALPESSOAL.Tables.VencimentosDescontosIRSSupl & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIRSSupl.Fk_VencimentoColumn.QualifiedName & " "
             strSql = strSql & "WHERE (" & Vencimento.Fk_EscolaColumn.QualifiedName & " = 1) AND (" & Vencimento.AnoColumn.QualifiedName & " = @Ano) "
             strSql = strSql & "GROUP BY " & Vencimento.MesColumn.QualifiedName & " "
             strSql = strSql & "HAVING (SUM(" & VencimentosDescontosIRSSupl.ValorDescontoPensoesColumn.QualifiedName & ") <> 0)"
@@ -65,8 +65,8 @@ Namespace DAL
             ' MesGuia below runs only behind the same flag, so it never meets the missing column.
             If ValidaMesPagamento = True Then
                 strSql = "SELECT " & Desconto.TipoDescontoColumn.QualifiedName & ", MONTH(" & GuiasVencimento.DataPagamentoColumn.QualifiedName & ") AS MesPag, MONTH(" & GuiasVencimento.DataGuiaColumn.QualifiedName & ") AS MesGuia "
-                strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.GuiasVencimento & " INNER JOIN "
-                strSql = strSql & GalmelioDal.DALPESSOAL.Tables.Desconto & " ON " & GuiasVencimento.Fk_DescontoColumn.QualifiedName & " = " & Desconto.Pk_DescontoColumn.QualifiedName & " "
+                strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.GuiasVencimento & " INNER JOIN "
+                strSql = strSql & InovarDal.DALPESSOAL.Tables.Desconto & " ON " & GuiasVencimento.Fk_DescontoColumn.QualifiedName & " = " & Desconto.Pk_DescontoColumn.QualifiedName & " "
                 ' Type codes 5 and 555 are the same codes used as tuple keys in
                 ' GetDescontoIRSPensoesComTipoDesconto.
                 strSql = strSql & "WHERE (YEAR(" & GuiasVencimento.DataPagamentoColumn.QualifiedName & ") = @Ano) AND (" & Desconto.TipoDescontoColumn.QualifiedName & " IN (5, 555)) "
@@ -155,8 +155,8 @@ Namespace DAL
             Ano = UtilService.GetAnoCivilCorreto(Ano)
 
             strSql = "SELECT " & Vencimento.MesColumn.QualifiedName & ", SUM(" & VencimentosDescontosIR.DescontoPensoesColumn.QualifiedName & ") AS Total "
-            strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
-            strSql = strSql & GalmelioDal.DALPESSOAL.Tables.VencimentosDescontosIR & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIR.Fk_VencimentoColumn.QualifiedName & " "
+            strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
+            strSql = strSql & InovarDal.DALPESSOAL.Tables.VencimentosDescontosIR & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIR.Fk_VencimentoColumn.QualifiedName & " "
             strSql = strSql & "WHERE (" & Vencimento.Fk_EscolaColumn.QualifiedName & " = 1) AND (" & Vencimento.FonteFinanciamentoColumn.QualifiedName & " = @FF) AND (" & Vencimento.AnoColumn.QualifiedName & " = @Ano) "
             strSql = strSql & "GROUP BY " & Vencimento.MesColumn.QualifiedName & " "
             strSql = strSql & "HAVING (SUM(" & VencimentosDescontosIR.DescontoPensoesColumn.QualifiedName & ") <> 0)"
@@ -164,8 +164,8 @@ Namespace DAL
             Dim DT As DataTable = SQL.Q(SubsonicProviderHelpers.Pessoal, strSql, SQL.Parameter("FF", FF), SQL.Parameter("Ano", Ano))
 
             strSql = "SELECT " & Vencimento.MesColumn.QualifiedName & ", SUM(" & VencimentosDescontosIRSSupl.ValorDescontoPensoesColumn.QualifiedName & ") AS Total "
-            strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
-            strSql = strSql & GalmelioDal.DALPESSOAL.Tables.VencimentosDescontosIRSSupl & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIRSSupl.Fk_VencimentoColumn.QualifiedName & " "
+            strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
+            strSql = strSql & InovarDal.DALPESSOAL.Tables.VencimentosDescontosIRSSupl & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIRSSupl.Fk_VencimentoColumn.QualifiedName & " "
             strSql = strSql & "WHERE (" & Vencimento.Fk_EscolaColumn.QualifiedName & " = 1) AND (" & Vencimento.FonteFinanciamentoColumn.QualifiedName & " = @FF) AND (" & Vencimento.AnoColumn.QualifiedName & " = @Ano) "
             strSql = strSql & "GROUP BY " & Vencimento.MesColumn.QualifiedName & " "
             strSql = strSql & "HAVING (SUM(" & VencimentosDescontosIRSSupl.ValorDescontoPensoesColumn.QualifiedName & ") <> 0)"
@@ -205,8 +205,8 @@ Namespace DAL
             Ano = UtilService.GetAnoCivilCorreto(Ano)
 
             strSql = "SELECT " & Vencimento.MesColumn.QualifiedName & ", SUM(" & VencimentosDescontosIR.DescontoPensoesColumn.QualifiedName & ") AS Total "
-            strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
-            strSql = strSql & GalmelioDal.DALPESSOAL.Tables.VencimentosDescontosIR & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIR.Fk_VencimentoColumn.QualifiedName & " "
+            strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
+            strSql = strSql & InovarDal.DALPESSOAL.Tables.VencimentosDescontosIR & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIR.Fk_VencimentoColumn.QualifiedName & " "
             strSql = strSql & "WHERE (" & Vencimento.Fk_EscolaColumn.QualifiedName & " = 1) AND (" & Vencimento.FonteFinanciamentoColumn.QualifiedName & " = @FF) AND (" & Vencimento.AnoColumn.QualifiedName & " = @Ano) "
             strSql = strSql & "GROUP BY " & Vencimento.MesColumn.QualifiedName & " "
             strSql = strSql & "HAVING (SUM(" & VencimentosDescontosIR.DescontoPensoesColumn.QualifiedName & ") <> 0)"
@@ -214,8 +214,8 @@ Namespace DAL
             Dim DT As DataTable = SQL.Q(SubsonicProviderHelpers.Pessoal, strSql, SQL.Parameter("FF", FF), SQL.Parameter("Ano", Ano))
 
             strSql = "SELECT " & Vencimento.MesColumn.QualifiedName & ", SUM(" & VencimentosDescontosIRSSupl.ValorDescontoPensoesColumn.QualifiedName & ") AS Total "
-            strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
-            strSql = strSql & GalmelioDal.DALPESSOAL.Tables.VencimentosDescontosIRSSupl & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIRSSupl.Fk_VencimentoColumn.QualifiedName & " "
+            strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
+            strSql = strSql & InovarDal.DALPESSOAL.Tables.VencimentosDescontosIRSSupl & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIRSSupl.Fk_VencimentoColumn.QualifiedName & " "
             strSql = strSql & "WHERE (" & Vencimento.Fk_EscolaColumn.QualifiedName & " = 1) AND (" & Vencimento.FonteFinanciamentoColumn.QualifiedName & " = @FF) AND (" & Vencimento.AnoColumn.QualifiedName & " = @Ano) "
             strSql = strSql & "GROUP BY " & Vencimento.MesColumn.QualifiedName & " "
             strSql = strSql & "HAVING (SUM(" & VencimentosDescontosIRSSupl.ValorDescontoPensoesColumn.QualifiedName & ") <> 0)"
@@ -272,9 +272,9 @@ Namespace DAL
             Ano = UtilService.GetAnoCivilCorreto(Ano)
 
             strSql = "SELECT 'IRS-' + " & Pessoal.DocenteColumn.QualifiedName & " + '-' + CAST(" & Vencimento.FonteFinanciamentoColumn.QualifiedName & " AS VARCHAR(50)) AS Docente, SUM(" & VencimentosDescontosIR.DescontoPensoesColumn.QualifiedName & ") AS Total "
-            strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
-            strSql = strSql & GalmelioDal.DALPESSOAL.Tables.VencimentosDescontosIR & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIR.Fk_VencimentoColumn.QualifiedName & " "
-            strSql = strSql & "INNER JOIN " & GalmelioDal.DALPESSOAL.Tables.Pessoal & " ON " & Vencimento.Fk_PessoalColumn.QualifiedName & " = " & Pessoal.Pk_PessoalColumn.QualifiedName & " "
+            strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
+            strSql = strSql & InovarDal.DALPESSOAL.Tables.VencimentosDescontosIR & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIR.Fk_VencimentoColumn.QualifiedName & " "
+            strSql = strSql & "INNER JOIN " & InovarDal.DALPESSOAL.Tables.Pessoal & " ON " & Vencimento.Fk_PessoalColumn.QualifiedName & " = " & Pessoal.Pk_PessoalColumn.QualifiedName & " "
             ' Mes is an Integer, so the list inserted here holds only numbers.
             strSql = strSql & "WHERE (" & Vencimento.Fk_EscolaColumn.QualifiedName & " = 1) AND (" & Vencimento.AnoColumn.QualifiedName & " = @Ano) AND (" & Vencimento.MesColumn.QualifiedName & " IN " & MesesRem & ") "
             strSql = strSql & "GROUP BY 'IRS-' + " & Pessoal.DocenteColumn.QualifiedName & " + '-'  + CAST(" & Vencimento.FonteFinanciamentoColumn.QualifiedName & " AS VARCHAR(50)) "
@@ -287,9 +287,9 @@ Namespace DAL
             result = DT.ToDictionary(Of String, Double)("Docente", "Total")
 
             strSql = "SELECT 'IRSS-' + " & Pessoal.DocenteColumn.QualifiedName & " + '-'  + CAST(" & Vencimento.FonteFinanciamentoColumn.QualifiedName & " AS VARCHAR(50)) AS Docente, SUM(" & VencimentosDescontosIRSSupl.ValorDescontoPensoesColumn.QualifiedName & ") AS Total "
-            strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
-            strSql = strSql & GalmelioDal.DALPESSOAL.Tables.VencimentosDescontosIRSSupl & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIRSSupl.Fk_VencimentoColumn.QualifiedName & " "
-            strSql = strSql & "INNER JOIN " & GalmelioDal.DALPESSOAL.Tables.Pessoal & " ON " & Vencimento.Fk_PessoalColumn.QualifiedName & " = " & Pessoal.Pk_PessoalColumn.QualifiedName & " "
+            strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.Vencimento & " INNER JOIN "
+            strSql = strSql & InovarDal.DALPESSOAL.Tables.VencimentosDescontosIRSSupl & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosDescontosIRSSupl.Fk_VencimentoColumn.QualifiedName & " "
+            strSql = strSql & "INNER JOIN " & InovarDal.DALPESSOAL.Tables.Pessoal & " ON " & Vencimento.Fk_PessoalColumn.QualifiedName & " = " & Pessoal.Pk_PessoalColumn.QualifiedName & " "
             strSql = strSql & "WHERE (" & Vencimento.Fk_EscolaColumn.QualifiedName & " = 1) AND (" & Vencimento.AnoColumn.QualifiedName & " = @Ano) AND (" & Vencimento.MesColumn.QualifiedName & " IN " & MesesRem & ") "
             strSql = strSql & "GROUP BY 'IRSS-' + " & Pessoal.DocenteColumn.QualifiedName & " + '-'  + CAST(" & Vencimento.FonteFinanciamentoColumn.QualifiedName & " AS VARCHAR(50)) "
             strSql = strSql & "HAVING (SUM(" & VencimentosDescontosIRSSupl.ValorDescontoPensoesColumn.QualifiedName & ") <> 0)"
@@ -321,8 +321,8 @@ Namespace DAL
             Ano = UtilService.GetAnoCivilCorreto(Ano)
 
             strSql = "SELECT " & Desconto.TipoDescontoColumn.QualifiedName & ", MONTH(" & GuiasVencimento.DataPagamentoColumn.QualifiedName & ") AS Mes, SUM(" & GuiasVencimento.FF111ValorColumn.QualifiedName & " + " & GuiasVencimento.FF123ValorColumn.QualifiedName & " + " & GuiasVencimento.FF153ValorColumn.QualifiedName & " + " & GuiasVencimento.FF242ValorColumn.QualifiedName & ") AS Total "
-            strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.GuiasVencimento & " INNER JOIN "
-            strSql = strSql & GalmelioDal.DALPESSOAL.Tables.Desconto & " ON " & GuiasVencimento.Fk_DescontoColumn.QualifiedName & " = " & Desconto.Pk_DescontoColumn.QualifiedName & " "
+            strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.GuiasVencimento & " INNER JOIN "
+            strSql = strSql & InovarDal.DALPESSOAL.Tables.Desconto & " ON " & GuiasVencimento.Fk_DescontoColumn.QualifiedName & " = " & Desconto.Pk_DescontoColumn.QualifiedName & " "
             strSql = strSql & "WHERE (YEAR(" & GuiasVencimento.DataPagamentoColumn.QualifiedName & ") = @Ano) AND (" & Desconto.TipoDescontoColumn.QualifiedName & " IN (5, 555)) "
             strSql = strSql & "GROUP BY " & Desconto.TipoDescontoColumn.QualifiedName & ", MONTH(" & GuiasVencimento.DataPagamentoColumn.QualifiedName & ") "
             Dim DT As DataTable = SQL.Q(SubsonicProviderHelpers.Pessoal, strSql, SQL.Parameter("Ano", Ano))
@@ -352,7 +352,7 @@ Namespace DAL
 
             Dim strSql As String = ""
             strSql = "SELECT " & TabelaRubrica.DesignacaoColumn.QualifiedName & " "
-            strSql = strSql & "FROM " & GalmelioDal.DALPESSOAL.Tables.TabelaRubrica & " "
+            strSql = strSql & "FROM " & InovarDal.DALPESSOAL.Tables.TabelaRubrica & " "
             ' Spaces are stripped from both the stored value and the argument, so "1 2" and "12"
             ' match each other.
             strSql = strSql & "WHERE (REPLACE(" & TabelaRubrica.ClassificacaoEconomicaColumn.QualifiedName & ",' ' ,'') = @Rubrica) "
@@ -373,7 +373,7 @@ Namespace DAL
             ' Does nothing and raises no error when the probe fails.
             If Not UseProgramaGalmelioPessoal() Then Exit Sub
 
-            Dim objReqFundos = New GalmelioServices.Pessoal.RequisicaoFundosService
+            Dim objReqFundos = New InovarServices.Pessoal.RequisicaoFundosService
             objReqFundos.DeleteDataPagamentoReqFundos(ListaIDReqFundosRubricas, UtilizadorLog)
 
         End Sub
@@ -383,7 +383,7 @@ Namespace DAL
             ' Does nothing and raises no error when the probe fails.
             If Not UseProgramaGalmelioPessoal() Then Exit Sub
 
-            Dim objReqFundos = New GalmelioServices.Pessoal.RequisicaoFundosService
+            Dim objReqFundos = New InovarServices.Pessoal.RequisicaoFundosService
             objReqFundos.UpdateDataPagamentoReqFundosRubrica(IDReqFundosRubrica, Dia, UtilizadorLog)
 
         End Sub

@@ -61,6 +61,52 @@ Namespace DALContab
 		
     End Class
 
+'''<summary>
+''' Collection class that wraps the D_AnaliticaDiscSInic active record object.
+'''</summary>
+<Serializable()> _
+Public Class D_AnaliticaDiscSInicCollection
+    Inherits ActiveList(Of D_AnaliticaDiscSInic, D_AnaliticaDiscSInicCollection)
+    ''' <summary>
+    ''' Keeps only the records whose property values equal every Equals clause in wheres, and
+    ''' removes the rest from this same collection, which is then returned. No copy is made. A
+    ''' clause with any other comparison never removes an item.
+    ''' </summary>
+    Public Function Filter() As D_AnaliticaDiscSInicCollection
+        ' Walking from the last index down means a removal never shifts the positions still to be
+        ' visited.
+        For i As Integer = Me.Count - 1 To 0 Step -1
+            Dim item As D_AnaliticaDiscSInic = Me(i)
+            For Each whereClause As Where In wheres
+                Dim isMatch As Boolean = False
+                ' The property is looked up by the clause's column name, so each property name
+                ' must stay spelled exactly like its column, case included.
+                Dim prop As System.Reflection.PropertyInfo = item.GetType().GetProperty(whereClause.ColumnName)
+                If prop.CanRead Then
+                    Dim val As Object = prop.GetValue(item, Nothing)
+                    Select Case whereClause.Comparison
+                        Case Comparison.Equals
+                            ' Equals on a boxed value also compares types, so the parameter must
+                            ' carry the property's type; a boxed Long 7 never equals an Integer 7.
+                            ' With a clause IdEscola = 7, a record holding 9 is dropped and one
+                            ' holding 7 stays.
+                            If Not val.Equals(whereClause.ParameterValue) Then
+                                isMatch = True
+                            End If
+                    End Select
+                End If
+                If isMatch Then
+                    ' Once the item is gone the remaining clauses need not be tested for it.
+                    Me.Remove(item)
+                    Exit For
+                End If
+            Next
+        Next
+        Return Me
+    End Function
+
+End Class
+
     ''' <summary>
 	''' An ActiveRecord class which wraps the D_AnaliticaDiscSInic table.
 	''' </summary>

@@ -8,14 +8,6 @@ Imports System.Web
 Imports System.Xml.Serialization
 
 Namespace DALContab
-	''' <summary>
-''' Strongly-typed collection for the D_POCEAquisicaoBensValores class.
-''' </summary>
-<Serializable()> _
-Partial Public Class D_POCEAquisicaoBensValoresCollection
-    Inherits ActiveList(Of D_POCEAquisicaoBensValores, D_POCEAquisicaoBensValoresCollection)
-End Class
-
 ''' <summary>
 ''' This is an ActiveRecord class which wraps the D_POCEAquisicaoBensValores table.
 ''' </summary>

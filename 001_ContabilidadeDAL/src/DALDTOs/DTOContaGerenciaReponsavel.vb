@@ -1,4 +1,4 @@
-Imports Galmelio.MOD.DAL.Models
+Imports Inovar.MOD.DAL.Models
 
 Namespace DALDTOs
     ''' <summary>

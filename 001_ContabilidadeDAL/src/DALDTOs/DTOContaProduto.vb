@@ -1,5 +1,5 @@
 Imports ContabilidadeDAL.ContabilidadeBD
-Imports Galmelio.MOD.DAL.Models
+Imports Inovar.MOD.DAL.Models
 
 Namespace DALDTOs
     Public Class DTOContaProduto

@@ -1,4 +1,4 @@
-Imports Galmelio.MOD.ModGerais
+Imports Inovar.MOD.ModGerais
 
 Namespace DALDTOs
 Public Class DTODadosGraficos

@@ -1,7 +1,7 @@
 Imports System
 Imports Xceed.Words.NET
 Imports Xceed.Document.NET
-Imports Galmelio.MOD.ModContabilidade
+Imports Inovar.MOD.ModContabilidade
 
 Namespace DALDTOs
 Public Class DTODadosReceitaDoEstado

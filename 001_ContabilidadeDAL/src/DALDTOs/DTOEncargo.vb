@@ -19,7 +19,7 @@ Namespace DALDTOs
         ''' <summary>
         ''' Held as given. ToDTOEncargoASE builds a new object instead of returning this one.
         ''' </summary>
-        Public Property _DTOEncargoSASE As GalmelioServices.DALDTOsSASE.DTOEncargo
+        Public Property _DTOEncargoSASE As InovarServices.DALDTOsSASE.DTOEncargo
 
         ''' <summary>
         ''' Used as the label number by GetDescricaoNumCompromisso only for off-budget charges dated
@@ -458,7 +458,7 @@ Namespace DALDTOs
         ''' values in this order. Dates are kept as strings, and only GetDescricaoNumCompromisso
         ''' parses one.
         ''' </summary>
-        Public Sub New(ByVal PKEncargo As Integer, ByVal NumeroCompromisso As Integer, ByVal DataCompromisso As String, ByVal NumeroRequisicao As Integer, ByVal CodigoRequisicao As String, ByVal NumeroRDF As Integer, ByVal CodigoRDF As String, ByVal DataRequisicao As String, ByVal DataRDF As String, ByVal FKFornecedor As Integer, ByVal NomeFornecedor As String, ByVal FKAlunoFornecedor As Integer, ByVal FKPessoalFornecedor As Integer, ByVal ValorTotalSemIva As Double, ByVal ValorTotalIva As Double, ByVal ValorTotalComIva As Double, ByVal FKFolio As Integer, ByVal NomeFolio As String, ByVal NumeroAtividade As String, ByVal NumeroFonteFinac As String, ByVal FKClassificacaoEconomica As Integer, ByVal ClassificacaoEconomica As String, ByVal FKFolhaCofre As Integer, ByVal NumeroFolhaCofre As Integer, ByVal DataFatura As String, ByVal NumeroFatura As String, ByVal FKTipoPagamento As Integer, ByVal FormaPagamento As String, ByVal DataPagamento As String, ByVal NomeAnexos As String, ByVal ValorTotalSemIvaInicial As Double, ByVal ValorTotalIvaInicial As Double, ByVal ValorTotalComIvaInicial As Double, ByVal CentroCustos As List(Of DTOEncargoCentroCusto), ByVal DataAutorizacaoPag As String, ByVal Observacoes As String, ByVal ExtraOrcamental As Boolean, ByVal FKEncargoSASE As Integer, ByVal NumeroAutorizacao As Integer, ByVal FKRubricaOrcamentalColuna6 As Integer, ByVal FKEncargoEstornado As Integer, ByVal FKEncargoSaseEstornado As Integer, ByVal DTOEncargoSASE As GalmelioServices.DALDTOsSASE.DTOEncargo, ByVal NumExtraOrc As Integer, ByVal KeyEncargoSimplificado As String, ByVal FkCliente As Integer, ByVal NumeroGuiaExtraorcamental As String, ByVal DUCGuiaExtraorcamental As String, ByVal DadosGuiaReposicaoExtraOrcamental As DTOEncargoGuiaExtraOrc)
+        Public Sub New(ByVal PKEncargo As Integer, ByVal NumeroCompromisso As Integer, ByVal DataCompromisso As String, ByVal NumeroRequisicao As Integer, ByVal CodigoRequisicao As String, ByVal NumeroRDF As Integer, ByVal CodigoRDF As String, ByVal DataRequisicao As String, ByVal DataRDF As String, ByVal FKFornecedor As Integer, ByVal NomeFornecedor As String, ByVal FKAlunoFornecedor As Integer, ByVal FKPessoalFornecedor As Integer, ByVal ValorTotalSemIva As Double, ByVal ValorTotalIva As Double, ByVal ValorTotalComIva As Double, ByVal FKFolio As Integer, ByVal NomeFolio As String, ByVal NumeroAtividade As String, ByVal NumeroFonteFinac As String, ByVal FKClassificacaoEconomica As Integer, ByVal ClassificacaoEconomica As String, ByVal FKFolhaCofre As Integer, ByVal NumeroFolhaCofre As Integer, ByVal DataFatura As String, ByVal NumeroFatura As String, ByVal FKTipoPagamento As Integer, ByVal FormaPagamento As String, ByVal DataPagamento As String, ByVal NomeAnexos As String, ByVal ValorTotalSemIvaInicial As Double, ByVal ValorTotalIvaInicial As Double, ByVal ValorTotalComIvaInicial As Double, ByVal CentroCustos As List(Of DTOEncargoCentroCusto), ByVal DataAutorizacaoPag As String, ByVal Observacoes As String, ByVal ExtraOrcamental As Boolean, ByVal FKEncargoSASE As Integer, ByVal NumeroAutorizacao As Integer, ByVal FKRubricaOrcamentalColuna6 As Integer, ByVal FKEncargoEstornado As Integer, ByVal FKEncargoSaseEstornado As Integer, ByVal DTOEncargoSASE As InovarServices.DALDTOsSASE.DTOEncargo, ByVal NumExtraOrc As Integer, ByVal KeyEncargoSimplificado As String, ByVal FkCliente As Integer, ByVal NumeroGuiaExtraorcamental As String, ByVal DUCGuiaExtraorcamental As String, ByVal DadosGuiaReposicaoExtraOrcamental As DTOEncargoGuiaExtraOrc)
             _PK_Encargo = PKEncargo
             _Numero_Compromisso = NumeroCompromisso
             _Data_Compromisso = DataCompromisso
@@ -550,14 +550,14 @@ Namespace DALDTOs
         ''' constructor's signature exactly; reordering fields here silently swaps values of the
         ''' same type.
         ''' </summary>
-        Public Function ToDTOEncargoASE(FkSetor As Integer) As GalmelioServices.DALDTOsSASE.DTOEncargo
+        Public Function ToDTOEncargoASE(FkSetor As Integer) As InovarServices.DALDTOsSASE.DTOEncargo
             ' The key passed is FKEncargoSASE, not PK_Encargo. The document list always starts
             ' empty. Centro_Custos, Forma_Pagamento, Nome_Folio, Fk_Cliente, _FKEncargoEstornado,
             ' _KeyEncargoSimplificado and the refund guide data are not carried over.
-            Return New GalmelioServices.DALDTOsSASE.DTOEncargo(Me.FKEncargoSASE, Me.Numero_Requisicao, Me._Codigo_Requisicao, Me._Numero_RDF, Me._Codigo_RDF, Me.Data_Requisicao, Me.Data_RDF, Me.FK_Fornecedor, Me.Nome_Fornecedor,
+            Return New InovarServices.DALDTOsSASE.DTOEncargo(Me.FKEncargoSASE, Me.Numero_Requisicao, Me._Codigo_Requisicao, Me._Numero_RDF, Me._Codigo_RDF, Me.Data_Requisicao, Me.Data_RDF, Me.FK_Fornecedor, Me.Nome_Fornecedor,
                                                                               Me.Valor_TotalSemIva, Me.Valor_TotalIva, Me.Valor_TotalComIva, Me._FK_FolhaCofre, Me.Numero_FolhaCofre, Me.Data_Fatura, Me.Numero_Fatura, Me.FK_TipoPagamento, Me.Data_Pagamento, Me.Nome_Anexos, FkSetor, "Setor",
                                                                               Me.Numero_Compromisso, Me.Data_Compromisso,
-                                                                              New List(Of GalmelioServices.DALDTOsSASE.DTODocumentosEncargo), Me.FK_ClassificacaoEconomica,
+                                                                              New List(Of InovarServices.DALDTOsSASE.DTODocumentosEncargo), Me.FK_ClassificacaoEconomica,
                                                                               Me.Classificacao_Economica, Me.Numero_FonteFinanc, Me.Numero_Atividade, Me.NumAutorizacao, Me.Data_AutorizacaoPag,
                                                                               Me._Observacoes, Me._FKRubricaOrcamentalColuna6, Me._ExtraOrcamental, Me.FK_Folio, Me._FKEncargoSaseEstornado, Me._NumExtraOrc, Me.ValorTotalSemIva_Inicial, Me.ValorTotalIva_Inicial, Me.ValorTotalComIva_Inicial)
 

@@ -1,4 +1,4 @@
-Imports Galmelio.GalmelioDAL.DAL
+Imports Galmelio.InovarDAL.DAL
 
 Namespace DALDTOs
     Public Class DTOPlanoAnualAtividades

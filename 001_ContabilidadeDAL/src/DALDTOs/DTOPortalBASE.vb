@@ -1,5 +1,5 @@
-Imports Galmelio.GalmelioDAL.DAL
-Imports Galmelio.PortalBaseModels.ServiceReferencePortalBase
+Imports Galmelio.InovarDAL.DAL
+Imports Inovar.PortalBaseModels.ServiceReferencePortalBase
 
 Namespace DALDTOs
     Public Class DTOPortalBASE

@@ -1,6 +1,6 @@
 Imports System.Data.SqlClient
-Imports GalmelioServices
-Imports GalmelioServices.DALDTOsSASE
+Imports InovarServices
+Imports InovarServices.DALDTOsSASE
 
 Namespace DALDTOs
     ''' <summary>
@@ -35,7 +35,7 @@ Namespace DALDTOs
                        ByVal FK_RelacaoNecessidadesSASE As Integer,
                        ByVal DictFolios As List(Of DTOFolio),
                        ByVal NumeroCabimento As Integer,
-                       ByVal dtoRelNecessidadesSase As GalmelioServices.DALDTOsSASE.DTORelacaoNecessidades,
+                       ByVal dtoRelNecessidadesSase As InovarServices.DALDTOsSASE.DTORelacaoNecessidades,
                        ByVal RelacaoSemProdutos As Boolean,
                        ByVal medida As Integer)
             _PK_RelacaoNecessidades = PKRelacaoNecessidades
@@ -109,7 +109,7 @@ Namespace DALDTOs
         ''' resolves to this class itself rather than the imported type of the same name. The
         ''' constructor parameter is qualified for the same reason.
         ''' </summary>
-        Public Property _dtoRelNecessidadesSase As GalmelioServices.DALDTOsSASE.DTORelacaoNecessidades
+        Public Property _dtoRelNecessidadesSase As InovarServices.DALDTOsSASE.DTORelacaoNecessidades
         Public Property _RelacaoSemProdutos As Boolean
         Public Property Medida As Integer
 

@@ -1,5 +1,5 @@
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioServices.DALDTOsSASE
+Imports InovarServices.DALDTOsSASE
 
 Namespace DALDTOs
     ''' <summary>

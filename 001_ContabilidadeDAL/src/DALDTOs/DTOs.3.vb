@@ -1,5 +1,5 @@
 Imports ContabilidadeDAL.DAL
-Imports GalmelioServices.DALDTOsSASE
+Imports InovarServices.DALDTOsSASE
 
 Namespace DALDTOs
 

@@ -7,7 +7,7 @@ Imports System.Collections.Generic
 Imports System.Data
 Imports System.Data.SqlClient
 Imports System.Xml.Serialization
-Imports GalmelioDal
+Imports InovarDal
 Imports System.Web
 
 #End Region

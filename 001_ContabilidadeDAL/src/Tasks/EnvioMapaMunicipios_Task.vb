@@ -1,6 +1,6 @@
 Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.DALDTOs
-Imports GalmelioServices
+Imports InovarServices
 
 Namespace Tasks
     Friend Class EnvioMapaMunicipios_Task
@@ -56,7 +56,7 @@ Namespace Tasks
 
                 ' Record 1 supplies the endpoint and the app key, which is used as the token for
                 ' every send below.
-                Dim escola As New GalmelioDal.DALIDENT.Escola(1)
+                Dim escola As New InovarDal.DALIDENT.Escola(1)
 
                 endpoint = escola.EndpointCentralMatriculas
                 token = escola.AppKey

@@ -1,0 +1,31 @@
+' Stands in for the missing DTODemoAlteracoesPatrimonioLiquido: one line of the statement of changes in net equity (DAPL).
+Namespace DALDTOs
+    ''' <summary>
+    ''' One line of the statement of changes in net equity: which total it is, its rubric for the
+    ''' Court of Auditors export, and the values the reports and checks read.
+    ''' </summary>
+    Public Class DTODemoAlteracoesPatrimonioLiquido
+        ''' <summary>
+        ''' The total lines of the statement that callers look up.
+        ''' </summary>
+        Public Enum Identificador
+            Nenhum
+            Total_1
+            Total_3
+            Total_6
+        End Enum
+
+        ''' <summary>
+        ''' The rubric of the line in the Court of Auditors export; Nenhum when it has none.
+        ''' </summary>
+        Public Enum TipoRubricaDAPL
+            Nenhum
+        End Enum
+
+        Public Property TipoIdent As Identificador
+        Public Property RubricaDAPL As TipoRubricaDAPL
+        Public Property Descricao As String
+        Public Property ResultadoLiquidoPeriodo As Double
+        Public Property TotalPatrimonioLiquido As Double
+    End Class
+End Namespace

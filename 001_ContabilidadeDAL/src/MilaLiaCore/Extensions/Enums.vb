@@ -1,0 +1,18 @@
+' Stands in for MilaLia.Core.Extensions.Enums, the core library's listings of an enumeration.
+Namespace Global.MilaLia.Core.Extensions
+
+    Public Module Enums
+
+        ''' <summary>Each value of the enumeration (as a number) with its name.</summary>
+        Public Function AsDictionary(Of T As Structure)() As Dictionary(Of Integer, String)
+            Return [Enum].GetValues(GetType(T)).Cast(Of Object)().ToDictionary(Function(v) Convert.ToInt32(v), Function(v) [Enum].GetName(GetType(T), v))
+        End Function
+
+        ''' <summary>The names of the enumeration's values, in order of value.</summary>
+        Public Function AsArray(Of T As Structure)() As String()
+            Return [Enum].GetValues(GetType(T)).Cast(Of Object)().Select(Function(v) [Enum].GetName(GetType(T), v)).ToArray()
+        End Function
+
+    End Module
+
+End Namespace

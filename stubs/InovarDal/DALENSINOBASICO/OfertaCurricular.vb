@@ -1,0 +1,93 @@
+﻿' Stands in for OfertaCurricular, the other product's SubSonic record of table OfertaCurricular in its basic-education (Basico) database; columns and members its callers here use only.
+Imports SubSonic
+
+Namespace InovarDal.DALENSINOBASICO
+
+    <Serializable()> _
+    Public Class OfertaCurricular
+        Inherits ActiveRecord(Of OfertaCurricular)
+
+        Public Sub New()
+            SetSQLProps()
+            MarkNew()
+        End Sub
+
+        Public Sub New(ByVal keyID As Object)
+            SetSQLProps()
+            LoadByKey(keyID)
+        End Sub
+
+        Public Sub New(ByVal columnName As String, ByVal columnValue As Object)
+            SetSQLProps()
+            LoadByParam(columnName, columnValue)
+        End Sub
+
+        Protected Shared Sub SetSQLProps()
+            GetTableSchema()
+        End Sub
+
+        Public Shared ReadOnly Property Schema() As TableSchema.Table
+            Get
+                If BaseSchema Is Nothing Then SetSQLProps()
+                Return BaseSchema
+            End Get
+        End Property
+
+        Private Shared Sub GetTableSchema()
+            If Not IsSchemaInitialized Then
+                Dim tblSchema As New TableSchema.Table("OfertaCurricular", TableType.Table, DataService.GetInstance("SubSonicProviderBasico"))
+                tblSchema.Columns = New TableSchema.TableColumnCollection()
+                tblSchema.SchemaName = "dbo"
+                Dim colvarPk_OfertaCurricular As New TableSchema.TableColumn(tblSchema)
+                colvarPk_OfertaCurricular.ColumnName = "Pk_OfertaCurricular"
+                colvarPk_OfertaCurricular.DataType = DbType.Int32
+                colvarPk_OfertaCurricular.IsPrimaryKey = True
+                colvarPk_OfertaCurricular.AutoIncrement = True
+                colvarPk_OfertaCurricular.IsNullable = False
+                tblSchema.Columns.Add(colvarPk_OfertaCurricular)
+                Dim colvarFk_MatrizCurricular As New TableSchema.TableColumn(tblSchema)
+                colvarFk_MatrizCurricular.ColumnName = "Fk_MatrizCurricular"
+                colvarFk_MatrizCurricular.DataType = DbType.Int32
+                colvarFk_MatrizCurricular.IsPrimaryKey = False
+                colvarFk_MatrizCurricular.AutoIncrement = False
+                colvarFk_MatrizCurricular.IsNullable = True
+                tblSchema.Columns.Add(colvarFk_MatrizCurricular)
+                Dim colvarFk_Turma As New TableSchema.TableColumn(tblSchema)
+                colvarFk_Turma.ColumnName = "Fk_Turma"
+                colvarFk_Turma.DataType = DbType.Int32
+                colvarFk_Turma.IsPrimaryKey = False
+                colvarFk_Turma.AutoIncrement = False
+                colvarFk_Turma.IsNullable = True
+                tblSchema.Columns.Add(colvarFk_Turma)
+                BaseSchema = tblSchema
+                DataService.Providers("SubSonicProviderBasico").AddSchema("OfertaCurricular", tblSchema)
+            End If
+        End Sub
+
+        Public Shared ReadOnly Property Fk_MatrizCurricularColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(1)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Fk_TurmaColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(2)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Pk_OfertaCurricularColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(0)
+            End Get
+        End Property
+
+        Public Structure Columns
+            Dim x As Integer
+            Public Shared Pk_OfertaCurricular As String = "Pk_OfertaCurricular"
+            Public Shared Fk_MatrizCurricular As String = "Fk_MatrizCurricular"
+            Public Shared Fk_Turma As String = "Fk_Turma"
+        End Structure
+    End Class
+
+End Namespace

@@ -1,0 +1,59 @@
+﻿' Stands in for Escola, the other product's SubSonic record of table D_Escola in its identification (Ident) database; columns and members its callers here use only.
+Imports SubSonic
+
+Namespace InovarDal.DALIDENT
+
+    <Serializable()> _
+    Public Class Escola
+        Inherits ActiveRecord(Of Escola)
+
+        Public Sub New()
+            SetSQLProps()
+            MarkNew()
+        End Sub
+
+        Public Sub New(ByVal keyID As Object)
+            SetSQLProps()
+            LoadByKey(keyID)
+        End Sub
+
+        Public Sub New(ByVal columnName As String, ByVal columnValue As Object)
+            SetSQLProps()
+            LoadByParam(columnName, columnValue)
+        End Sub
+
+        Protected Shared Sub SetSQLProps()
+            GetTableSchema()
+        End Sub
+
+        Public Shared ReadOnly Property Schema() As TableSchema.Table
+            Get
+                If BaseSchema Is Nothing Then SetSQLProps()
+                Return BaseSchema
+            End Get
+        End Property
+
+        Private Shared Sub GetTableSchema()
+            If Not IsSchemaInitialized Then
+                Dim tblSchema As New TableSchema.Table("D_Escola", TableType.Table, DataService.GetInstance("SubSonicProviderIdent"))
+                tblSchema.Columns = New TableSchema.TableColumnCollection()
+                tblSchema.SchemaName = "dbo"
+                Dim colvarPk_Escola As New TableSchema.TableColumn(tblSchema)
+                colvarPk_Escola.ColumnName = "Pk_Escola"
+                colvarPk_Escola.DataType = DbType.Int32
+                colvarPk_Escola.IsPrimaryKey = True
+                colvarPk_Escola.AutoIncrement = True
+                colvarPk_Escola.IsNullable = False
+                tblSchema.Columns.Add(colvarPk_Escola)
+                BaseSchema = tblSchema
+                DataService.Providers("SubSonicProviderIdent").AddSchema("D_Escola", tblSchema)
+            End If
+        End Sub
+
+        Public Structure Columns
+            Dim x As Integer
+            Public Shared Pk_Escola As String = "Pk_Escola"
+        End Structure
+    End Class
+
+End Namespace

@@ -1,0 +1,59 @@
+﻿' Stands in for Professor, the other product's SubSonic record of table D_Professor in its identification (Ident) database; columns and members its callers here use only.
+Imports SubSonic
+
+Namespace InovarDal.DALIDENT
+
+    <Serializable()> _
+    Public Class Professor
+        Inherits ActiveRecord(Of Professor)
+
+        Public Sub New()
+            SetSQLProps()
+            MarkNew()
+        End Sub
+
+        Public Sub New(ByVal keyID As Object)
+            SetSQLProps()
+            LoadByKey(keyID)
+        End Sub
+
+        Public Sub New(ByVal columnName As String, ByVal columnValue As Object)
+            SetSQLProps()
+            LoadByParam(columnName, columnValue)
+        End Sub
+
+        Protected Shared Sub SetSQLProps()
+            GetTableSchema()
+        End Sub
+
+        Public Shared ReadOnly Property Schema() As TableSchema.Table
+            Get
+                If BaseSchema Is Nothing Then SetSQLProps()
+                Return BaseSchema
+            End Get
+        End Property
+
+        Private Shared Sub GetTableSchema()
+            If Not IsSchemaInitialized Then
+                Dim tblSchema As New TableSchema.Table("D_Professor", TableType.Table, DataService.GetInstance("SubSonicProviderIdent"))
+                tblSchema.Columns = New TableSchema.TableColumnCollection()
+                tblSchema.SchemaName = "dbo"
+                Dim colvarPk_Professor As New TableSchema.TableColumn(tblSchema)
+                colvarPk_Professor.ColumnName = "Pk_Professor"
+                colvarPk_Professor.DataType = DbType.Int32
+                colvarPk_Professor.IsPrimaryKey = True
+                colvarPk_Professor.AutoIncrement = True
+                colvarPk_Professor.IsNullable = False
+                tblSchema.Columns.Add(colvarPk_Professor)
+                BaseSchema = tblSchema
+                DataService.Providers("SubSonicProviderIdent").AddSchema("D_Professor", tblSchema)
+            End If
+        End Sub
+
+        Public Structure Columns
+            Dim x As Integer
+            Public Shared Pk_Professor As String = "Pk_Professor"
+        End Structure
+    End Class
+
+End Namespace

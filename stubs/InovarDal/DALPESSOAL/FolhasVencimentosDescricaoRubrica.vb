@@ -1,0 +1,199 @@
+﻿' Stands in for FolhasVencimentosDescricaoRubrica, the other product's SubSonic record of table FolhasVencimentosDescricaoRubrica in its staff and payroll (Pessoal) database; columns and members its callers here use only.
+Imports SubSonic
+
+Namespace InovarDal.DALPESSOAL
+
+    <Serializable()> _
+    Public Class FolhasVencimentosDescricaoRubrica
+        Inherits ActiveRecord(Of FolhasVencimentosDescricaoRubrica)
+
+        Public Sub New()
+            SetSQLProps()
+            MarkNew()
+        End Sub
+
+        Public Sub New(ByVal keyID As Object)
+            SetSQLProps()
+            LoadByKey(keyID)
+        End Sub
+
+        Public Sub New(ByVal columnName As String, ByVal columnValue As Object)
+            SetSQLProps()
+            LoadByParam(columnName, columnValue)
+        End Sub
+
+        Protected Shared Sub SetSQLProps()
+            GetTableSchema()
+        End Sub
+
+        Public Shared ReadOnly Property Schema() As TableSchema.Table
+            Get
+                If BaseSchema Is Nothing Then SetSQLProps()
+                Return BaseSchema
+            End Get
+        End Property
+
+        Private Shared Sub GetTableSchema()
+            If Not IsSchemaInitialized Then
+                Dim tblSchema As New TableSchema.Table("FolhasVencimentosDescricaoRubrica", TableType.Table, DataService.GetInstance("SubSonicProviderPessoal"))
+                tblSchema.Columns = New TableSchema.TableColumnCollection()
+                tblSchema.SchemaName = "dbo"
+                Dim colvarPk_FolhasVencimentosDescricaoRubrica As New TableSchema.TableColumn(tblSchema)
+                colvarPk_FolhasVencimentosDescricaoRubrica.ColumnName = "Pk_FolhasVencimentosDescricaoRubrica"
+                colvarPk_FolhasVencimentosDescricaoRubrica.DataType = DbType.Int32
+                colvarPk_FolhasVencimentosDescricaoRubrica.IsPrimaryKey = True
+                colvarPk_FolhasVencimentosDescricaoRubrica.AutoIncrement = True
+                colvarPk_FolhasVencimentosDescricaoRubrica.IsNullable = False
+                tblSchema.Columns.Add(colvarPk_FolhasVencimentosDescricaoRubrica)
+                Dim colvarActiv190Valor As New TableSchema.TableColumn(tblSchema)
+                colvarActiv190Valor.ColumnName = "Activ190Valor"
+                colvarActiv190Valor.DataType = DbType.Decimal
+                colvarActiv190Valor.IsPrimaryKey = False
+                colvarActiv190Valor.AutoIncrement = False
+                colvarActiv190Valor.IsNullable = True
+                tblSchema.Columns.Add(colvarActiv190Valor)
+                Dim colvarActiv191Valor As New TableSchema.TableColumn(tblSchema)
+                colvarActiv191Valor.ColumnName = "Activ191Valor"
+                colvarActiv191Valor.DataType = DbType.Decimal
+                colvarActiv191Valor.IsPrimaryKey = False
+                colvarActiv191Valor.AutoIncrement = False
+                colvarActiv191Valor.IsNullable = True
+                tblSchema.Columns.Add(colvarActiv191Valor)
+                Dim colvarActiv192Valor As New TableSchema.TableColumn(tblSchema)
+                colvarActiv192Valor.ColumnName = "Activ192Valor"
+                colvarActiv192Valor.DataType = DbType.Decimal
+                colvarActiv192Valor.IsPrimaryKey = False
+                colvarActiv192Valor.AutoIncrement = False
+                colvarActiv192Valor.IsNullable = True
+                tblSchema.Columns.Add(colvarActiv192Valor)
+                Dim colvarActiv197Valor As New TableSchema.TableColumn(tblSchema)
+                colvarActiv197Valor.ColumnName = "Activ197Valor"
+                colvarActiv197Valor.DataType = DbType.Decimal
+                colvarActiv197Valor.IsPrimaryKey = False
+                colvarActiv197Valor.AutoIncrement = False
+                colvarActiv197Valor.IsNullable = True
+                tblSchema.Columns.Add(colvarActiv197Valor)
+                Dim colvarActiv198Valor As New TableSchema.TableColumn(tblSchema)
+                colvarActiv198Valor.ColumnName = "Activ198Valor"
+                colvarActiv198Valor.DataType = DbType.Decimal
+                colvarActiv198Valor.IsPrimaryKey = False
+                colvarActiv198Valor.AutoIncrement = False
+                colvarActiv198Valor.IsNullable = True
+                tblSchema.Columns.Add(colvarActiv198Valor)
+                Dim colvarActiv199Valor As New TableSchema.TableColumn(tblSchema)
+                colvarActiv199Valor.ColumnName = "Activ199Valor"
+                colvarActiv199Valor.DataType = DbType.Decimal
+                colvarActiv199Valor.IsPrimaryKey = False
+                colvarActiv199Valor.AutoIncrement = False
+                colvarActiv199Valor.IsNullable = True
+                tblSchema.Columns.Add(colvarActiv199Valor)
+                Dim colvarActiv957Valor As New TableSchema.TableColumn(tblSchema)
+                colvarActiv957Valor.ColumnName = "Activ957Valor"
+                colvarActiv957Valor.DataType = DbType.Decimal
+                colvarActiv957Valor.IsPrimaryKey = False
+                colvarActiv957Valor.AutoIncrement = False
+                colvarActiv957Valor.IsNullable = True
+                tblSchema.Columns.Add(colvarActiv957Valor)
+                Dim colvarDescricao As New TableSchema.TableColumn(tblSchema)
+                colvarDescricao.ColumnName = "Descricao"
+                colvarDescricao.DataType = DbType.String
+                colvarDescricao.IsPrimaryKey = False
+                colvarDescricao.AutoIncrement = False
+                colvarDescricao.IsNullable = True
+                tblSchema.Columns.Add(colvarDescricao)
+                Dim colvarFk_FolhaVencimentosDescricao As New TableSchema.TableColumn(tblSchema)
+                colvarFk_FolhaVencimentosDescricao.ColumnName = "Fk_FolhaVencimentosDescricao"
+                colvarFk_FolhaVencimentosDescricao.DataType = DbType.Int32
+                colvarFk_FolhaVencimentosDescricao.IsPrimaryKey = False
+                colvarFk_FolhaVencimentosDescricao.AutoIncrement = False
+                colvarFk_FolhaVencimentosDescricao.IsNullable = True
+                tblSchema.Columns.Add(colvarFk_FolhaVencimentosDescricao)
+                Dim colvarFk_Rubrica As New TableSchema.TableColumn(tblSchema)
+                colvarFk_Rubrica.ColumnName = "Fk_Rubrica"
+                colvarFk_Rubrica.DataType = DbType.Int32
+                colvarFk_Rubrica.IsPrimaryKey = False
+                colvarFk_Rubrica.AutoIncrement = False
+                colvarFk_Rubrica.IsNullable = True
+                tblSchema.Columns.Add(colvarFk_Rubrica)
+                BaseSchema = tblSchema
+                DataService.Providers("SubSonicProviderPessoal").AddSchema("FolhasVencimentosDescricaoRubrica", tblSchema)
+            End If
+        End Sub
+
+        Public Shared ReadOnly Property Activ190ValorColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(1)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Activ191ValorColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(2)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Activ192ValorColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(3)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Activ197ValorColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(4)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Activ198ValorColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(5)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Activ199ValorColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(6)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Activ957ValorColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(7)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property DescricaoColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(8)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Fk_FolhaVencimentosDescricaoColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(9)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Fk_RubricaColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(10)
+            End Get
+        End Property
+
+        Public Structure Columns
+            Dim x As Integer
+            Public Shared Pk_FolhasVencimentosDescricaoRubrica As String = "Pk_FolhasVencimentosDescricaoRubrica"
+            Public Shared Activ190Valor As String = "Activ190Valor"
+            Public Shared Activ191Valor As String = "Activ191Valor"
+            Public Shared Activ192Valor As String = "Activ192Valor"
+            Public Shared Activ197Valor As String = "Activ197Valor"
+            Public Shared Activ198Valor As String = "Activ198Valor"
+            Public Shared Activ199Valor As String = "Activ199Valor"
+            Public Shared Activ957Valor As String = "Activ957Valor"
+            Public Shared Descricao As String = "Descricao"
+            Public Shared Fk_FolhaVencimentosDescricao As String = "Fk_FolhaVencimentosDescricao"
+            Public Shared Fk_Rubrica As String = "Fk_Rubrica"
+        End Structure
+    End Class
+
+End Namespace

@@ -1,0 +1,79 @@
+﻿' Stands in for RequisicaoFundosResumo, the other product's SubSonic record of table RequisicaoFundosResumo in its staff and payroll (Pessoal) database; columns and members its callers here use only.
+Imports SubSonic
+
+Namespace InovarDal.DALPESSOAL
+
+    <Serializable()> _
+    Public Class RequisicaoFundosResumo
+        Inherits ActiveRecord(Of RequisicaoFundosResumo)
+
+        Public Sub New()
+            SetSQLProps()
+            MarkNew()
+        End Sub
+
+        Public Sub New(ByVal keyID As Object)
+            SetSQLProps()
+            LoadByKey(keyID)
+        End Sub
+
+        Public Sub New(ByVal columnName As String, ByVal columnValue As Object)
+            SetSQLProps()
+            LoadByParam(columnName, columnValue)
+        End Sub
+
+        Protected Shared Sub SetSQLProps()
+            GetTableSchema()
+        End Sub
+
+        Public Shared ReadOnly Property Schema() As TableSchema.Table
+            Get
+                If BaseSchema Is Nothing Then SetSQLProps()
+                Return BaseSchema
+            End Get
+        End Property
+
+        Private Shared Sub GetTableSchema()
+            If Not IsSchemaInitialized Then
+                Dim tblSchema As New TableSchema.Table("RequisicaoFundosResumo", TableType.Table, DataService.GetInstance("SubSonicProviderPessoal"))
+                tblSchema.Columns = New TableSchema.TableColumnCollection()
+                tblSchema.SchemaName = "dbo"
+                Dim colvarPk_RequisicaoFundosResumo As New TableSchema.TableColumn(tblSchema)
+                colvarPk_RequisicaoFundosResumo.ColumnName = "Pk_RequisicaoFundosResumo"
+                colvarPk_RequisicaoFundosResumo.DataType = DbType.Int32
+                colvarPk_RequisicaoFundosResumo.IsPrimaryKey = True
+                colvarPk_RequisicaoFundosResumo.AutoIncrement = True
+                colvarPk_RequisicaoFundosResumo.IsNullable = False
+                tblSchema.Columns.Add(colvarPk_RequisicaoFundosResumo)
+                Dim colvarFk_FolhaCofre As New TableSchema.TableColumn(tblSchema)
+                colvarFk_FolhaCofre.ColumnName = "Fk_FolhaCofre"
+                colvarFk_FolhaCofre.DataType = DbType.Int32
+                colvarFk_FolhaCofre.IsPrimaryKey = False
+                colvarFk_FolhaCofre.AutoIncrement = False
+                colvarFk_FolhaCofre.IsNullable = True
+                tblSchema.Columns.Add(colvarFk_FolhaCofre)
+                BaseSchema = tblSchema
+                DataService.Providers("SubSonicProviderPessoal").AddSchema("RequisicaoFundosResumo", tblSchema)
+            End If
+        End Sub
+
+        Public Shared ReadOnly Property Fk_FolhaCofreColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(1)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Pk_RequisicaoFundosResumoColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(0)
+            End Get
+        End Property
+
+        Public Structure Columns
+            Dim x As Integer
+            Public Shared Pk_RequisicaoFundosResumo As String = "Pk_RequisicaoFundosResumo"
+            Public Shared Fk_FolhaCofre As String = "Fk_FolhaCofre"
+        End Structure
+    End Class
+
+End Namespace

@@ -1,0 +1,67 @@
+﻿' Stands in for Configuraco, the other product's SubSonic record of table D_Configuracoes in its school social-action (SASE) database; columns and members its callers here use only.
+Imports SubSonic
+
+Namespace InovarDal.DALSASE
+
+    <Serializable()> _
+    Public Class Configuraco
+        Inherits ActiveRecord(Of Configuraco)
+
+        Public Sub New()
+            SetSQLProps()
+            MarkNew()
+        End Sub
+
+        Public Sub New(ByVal keyID As Object)
+            SetSQLProps()
+            LoadByKey(keyID)
+        End Sub
+
+        Public Sub New(ByVal columnName As String, ByVal columnValue As Object)
+            SetSQLProps()
+            LoadByParam(columnName, columnValue)
+        End Sub
+
+        Protected Shared Sub SetSQLProps()
+            GetTableSchema()
+        End Sub
+
+        Public Shared ReadOnly Property Schema() As TableSchema.Table
+            Get
+                If BaseSchema Is Nothing Then SetSQLProps()
+                Return BaseSchema
+            End Get
+        End Property
+
+        Private Shared Sub GetTableSchema()
+            If Not IsSchemaInitialized Then
+                Dim tblSchema As New TableSchema.Table("D_Configuracoes", TableType.Table, DataService.GetInstance("SubSonicProviderInovarAse"))
+                tblSchema.Columns = New TableSchema.TableColumnCollection()
+                tblSchema.SchemaName = "dbo"
+                Dim colvarPk_Configuraco As New TableSchema.TableColumn(tblSchema)
+                colvarPk_Configuraco.ColumnName = "Pk_Configuraco"
+                colvarPk_Configuraco.DataType = DbType.Int32
+                colvarPk_Configuraco.IsPrimaryKey = True
+                colvarPk_Configuraco.AutoIncrement = True
+                colvarPk_Configuraco.IsNullable = False
+                tblSchema.Columns.Add(colvarPk_Configuraco)
+                Dim colvarFk_Escola As New TableSchema.TableColumn(tblSchema)
+                colvarFk_Escola.ColumnName = "Fk_Escola"
+                colvarFk_Escola.DataType = DbType.Int32
+                colvarFk_Escola.IsPrimaryKey = False
+                colvarFk_Escola.AutoIncrement = False
+                colvarFk_Escola.IsNullable = True
+                tblSchema.Columns.Add(colvarFk_Escola)
+                BaseSchema = tblSchema
+                DataService.Providers("SubSonicProviderInovarAse").AddSchema("D_Configuracoes", tblSchema)
+            End If
+        End Sub
+
+        Public Structure Columns
+            Dim x As Integer
+            Public Shared Pk_Configuraco As String = "Pk_Configuraco"
+            Public Shared Fk_Escola As String = "Fk_Escola"
+        End Structure
+    End Class
+
+End Namespace

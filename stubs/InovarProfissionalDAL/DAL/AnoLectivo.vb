@@ -1,0 +1,67 @@
+﻿' Stands in for AnoLectivo, the other product's SubSonic record of table AnoLectivo in its vocational-courses (Profissional) database; columns and members its callers here use only.
+Imports SubSonic
+
+Namespace InovarProfissionalDAL.DAL
+
+    <Serializable()> _
+    Public Class AnoLectivo
+        Inherits ActiveRecord(Of AnoLectivo)
+
+        Public Sub New()
+            SetSQLProps()
+            MarkNew()
+        End Sub
+
+        Public Sub New(ByVal keyID As Object)
+            SetSQLProps()
+            LoadByKey(keyID)
+        End Sub
+
+        Public Sub New(ByVal columnName As String, ByVal columnValue As Object)
+            SetSQLProps()
+            LoadByParam(columnName, columnValue)
+        End Sub
+
+        Protected Shared Sub SetSQLProps()
+            GetTableSchema()
+        End Sub
+
+        Public Shared ReadOnly Property Schema() As TableSchema.Table
+            Get
+                If BaseSchema Is Nothing Then SetSQLProps()
+                Return BaseSchema
+            End Get
+        End Property
+
+        Private Shared Sub GetTableSchema()
+            If Not IsSchemaInitialized Then
+                Dim tblSchema As New TableSchema.Table("AnoLectivo", TableType.Table, DataService.GetInstance("SubSonicProviderProfissional"))
+                tblSchema.Columns = New TableSchema.TableColumnCollection()
+                tblSchema.SchemaName = "dbo"
+                Dim colvarPk_AnoLectivo As New TableSchema.TableColumn(tblSchema)
+                colvarPk_AnoLectivo.ColumnName = "Pk_AnoLectivo"
+                colvarPk_AnoLectivo.DataType = DbType.Int32
+                colvarPk_AnoLectivo.IsPrimaryKey = True
+                colvarPk_AnoLectivo.AutoIncrement = True
+                colvarPk_AnoLectivo.IsNullable = False
+                tblSchema.Columns.Add(colvarPk_AnoLectivo)
+                Dim colvarAno As New TableSchema.TableColumn(tblSchema)
+                colvarAno.ColumnName = "Ano"
+                colvarAno.DataType = DbType.Int32
+                colvarAno.IsPrimaryKey = False
+                colvarAno.AutoIncrement = False
+                colvarAno.IsNullable = True
+                tblSchema.Columns.Add(colvarAno)
+                BaseSchema = tblSchema
+                DataService.Providers("SubSonicProviderProfissional").AddSchema("AnoLectivo", tblSchema)
+            End If
+        End Sub
+
+        Public Structure Columns
+            Dim x As Integer
+            Public Shared Pk_AnoLectivo As String = "Pk_AnoLectivo"
+            Public Shared Ano As String = "Ano"
+        End Structure
+    End Class
+
+End Namespace

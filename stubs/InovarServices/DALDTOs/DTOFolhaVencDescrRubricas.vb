@@ -1,0 +1,8 @@
+﻿' Stands in for DTOFolhaVencDescrRubricas, the other product's staff and payroll (Pessoal) DTO; carries only the members its callers here use.
+Namespace InovarServices.DALDTOs
+
+    Public Class DTOFolhaVencDescrRubricas
+        Public Property Valor_Total As Double
+    End Class
+
+End Namespace

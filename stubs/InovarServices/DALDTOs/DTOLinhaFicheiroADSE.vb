@@ -1,0 +1,13 @@
+﻿' Stands in for DTOLinhaFicheiroADSE, the other product's staff and payroll (Pessoal) DTO; carries only the members its callers here use.
+Namespace InovarServices.DALDTOs
+
+    Public Class DTOLinhaFicheiroADSE
+        Public Property AnoMes_Reporte As String
+        Public Property Contrib111_Valor As Double
+        Public Property Contrib123_Valor As Double
+        Public Property Contrib242_Valor As Double
+        Public Property Fonte_Financiamento As String
+        Public Property PKPessoal As Integer
+    End Class
+
+End Namespace

@@ -1,0 +1,10 @@
+﻿' Stands in for DTOLinhaBalancoMercadorias, the other product's school social-action (SASE) DTO; carries only the members its callers here use.
+Namespace InovarServices.DALDTOsSASE
+
+    Public Class DTOLinhaBalancoMercadorias
+        Public Property Existencia_Final As Double
+        Public Property Tipo_Linha As Integer
+        Public Property Trimestre_Anterior As Integer
+    End Class
+
+End Namespace
