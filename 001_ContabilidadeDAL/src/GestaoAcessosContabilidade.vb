@@ -25,7 +25,7 @@ Public Class GestaoAcessosContabilidade
 
         Dim res As New Dictionary(Of Int32, String)
 
-        Dim listaIDSDistintos = DB.Select(ControloAcessosContabilidade.Columns.Fk_Utilizador).From(ControloAcessosContabilidade.Schema).ExecuteDataSet.Tables(0).Distinct(ControloAcessosContabilidade.Columns.Fk_Utilizador)
+        Dim listaIDSDistintos = DALIMAGENS.DB.Select(ControloAcessosContabilidade.Columns.Fk_Utilizador).From(ControloAcessosContabilidade.Schema).ExecuteDataSet.Tables(0).Distinct(ControloAcessosContabilidade.Columns.Fk_Utilizador)
 
         Dim dtutilizadores = SQL.Q(cnnStrUtilizadores, $"select FK_Utilizador, Nome from NomesUtilizadores where FK_Utilizador in {DAL.UtilService.BuildIN(listaIDSDistintos)}")
 
@@ -65,7 +65,7 @@ Public Class GestaoAcessosContabilidade
     ''' </summary>
     Public Function DaListaAcessosUtilizador(IDUtilizador As Integer) As List(Of DTOControloAcesso)
         Dim listaDevolver As New List(Of DTOControloAcesso)
-        Dim ds = DB.Select().From(ControloAcessosContabilidade.Schema).Where(ControloAcessosContabilidade.Columns.Fk_Utilizador).IsEqualTo(IDUtilizador).OrderDesc(ControloAcessosContabilidade.Columns.DataEntrada).ExecuteDataSet
+        Dim ds = DALIMAGENS.DB.Select().From(ControloAcessosContabilidade.Schema).Where(ControloAcessosContabilidade.Columns.Fk_Utilizador).IsEqualTo(IDUtilizador).OrderDesc(ControloAcessosContabilidade.Columns.DataEntrada).ExecuteDataSet
 
         For Each rw As DataRow In ds.Tables(0).Rows
             Dim TipoUtilizador As String = ""
@@ -100,7 +100,7 @@ Public Class GestaoAcessosContabilidade
         ' Matches rows whose entry or exit falls on the calendar day of data, ignoring the time. A
         ' session that crosses midnight appears on both days. Only the integer day, month and year
         ' are put into the SQL text.
-        Dim qq = DB.Select().From(ControloAcessosContabilidade.Schema).BuildSqlStatement &
+        Dim qq = DALIMAGENS.DB.Select().From(ControloAcessosContabilidade.Schema).BuildSqlStatement &
             " WHERE (DAY(" & ControloAcessosContabilidade.Columns.DataEntrada & ") = " & data.Day & " AND MONTH(" & ControloAcessosContabilidade.Columns.DataEntrada & ") = " & data.Month & " AND YEAR(" & ControloAcessosContabilidade.Columns.DataEntrada & ") = " & data.Year & ") OR (DAY(" & ControloAcessosContabilidade.Columns.DataSaida & ") = " & data.Day & " AND MONTH(" & ControloAcessosContabilidade.Columns.DataSaida & ") = " & data.Month & " AND YEAR(" & ControloAcessosContabilidade.Columns.DataSaida & ") = " & data.Year & ")"
 
         For Each rw As DataRow In SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Imagens, qq).Rows

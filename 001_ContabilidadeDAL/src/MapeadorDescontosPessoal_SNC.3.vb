@@ -1,42 +1,4 @@
 Partial Public Class MapeadorDescontosPessoal_SNC
-#Region "Propriedades de Instância"
-    Public Property TipoDesconto As String
-        Get
-            Return _TipoDesconto
-        End Get
-        Set(ByVal value As String)
-            _TipoDesconto = value
-        End Set
-    End Property
-    Public Property Sigla As String
-        Get
-            Return _Sigla
-        End Get
-        Set(ByVal value As String)
-            _Sigla = value
-        End Set
-    End Property
-    Public Property NomeLongo As String
-        Get
-            Return _NomeLongo
-        End Get
-        Set(ByVal value As String)
-            _NomeLongo = value
-        End Set
-    End Property
-    ''' <summary>
-    ''' Holds the account as "&lt;account&gt;#&lt;funding source&gt;_000_&lt;name&gt;_&lt;D|ND&gt;".
-    ''' The trailing "_D" or "_ND" is read by GetContaDesconto, so it must stay at the end.
-    ''' </summary>
-    Public Property ContaPOC As String
-        Get
-            Return _ContaPOC
-        End Get
-        Set(ByVal value As String)
-            _ContaPOC = value
-        End Set
-    End Property
-#End Region
 #Region "Métodos de Classe"
     Private Shared Function GetTodos_2021() As List(Of MapeadorDescontosPessoal_SNC)
         Dim Resultado As List(Of MapeadorDescontosPessoal_SNC)

@@ -96,6 +96,7 @@ Namespace SubSonic
         Friend Shared Function TableSchemaOfT() As TableSchema.Table
             If _baseSchema Is Nothing Then
                 Dim first As New T()
+                If _baseSchema Is Nothing Then Throw New InvalidOperationException(GetType(T).Name & " builds no schema.")
             End If
             Return _baseSchema
         End Function
@@ -258,6 +259,11 @@ Namespace SubSonic
                     sets.Add("[" & col.ColumnName & "] = " & pName)
                     parameters.Add(NewParameter(col, pName, GetColumnValue(Of Object)(col.ColumnName)))
                 Next
+                If sets.Count = 0 Then
+                    ' Nothing changed: there is nothing to write.
+                    _dirtyColumns.Clear()
+                    Return
+                End If
                 Dim keyName As String = "@p" & parameters.Count
                 parameters.Add(NewParameter(pk, keyName, GetColumnValue(Of Object)(pk.ColumnName)))
                 sql.Append("UPDATE ").Append(table.QualifiedName).Append(" SET ").Append(String.Join(", ", sets)) _

@@ -175,8 +175,8 @@ Namespace SubSonic
 
         ''' <summary>
         ''' A plain column name is qualified with the table of the FROM clause that has it, the
-        ''' FROM table first and then the joined tables; anything else (a qualified name, an
-        ''' expression, "DISTINCT x", "x AS y") is used as written.
+        ''' FROM table first and then the joined tables, or else bracketed; anything else (a
+        ''' qualified name, an expression, "DISTINCT x", "x AS y") is used as written.
         ''' </summary>
         Friend Function ResolveColumn(ByVal columnName As String) As String
             If columnName.IndexOfAny(New Char() {"["c, "."c, "("c, " "c, "*"c}) >= 0 Then Return columnName
@@ -188,8 +188,9 @@ Namespace SubSonic
                     If col IsNot Nothing Then Exit For
                 Next
             End If
-            If col Is Nothing Then Return columnName
-            Return col.QualifiedName
+            If col IsNot Nothing Then Return col.QualifiedName
+            If System.Text.RegularExpressions.Regex.IsMatch(columnName, "^[A-Za-z_][A-Za-z0-9_]*$") Then Return "[" & columnName & "]"
+            Return columnName
         End Function
 
         Friend ReadOnly Property FromTable() As TableSchema.Table

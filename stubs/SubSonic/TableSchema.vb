@@ -116,6 +116,16 @@ Namespace SubSonic
             Public Property IsForeignKey() As Boolean
             Public Property IsReadOnly() As Boolean
 
+            ''' <summary>
+            ''' The name of the record property for the column, which the generated records give
+            ''' the column's own name; it is also the name the column has in a query's result.
+            ''' </summary>
+            Public ReadOnly Property PropertyName() As String
+                Get
+                    Return ColumnName
+                End Get
+            End Property
+
             Friend ReadOnly Property Table() As Table
                 Get
                     Return _table

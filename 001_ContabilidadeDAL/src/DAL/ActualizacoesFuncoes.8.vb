@@ -3,7 +3,6 @@ Imports ContabilidadeDAL.SubSonicHelper
 Imports ICSharpCode.SharpZipLib.Zip
 Imports System.Web
 Imports System.Text.RegularExpressions
-Imports ServiceStack
 Imports ServiceStack.Text
 Imports ServiceStack.DataAnnotations
 Imports InovarRecorrenteDAL.DAL

@@ -12,7 +12,7 @@ Namespace DAL
 
 
         ''' <summary>
-        ''' Members take implicit values 0 to 5 by position, so reordering changes their numeric
+        ''' Members take implicit values 0 to 6 by position, so reordering changes their numeric
         ''' values.
         ''' </summary>
         Public Enum TipoRegisto
@@ -22,6 +22,7 @@ Namespace DAL
             Abates
             SaldosIniciais
             EncerramentoAnalitica
+            Novo
         End Enum
 
 

@@ -51,7 +51,7 @@ Partial Public Class ContabilidadeAnaliticaService
             ' When the flag is False or the query throws, the table stays empty and the loop adds
             ' nothing. The matriculation list below is still requested with the same flag.
             If TemInovarAlunos Then
-                DtCargaHorariaProf = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Basico, sql, SQL.Parameter(Of Integer)("AnoLetivo", AnoLetivo))
+                DtCargaHorariaProf = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Basico, sql, MilaLia.Core.SQL.Parameter(Of Integer)("AnoLetivo", AnoLetivo))
             End If
         Catch ex As Exception
         End Try
@@ -270,9 +270,9 @@ Partial Public Class ContabilidadeAnaliticaService
             If TemEFA Then
                 ' AnoLetivo1 is passed as AnoLetivo + 1 so that classes starting in the second
                 ' calendar year of the school year are also found.
-                DtCargaHorariaProf = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.EFA, sql,
-                                           SQL.Parameter(Of Integer)("AnoLetivo", AnoLetivo),
-                                           {SQL.Parameter(Of Integer)("AnoLetivo1", AnoLetivo + 1)})
+                DtCargaHorariaProf = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.EFA, sql,
+                                           MilaLia.Core.SQL.Parameter(Of Integer)("AnoLetivo", AnoLetivo),
+                                           {MilaLia.Core.SQL.Parameter(Of Integer)("AnoLetivo1", AnoLetivo + 1)})
             End If
         Catch ex As Exception
         End Try
@@ -415,7 +415,7 @@ Partial Public Class ContabilidadeAnaliticaService
         Dim DtCargaHorariaProf As New DataTable
         Try
             If TemInovarProfissional Then
-                DtCargaHorariaProf = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Profissional, sql, SQL.Parameter(Of Integer)("AnoLetivo", AnoLetivo))
+                DtCargaHorariaProf = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Profissional, sql, MilaLia.Core.SQL.Parameter(Of Integer)("AnoLetivo", AnoLetivo))
             End If
         Catch ex As Exception
         End Try

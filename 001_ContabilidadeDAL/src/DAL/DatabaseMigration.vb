@@ -85,7 +85,7 @@ Namespace DAL
                         Atividade = Folio.Descricao_Atividade
                     End If
 
-                    Dim ContaPOC_Oficial = MapeadorPOC_Oficial.GetContaPocOficial(Ano, 0, AliniaSubAlinea, FonteFinanciamento, Atividade)
+                    Dim ContaPOC_Oficial = MapeadorPOC_Oficial.GetContaPocOficial(Ano, 0, AliniaSubAlinea, FonteFinanciamento, Atividade, Nothing)
 
                     ' An empty official code means no mapping, and the entry keeps its old code.
                     If ContaPOC_Oficial._CodigoConta <> "" Then
@@ -147,7 +147,7 @@ Namespace DAL
                     AliniaSubAlinea &= "." & aa(i)
                 Next
 
-                Dim ContaPOC_Oficial = MapeadorPOC_Oficial.GetContaPocOficial(Ano, 0, AliniaSubAlinea, FonteFinanciamento)
+                Dim ContaPOC_Oficial = MapeadorPOC_Oficial.GetContaPocOficial(Ano, 0, AliniaSubAlinea, FonteFinanciamento, Nothing)
 
                 If ContaPOC_Oficial._CodigoConta <> "" Then
                     Dim cc = MapeadorPOC_Oficial.BuildContaPoc(Ano, ContaPOC_Oficial, FonteFinanciamento)
@@ -217,7 +217,7 @@ Namespace DAL
                         Atividade = Folio.Descricao_Atividade
                     End If
 
-                    Dim ContaPOC_Oficial = MapeadorPOC_Oficial.GetContaPocOficial(Ano, 0, AliniaSubAlinea, FonteFinanciamento, Atividade)
+                    Dim ContaPOC_Oficial = MapeadorPOC_Oficial.GetContaPocOficial(Ano, 0, AliniaSubAlinea, FonteFinanciamento, Atividade, Nothing)
 
                     If ContaPOC_Oficial._CodigoConta <> "" Then
                         Dim cc = MapeadorPOC_Oficial.BuildContaPoc(Ano, ContaPOC_Oficial, FonteFinanciamento)
@@ -304,7 +304,7 @@ Namespace DAL
                             Atividade = Folio.Descricao_Atividade
                         End If
 
-                        Dim ContaPOC_Oficial = MapeadorPOC_Oficial.GetContaPocOficial(Ano, 0, AliniaSubAlinea, FonteFinanciamento, Atividade)
+                        Dim ContaPOC_Oficial = MapeadorPOC_Oficial.GetContaPocOficial(Ano, 0, AliniaSubAlinea, FonteFinanciamento, Atividade, Nothing)
 
                         If ContaPOC_Oficial._CodigoConta <> "" Then
                             Dim cc = MapeadorPOC_Oficial.BuildContaPoc(Ano, ContaPOC_Oficial, FonteFinanciamento)
@@ -388,7 +388,7 @@ Namespace DAL
             Dim dt = SQL.Q(SubsonicProviderHelpers.Contabilidade, Query, Parameter(Of Integer)("Ano", Ano))
 
             For Each dr As DataRow In dt.Rows
-                _ListaFolios.Add(New DTOFolio(dr.Try("PK_Folio", 0), dr.Try("TipoFolio", 0), dr.Try("Descricao", ""), dr.Try("ClassificacaoEconomica", ""), dr.Try("Alinea", ""), dr.Try("SubAlinea", ""), dr.Try("FK_Atividade", 0), dr.Try("NumAtividade", ""), dr.Try("FK_FonteFinanciamento", 0), dr.Try("NumFonteFinanciamento", ""), dr.Try("FK_ColunaCaixa", 0), "", True))
+                _ListaFolios.Add(New DTOFolio(dr.Try("PK_Folio", 0), dr.Try("TipoFolio", 0), dr.Try("Descricao", ""), dr.Try("ClassificacaoEconomica", ""), dr.Try("Alinea", ""), dr.Try("SubAlinea", ""), dr.Try("FK_Atividade", 0), dr.Try("NumAtividade", ""), dr.Try("FK_FonteFinanciamento", 0), dr.Try("NumFonteFinanciamento", ""), dr.Try("FK_ColunaCaixa", 0), "", True, 0, False))
             Next
         End Sub
 

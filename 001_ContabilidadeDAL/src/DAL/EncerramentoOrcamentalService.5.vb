@@ -240,7 +240,7 @@ Partial Public Class EncerramentoOrcamentalService
         Sql = Sql & "WHERE " & D_EncerramentoLiquidacao.Columns.FK_ReceitaNC & "=@IdLiquidacao AND " &
             D_EncerramentoLiquidacao.Columns.DeletedOn & " IS NULL ORDER BY " & D_EncerramentoLiquidacao.Columns.ModifiedBy & " DESC"
 
-        Dim dt As DataTable = SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, Sql, SQL.Parameter("IdLiquidacao", IdLiquidacao))
+        Dim dt As DataTable = MilaLia.Core.SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, Sql, MilaLia.Core.SQL.Parameter("IdLiquidacao", IdLiquidacao))
         If dt.Rows.Count = 0 Then
             Return 0
         End If

@@ -9,7 +9,7 @@ Public Class FFService
     ''' <summary>
     ''' Before 2021 the default measure gives the bare "111". From 2021 the default gives "311017".
     ''' </summary>
-    Public Shared Function GetFF_111(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_111(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2021
                 Select Case Medida
@@ -40,7 +40,7 @@ Public Class FFService
 
     End Function
 
-    Public Shared Function GetFF_113(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_113(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2021
                 Select Case Medida
@@ -62,7 +62,7 @@ Public Class FFService
     End Function
 
 
-    Public Shared Function GetFF_119(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_119(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2021
                 Select Case Medida
@@ -83,7 +83,7 @@ Public Class FFService
     End Function
 
 
-    Public Shared Function GetFF_121(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_121(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2021
                 Select Case Medida
@@ -111,7 +111,7 @@ Public Class FFService
         End Select
     End Function
 
-    Public Shared Function GetFF_123(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_123(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2021
                 Select Case Medida
@@ -168,7 +168,7 @@ Public Class FFService
         End Select
     End Function
 
-    Public Shared Function GetFF_129(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_129(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2021
                 Select Case Medida
@@ -211,7 +211,7 @@ Public Class FFService
     End Function
 
 
-    Public Shared Function GetFF_243(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_243(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2021
                 Select Case Medida
@@ -232,7 +232,7 @@ Public Class FFService
 
     End Function
 
-    Public Shared Function GetFF_282(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_282(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2021
                 Return "282"
@@ -256,7 +256,7 @@ Public Class FFService
     ''' GetFF_31H does so before 2025. Callers comparing against these results see "0" in those
     ''' years.
     ''' </summary>
-    Public Shared Function GetFF_483(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_483(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2022
                 Return "0"
@@ -266,7 +266,7 @@ Public Class FFService
 
     End Function
 
-    Public Shared Function GetFF_48B(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_48B(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2022
                 Return "0"
@@ -285,7 +285,7 @@ Public Class FFService
 
     End Function
 
-    Public Shared Function GetFF_288(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_288(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2021
                 Select Case Medida
@@ -309,7 +309,7 @@ Public Class FFService
         End Select
     End Function
 
-    Public Shared Function GetFF_462(Ano As Integer, Medida As String) As String
+    Public Shared Function GetFF_462(Ano As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2022
                 Return "0"

@@ -13,7 +13,7 @@ Partial Public Class FluxosCaixa2018Service
 
         ' Only the first row of the requested type is filled. If no row has that type, nothing is
         ' added.
-        Dim D As Dados = LstDados.Find(Function(x) x.Linha.OpcoesLinha.Tipo = Tipo)
+        Dim D As Dados = LstDados.Find(Function(x) x.Linha.Tipo = Tipo)
         If D Is Nothing Then Return
 
         Dim LstValoresAtivosFixosTangiveis = LstValoresLancamentos.FindAll(Function(x) UtilService.ClassificacaoTratada(x.DadosConta._Classificacao).StartsWith1(LstIniciaisClassificacao))
@@ -51,9 +51,9 @@ Partial Public Class FluxosCaixa2018Service
         Next
 
     End Sub
-    Private Sub PreencheSubLinhasFFClassif(ByRef LstDados As List(Of Dados), ByVal Tipo As TipoItem, ByVal LstIniciaisClassificacao As List(Of String), ByVal LstInicialConta As List(Of String), ByVal LstInicialConta2 As List(Of String), ByVal LstIniciaisClassificacaoIgnorar As List(Of String), ByVal LstIniciais2Ignorar As List(Of String))
+    Private Sub PreencheSubLinhasFFClassif(ByRef LstDados As List(Of Dados), ByVal Tipo As TipoItem, ByVal LstIniciaisClassificacao As List(Of String), ByVal LstInicialConta As List(Of String), ByVal LstInicialConta2 As List(Of String), Optional ByVal LstIniciaisClassificacaoIgnorar As List(Of String) = Nothing, Optional ByVal LstIniciais2Ignorar As List(Of String) = Nothing)
 
-        Dim D As Dados = LstDados.Find(Function(x) x.Linha.OpcoesLinha.Tipo = Tipo)
+        Dim D As Dados = LstDados.Find(Function(x) x.Linha.Tipo = Tipo)
         If D Is Nothing Then Return
 
 
@@ -61,7 +61,7 @@ Partial Public Class FluxosCaixa2018Service
         Dim LstValoresAtivosFixosTangiveisAnoAnterior = _LstValoresLancAnoAnterior.FindAll(Function(x) UtilService.ClassificacaoTratada(x.DadosConta._Classificacao).StartsWith1(LstIniciaisClassificacao))
 
         ' The exclusion filter runs only when prefixes are given. An empty list keeps every entry.
-        If LstIniciaisClassificacaoIgnorar.Count > 0 Then
+        If LstIniciaisClassificacaoIgnorar IsNot Nothing AndAlso LstIniciaisClassificacaoIgnorar.Count > 0 Then
             LstValoresAtivosFixosTangiveis = LstValoresAtivosFixosTangiveis.FindAll(Function(x) Not UtilService.ClassificacaoTratada(x.DadosConta._Classificacao).StartsWith1(LstIniciaisClassificacaoIgnorar))
             LstValoresAtivosFixosTangiveisAnoAnterior = LstValoresAtivosFixosTangiveisAnoAnterior.FindAll(Function(x) Not UtilService.ClassificacaoTratada(x.DadosConta._Classificacao).StartsWith1(LstIniciaisClassificacaoIgnorar))
         End If
@@ -171,7 +171,7 @@ Partial Public Class FluxosCaixa2018Service
 
             ' Exclusion here checks the classification of the matched payments, not of the entry
             ' being listed.
-            If LstIniciaisIgnorar.Count > 0 Then
+            If LstIniciaisIgnorar IsNot Nothing AndAlso LstIniciaisIgnorar.Count > 0 Then
                 LstRubPagamento = LstRubPagamento.FindAll(Function(x) Not UtilService.ClassificacaoTratada(x.DadosConta._Classificacao).StartsWith1(LstIniciaisIgnorar))
             End If
 
@@ -217,14 +217,14 @@ Partial Public Class FluxosCaixa2018Service
     ''' returns Nothing when no row has the type. Otherwise it returns the line it added to that
     ''' row.
     ''' </summary>
-    Private Function AddSubLinha(ByRef LstDados As List(Of Dados), ByVal Descricao As String, ByVal Tipo As TipoItem, ByVal LstInicialConta As List(Of String), ByVal LstIniciaisIgnorar As List(Of String)) As Dados.DadosLinha
-        Dim D As Dados = LstDados.Find(Function(x) x.Linha.OpcoesLinha.Tipo = Tipo)
+    Private Function AddSubLinha(ByRef LstDados As List(Of Dados), ByVal Descricao As String, ByVal Tipo As TipoItem, ByVal LstInicialConta As List(Of String), Optional ByVal LstIniciaisIgnorar As List(Of String) = Nothing) As Dados.DadosLinha
+        Dim D As Dados = LstDados.Find(Function(x) x.Linha.Tipo = Tipo)
         If D Is Nothing Then Return Nothing
 
         Dim Valores = _LstValoresLanc.FindAll(Function(x) x.DadosConta._CodigoConta.StartsWith1(LstInicialConta))
         Dim ValoresAnoAnterior = _LstValoresLancAnoAnterior.FindAll(Function(x) x.DadosConta._CodigoConta.StartsWith1(LstInicialConta))
 
-        If LstIniciaisIgnorar.Count > 0 Then
+        If LstIniciaisIgnorar IsNot Nothing AndAlso LstIniciaisIgnorar.Count > 0 Then
             Valores = Valores.FindAll(Function(x) Not UtilService.ClassificacaoTratada(x.DadosConta._Classificacao).StartsWith1(LstIniciaisIgnorar))
             ValoresAnoAnterior = ValoresAnoAnterior.FindAll(Function(x) Not UtilService.ClassificacaoTratada(x.DadosConta._Classificacao).StartsWith1(LstIniciaisIgnorar))
         End If
@@ -242,10 +242,10 @@ Partial Public Class FluxosCaixa2018Service
     ''' computed first. If no row matches, both totals become zero.
     ''' </summary>
     Private Sub CalculaTotais_Linha(ByRef LstDados As List(Of Dados), ByVal LTiposSomar As List(Of TipoItem), ByVal Tipo As TipoItem)
-        Dim D As Dados = LstDados.Find(Function(x) x.Linha.OpcoesLinha.Tipo = Tipo)
+        Dim D As Dados = LstDados.Find(Function(x) x.Linha.Tipo = Tipo)
         If D Is Nothing Then Return
 
-        Dim ListaDadosSomar As List(Of Dados) = LstDados.FindAll(Function(x) LTiposSomar.Contains(x.Linha.OpcoesLinha.Tipo))
+        Dim ListaDadosSomar As List(Of Dados) = LstDados.FindAll(Function(x) LTiposSomar.Contains(x.Linha.Tipo))
 
         Dim LinN As Double = 0
         Dim LinN1 As Double = 0

@@ -250,7 +250,7 @@ Namespace DAL
                 ' account on different sheets stays separate. Each sum is rounded to 2 decimals.
                 Dim keyCH = ChaveFCConta & "#" & FKFolhaCofre & "#" & FKFolhaCofreSASE & "#" & FKEncargo
                 If Not Dc.ContainsKey(keyCH) Then
-                    Dc.Add(keyCH, New ValoresConta(ValorD, ValorC, FKFolhaCofre, FKFolhaCofreSASE, FKEncargo, dadosConta, AnoEconomico, 0))
+                    Dc.Add(keyCH, New ValoresConta(ValorD, ValorC, FKFolhaCofre, FKFolhaCofreSASE, FKEncargo, dadosConta, AnoEconomico, 0) With {.Data = Lanc._Data})
                 Else
                     Dim ValAux = Dc(keyCH)
                     ValAux.ValorDebito = UtilService.Arredonda(ValAux.ValorDebito + ValorD, 2)

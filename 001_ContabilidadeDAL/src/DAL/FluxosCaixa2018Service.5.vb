@@ -143,7 +143,7 @@ Namespace DAL
         ''' </summary>
         Private Sub AtualizaColunaFF_ClassifAno2017(ByRef LstDados As List(Of Dados), LstDadosAno2017 As List(Of Dados.DadosLinha), Tipo As TipoItem, Recebimentos As Boolean)
 
-            Dim itm = LstDados.Find(Function(x) x.Tipo = Tipo) 'recebimentos operacionais 
+            Dim itm = LstDados.Find(Function(x) x.Linha.Tipo = Tipo) 'recebimentos operacionais 
             If itm Is Nothing Then Exit Sub
 
             'fontes financiamento

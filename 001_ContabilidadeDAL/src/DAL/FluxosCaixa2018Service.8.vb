@@ -48,17 +48,17 @@ Partial Public Class FluxosCaixa2018Service
             ''' </summary>
             Public Sub New(Descricao As String,
                            Tipo As TipoItem,
-                           FormatacaoLinha As Formatacao,
-                           Notas As String,
-                           FF As String,
-                           ClEconomica As String,
-                           ValorN As Double,
-                           ValorN1 As Double,
-                           ValorNstr As String,
-                           ValorN1str As String)
+                           Optional FormatacaoLinha As Formatacao = Nothing,
+                           Optional Notas As String = "",
+                           Optional FF As String = "",
+                           Optional ClEconomica As String = "",
+                           Optional ValorN As Double = 0,
+                           Optional ValorN1 As Double = 0,
+                           Optional ValorNstr As String = "",
+                           Optional ValorN1str As String = "")
                 Me.Descricao = Descricao
                 Me.Tipo = Tipo
-                Me.FormatacaoLinha = FormatacaoLinha
+                Me.FormatacaoLinha = If(FormatacaoLinha, Formatacao.GetDefault)
                 Me.Notas = Notas
                 Me.FF = FF
                 Me.ClEconomica = ClEconomica
@@ -67,7 +67,7 @@ Partial Public Class FluxosCaixa2018Service
                 Me.ValorNstr = ValorNstr
                 Me.ValorN1str = ValorN1str
                 ' This writes into the Formatacao instance passed in, and indents Descricao.
-                AplicaFormatacao(FormatacaoLinha.Negrito, FormatacaoLinha.Sublinhado, FormatacaoLinha.NumTabs, FormatacaoLinha.AlinhaDireita)
+                AplicaFormatacao(Me.FormatacaoLinha.Negrito, Me.FormatacaoLinha.Sublinhado, Me.FormatacaoLinha.NumTabs, Me.FormatacaoLinha.AlinhaDireita)
             End Sub
 
             ''' <summary>
@@ -114,7 +114,7 @@ Partial Public Class FluxosCaixa2018Service
         Public Property NumTabs As Integer
         Public Property AlinhaDireita As Boolean
 
-        Public Sub New(Negrito As Boolean, Sublinhado As Boolean, NumTabs As Integer, AlinhaDireita As Boolean)
+        Public Sub New(Optional Negrito As Boolean = False, Optional Sublinhado As Boolean = False, Optional NumTabs As Integer = 0, Optional AlinhaDireita As Boolean = False)
             Me.Negrito = Negrito
             Me.Sublinhado = Sublinhado
             Me.NumTabs = NumTabs
@@ -151,6 +151,7 @@ Partial Public Class FluxosCaixa2018Service
         Public Property FkEncargoASE As Integer
         Public Property DadosConta As DTOContas
         Public Property AnoEconomico As Integer
+        Public Property Data As Date
 
         ''' <summary>
         ''' The parameter order differs from the property order: FkEncargoASE comes last, after

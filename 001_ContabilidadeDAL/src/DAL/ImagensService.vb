@@ -11,7 +11,7 @@ Namespace DAL
     Public Class ImagensService
 
         Public Function DaLogotiposRelatorios(IDEscola As Integer) As DTOLogotiposRelatorios
-            Dim logos As New DTOLogotiposRelatorios
+            Dim logos As New DTOLogotiposRelatorios(Nothing, Nothing, False, Nothing)
 
             Dim svcUtils As New UtilService
             Dim logotiposRelContab As New LogotiposRelatoriosContabilidade(LogotiposRelatoriosContabilidade.Columns.FK_Escola, IDEscola)
@@ -25,7 +25,7 @@ Namespace DAL
         End Function
 
         Public Function DaLogotiposRelatoriosByte(IDEscola As Integer) As DTOLogotiposRelatoriosByte
-            Dim logos As New DTOLogotiposRelatoriosByte
+            Dim logos As New DTOLogotiposRelatoriosByte(Nothing, Nothing, False, Nothing)
             Dim logotiposRelContab As New LogotiposRelatoriosContabilidade(LogotiposRelatoriosContabilidade.Columns.FK_Escola, IDEscola)
             If (logotiposRelContab.LogotipoEscola IsNot DBNull.Value) Then logos.Logotipo_Escola = logotiposRelContab.LogotipoEscola
             If (logotiposRelContab.LogotipoMinisterio IsNot DBNull.Value) Then logos.Logotipo_ME = logotiposRelContab.LogotipoMinisterio

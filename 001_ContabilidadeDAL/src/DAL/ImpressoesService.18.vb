@@ -15,7 +15,7 @@ Partial Public Class ImpressoesService
 
     Public Function ImprimirAtivosNaoCorrentes(ByVal IDEscola As Integer, ByVal AnoEconomico As Integer, ByVal Mes As Integer) As List(Of DTOAmortizacoesProvisoes)
         Dim objContasNew As New ContasService()
-        Dim Contas = objContasNew.GetContas(AnoEconomico, IDEscola, 1, "4", False).Values.ToList().FindAll(Function(x) (New List(Of String) From {"43", "44"}).Contains(Left(x._CodigoConta, 2)))
+        Dim Contas = objContasNew.GetContas(IDEscola, False, AnoEconomico).Values.ToList().FindAll(Function(x) (New List(Of String) From {"43", "44"}).Contains(Left(x._CodigoConta, 2)))
         ' Revaluation accounts (438, 448, 439, 449) are removed so they never become report rows.
         ' Their postings are netted into the base accounts further down.
         Contas.RemoveAll(Function(x) (New List(Of String) From {"438", "448", "439", "449"}).Contains(Left(x._CodigoConta, 3)))

@@ -131,20 +131,20 @@ Public Class IntegracaoMEGAService
 
             ' PK 0 and FkEncargo 0 mark a line not yet saved and without an encargo. Once saved
             ' with Ativo True, it is what GetNumTotalPedidosSemCompromissos counts.
-            LstRet.Add(New DTOIntegracaoMEGA(PK_IntegracaoMEGA:=0,
+            LstRet.Add(New DTOIntegracaoMEGA(PkIntegracaoMega:=0,
                                              Pedido:=oPedidoIGEFE,
                                              AnoLetivoIgefe:=AnoLetivoIGEFE,
                                              AnoLetivo:=AnoLetivo,
                                              FkEncargo:=0,
                                              Compromisso:=0,
                                              DataComp:=Nothing,
-                                             NrFatura:="",
-                                             NumRDF:=0,
-                                             DataRDF:=Nothing,
-                                             NrFolhaCofre:="",
+                                             NumFatura:="",
+                                             Obrigacao:=0,
+                                             DataObrig:=Nothing,
+                                             Pagamento:="",
                                              NumCompJaCriadoNoIgefe:=False,
                                              Ativo:=True,
-                                             CreatedOn:=Nothing))
+                                             CridadoEm:=Nothing))
         Next
 
         'Ordenar as listas
@@ -213,18 +213,18 @@ Public Class IntegracaoMEGAService
             'Não adicionar na lista os Pedidos do SGE qua já estão nos Compromissos
             If LstPedidosEncargoComCompromisso.ContainsKey(oPedidoIGEFE.id_pedido) Then Continue For
 
-            LstRet.Add(New DTOIntegracaoMEGA(PK_IntegracaoMEGA:=0,
+            LstRet.Add(New DTOIntegracaoMEGA(PkIntegracaoMega:=0,
                                              Pedido:=oPedidoIGEFE,
                                              AnoLetivoIgefe:=AnoLetivoIGEFE,
                                              AnoLetivo:=AnoLetivo,
                                              FkEncargo:=0,
                                              Compromisso:=0,
                                              DataComp:=Nothing,
-                                             NrFatura:="",
-                                             NumRDF:=0,
-                                             DataRDF:=Nothing,
-                                             NrFolhaCofre:="",
-                                             NumCompJaCriadoNoIgefe:=False, Ativo:=True, CreatedOn:=Nothing))
+                                             NumFatura:="",
+                                             Obrigacao:=0,
+                                             DataObrig:=Nothing,
+                                             Pagamento:="",
+                                             NumCompJaCriadoNoIgefe:=False, Ativo:=True, CridadoEm:=Nothing))
         Next
 
         'Ordenar as listas
@@ -333,20 +333,20 @@ Public Class IntegracaoMEGAService
                 'CReate By não existia inicialmente na BD e foi colegado posteriormente e passei a popular com os que eram valorizados com minvalue a nothing
                 'A partir desta alteração ficou a data de colocação do pedido
                 LstRet.Add(
-                    New DTOIntegracaoMEGA(PK_IntegracaoMEGA:=PK_IntegracaoMEGA,
+                    New DTOIntegracaoMEGA(PkIntegracaoMega:=PK_IntegracaoMEGA,
                                           Pedido:=oLinhaPedido,
                                           AnoLetivoIgefe:=AnoLetivoIGEFE,
                                           AnoLetivo:=AnoLetivo,
                                           FkEncargo:=FK_Encargo,
                                           Compromisso:=Compromisso,
                                           DataComp:=DataCompromisso,
-                                          NrFatura:=NrFatura,
-                                          NumRDF:=NumRDF,
-                                          DataRDF:=DataRDF,
-                                          NrFolhaCofre:=NrFolhaCofre.ToString,
+                                          NumFatura:=NrFatura,
+                                          Obrigacao:=NumRDF,
+                                          DataObrig:=DataRDF,
+                                          Pagamento:=NrFolhaCofre.ToString,
                                           NumCompJaCriadoNoIgefe:=NumCompColocadoIgefe,
                                           Ativo:=Ativo,
-                                          CreatedOn:=CreatedOn))
+                                          CridadoEm:=CreatedOn))
             Next
 
         End If

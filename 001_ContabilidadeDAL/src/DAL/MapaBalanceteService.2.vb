@@ -11,7 +11,7 @@ Partial Public Class MapaBalanceteService
     ''' Returns one line per account with opening, carried, previous-month, current and final
     ''' debit/credit columns, plus subtotal lines, sorted by code.
     ''' </summary>
-    Public Function GenerateBalanceteNovo(IDEscola As Integer, AnoEconomico As Integer, Mes As Integer, TemProgramaASE As Boolean, DataInicio As Date?, DataFim As Date?) As List(Of DTOBalancetePOC)
+    Public Function GenerateBalanceteNovo(IDEscola As Integer, AnoEconomico As Integer, Mes As Integer, TemProgramaASE As Boolean, Optional DataInicio As Date? = Nothing, Optional DataFim As Date? = Nothing) As List(Of DTOBalancetePOC)
 
         'A Partir de 2018 a tabela auxiliar vai utilizar o ID do ContasRefletidas na tabela ContasSaldoIniciais
         If AnoEconomico >= 2018 Then

@@ -388,7 +388,7 @@ Namespace DAL
         ''' <param name="Mes">Mês do Balancete</param>
         ''' <param name="Ldto">lista dto de Balancete</param>
         ''' <param name="UtilizadorLOG">Utilizador do LOG</param>
-        Public Sub SaveBalancetePOC(IDEscola As Integer, FKAnoEconomico As Integer, Mes As Integer, ByRef Ldto As List(Of DTOBalancetePOC), UtilizadorLOG As String, DataInicio As Date?, DataFim As Date?)
+        Public Sub SaveBalancetePOC(IDEscola As Integer, FKAnoEconomico As Integer, Mes As Integer, ByRef Ldto As List(Of DTOBalancetePOC), UtilizadorLOG As String, Optional DataInicio As Date? = Nothing, Optional DataFim As Date? = Nothing)
             '' reparar a gravação: a partir de 3.1.2021
             If DataInicio IsNot Nothing AndAlso DataInicio.Value.Year <= 2020 Then
                 ' Ranges that start in 2020 or earlier are dropped, so the header is looked up and

@@ -111,7 +111,7 @@ Namespace DAL
 
         End Function
         Public Sub DeleteBalancetePOC(IDEscola As Integer, FKAnoEconomico As Integer, AnoEconomico As Integer,
-                Mes As Integer, UtilizadorLOG As String, DataInicio As Date?, DataFim As Date?)
+                Mes As Integer, UtilizadorLOG As String, Optional DataInicio As Date? = Nothing, Optional DataFim As Date? = Nothing)
 
             Dim UtilS As New UtilService
 

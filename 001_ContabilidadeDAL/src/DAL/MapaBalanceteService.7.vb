@@ -426,7 +426,7 @@ Namespace DAL
         ''' trial balance".
         ''' </summary>
         Public Function GetPKBalancete(ByVal IDEscola As Integer, ByVal FKAnoEconomico As Integer, ByVal Mes As Integer,
-                                       ByVal DataFim As Date) As Integer
+                                       Optional ByVal DataInicio As Date? = Nothing, Optional ByVal DataFim As Date? = Nothing) As Integer
 
             Dim sQuery As String
 
@@ -435,7 +435,11 @@ Namespace DAL
             '-------------------------------------------------------
             sQuery = DALContab.DB.Select(DALContab.M_BalancetePOC.Columns.PK_BalancetePOC).From(DALContab.M_BalancetePOC.Schema).BuildSqlStatement
             sQuery = sQuery & "Where " & DALContab.M_BalancetePOC.Columns.FK_Escola & "=@IDEscola And " & DALContab.M_BalancetePOC.Columns.FK_AnoEconomico & "=@FKAnoEconomico And " & DALContab.M_BalancetePOC.Columns.Mes & "=@Mes "
-            sQuery = sQuery & "AND " & DALContab.M_BalancetePOC.Columns.DataFim & "= '" & DataFim.ToSqlDate & "' "
+            If DataFim.HasValue Then
+                sQuery = sQuery & "AND " & DALContab.M_BalancetePOC.Columns.DataFim & "= '" & DataFim.Value.ToSqlDate & "' "
+            Else
+                sQuery = sQuery & "AND " & DALContab.M_BalancetePOC.Columns.DataFim & " IS NULL "
+            End If
 
             Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sQuery, SQL.Parameter(Of Integer)("IDEscola", IDEscola), SQL.Parameter(Of Integer)("FKAnoEconomico", FKAnoEconomico), SQL.Parameter(Of Integer)("Mes", Mes))
             ' When several headers match, the first row returned is used.

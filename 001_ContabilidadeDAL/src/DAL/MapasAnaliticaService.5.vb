@@ -104,7 +104,7 @@ Namespace DAL
                         ' is split evenly among them. For example, a Total of 900 over 3 entries
                         ' gives 300 to each.
                         If nv = 9911 Or nv = 9919 Then 'escola
-                            resp = lista.Find(Function(x) x.Cod = nv2.Nivel2.ContaPOC)
+                            resp = lista.Find(Function(x) x.ContaPOC = nv2.Nivel2.ContaPOC)
                             Dim cont = lnv2Filtro.Count
                             If resp IsNot Nothing Then
                                 If cont > 1 Then
@@ -112,7 +112,7 @@ Namespace DAL
                                 End If
                             End If
                         Else
-                            resp = lista.Find(Function(x) x.Cod = CodOrigem)
+                            resp = lista.Find(Function(x) x.ContaPOC = CodOrigem)
                         End If
 
                         If resp Is Nothing Then
@@ -192,9 +192,9 @@ Namespace DAL
                                 ' level-3 entries across every level-2 group whose level-3 and
                                 ' level-4 accounts match the ones derived from this entry's
                                 ' account.
-                                Dim cont = aNv3.FindAll(Function(x) x.Nivel3.ContaPOC = ContaOutras1 And x.Nivel4.ContaPOC = ContaOutras2).Count
+                                Dim cont = aNv3.FindAll(Function(x) x.Nivel3.ContaPOC = ContaOutras1 And x.ListaNiveis4.Exists(Function(y) y.Nivel4.ContaPOC = ContaOutras2)).Count
 
-                                resp = lista.Find(Function(x) x.Cod = nv3.Nivel3.ContaPOC)
+                                resp = lista.Find(Function(x) x.ContaPOC = nv3.Nivel3.ContaPOC)
                                 If resp IsNot Nothing Then
                                     If cont > 1 Then
                                         QTdresp = cont
@@ -202,7 +202,7 @@ Namespace DAL
                                 End If
 
                             Else
-                                resp = lista.Find(Function(x) x.Cod = CodOrigem)
+                                resp = lista.Find(Function(x) x.ContaPOC = CodOrigem)
                             End If
 
                             If resp Is Nothing Then

@@ -13,7 +13,7 @@ Partial Public Class MapasFluxoService
     ''' Builds the receipts side of the cash-flow statement from the start of the year to the end of
     ''' Mes, returning the lines in display order together with total II.
     ''' </summary>
-    Public Function GetListaFluxosCaixaRecebimentos(ByVal AnoEconomico As Integer, ByVal IdEscola As Integer, ByVal Mes As Integer, ByVal UsaAse As Boolean, ByVal FkAnoEconomico As Integer, ByVal ReceitasComoOpTesouraria As Boolean) As DTOFluxosCaixa
+    Public Function GetListaFluxosCaixaRecebimentos(ByVal AnoEconomico As Integer, ByVal IdEscola As Integer, ByVal Mes As Integer, ByVal UsaAse As Boolean, ByVal FkAnoEconomico As Integer, Optional ByVal ReceitasComoOpTesouraria As Boolean = False) As DTOFluxosCaixa
         Dim ano As Integer = AnoEconomico
         Dim desde As New DateTime(ano, 1, 1)
         ' Month-end boundary, e.g. year 2024 and Mes 2 give 29 Feb 2024; Mes outside 1 to 12 makes

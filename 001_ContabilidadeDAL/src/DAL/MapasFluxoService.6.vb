@@ -3,7 +3,7 @@ Imports ContabilidadeDAL.DALDTOs
 Namespace DAL
 Partial Public Class MapasFluxoService
 
-    Public Function GetListaFluxosCaixaPagamentos(AnoEconomico As Integer, IdEscola As Integer, Mes As Integer, FluxosRecebimentos As DTOFluxosCaixa, UsaAse As Boolean, FkAnoEconomico As Integer, ReceitasComoOpTesouraria As Boolean) As DTOFluxosCaixa
+    Public Function GetListaFluxosCaixaPagamentos(AnoEconomico As Integer, IdEscola As Integer, Mes As Integer, FluxosRecebimentos As DTOFluxosCaixa, UsaAse As Boolean, FkAnoEconomico As Integer, Optional ReceitasComoOpTesouraria As Boolean = False) As DTOFluxosCaixa
 
         Dim BalanceteFF As New BalanceteService
         Dim lstBalancete As List(Of DTOBalancete) = BalanceteFF.GetBalancete(IdEscola, AnoEconomico, Mes, False, UsaAse)

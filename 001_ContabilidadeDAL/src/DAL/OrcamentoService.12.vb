@@ -239,7 +239,7 @@ Partial Public Class OrcamentoService
         Dim TotalFF111 As Double = UtilService.Arredonda(lsOrcAtribFF111.Sum(Function(x) x.ATRIB), 2)
 
         'VALOR FF019
-        Dim lsOrcAtribFF019 As List(Of LinhasOrcamentoAtribuido) = LstInfo.FindAll(Function(x) x.CodigoFF.Contains(FFService.GetFF_111_019(AnoEconomico)))
+        Dim lsOrcAtribFF019 As List(Of LinhasOrcamentoAtribuido) = LstInfo.FindAll(Function(x) x.CodigoFF.Contains(FFService.GetFF_111(AnoEconomico, "019")))
         Dim TotalFF019 As Double = UtilService.Arredonda(lsOrcAtribFF019.Sum(Function(x) x.ATRIB), 2)
 
         Dim OrcSrv As New ContasOrcamentoService

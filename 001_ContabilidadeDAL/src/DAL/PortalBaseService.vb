@@ -7,7 +7,7 @@ Imports MilaLia.Core
 Imports System.Xml.Serialization
 Imports System.IO
 Imports Inovar.PortalBaseModels
-Imports Inovar.PortalBaseModels.ServiceReferencePortalBase
+Imports ContabilidadeDAL.ServiceReferencePortalBASE
 Imports RestSharp
 Imports DALSASE = InovarDal.DALSASE
 
@@ -668,7 +668,7 @@ Public Class PortalBaseService
         Dim PrecisoAutenticar As New Inovar.PortalBaseModels.DadosXml With {.Xml = Xml}
         Dim sf As String = ServiceStack.Text.JsonSerializer.SerializeToString(Of Inovar.PortalBaseModels.DadosXml)(PrecisoAutenticar)
         request.AddParameter("application/json", sf, ParameterType.RequestBody)
-        Dim response = client.Execute(Of Inovar.PortalBaseModels.APIResponse(Of List(Of String)))(request)
+        Dim response = client.Execute(Of DALDTOs.APIResponse(Of List(Of String)))(request)
         ' A status other than OK becomes a single error line, so CreateXML treats it as a failed
         ' validation.
         If response.StatusCode <> Net.HttpStatusCode.OK Then

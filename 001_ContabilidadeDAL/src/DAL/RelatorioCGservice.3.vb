@@ -19,7 +19,7 @@ Namespace DAL
             Dim itens = {TipoItem.Rub_DFC37, TipoItem.Rub_DFC38, TipoItem.Rub_DFC39, TipoItem.Rub_DFC40, TipoItem.Rub_DFC41, TipoItem.Rub_DFC42, TipoItem.Rub_DFC43}
             ' FindAll keeps the order of lst, not the order of itens, so rows appear in the order
             ' the rubrics arrive.
-            Dim rubricas = lst.FindAll(Function(o) itens.Contains(o.Linha.tItem))
+            Dim rubricas = lst.FindAll(Function(o) itens.Contains(o.Linha.Tipo))
 
             ' Header columns are year N and N-1, e.g. ano = 2018 gives "2018" and "2017".
             tabDados.Add({"Rubricas", "Notas", ano.ToString, (ano - 1).ToString})
@@ -65,7 +65,7 @@ Namespace DAL
 
         End Sub
         Private Function GetValoresFluxosCaixa(lst As List(Of FluxosCaixa2018Service.Dados), linha As TipoItem) As Tuple(Of Double, Double)
-            Dim dados = lst.Find(Function(o) o.Linha.tItem = linha)
+            Dim dados = lst.Find(Function(o) o.Linha.Tipo = linha)
             If dados Is Nothing Then Return Tuple.Create(0.00, 0.00)
 
             Return Tuple.Create(dados.Linha.ValorN, dados.Linha.ValorN1)

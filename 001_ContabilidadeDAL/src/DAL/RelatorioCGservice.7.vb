@@ -227,7 +227,7 @@ Partial Public Class RelatorioCGservice
 
         ' Only the year is passed as a parameter. The month list and the school id 1 are written
         ' into the SQL text.
-        Dim Dt = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Pessoal, Sql, SQL.Parameter("_AnoEconomico", ano))
+        Dim Dt = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Pessoal, Sql, MilaLia.Core.SQL.Parameter("_AnoEconomico", ano))
 
         Dim TotalPATotal_Quadro As Integer = 0
         Dim TotalPATotal_QZP As Integer = 0

@@ -238,11 +238,11 @@ Namespace DAL
             Query &= "WHERE (" & DALContab.D_GrupoReportReport.FK_ReportColumn.QualifiedName & " = @FKReport) AND (" & DALContab.D_GrupoReportReport.FK_GrupoReportColumn.QualifiedName & " = @FKGrupo) "
             Query &= "GROUP BY " & DALContab.D_GrupoReportReport.PK_GrupoReportReportColumn.QualifiedName & " "
 
-            Dim Dt As DataTable = SQL.Q(
+            Dim Dt As DataTable = MilaLia.Core.SQL.Q(
                 SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade,
                 Query,
-                SQL.Parameter("FKReport", FKReport),
-                New SqlParameter() {SQL.Parameter("FKGrupo", FKGrupo)}
+                MilaLia.Core.SQL.Parameter("FKReport", FKReport),
+                New SqlParameter() {MilaLia.Core.SQL.Parameter("FKGrupo", FKGrupo)}
             )
 
             If Dt.Rows.Count > 0 Then

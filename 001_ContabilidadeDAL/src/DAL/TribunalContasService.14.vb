@@ -245,7 +245,7 @@ Namespace DAL
         ''' </summary>
         Public Function GetValorDResultadosCustos(ByVal Dresultados As DTODemoResultadosPOC, ByVal Conta As String) As Decimal
 
-            Dim ValorCusto = Dresultados._Custos.Find(Function(x) x._CodigoRegisto = Conta)
+            Dim ValorCusto = Dresultados._Custos.Find(Function(x) x._ContaPOC = Conta)
 
             If ValorCusto Is Nothing Then
                 Return 0
@@ -259,13 +259,85 @@ Namespace DAL
 
         Public Function GetValorDResultadosCustosTipoReg(ByVal Dresultados As DTODemoResultadosPOC, ByVal TipoReg As String) As Decimal
 
-            Dim ValorCusto = Dresultados._Custos.Find(Function(x) x._CodigoTipoRegisto = TipoReg)
+            Dim ValorCusto = Dresultados._Custos.Find(Function(x) x._TipoRegisto = TipoReg)
 
             If ValorCusto Is Nothing Then
                 Return 0
             End If
 
             Return Math.Round(CDec(ValorCusto._ValorAno), 2, MidpointRounding.AwayFromZero)
+
+        End Function
+
+        Public Function GetValorDResultadosAnoAnteriorCustos(ByVal Dresultados As DTODemoResultadosPOC, ByVal Conta As String) As Decimal
+
+            Dim Valor = Dresultados._Custos.Find(Function(x) x._ContaPOC = Conta)
+
+            If Valor Is Nothing Then
+                Return 0
+            End If
+
+            Return Math.Round(CDec(Valor._ValorAnoAnterior), 2, MidpointRounding.AwayFromZero)
+
+        End Function
+
+        Public Function GetValorDResultadosAnoAnteriorCustosTipoReg(ByVal Dresultados As DTODemoResultadosPOC, ByVal TipoReg As String) As Decimal
+
+            Dim Valor = Dresultados._Custos.Find(Function(x) x._TipoRegisto = TipoReg)
+
+            If Valor Is Nothing Then
+                Return 0
+            End If
+
+            Return Math.Round(CDec(Valor._ValorAnoAnterior), 2, MidpointRounding.AwayFromZero)
+
+        End Function
+
+        Public Function GetValorDResultadosProveitos(ByVal Dresultados As DTODemoResultadosPOC, ByVal Conta As String) As Decimal
+
+            Dim Valor = Dresultados._Proveitos.Find(Function(x) x._ContaPOC = Conta)
+
+            If Valor Is Nothing Then
+                Return 0
+            End If
+
+            Return Math.Round(CDec(Valor._ValorAno), 2, MidpointRounding.AwayFromZero)
+
+        End Function
+
+        Public Function GetValorDResultadosProveitosTipoReg(ByVal Dresultados As DTODemoResultadosPOC, ByVal TipoReg As String) As Decimal
+
+            Dim Valor = Dresultados._Proveitos.Find(Function(x) x._TipoRegisto = TipoReg)
+
+            If Valor Is Nothing Then
+                Return 0
+            End If
+
+            Return Math.Round(CDec(Valor._ValorAno), 2, MidpointRounding.AwayFromZero)
+
+        End Function
+
+        Public Function GetValorDResultadosAnoAnteriorProveitos(ByVal Dresultados As DTODemoResultadosPOC, ByVal Conta As String) As Decimal
+
+            Dim Valor = Dresultados._Proveitos.Find(Function(x) x._ContaPOC = Conta)
+
+            If Valor Is Nothing Then
+                Return 0
+            End If
+
+            Return Math.Round(CDec(Valor._ValorAnoAnterior), 2, MidpointRounding.AwayFromZero)
+
+        End Function
+
+        Public Function GetValorDResultadosAnoAnteriorProveitosTipoReg(ByVal Dresultados As DTODemoResultadosPOC, ByVal TipoReg As String) As Decimal
+
+            Dim Valor = Dresultados._Proveitos.Find(Function(x) x._TipoRegisto = TipoReg)
+
+            If Valor Is Nothing Then
+                Return 0
+            End If
+
+            Return Math.Round(CDec(Valor._ValorAnoAnterior), 2, MidpointRounding.AwayFromZero)
 
         End Function
 

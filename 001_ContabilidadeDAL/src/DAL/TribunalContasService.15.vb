@@ -13,9 +13,9 @@ Partial Public Class TribunalContasService
         If AnoAnterior Then
             ' Only the summed total is rounded, not each line, and midpoints go away from zero, so
             ' 10.005 becomes 10.01 where banker's rounding would give 10.00.
-            Return Math.Round(Balanco._Activos.FindAll(Function(x) x._CodPOC = Conta).Sum(Function(x) CDec(x._ValorAnoAnterior_AL)), 2, MidpointRounding.AwayFromZero)
+            Return Math.Round(Balanco._Activos.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAnoAnterior_AL)), 2, MidpointRounding.AwayFromZero)
         Else
-            Return Math.Round(Balanco._Activos.FindAll(Function(x) x._CodPOC = Conta).Sum(Function(x) CDec(x._ValorAno_AL)), 2, MidpointRounding.AwayFromZero)
+            Return Math.Round(Balanco._Activos.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAno_AL)), 2, MidpointRounding.AwayFromZero)
         End If
     End Function
 
@@ -23,17 +23,29 @@ Partial Public Class TribunalContasService
         If AnoAnterior Then
             ' Each line is counted once even if Conta1 equals Conta2, because the filter selects
             ' lines rather than adding per code.
-            Return Math.Round(Balanco._Activos.FindAll(Function(x) x._CodPOC = Conta1 Or x._CodPOC = Conta2).Sum(Function(x) CDec(x._ValorAnoAnterior_AL)), 2, MidpointRounding.AwayFromZero)
+            Return Math.Round(Balanco._Activos.FindAll(Function(x) x._ContaPOC = Conta1 Or x._ContaPOC = Conta2).Sum(Function(x) CDec(x._ValorAnoAnterior_AL)), 2, MidpointRounding.AwayFromZero)
         Else
-            Return Math.Round(Balanco._Activos.FindAll(Function(x) x._CodPOC = Conta1 Or x._CodPOC = Conta2).Sum(Function(x) CDec(x._ValorAno_AL)), 2, MidpointRounding.AwayFromZero)
+            Return Math.Round(Balanco._Activos.FindAll(Function(x) x._ContaPOC = Conta1 Or x._ContaPOC = Conta2).Sum(Function(x) CDec(x._ValorAno_AL)), 2, MidpointRounding.AwayFromZero)
         End If
     End Function
     Public Function GetTotalBalancoAtivoAmortProvisoesAno(Balanco As DTOBalancoPOC, Conta As String) As Decimal
-        Return Math.Round(Balanco._Activos.FindAll(Function(x) x._CodPOC = Conta).Sum(Function(x) CDec(x._ValorAno_AP)), 2, MidpointRounding.AwayFromZero)
+        Return Math.Round(Balanco._Activos.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAno_AP)), 2, MidpointRounding.AwayFromZero)
     End Function
 
     Public Function GetTotalBalancoAtivoAmortProvisoesAno(Balanco As DTOBalancoPOC, Conta1 As String, Conta2 As String) As Decimal
-        Return Math.Round(Balanco._Activos.FindAll(Function(x) x._CodPOC = Conta1 Or x._CodPOC = Conta2).Sum(Function(x) CDec(x._ValorAno_AP)), 2, MidpointRounding.AwayFromZero)
+        Return Math.Round(Balanco._Activos.FindAll(Function(x) x._ContaPOC = Conta1 Or x._ContaPOC = Conta2).Sum(Function(x) CDec(x._ValorAno_AP)), 2, MidpointRounding.AwayFromZero)
+    End Function
+
+    Public Function GetTotalBalancoAtivoAno(Balanco As DTOBalancoPOC, Conta As String) As Decimal
+        Return Math.Round(Balanco._Activos.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAno_AB)), 2, MidpointRounding.AwayFromZero)
+    End Function
+
+    Public Function GetTotalBalancoPassivoDoAno(Balanco As DTOBalancoPOC, Conta As String) As Decimal
+        Return Math.Round(Balanco._FundosProprios.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAno_AP)), 2, MidpointRounding.AwayFromZero)
+    End Function
+
+    Public Function GetTotalBalancoPassivoDoAnoAnteriror(Balanco As DTOBalancoPOC, Conta As String) As Decimal
+        Return Math.Round(Balanco._FundosProprios.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAnoAnterior_AP)), 2, MidpointRounding.AwayFromZero)
     End Function
 
 End Class

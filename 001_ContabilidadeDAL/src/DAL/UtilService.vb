@@ -438,7 +438,7 @@ Public Class UtilService
     End Function
     Function DaTabelaMesesLectivos() As System.Data.DataTable
         'retorna uma tabale com os 12 meses
-        Dim DtTable As New Data.DataTable
+        Dim DtTable As New System.Data.DataTable
         DtTable.Columns.Add("PK_Mes", Type.GetType("System.Int32"))
         DtTable.Columns.Add("Mes", Type.GetType("System.String"))
         DtTable.Columns.Add("MesReduzido", Type.GetType("System.String"))
@@ -1148,6 +1148,13 @@ TryAgain:
             res &= ", '" & value.Date.ToSqlDate & "'"
         Next
         Return String.Concat("(", res.Substring(2), ")")
+    End Function
+    Public Shared Function GetSplittedList(Of T)(ByVal Lista As List(Of T), ByVal Tamanho As Integer) As List(Of List(Of T))
+        Dim res As New List(Of List(Of T))
+        For i As Integer = 0 To Lista.Count - 1 Step Tamanho
+            res.Add(Lista.GetRange(i, Math.Min(Tamanho, Lista.Count - i)))
+        Next
+        Return res
     End Function
     Public Function BuildLike(ByVal column As String, ByVal value As String) As String
 

@@ -28,7 +28,7 @@ Public Class M_SalaCollection
 
             ' An item is dropped as soon as one Equals condition fails, so all Equals conditions
             ' must hold for it to stay.
-            For Each Where In Wheres
+            For Each Where As Where In Wheres
 
                 Dim ThinksRemove As Boolean = False
 

@@ -24,7 +24,7 @@ Public Class M_SaldosIniciaisCentroCustosCollection
         For i As Integer = Me.Count - 1 To 0 Step -1
             Dim item As M_SaldosIniciaisCentroCustos = Me(i)
 
-            For Each Where In Wheres
+            For Each Where As Where In Wheres
 
                 Dim ThinksRemove As Boolean = False
 

@@ -304,10 +304,10 @@ SetDefaults()
 			' A null column reads as 0, so 0 can mean either null or a stored zero. Check
 			' FK_ProdutoHasValue to tell them apart. The other integer columns follow the same
 			' rule.
-			If GetColumnValue(Of [Integer]?)(Columns.FK_Produto) Is Nothing Then
+			If GetColumnValue(Of Integer?)(Columns.FK_Produto) Is Nothing Then
 				Return 0
 			Else
-				Return CType(GetColumnValue(Of [Integer]?) (Columns.FK_Produto), Integer)
+				Return CType(GetColumnValue(Of Integer?) (Columns.FK_Produto), Integer)
 			End If
 		  End Get
 		Set(ByVal value As Integer)
@@ -318,10 +318,10 @@ SetDefaults()
 		Public Property FK_ProdutoHasValue As Boolean	
 		Get
 		   ' True whenever the column holds a value, including 0.
-		   Return If(GetColumnValue(Of [Integer]?)(Columns.FK_Produto) Is Nothing, False, True)
+		   Return If(GetColumnValue(Of Integer?)(Columns.FK_Produto) Is Nothing, False, True)
 		End Get
 		Set(ByVal value As Boolean)
-			Dim tmpValue As [Integer]? = GetColumnValue(Of [Integer]?)(Columns.FK_Produto)
+			Dim tmpValue As Integer? = GetColumnValue(Of Integer?)(Columns.FK_Produto)
 			' False clears the column to null. True fills a null with 0 but leaves an existing
 			' value unchanged.
 			If value = False Then
@@ -396,10 +396,10 @@ SetDefaults()
 		<XmlAttribute("FK_Destinatario")> 
 		Public Property FK_Destinatario As Integer		
 		Get
-			If GetColumnValue(Of [Integer]?)(Columns.FK_Destinatario) Is Nothing Then
+			If GetColumnValue(Of Integer?)(Columns.FK_Destinatario) Is Nothing Then
 				Return 0
 			Else
-				Return CType(GetColumnValue(Of [Integer]?) (Columns.FK_Destinatario), Integer)
+				Return CType(GetColumnValue(Of Integer?) (Columns.FK_Destinatario), Integer)
 			End If
 		  End Get
 		Set(ByVal value As Integer)
@@ -409,10 +409,10 @@ SetDefaults()
 		<XmlIgnore()> 
 		Public Property FK_DestinatarioHasValue As Boolean	
 		Get
-		   Return If(GetColumnValue(Of [Integer]?)(Columns.FK_Destinatario) Is Nothing, False, True)
+		   Return If(GetColumnValue(Of Integer?)(Columns.FK_Destinatario) Is Nothing, False, True)
 		End Get
 		Set(ByVal value As Boolean)
-			Dim tmpValue As [Integer]? = GetColumnValue(Of [Integer]?)(Columns.FK_Destinatario)
+			Dim tmpValue As Integer? = GetColumnValue(Of Integer?)(Columns.FK_Destinatario)
 			If value = False Then
 				SetColumnValue(Columns.FK_Destinatario, Nothing)
 			ElseIf value = True And tmpValue Is Nothing Then
@@ -512,10 +512,10 @@ SetDefaults()
 		<XmlAttribute("Fk_RelacaoNec")> 
 		Public Property Fk_RelacaoNec As Integer		
 		Get
-			If GetColumnValue(Of [Integer]?)(Columns.Fk_RelacaoNec) Is Nothing Then
+			If GetColumnValue(Of Integer?)(Columns.Fk_RelacaoNec) Is Nothing Then
 				Return 0
 			Else
-				Return CType(GetColumnValue(Of [Integer]?) (Columns.Fk_RelacaoNec), Integer)
+				Return CType(GetColumnValue(Of Integer?) (Columns.Fk_RelacaoNec), Integer)
 			End If
 		  End Get
 		Set(ByVal value As Integer)
@@ -525,10 +525,10 @@ SetDefaults()
 		<XmlIgnore()> 
 		Public Property Fk_RelacaoNecHasValue As Boolean	
 		Get
-		   Return If(GetColumnValue(Of [Integer]?)(Columns.Fk_RelacaoNec) Is Nothing, False, True)
+		   Return If(GetColumnValue(Of Integer?)(Columns.Fk_RelacaoNec) Is Nothing, False, True)
 		End Get
 		Set(ByVal value As Boolean)
-			Dim tmpValue As [Integer]? = GetColumnValue(Of [Integer]?)(Columns.Fk_RelacaoNec)
+			Dim tmpValue As Integer? = GetColumnValue(Of Integer?)(Columns.Fk_RelacaoNec)
 			If value = False Then
 				SetColumnValue(Columns.Fk_RelacaoNec, Nothing)
 			ElseIf value = True And tmpValue Is Nothing Then
@@ -540,10 +540,10 @@ SetDefaults()
 		<XmlAttribute("Fk_ExistenciasValor")> 
 		Public Property Fk_ExistenciasValor As Integer		
 		Get
-			If GetColumnValue(Of [Integer]?)(Columns.Fk_ExistenciasValor) Is Nothing Then
+			If GetColumnValue(Of Integer?)(Columns.Fk_ExistenciasValor) Is Nothing Then
 				Return 0
 			Else
-				Return CType(GetColumnValue(Of [Integer]?) (Columns.Fk_ExistenciasValor), Integer)
+				Return CType(GetColumnValue(Of Integer?) (Columns.Fk_ExistenciasValor), Integer)
 			End If
 		  End Get
 		Set(ByVal value As Integer)
@@ -553,10 +553,10 @@ SetDefaults()
 		<XmlIgnore()> 
 		Public Property Fk_ExistenciasValorHasValue As Boolean	
 		Get
-		   Return If(GetColumnValue(Of [Integer]?)(Columns.Fk_ExistenciasValor) Is Nothing, False, True)
+		   Return If(GetColumnValue(Of Integer?)(Columns.Fk_ExistenciasValor) Is Nothing, False, True)
 		End Get
 		Set(ByVal value As Boolean)
-			Dim tmpValue As [Integer]? = GetColumnValue(Of [Integer]?)(Columns.Fk_ExistenciasValor)
+			Dim tmpValue As Integer? = GetColumnValue(Of Integer?)(Columns.Fk_ExistenciasValor)
 			If value = False Then
 				SetColumnValue(Columns.Fk_ExistenciasValor, Nothing)
 			ElseIf value = True And tmpValue Is Nothing Then
@@ -578,10 +578,10 @@ SetDefaults()
 		<XmlAttribute("Fk_RelacaoNecValor")> 
 		Public Property Fk_RelacaoNecValor As Integer		
 		Get
-			If GetColumnValue(Of [Integer]?)(Columns.Fk_RelacaoNecValor) Is Nothing Then
+			If GetColumnValue(Of Integer?)(Columns.Fk_RelacaoNecValor) Is Nothing Then
 				Return 0
 			Else
-				Return CType(GetColumnValue(Of [Integer]?) (Columns.Fk_RelacaoNecValor), Integer)
+				Return CType(GetColumnValue(Of Integer?) (Columns.Fk_RelacaoNecValor), Integer)
 			End If
 		  End Get
 		Set(ByVal value As Integer)
@@ -591,10 +591,10 @@ SetDefaults()
 		<XmlIgnore()> 
 		Public Property Fk_RelacaoNecValorHasValue As Boolean	
 		Get
-		   Return If(GetColumnValue(Of [Integer]?)(Columns.Fk_RelacaoNecValor) Is Nothing, False, True)
+		   Return If(GetColumnValue(Of Integer?)(Columns.Fk_RelacaoNecValor) Is Nothing, False, True)
 		End Get
 		Set(ByVal value As Boolean)
-			Dim tmpValue As [Integer]? = GetColumnValue(Of [Integer]?)(Columns.Fk_RelacaoNecValor)
+			Dim tmpValue As Integer? = GetColumnValue(Of Integer?)(Columns.Fk_RelacaoNecValor)
 			If value = False Then
 				SetColumnValue(Columns.Fk_RelacaoNecValor, Nothing)
 			ElseIf value = True And tmpValue Is Nothing Then

@@ -1,5 +1,5 @@
 Imports Galmelio.InovarDAL.DAL
-Imports Inovar.PortalBaseModels.ServiceReferencePortalBase
+Imports ContabilidadeDAL.ServiceReferencePortalBASE
 
 Namespace DALDTOs
     Public Class DTOPortalBASE

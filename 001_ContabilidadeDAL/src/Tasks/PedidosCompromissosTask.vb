@@ -79,8 +79,8 @@ Namespace Tasks
             Dim serviceEscola As New EscolaService
             Dim dtoDadosEscola As DTODadosEscola = serviceEscola.GetValoresDTODadosEscola(1, "")
             Dim nomeEscola As String = dtoDadosEscola.CodigoEscola
-            Dim urlEscola As String = UrlSite
-            Dim NIF As String = NIFEscola
+            Dim urlEscola As String = CommonData.UrlSite
+            Dim NIF As String = CommonData.NIFEscola
 
             Dim codigoEscola As Integer = 0
 
@@ -102,9 +102,9 @@ Namespace Tasks
             Dim service As New IntegracaoMEGAService()
 
             ' Only the start year is passed; requests are fetched from 2019 onward.
-            Dim List As List(Of DTOIntegracaoMEGA) = service.GetPedidosCompromissosIGEFE(IDEscola, codigoEscola, NIF, versaoModuloAssistencia, urlEscola, anoInicio, UtilizadorIntegracao, False)
+            Dim List As List(Of DTOIntegracaoMEGA) = service.GetPedidosCompromissosIGEFE(CommonData.IDEscola, codigoEscola, NIF, versaoModuloAssistencia, urlEscola, anoInicio, UtilizadorIntegracao, False)
 
-            service.SaveIntegracaoMEGA(IDEscola, List, UtilizadorIntegracao)
+            service.SaveIntegracaoMEGA(CommonData.IDEscola, List, UtilizadorIntegracao)
 
 
         End Sub

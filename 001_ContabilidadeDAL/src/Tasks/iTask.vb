@@ -31,6 +31,10 @@ Namespace Tasks
         Friend Property CommonData As TaskCommonData
         Friend Property TaskStatus As Status = Status.NotRun
         Protected Property Observations As String = ""
+        ''' <summary>
+        ''' Set by a task that ends in error; its text is the run's error.
+        ''' </summary>
+        Protected Property Exception As Exception
 
         Private _CorridoEm As DateTime
         Private _Erro As String = ""
@@ -75,8 +79,10 @@ Namespace Tasks
             If Not CanRun() Then Exit Sub
             _CorridoEm = Now
             Observations = ""
+            Exception = Nothing
             Try
                 TaskStatus = Run()
+                If Exception IsNot Nothing Then _Erro = Exception.ToString
             Catch ex As Exception
                 TaskStatus = Status.HasError
                 _Erro = ex.ToString

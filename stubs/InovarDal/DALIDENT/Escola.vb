@@ -45,14 +45,48 @@ Namespace InovarDal.DALIDENT
                 colvarPk_Escola.AutoIncrement = True
                 colvarPk_Escola.IsNullable = False
                 tblSchema.Columns.Add(colvarPk_Escola)
+                Dim colvarAppKey As New TableSchema.TableColumn(tblSchema)
+                colvarAppKey.ColumnName = "AppKey"
+                colvarAppKey.DataType = DbType.String
+                colvarAppKey.IsPrimaryKey = False
+                colvarAppKey.AutoIncrement = False
+                colvarAppKey.IsNullable = True
+                tblSchema.Columns.Add(colvarAppKey)
+                Dim colvarEndpointCentralMatriculas As New TableSchema.TableColumn(tblSchema)
+                colvarEndpointCentralMatriculas.ColumnName = "EndpointCentralMatriculas"
+                colvarEndpointCentralMatriculas.DataType = DbType.String
+                colvarEndpointCentralMatriculas.IsPrimaryKey = False
+                colvarEndpointCentralMatriculas.AutoIncrement = False
+                colvarEndpointCentralMatriculas.IsNullable = True
+                tblSchema.Columns.Add(colvarEndpointCentralMatriculas)
                 BaseSchema = tblSchema
                 DataService.Providers("SubSonicProviderIdent").AddSchema("D_Escola", tblSchema)
             End If
         End Sub
 
+        Public Property AppKey() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.AppKey)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.AppKey, value)
+            End Set
+        End Property
+
+        Public Property EndpointCentralMatriculas() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.EndpointCentralMatriculas)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.EndpointCentralMatriculas, value)
+            End Set
+        End Property
+
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_Escola As String = "Pk_Escola"
+            Public Shared AppKey As String = "AppKey"
+            Public Shared EndpointCentralMatriculas As String = "EndpointCentralMatriculas"
         End Structure
     End Class
 

@@ -38,13 +38,20 @@ Namespace InovarDal.DALIDENT
                 Dim tblSchema As New TableSchema.Table("D_EscolasAgrupamento", TableType.Table, DataService.GetInstance("SubSonicProviderIdent"))
                 tblSchema.Columns = New TableSchema.TableColumnCollection()
                 tblSchema.SchemaName = "dbo"
-                Dim colvarPk_EscolasAgrupamento As New TableSchema.TableColumn(tblSchema)
-                colvarPk_EscolasAgrupamento.ColumnName = "Pk_EscolasAgrupamento"
-                colvarPk_EscolasAgrupamento.DataType = DbType.Int32
-                colvarPk_EscolasAgrupamento.IsPrimaryKey = True
-                colvarPk_EscolasAgrupamento.AutoIncrement = True
-                colvarPk_EscolasAgrupamento.IsNullable = False
-                tblSchema.Columns.Add(colvarPk_EscolasAgrupamento)
+                Dim colvarPk_EscolaAgrupamento As New TableSchema.TableColumn(tblSchema)
+                colvarPk_EscolaAgrupamento.ColumnName = "Pk_EscolaAgrupamento"
+                colvarPk_EscolaAgrupamento.DataType = DbType.Int32
+                colvarPk_EscolaAgrupamento.IsPrimaryKey = True
+                colvarPk_EscolaAgrupamento.AutoIncrement = True
+                colvarPk_EscolaAgrupamento.IsNullable = False
+                tblSchema.Columns.Add(colvarPk_EscolaAgrupamento)
+                Dim colvarActiva As New TableSchema.TableColumn(tblSchema)
+                colvarActiva.ColumnName = "Activa"
+                colvarActiva.DataType = DbType.Boolean
+                colvarActiva.IsPrimaryKey = False
+                colvarActiva.AutoIncrement = False
+                colvarActiva.IsNullable = True
+                tblSchema.Columns.Add(colvarActiva)
                 Dim colvarCodigoEscolaMISI As New TableSchema.TableColumn(tblSchema)
                 colvarCodigoEscolaMISI.ColumnName = "CodigoEscolaMISI"
                 colvarCodigoEscolaMISI.DataType = DbType.String
@@ -52,15 +59,60 @@ Namespace InovarDal.DALIDENT
                 colvarCodigoEscolaMISI.AutoIncrement = False
                 colvarCodigoEscolaMISI.IsNullable = True
                 tblSchema.Columns.Add(colvarCodigoEscolaMISI)
+                Dim colvarNomeEscola As New TableSchema.TableColumn(tblSchema)
+                colvarNomeEscola.ColumnName = "NomeEscola"
+                colvarNomeEscola.DataType = DbType.String
+                colvarNomeEscola.IsPrimaryKey = False
+                colvarNomeEscola.AutoIncrement = False
+                colvarNomeEscola.IsNullable = True
+                tblSchema.Columns.Add(colvarNomeEscola)
                 BaseSchema = tblSchema
                 DataService.Providers("SubSonicProviderIdent").AddSchema("D_EscolasAgrupamento", tblSchema)
             End If
         End Sub
 
+        Public Property Activa() As Boolean
+            Get
+                Return GetColumnValue(Of Boolean)(Columns.Activa)
+            End Get
+            Set(ByVal value As Boolean)
+                SetColumnValue(Columns.Activa, value)
+            End Set
+        End Property
+
+        Public Property CodigoEscolaMISI() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.CodigoEscolaMISI)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.CodigoEscolaMISI, value)
+            End Set
+        End Property
+
+        Public Property NomeEscola() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.NomeEscola)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.NomeEscola, value)
+            End Set
+        End Property
+
+        Public Property Pk_EscolaAgrupamento() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Pk_EscolaAgrupamento)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Pk_EscolaAgrupamento, value)
+            End Set
+        End Property
+
         Public Structure Columns
             Dim x As Integer
-            Public Shared Pk_EscolasAgrupamento As String = "Pk_EscolasAgrupamento"
+            Public Shared Pk_EscolaAgrupamento As String = "Pk_EscolaAgrupamento"
+            Public Shared Activa As String = "Activa"
             Public Shared CodigoEscolaMISI As String = "CodigoEscolaMISI"
+            Public Shared NomeEscola As String = "NomeEscola"
         End Structure
     End Class
 

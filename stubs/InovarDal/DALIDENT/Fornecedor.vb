@@ -176,6 +176,92 @@ Namespace InovarDal.DALIDENT
             End If
         End Sub
 
+        Public Property Fk_Aluno() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_Aluno)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_Aluno, value)
+            End Set
+        End Property
+
+        ''' <summary>False when the column is NULL (then Fk_Aluno reads as the type's default); setting False stores NULL.</summary>
+        Public Property Fk_AlunoHasValue() As Boolean
+            Get
+                Return GetColumnValue(Of Integer?)(Columns.Fk_Aluno).HasValue
+            End Get
+            Set(ByVal value As Boolean)
+                If Not value Then
+                    SetColumnValue(Columns.Fk_Aluno, Nothing)
+                ElseIf Not GetColumnValue(Of Integer?)(Columns.Fk_Aluno).HasValue Then
+                    SetColumnValue(Columns.Fk_Aluno, New Integer())
+                End If
+            End Set
+        End Property
+
+        Public Property Iban() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Iban)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Iban, value)
+            End Set
+        End Property
+
+        Public Property Nib() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Nib)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Nib, value)
+            End Set
+        End Property
+
+        Public Property Nif() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Nif)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Nif, value)
+            End Set
+        End Property
+
+        Public Property Nome() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Nome)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Nome, value)
+            End Set
+        End Property
+
+        Public Property Pk_Fornecedor() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Pk_Fornecedor)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Pk_Fornecedor, value)
+            End Set
+        End Property
+
+        Public Property Swift_Bic() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Swift_Bic)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Swift_Bic, value)
+            End Set
+        End Property
+
+        Public Property TipoFornecedor() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.TipoFornecedor)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.TipoFornecedor, value)
+            End Set
+        End Property
+
         Public Shared ReadOnly Property CodigoFornecedorColumn() As TableSchema.TableColumn
             Get
                 Return Schema.Columns(1)

@@ -71,6 +71,15 @@ Namespace InovarDal.DALPESSOAL
             End If
         End Sub
 
+        Public Property TipoDesconto() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.TipoDesconto)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.TipoDesconto, value)
+            End Set
+        End Property
+
         Public Shared ReadOnly Property DescontoXColumn() As TableSchema.TableColumn
             Get
                 Return Schema.Columns(1)

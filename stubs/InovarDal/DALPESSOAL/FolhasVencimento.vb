@@ -68,7 +68,7 @@ Namespace InovarDal.DALPESSOAL
                 tblSchema.Columns.Add(colvarFolhaVencimentosUnica)
                 Dim colvarFonteFinanciamento As New TableSchema.TableColumn(tblSchema)
                 colvarFonteFinanciamento.ColumnName = "FonteFinanciamento"
-                colvarFonteFinanciamento.DataType = DbType.String
+                colvarFonteFinanciamento.DataType = DbType.Int32
                 colvarFonteFinanciamento.IsPrimaryKey = False
                 colvarFonteFinanciamento.AutoIncrement = False
                 colvarFonteFinanciamento.IsNullable = True
@@ -84,6 +84,38 @@ Namespace InovarDal.DALPESSOAL
                 DataService.Providers("SubSonicProviderPessoal").AddSchema("FolhasVencimento", tblSchema)
             End If
         End Sub
+
+        Public Property FonteFinanciamento() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.FonteFinanciamento)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.FonteFinanciamento, value)
+            End Set
+        End Property
+
+        Public Property Mes() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Mes)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Mes, value)
+            End Set
+        End Property
+
+        ''' <summary>False when the column is NULL (then Mes reads as the type's default); setting False stores NULL.</summary>
+        Public Property MesHasValue() As Boolean
+            Get
+                Return GetColumnValue(Of Integer?)(Columns.Mes).HasValue
+            End Get
+            Set(ByVal value As Boolean)
+                If Not value Then
+                    SetColumnValue(Columns.Mes, Nothing)
+                ElseIf Not GetColumnValue(Of Integer?)(Columns.Mes).HasValue Then
+                    SetColumnValue(Columns.Mes, New Integer())
+                End If
+            End Set
+        End Property
 
         Public Shared ReadOnly Property AnoColumn() As TableSchema.TableColumn
             Get

@@ -113,6 +113,24 @@ Namespace InovarDal.DALPESSOAL
             End If
         End Sub
 
+        Public Property Fk_FolhaVencimentos() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_FolhaVencimentos)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_FolhaVencimentos, value)
+            End Set
+        End Property
+
+        Public Property NumeroFolha() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.NumeroFolha)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.NumeroFolha, value)
+            End Set
+        End Property
+
         Public Shared ReadOnly Property DataPagamentoColumn() As TableSchema.TableColumn
             Get
                 Return Schema.Columns(1)

@@ -194,7 +194,7 @@ Namespace InovarDal.DALPESSOAL
                 tblSchema.Columns.Add(colvarMesAdicional)
                 Dim colvarNumeroGuia As New TableSchema.TableColumn(tblSchema)
                 colvarNumeroGuia.ColumnName = "NumeroGuia"
-                colvarNumeroGuia.DataType = DbType.String
+                colvarNumeroGuia.DataType = DbType.Int32
                 colvarNumeroGuia.IsPrimaryKey = False
                 colvarNumeroGuia.AutoIncrement = False
                 colvarNumeroGuia.IsNullable = True
@@ -210,6 +210,65 @@ Namespace InovarDal.DALPESSOAL
                 DataService.Providers("SubSonicProviderPessoal").AddSchema("GuiasVencimento", tblSchema)
             End If
         End Sub
+
+        Public Property DataGuia() As DateTime
+            Get
+                Return GetColumnValue(Of DateTime)(Columns.DataGuia)
+            End Get
+            Set(ByVal value As DateTime)
+                SetColumnValue(Columns.DataGuia, value)
+            End Set
+        End Property
+
+        Public Property Descricao() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Descricao)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Descricao, value)
+            End Set
+        End Property
+
+        Public Property Fk_Desconto() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_Desconto)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_Desconto, value)
+            End Set
+        End Property
+
+        ''' <summary>False when the column is NULL (then Fk_Desconto reads as the type's default); setting False stores NULL.</summary>
+        Public Property Fk_DescontoHasValue() As Boolean
+            Get
+                Return GetColumnValue(Of Integer?)(Columns.Fk_Desconto).HasValue
+            End Get
+            Set(ByVal value As Boolean)
+                If Not value Then
+                    SetColumnValue(Columns.Fk_Desconto, Nothing)
+                ElseIf Not GetColumnValue(Of Integer?)(Columns.Fk_Desconto).HasValue Then
+                    SetColumnValue(Columns.Fk_Desconto, New Integer())
+                End If
+            End Set
+        End Property
+
+        Public Property NumeroGuia() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.NumeroGuia)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.NumeroGuia, value)
+            End Set
+        End Property
+
+        Public Property Valor() As Decimal
+            Get
+                Return GetColumnValue(Of Decimal)(Columns.Valor)
+            End Get
+            Set(ByVal value As Decimal)
+                SetColumnValue(Columns.Valor, value)
+            End Set
+        End Property
 
         Public Shared ReadOnly Property DataGuiaColumn() As TableSchema.TableColumn
             Get

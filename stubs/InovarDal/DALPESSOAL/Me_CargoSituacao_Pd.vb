@@ -38,21 +38,43 @@ Namespace InovarDal.DALPESSOAL
                 Dim tblSchema As New TableSchema.Table("Me_CargoSituacao_Pd", TableType.Table, DataService.GetInstance("SubSonicProviderPessoal"))
                 tblSchema.Columns = New TableSchema.TableColumnCollection()
                 tblSchema.SchemaName = "dbo"
-                Dim colvarPk_Me_CargoSituacao_Pd As New TableSchema.TableColumn(tblSchema)
-                colvarPk_Me_CargoSituacao_Pd.ColumnName = "Pk_Me_CargoSituacao_Pd"
-                colvarPk_Me_CargoSituacao_Pd.DataType = DbType.Int32
-                colvarPk_Me_CargoSituacao_Pd.IsPrimaryKey = True
-                colvarPk_Me_CargoSituacao_Pd.AutoIncrement = True
-                colvarPk_Me_CargoSituacao_Pd.IsNullable = False
-                tblSchema.Columns.Add(colvarPk_Me_CargoSituacao_Pd)
+                Dim colvarPk_CargoSituacaoPD As New TableSchema.TableColumn(tblSchema)
+                colvarPk_CargoSituacaoPD.ColumnName = "Pk_CargoSituacaoPD"
+                colvarPk_CargoSituacaoPD.DataType = DbType.Int32
+                colvarPk_CargoSituacaoPD.IsPrimaryKey = True
+                colvarPk_CargoSituacaoPD.AutoIncrement = True
+                colvarPk_CargoSituacaoPD.IsNullable = False
+                tblSchema.Columns.Add(colvarPk_CargoSituacaoPD)
+                Dim colvarCodCargo As New TableSchema.TableColumn(tblSchema)
+                colvarCodCargo.ColumnName = "CodCargo"
+                colvarCodCargo.DataType = DbType.String
+                colvarCodCargo.IsPrimaryKey = False
+                colvarCodCargo.AutoIncrement = False
+                colvarCodCargo.IsNullable = True
+                tblSchema.Columns.Add(colvarCodCargo)
+                Dim colvarDesignacaoEscola As New TableSchema.TableColumn(tblSchema)
+                colvarDesignacaoEscola.ColumnName = "DesignacaoEscola"
+                colvarDesignacaoEscola.DataType = DbType.String
+                colvarDesignacaoEscola.IsPrimaryKey = False
+                colvarDesignacaoEscola.AutoIncrement = False
+                colvarDesignacaoEscola.IsNullable = True
+                tblSchema.Columns.Add(colvarDesignacaoEscola)
                 BaseSchema = tblSchema
                 DataService.Providers("SubSonicProviderPessoal").AddSchema("Me_CargoSituacao_Pd", tblSchema)
             End If
         End Sub
 
+        Public Shared ReadOnly Property Pk_CargoSituacaoPDColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(0)
+            End Get
+        End Property
+
         Public Structure Columns
             Dim x As Integer
-            Public Shared Pk_Me_CargoSituacao_Pd As String = "Pk_Me_CargoSituacao_Pd"
+            Public Shared Pk_CargoSituacaoPD As String = "Pk_CargoSituacaoPD"
+            Public Shared CodCargo As String = "CodCargo"
+            Public Shared DesignacaoEscola As String = "DesignacaoEscola"
         End Structure
     End Class
 

@@ -54,7 +54,7 @@ Namespace InovarDal.DALPESSOAL
                 tblSchema.Columns.Add(colvarActivo)
                 Dim colvarCf As New TableSchema.TableColumn(tblSchema)
                 colvarCf.ColumnName = "Cf"
-                colvarCf.DataType = DbType.String
+                colvarCf.DataType = DbType.Int32
                 colvarCf.IsPrimaryKey = False
                 colvarCf.AutoIncrement = False
                 colvarCf.IsNullable = True
@@ -80,6 +80,20 @@ Namespace InovarDal.DALPESSOAL
                 colvarDocente.AutoIncrement = False
                 colvarDocente.IsNullable = True
                 tblSchema.Columns.Add(colvarDocente)
+                Dim colvarEmail As New TableSchema.TableColumn(tblSchema)
+                colvarEmail.ColumnName = "Email"
+                colvarEmail.DataType = DbType.String
+                colvarEmail.IsPrimaryKey = False
+                colvarEmail.AutoIncrement = False
+                colvarEmail.IsNullable = True
+                tblSchema.Columns.Add(colvarEmail)
+                Dim colvarIban As New TableSchema.TableColumn(tblSchema)
+                colvarIban.ColumnName = "Iban"
+                colvarIban.DataType = DbType.String
+                colvarIban.IsPrimaryKey = False
+                colvarIban.AutoIncrement = False
+                colvarIban.IsNullable = True
+                tblSchema.Columns.Add(colvarIban)
                 Dim colvarId_Categoria As New TableSchema.TableColumn(tblSchema)
                 colvarId_Categoria.ColumnName = "Id_Categoria"
                 colvarId_Categoria.DataType = DbType.Int32
@@ -101,6 +115,13 @@ Namespace InovarDal.DALPESSOAL
                 colvarMorada.AutoIncrement = False
                 colvarMorada.IsNullable = True
                 tblSchema.Columns.Add(colvarMorada)
+                Dim colvarNib As New TableSchema.TableColumn(tblSchema)
+                colvarNib.ColumnName = "Nib"
+                colvarNib.DataType = DbType.String
+                colvarNib.IsPrimaryKey = False
+                colvarNib.AutoIncrement = False
+                colvarNib.IsNullable = True
+                tblSchema.Columns.Add(colvarNib)
                 Dim colvarNome As New TableSchema.TableColumn(tblSchema)
                 colvarNome.ColumnName = "Nome"
                 colvarNome.DataType = DbType.String
@@ -115,6 +136,27 @@ Namespace InovarDal.DALPESSOAL
                 colvarNumproc.AutoIncrement = False
                 colvarNumproc.IsNullable = True
                 tblSchema.Columns.Add(colvarNumproc)
+                Dim colvarSwift_Bic As New TableSchema.TableColumn(tblSchema)
+                colvarSwift_Bic.ColumnName = "Swift_Bic"
+                colvarSwift_Bic.DataType = DbType.String
+                colvarSwift_Bic.IsPrimaryKey = False
+                colvarSwift_Bic.AutoIncrement = False
+                colvarSwift_Bic.IsNullable = True
+                tblSchema.Columns.Add(colvarSwift_Bic)
+                Dim colvarTelef As New TableSchema.TableColumn(tblSchema)
+                colvarTelef.ColumnName = "Telef"
+                colvarTelef.DataType = DbType.String
+                colvarTelef.IsPrimaryKey = False
+                colvarTelef.AutoIncrement = False
+                colvarTelef.IsNullable = True
+                tblSchema.Columns.Add(colvarTelef)
+                Dim colvarTelemovel As New TableSchema.TableColumn(tblSchema)
+                colvarTelemovel.ColumnName = "Telemovel"
+                colvarTelemovel.DataType = DbType.String
+                colvarTelemovel.IsPrimaryKey = False
+                colvarTelemovel.AutoIncrement = False
+                colvarTelemovel.IsNullable = True
+                tblSchema.Columns.Add(colvarTelemovel)
                 Dim colvarVinculo As New TableSchema.TableColumn(tblSchema)
                 colvarVinculo.ColumnName = "Vinculo"
                 colvarVinculo.DataType = DbType.Int32
@@ -126,6 +168,124 @@ Namespace InovarDal.DALPESSOAL
                 DataService.Providers("SubSonicProviderPessoal").AddSchema("Pessoal", tblSchema)
             End If
         End Sub
+
+        Public Property Cf() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Cf)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Cf, value)
+            End Set
+        End Property
+
+        ''' <summary>False when the column is NULL (then Cf reads as the type's default); setting False stores NULL.</summary>
+        Public Property CfHasValue() As Boolean
+            Get
+                Return GetColumnValue(Of Integer?)(Columns.Cf).HasValue
+            End Get
+            Set(ByVal value As Boolean)
+                If Not value Then
+                    SetColumnValue(Columns.Cf, Nothing)
+                ElseIf Not GetColumnValue(Of Integer?)(Columns.Cf).HasValue Then
+                    SetColumnValue(Columns.Cf, New Integer())
+                End If
+            End Set
+        End Property
+
+        Public Property Email() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Email)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Email, value)
+            End Set
+        End Property
+
+        Public Property Iban() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Iban)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Iban, value)
+            End Set
+        End Property
+
+        Public Property Id_CodPostal() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Id_CodPostal)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Id_CodPostal, value)
+            End Set
+        End Property
+
+        ''' <summary>False when the column is NULL (then Id_CodPostal reads as the type's default); setting False stores NULL.</summary>
+        Public Property Id_CodPostalHasValue() As Boolean
+            Get
+                Return GetColumnValue(Of Integer?)(Columns.Id_CodPostal).HasValue
+            End Get
+            Set(ByVal value As Boolean)
+                If Not value Then
+                    SetColumnValue(Columns.Id_CodPostal, Nothing)
+                ElseIf Not GetColumnValue(Of Integer?)(Columns.Id_CodPostal).HasValue Then
+                    SetColumnValue(Columns.Id_CodPostal, New Integer())
+                End If
+            End Set
+        End Property
+
+        Public Property Morada() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Morada)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Morada, value)
+            End Set
+        End Property
+
+        Public Property Nib() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Nib)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Nib, value)
+            End Set
+        End Property
+
+        Public Property Nome() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Nome)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Nome, value)
+            End Set
+        End Property
+
+        Public Property Swift_Bic() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Swift_Bic)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Swift_Bic, value)
+            End Set
+        End Property
+
+        Public Property Telef() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Telef)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Telef, value)
+            End Set
+        End Property
+
+        Public Property Telemovel() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Telemovel)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Telemovel, value)
+            End Set
+        End Property
 
         Public Shared ReadOnly Property ActivoColumn() As TableSchema.TableColumn
             Get
@@ -159,31 +319,31 @@ Namespace InovarDal.DALPESSOAL
 
         Public Shared ReadOnly Property Id_CategoriaColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(6)
+                Return Schema.Columns(8)
             End Get
         End Property
 
         Public Shared ReadOnly Property Id_CodPostalColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(7)
+                Return Schema.Columns(9)
             End Get
         End Property
 
         Public Shared ReadOnly Property MoradaColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(8)
+                Return Schema.Columns(10)
             End Get
         End Property
 
         Public Shared ReadOnly Property NomeColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(9)
+                Return Schema.Columns(12)
             End Get
         End Property
 
         Public Shared ReadOnly Property NumprocColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(10)
+                Return Schema.Columns(13)
             End Get
         End Property
 
@@ -195,7 +355,7 @@ Namespace InovarDal.DALPESSOAL
 
         Public Shared ReadOnly Property VinculoColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(11)
+                Return Schema.Columns(17)
             End Get
         End Property
 
@@ -207,11 +367,17 @@ Namespace InovarDal.DALPESSOAL
             Public Shared DataCessacaoFuncao As String = "DataCessacaoFuncao"
             Public Shared Deleted As String = "Deleted"
             Public Shared Docente As String = "Docente"
+            Public Shared Email As String = "Email"
+            Public Shared Iban As String = "Iban"
             Public Shared Id_Categoria As String = "Id_Categoria"
             Public Shared Id_CodPostal As String = "Id_CodPostal"
             Public Shared Morada As String = "Morada"
+            Public Shared Nib As String = "Nib"
             Public Shared Nome As String = "Nome"
             Public Shared Numproc As String = "Numproc"
+            Public Shared Swift_Bic As String = "Swift_Bic"
+            Public Shared Telef As String = "Telef"
+            Public Shared Telemovel As String = "Telemovel"
             Public Shared Vinculo As String = "Vinculo"
         End Structure
     End Class

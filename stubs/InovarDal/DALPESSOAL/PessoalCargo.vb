@@ -45,14 +45,64 @@ Namespace InovarDal.DALPESSOAL
                 colvarPk_PessoalCargo.AutoIncrement = True
                 colvarPk_PessoalCargo.IsNullable = False
                 tblSchema.Columns.Add(colvarPk_PessoalCargo)
+                Dim colvarAnoLectivo As New TableSchema.TableColumn(tblSchema)
+                colvarAnoLectivo.ColumnName = "AnoLectivo"
+                colvarAnoLectivo.DataType = DbType.Int32
+                colvarAnoLectivo.IsPrimaryKey = False
+                colvarAnoLectivo.AutoIncrement = False
+                colvarAnoLectivo.IsNullable = True
+                tblSchema.Columns.Add(colvarAnoLectivo)
+                Dim colvarFk_Cargo As New TableSchema.TableColumn(tblSchema)
+                colvarFk_Cargo.ColumnName = "Fk_Cargo"
+                colvarFk_Cargo.DataType = DbType.Int32
+                colvarFk_Cargo.IsPrimaryKey = False
+                colvarFk_Cargo.AutoIncrement = False
+                colvarFk_Cargo.IsNullable = True
+                tblSchema.Columns.Add(colvarFk_Cargo)
+                Dim colvarFk_Pessoal As New TableSchema.TableColumn(tblSchema)
+                colvarFk_Pessoal.ColumnName = "Fk_Pessoal"
+                colvarFk_Pessoal.DataType = DbType.Int32
+                colvarFk_Pessoal.IsPrimaryKey = False
+                colvarFk_Pessoal.AutoIncrement = False
+                colvarFk_Pessoal.IsNullable = True
+                tblSchema.Columns.Add(colvarFk_Pessoal)
+                Dim colvarReducaoCL As New TableSchema.TableColumn(tblSchema)
+                colvarReducaoCL.ColumnName = "ReducaoCL"
+                colvarReducaoCL.DataType = DbType.String
+                colvarReducaoCL.IsPrimaryKey = False
+                colvarReducaoCL.AutoIncrement = False
+                colvarReducaoCL.IsNullable = True
+                tblSchema.Columns.Add(colvarReducaoCL)
                 BaseSchema = tblSchema
                 DataService.Providers("SubSonicProviderPessoal").AddSchema("PessoalCargo", tblSchema)
             End If
         End Sub
 
+        Public Shared ReadOnly Property AnoLectivoColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(1)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Fk_CargoColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(2)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Fk_PessoalColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(3)
+            End Get
+        End Property
+
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_PessoalCargo As String = "Pk_PessoalCargo"
+            Public Shared AnoLectivo As String = "AnoLectivo"
+            Public Shared Fk_Cargo As String = "Fk_Cargo"
+            Public Shared Fk_Pessoal As String = "Fk_Pessoal"
+            Public Shared ReducaoCL As String = "ReducaoCL"
         End Structure
     End Class
 

@@ -52,6 +52,13 @@ Namespace InovarDal.DALPESSOAL
                 colvarAno.AutoIncrement = False
                 colvarAno.IsNullable = True
                 tblSchema.Columns.Add(colvarAno)
+                Dim colvarCreatedOn As New TableSchema.TableColumn(tblSchema)
+                colvarCreatedOn.ColumnName = "CreatedOn"
+                colvarCreatedOn.DataType = DbType.DateTime
+                colvarCreatedOn.IsPrimaryKey = False
+                colvarCreatedOn.AutoIncrement = False
+                colvarCreatedOn.IsNullable = True
+                tblSchema.Columns.Add(colvarCreatedOn)
                 Dim colvarFk_Escola As New TableSchema.TableColumn(tblSchema)
                 colvarFk_Escola.ColumnName = "Fk_Escola"
                 colvarFk_Escola.DataType = DbType.Int32
@@ -61,7 +68,7 @@ Namespace InovarDal.DALPESSOAL
                 tblSchema.Columns.Add(colvarFk_Escola)
                 Dim colvarFonteFinanciamento As New TableSchema.TableColumn(tblSchema)
                 colvarFonteFinanciamento.ColumnName = "FonteFinanciamento"
-                colvarFonteFinanciamento.DataType = DbType.String
+                colvarFonteFinanciamento.DataType = DbType.Int32
                 colvarFonteFinanciamento.IsPrimaryKey = False
                 colvarFonteFinanciamento.AutoIncrement = False
                 colvarFonteFinanciamento.IsNullable = True
@@ -85,6 +92,47 @@ Namespace InovarDal.DALPESSOAL
             End If
         End Sub
 
+        Public Property CreatedOn() As DateTime
+            Get
+                Return GetColumnValue(Of DateTime)(Columns.CreatedOn)
+            End Get
+            Set(ByVal value As DateTime)
+                SetColumnValue(Columns.CreatedOn, value)
+            End Set
+        End Property
+
+        Public Property FonteFinanciamento() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.FonteFinanciamento)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.FonteFinanciamento, value)
+            End Set
+        End Property
+
+        ''' <summary>False when the column is NULL (then FonteFinanciamento reads as the type's default); setting False stores NULL.</summary>
+        Public Property FonteFinanciamentoHasValue() As Boolean
+            Get
+                Return GetColumnValue(Of Integer?)(Columns.FonteFinanciamento).HasValue
+            End Get
+            Set(ByVal value As Boolean)
+                If Not value Then
+                    SetColumnValue(Columns.FonteFinanciamento, Nothing)
+                ElseIf Not GetColumnValue(Of Integer?)(Columns.FonteFinanciamento).HasValue Then
+                    SetColumnValue(Columns.FonteFinanciamento, New Integer())
+                End If
+            End Set
+        End Property
+
+        Public Property Mes() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Mes)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Mes, value)
+            End Set
+        End Property
+
         Public Shared ReadOnly Property AnoColumn() As TableSchema.TableColumn
             Get
                 Return Schema.Columns(1)
@@ -93,25 +141,25 @@ Namespace InovarDal.DALPESSOAL
 
         Public Shared ReadOnly Property Fk_EscolaColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(2)
+                Return Schema.Columns(3)
             End Get
         End Property
 
         Public Shared ReadOnly Property FonteFinanciamentoColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(3)
+                Return Schema.Columns(4)
             End Get
         End Property
 
         Public Shared ReadOnly Property MesColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(4)
+                Return Schema.Columns(5)
             End Get
         End Property
 
         Public Shared ReadOnly Property NumeroRequisicaoColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(5)
+                Return Schema.Columns(6)
             End Get
         End Property
 
@@ -125,6 +173,7 @@ Namespace InovarDal.DALPESSOAL
             Dim x As Integer
             Public Shared Pk_RequisicaoFundos As String = "Pk_RequisicaoFundos"
             Public Shared Ano As String = "Ano"
+            Public Shared CreatedOn As String = "CreatedOn"
             Public Shared Fk_Escola As String = "Fk_Escola"
             Public Shared FonteFinanciamento As String = "FonteFinanciamento"
             Public Shared Mes As String = "Mes"

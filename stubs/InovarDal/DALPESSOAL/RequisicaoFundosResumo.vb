@@ -45,6 +45,13 @@ Namespace InovarDal.DALPESSOAL
                 colvarPk_RequisicaoFundosResumo.AutoIncrement = True
                 colvarPk_RequisicaoFundosResumo.IsNullable = False
                 tblSchema.Columns.Add(colvarPk_RequisicaoFundosResumo)
+                Dim colvarDataEntradaFC As New TableSchema.TableColumn(tblSchema)
+                colvarDataEntradaFC.ColumnName = "DataEntradaFC"
+                colvarDataEntradaFC.DataType = DbType.DateTime
+                colvarDataEntradaFC.IsPrimaryKey = False
+                colvarDataEntradaFC.AutoIncrement = False
+                colvarDataEntradaFC.IsNullable = True
+                tblSchema.Columns.Add(colvarDataEntradaFC)
                 Dim colvarFk_FolhaCofre As New TableSchema.TableColumn(tblSchema)
                 colvarFk_FolhaCofre.ColumnName = "Fk_FolhaCofre"
                 colvarFk_FolhaCofre.DataType = DbType.Int32
@@ -57,9 +64,41 @@ Namespace InovarDal.DALPESSOAL
             End If
         End Sub
 
+        Public Property DataEntradaFC() As DateTime
+            Get
+                Return GetColumnValue(Of DateTime)(Columns.DataEntradaFC)
+            End Get
+            Set(ByVal value As DateTime)
+                SetColumnValue(Columns.DataEntradaFC, value)
+            End Set
+        End Property
+
+        ''' <summary>False when the column is NULL (then DataEntradaFC reads as the type's default); setting False stores NULL.</summary>
+        Public Property DataEntradaFCHasValue() As Boolean
+            Get
+                Return GetColumnValue(Of DateTime?)(Columns.DataEntradaFC).HasValue
+            End Get
+            Set(ByVal value As Boolean)
+                If Not value Then
+                    SetColumnValue(Columns.DataEntradaFC, Nothing)
+                ElseIf Not GetColumnValue(Of DateTime?)(Columns.DataEntradaFC).HasValue Then
+                    SetColumnValue(Columns.DataEntradaFC, New DateTime())
+                End If
+            End Set
+        End Property
+
+        Public Property Fk_FolhaCofre() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_FolhaCofre)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_FolhaCofre, value)
+            End Set
+        End Property
+
         Public Shared ReadOnly Property Fk_FolhaCofreColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(1)
+                Return Schema.Columns(2)
             End Get
         End Property
 
@@ -72,6 +111,7 @@ Namespace InovarDal.DALPESSOAL
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_RequisicaoFundosResumo As String = "Pk_RequisicaoFundosResumo"
+            Public Shared DataEntradaFC As String = "DataEntradaFC"
             Public Shared Fk_FolhaCofre As String = "Fk_FolhaCofre"
         End Structure
     End Class

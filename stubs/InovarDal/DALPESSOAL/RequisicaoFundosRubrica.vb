@@ -101,6 +101,13 @@ Namespace InovarDal.DALPESSOAL
                 colvarDataPagamento.AutoIncrement = False
                 colvarDataPagamento.IsNullable = True
                 tblSchema.Columns.Add(colvarDataPagamento)
+                Dim colvarDescricao As New TableSchema.TableColumn(tblSchema)
+                colvarDescricao.ColumnName = "Descricao"
+                colvarDescricao.DataType = DbType.String
+                colvarDescricao.IsPrimaryKey = False
+                colvarDescricao.AutoIncrement = False
+                colvarDescricao.IsNullable = True
+                tblSchema.Columns.Add(colvarDescricao)
                 Dim colvarFk_RequisicaoFundos As New TableSchema.TableColumn(tblSchema)
                 colvarFk_RequisicaoFundos.ColumnName = "Fk_RequisicaoFundos"
                 colvarFk_RequisicaoFundos.DataType = DbType.Int32
@@ -168,15 +175,21 @@ Namespace InovarDal.DALPESSOAL
             End Get
         End Property
 
-        Public Shared ReadOnly Property Fk_RequisicaoFundosColumn() As TableSchema.TableColumn
+        Public Shared ReadOnly Property DescricaoColumn() As TableSchema.TableColumn
             Get
                 Return Schema.Columns(9)
             End Get
         End Property
 
-        Public Shared ReadOnly Property Fk_RubricaColumn() As TableSchema.TableColumn
+        Public Shared ReadOnly Property Fk_RequisicaoFundosColumn() As TableSchema.TableColumn
             Get
                 Return Schema.Columns(10)
+            End Get
+        End Property
+
+        Public Shared ReadOnly Property Fk_RubricaColumn() As TableSchema.TableColumn
+            Get
+                Return Schema.Columns(11)
             End Get
         End Property
 
@@ -191,6 +204,7 @@ Namespace InovarDal.DALPESSOAL
             Public Shared Activ199Valor As String = "Activ199Valor"
             Public Shared Activ957Valor As String = "Activ957Valor"
             Public Shared DataPagamento As String = "DataPagamento"
+            Public Shared Descricao As String = "Descricao"
             Public Shared Fk_RequisicaoFundos As String = "Fk_RequisicaoFundos"
             Public Shared Fk_Rubrica As String = "Fk_Rubrica"
         End Structure

@@ -92,6 +92,69 @@ Namespace InovarDal.DALPESSOAL
             End If
         End Sub
 
+        Public Property ClassificacaoEconomica() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.ClassificacaoEconomica)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.ClassificacaoEconomica, value)
+            End Set
+        End Property
+
+        Public Property CodigoInterno() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.CodigoInterno)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.CodigoInterno, value)
+            End Set
+        End Property
+
+        Public Property Designacao() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Designacao)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Designacao, value)
+            End Set
+        End Property
+
+        Public Property Docente() As Boolean
+            Get
+                Return GetColumnValue(Of Boolean)(Columns.Docente)
+            End Get
+            Set(ByVal value As Boolean)
+                SetColumnValue(Columns.Docente, value)
+            End Set
+        End Property
+
+        Public Property Pk_TabelaRubrica() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Pk_TabelaRubrica)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Pk_TabelaRubrica, value)
+            End Set
+        End Property
+
+        Public Property Retroactivo() As Boolean
+            Get
+                Return GetColumnValue(Of Boolean)(Columns.Retroactivo)
+            End Get
+            Set(ByVal value As Boolean)
+                SetColumnValue(Columns.Retroactivo, value)
+            End Set
+        End Property
+
+        Public Property TipoAbono() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.TipoAbono)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.TipoAbono, value)
+            End Set
+        End Property
+
         Public Shared ReadOnly Property ClassificacaoEconomicaColumn() As TableSchema.TableColumn
             Get
                 Return Schema.Columns(1)

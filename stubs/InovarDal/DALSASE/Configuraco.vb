@@ -52,15 +52,49 @@ Namespace InovarDal.DALSASE
                 colvarFk_Escola.AutoIncrement = False
                 colvarFk_Escola.IsNullable = True
                 tblSchema.Columns.Add(colvarFk_Escola)
+                Dim colvarUsaSige2 As New TableSchema.TableColumn(tblSchema)
+                colvarUsaSige2.ColumnName = "UsaSige2"
+                colvarUsaSige2.DataType = DbType.Boolean
+                colvarUsaSige2.IsPrimaryKey = False
+                colvarUsaSige2.AutoIncrement = False
+                colvarUsaSige2.IsNullable = True
+                tblSchema.Columns.Add(colvarUsaSige2)
+                Dim colvarUsaSige3 As New TableSchema.TableColumn(tblSchema)
+                colvarUsaSige3.ColumnName = "UsaSige3"
+                colvarUsaSige3.DataType = DbType.Boolean
+                colvarUsaSige3.IsPrimaryKey = False
+                colvarUsaSige3.AutoIncrement = False
+                colvarUsaSige3.IsNullable = True
+                tblSchema.Columns.Add(colvarUsaSige3)
                 BaseSchema = tblSchema
                 DataService.Providers("SubSonicProviderInovarAse").AddSchema("D_Configuracoes", tblSchema)
             End If
         End Sub
 
+        Public Property UsaSige2() As Boolean
+            Get
+                Return GetColumnValue(Of Boolean)(Columns.UsaSige2)
+            End Get
+            Set(ByVal value As Boolean)
+                SetColumnValue(Columns.UsaSige2, value)
+            End Set
+        End Property
+
+        Public Property UsaSige3() As Boolean
+            Get
+                Return GetColumnValue(Of Boolean)(Columns.UsaSige3)
+            End Get
+            Set(ByVal value As Boolean)
+                SetColumnValue(Columns.UsaSige3, value)
+            End Set
+        End Property
+
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_Configuraco As String = "Pk_Configuraco"
             Public Shared Fk_Escola As String = "Fk_Escola"
+            Public Shared UsaSige2 As String = "UsaSige2"
+            Public Shared UsaSige3 As String = "UsaSige3"
         End Structure
     End Class
 

@@ -73,6 +73,13 @@ Namespace InovarDal.DALSASE
                 colvarModifiedOn.AutoIncrement = False
                 colvarModifiedOn.IsNullable = True
                 tblSchema.Columns.Add(colvarModifiedOn)
+                Dim colvarQuantidadeUsada As New TableSchema.TableColumn(tblSchema)
+                colvarQuantidadeUsada.ColumnName = "QuantidadeUsada"
+                colvarQuantidadeUsada.DataType = DbType.Decimal
+                colvarQuantidadeUsada.IsPrimaryKey = False
+                colvarQuantidadeUsada.AutoIncrement = False
+                colvarQuantidadeUsada.IsNullable = True
+                tblSchema.Columns.Add(colvarQuantidadeUsada)
                 Dim colvarValorAcertoIvaEncargo As New TableSchema.TableColumn(tblSchema)
                 colvarValorAcertoIvaEncargo.ColumnName = "ValorAcertoIvaEncargo"
                 colvarValorAcertoIvaEncargo.DataType = DbType.Decimal
@@ -84,6 +91,42 @@ Namespace InovarDal.DALSASE
                 DataService.Providers("SubSonicProviderInovarAse").AddSchema("M_EncargoProdutoRelNecessidadesProduto", tblSchema)
             End If
         End Sub
+
+        Public Property Fk_EncargoProduto() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_EncargoProduto)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_EncargoProduto, value)
+            End Set
+        End Property
+
+        Public Property Fk_RelacaoNecessidadesValor() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_RelacaoNecessidadesValor)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_RelacaoNecessidadesValor, value)
+            End Set
+        End Property
+
+        Public Property QuantidadeUsada() As Decimal
+            Get
+                Return GetColumnValue(Of Decimal)(Columns.QuantidadeUsada)
+            End Get
+            Set(ByVal value As Decimal)
+                SetColumnValue(Columns.QuantidadeUsada, value)
+            End Set
+        End Property
+
+        Public Property ValorAcertoIvaEncargo() As Decimal
+            Get
+                Return GetColumnValue(Of Decimal)(Columns.ValorAcertoIvaEncargo)
+            End Get
+            Set(ByVal value As Decimal)
+                SetColumnValue(Columns.ValorAcertoIvaEncargo, value)
+            End Set
+        End Property
 
         Public Shared ReadOnly Property Fk_EncargoProdutoColumn() As TableSchema.TableColumn
             Get
@@ -105,7 +148,7 @@ Namespace InovarDal.DALSASE
 
         Public Shared ReadOnly Property ValorAcertoIvaEncargoColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(5)
+                Return Schema.Columns(6)
             End Get
         End Property
 
@@ -116,6 +159,7 @@ Namespace InovarDal.DALSASE
             Public Shared Fk_RelacaoNecessidadesValor As String = "Fk_RelacaoNecessidadesValor"
             Public Shared ModifiedBy As String = "ModifiedBy"
             Public Shared ModifiedOn As String = "ModifiedOn"
+            Public Shared QuantidadeUsada As String = "QuantidadeUsada"
             Public Shared ValorAcertoIvaEncargo As String = "ValorAcertoIvaEncargo"
         End Structure
     End Class

@@ -45,6 +45,13 @@ Namespace InovarDal.DALSASE
                 colvarPk_FolhaCofreMovimento.AutoIncrement = True
                 colvarPk_FolhaCofreMovimento.IsNullable = False
                 tblSchema.Columns.Add(colvarPk_FolhaCofreMovimento)
+                Dim colvarDataMovimento As New TableSchema.TableColumn(tblSchema)
+                colvarDataMovimento.ColumnName = "DataMovimento"
+                colvarDataMovimento.DataType = DbType.DateTime
+                colvarDataMovimento.IsPrimaryKey = False
+                colvarDataMovimento.AutoIncrement = False
+                colvarDataMovimento.IsNullable = True
+                tblSchema.Columns.Add(colvarDataMovimento)
                 Dim colvarDescricaoMovimento As New TableSchema.TableColumn(tblSchema)
                 colvarDescricaoMovimento.ColumnName = "DescricaoMovimento"
                 colvarDescricaoMovimento.DataType = DbType.String
@@ -75,35 +82,35 @@ Namespace InovarDal.DALSASE
                 tblSchema.Columns.Add(colvarFk_Sector)
                 Dim colvarMovimentoBancarioCredito As New TableSchema.TableColumn(tblSchema)
                 colvarMovimentoBancarioCredito.ColumnName = "MovimentoBancarioCredito"
-                colvarMovimentoBancarioCredito.DataType = DbType.String
+                colvarMovimentoBancarioCredito.DataType = DbType.Decimal
                 colvarMovimentoBancarioCredito.IsPrimaryKey = False
                 colvarMovimentoBancarioCredito.AutoIncrement = False
                 colvarMovimentoBancarioCredito.IsNullable = True
                 tblSchema.Columns.Add(colvarMovimentoBancarioCredito)
                 Dim colvarMovimentoBancarioDebito As New TableSchema.TableColumn(tblSchema)
                 colvarMovimentoBancarioDebito.ColumnName = "MovimentoBancarioDebito"
-                colvarMovimentoBancarioDebito.DataType = DbType.String
+                colvarMovimentoBancarioDebito.DataType = DbType.Decimal
                 colvarMovimentoBancarioDebito.IsPrimaryKey = False
                 colvarMovimentoBancarioDebito.AutoIncrement = False
                 colvarMovimentoBancarioDebito.IsNullable = True
                 tblSchema.Columns.Add(colvarMovimentoBancarioDebito)
                 Dim colvarNumDoc As New TableSchema.TableColumn(tblSchema)
                 colvarNumDoc.ColumnName = "NumDoc"
-                colvarNumDoc.DataType = DbType.String
+                colvarNumDoc.DataType = DbType.Int32
                 colvarNumDoc.IsPrimaryKey = False
                 colvarNumDoc.AutoIncrement = False
                 colvarNumDoc.IsNullable = True
                 tblSchema.Columns.Add(colvarNumDoc)
                 Dim colvarReceitasDespesasCredito As New TableSchema.TableColumn(tblSchema)
                 colvarReceitasDespesasCredito.ColumnName = "ReceitasDespesasCredito"
-                colvarReceitasDespesasCredito.DataType = DbType.String
+                colvarReceitasDespesasCredito.DataType = DbType.Decimal
                 colvarReceitasDespesasCredito.IsPrimaryKey = False
                 colvarReceitasDespesasCredito.AutoIncrement = False
                 colvarReceitasDespesasCredito.IsNullable = True
                 tblSchema.Columns.Add(colvarReceitasDespesasCredito)
                 Dim colvarReceitasDespesasDebito As New TableSchema.TableColumn(tblSchema)
                 colvarReceitasDespesasDebito.ColumnName = "ReceitasDespesasDebito"
-                colvarReceitasDespesasDebito.DataType = DbType.String
+                colvarReceitasDespesasDebito.DataType = DbType.Decimal
                 colvarReceitasDespesasDebito.IsPrimaryKey = False
                 colvarReceitasDespesasDebito.AutoIncrement = False
                 colvarReceitasDespesasDebito.IsNullable = True
@@ -113,33 +120,119 @@ Namespace InovarDal.DALSASE
             End If
         End Sub
 
+        Public Property DataMovimento() As DateTime
+            Get
+                Return GetColumnValue(Of DateTime)(Columns.DataMovimento)
+            End Get
+            Set(ByVal value As DateTime)
+                SetColumnValue(Columns.DataMovimento, value)
+            End Set
+        End Property
+
+        ''' <summary>False when the column is NULL (then DataMovimento reads as the type's default); setting False stores NULL.</summary>
+        Public Property DataMovimentoHasValue() As Boolean
+            Get
+                Return GetColumnValue(Of DateTime?)(Columns.DataMovimento).HasValue
+            End Get
+            Set(ByVal value As Boolean)
+                If Not value Then
+                    SetColumnValue(Columns.DataMovimento, Nothing)
+                ElseIf Not GetColumnValue(Of DateTime?)(Columns.DataMovimento).HasValue Then
+                    SetColumnValue(Columns.DataMovimento, New DateTime())
+                End If
+            End Set
+        End Property
+
+        Public Property Fk_Sector() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_Sector)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_Sector, value)
+            End Set
+        End Property
+
+        Public Property MovimentoBancarioCredito() As Decimal
+            Get
+                Return GetColumnValue(Of Decimal)(Columns.MovimentoBancarioCredito)
+            End Get
+            Set(ByVal value As Decimal)
+                SetColumnValue(Columns.MovimentoBancarioCredito, value)
+            End Set
+        End Property
+
+        Public Property MovimentoBancarioDebito() As Decimal
+            Get
+                Return GetColumnValue(Of Decimal)(Columns.MovimentoBancarioDebito)
+            End Get
+            Set(ByVal value As Decimal)
+                SetColumnValue(Columns.MovimentoBancarioDebito, value)
+            End Set
+        End Property
+
+        Public Property NumDoc() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.NumDoc)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.NumDoc, value)
+            End Set
+        End Property
+
+        Public Property Pk_FolhaCofreMovimento() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Pk_FolhaCofreMovimento)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Pk_FolhaCofreMovimento, value)
+            End Set
+        End Property
+
+        Public Property ReceitasDespesasCredito() As Decimal
+            Get
+                Return GetColumnValue(Of Decimal)(Columns.ReceitasDespesasCredito)
+            End Get
+            Set(ByVal value As Decimal)
+                SetColumnValue(Columns.ReceitasDespesasCredito, value)
+            End Set
+        End Property
+
+        Public Property ReceitasDespesasDebito() As Decimal
+            Get
+                Return GetColumnValue(Of Decimal)(Columns.ReceitasDespesasDebito)
+            End Get
+            Set(ByVal value As Decimal)
+                SetColumnValue(Columns.ReceitasDespesasDebito, value)
+            End Set
+        End Property
+
         Public Shared ReadOnly Property DescricaoMovimentoColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(1)
+                Return Schema.Columns(2)
             End Get
         End Property
 
         Public Shared ReadOnly Property Fk_FolhaCofrePrincipalColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(3)
+                Return Schema.Columns(4)
             End Get
         End Property
 
         Public Shared ReadOnly Property MovimentoBancarioCreditoColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(5)
+                Return Schema.Columns(6)
             End Get
         End Property
 
         Public Shared ReadOnly Property MovimentoBancarioDebitoColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(6)
+                Return Schema.Columns(7)
             End Get
         End Property
 
         Public Shared ReadOnly Property NumDocColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(7)
+                Return Schema.Columns(8)
             End Get
         End Property
 
@@ -151,19 +244,20 @@ Namespace InovarDal.DALSASE
 
         Public Shared ReadOnly Property ReceitasDespesasCreditoColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(8)
+                Return Schema.Columns(9)
             End Get
         End Property
 
         Public Shared ReadOnly Property ReceitasDespesasDebitoColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(9)
+                Return Schema.Columns(10)
             End Get
         End Property
 
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_FolhaCofreMovimento As String = "Pk_FolhaCofreMovimento"
+            Public Shared DataMovimento As String = "DataMovimento"
             Public Shared DescricaoMovimento As String = "DescricaoMovimento"
             Public Shared Fk_FolhaCofreMovimento As String = "Fk_FolhaCofreMovimento"
             Public Shared Fk_FolhaCofrePrincipal As String = "Fk_FolhaCofrePrincipal"

@@ -45,6 +45,13 @@ Namespace InovarDal.DALSASE
                 colvarPk_ProdutoEntrada.AutoIncrement = True
                 colvarPk_ProdutoEntrada.IsNullable = False
                 tblSchema.Columns.Add(colvarPk_ProdutoEntrada)
+                Dim colvarDataEntrada As New TableSchema.TableColumn(tblSchema)
+                colvarDataEntrada.ColumnName = "DataEntrada"
+                colvarDataEntrada.DataType = DbType.DateTime
+                colvarDataEntrada.IsPrimaryKey = False
+                colvarDataEntrada.AutoIncrement = False
+                colvarDataEntrada.IsNullable = True
+                tblSchema.Columns.Add(colvarDataEntrada)
                 Dim colvarFk_EncargoProduto As New TableSchema.TableColumn(tblSchema)
                 colvarFk_EncargoProduto.ColumnName = "Fk_EncargoProduto"
                 colvarFk_EncargoProduto.DataType = DbType.Int32
@@ -52,15 +59,77 @@ Namespace InovarDal.DALSASE
                 colvarFk_EncargoProduto.AutoIncrement = False
                 colvarFk_EncargoProduto.IsNullable = True
                 tblSchema.Columns.Add(colvarFk_EncargoProduto)
+                Dim colvarFk_MovimentoProgramaExterno As New TableSchema.TableColumn(tblSchema)
+                colvarFk_MovimentoProgramaExterno.ColumnName = "Fk_MovimentoProgramaExterno"
+                colvarFk_MovimentoProgramaExterno.DataType = DbType.Int32
+                colvarFk_MovimentoProgramaExterno.IsPrimaryKey = False
+                colvarFk_MovimentoProgramaExterno.AutoIncrement = False
+                colvarFk_MovimentoProgramaExterno.IsNullable = True
+                tblSchema.Columns.Add(colvarFk_MovimentoProgramaExterno)
+                Dim colvarQuantidadeEntrada As New TableSchema.TableColumn(tblSchema)
+                colvarQuantidadeEntrada.ColumnName = "QuantidadeEntrada"
+                colvarQuantidadeEntrada.DataType = DbType.Decimal
+                colvarQuantidadeEntrada.IsPrimaryKey = False
+                colvarQuantidadeEntrada.AutoIncrement = False
+                colvarQuantidadeEntrada.IsNullable = True
+                tblSchema.Columns.Add(colvarQuantidadeEntrada)
                 BaseSchema = tblSchema
                 DataService.Providers("SubSonicProviderInovarAse").AddSchema("P_ProdutoEntrada", tblSchema)
             End If
         End Sub
 
+        Public Property DataEntrada() As DateTime
+            Get
+                Return GetColumnValue(Of DateTime)(Columns.DataEntrada)
+            End Get
+            Set(ByVal value As DateTime)
+                SetColumnValue(Columns.DataEntrada, value)
+            End Set
+        End Property
+
+        Public Property Fk_EncargoProduto() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_EncargoProduto)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_EncargoProduto, value)
+            End Set
+        End Property
+
+        Public Property Fk_MovimentoProgramaExterno() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_MovimentoProgramaExterno)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_MovimentoProgramaExterno, value)
+            End Set
+        End Property
+
+        Public Property Pk_ProdutoEntrada() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Pk_ProdutoEntrada)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Pk_ProdutoEntrada, value)
+            End Set
+        End Property
+
+        Public Property QuantidadeEntrada() As Decimal
+            Get
+                Return GetColumnValue(Of Decimal)(Columns.QuantidadeEntrada)
+            End Get
+            Set(ByVal value As Decimal)
+                SetColumnValue(Columns.QuantidadeEntrada, value)
+            End Set
+        End Property
+
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_ProdutoEntrada As String = "Pk_ProdutoEntrada"
+            Public Shared DataEntrada As String = "DataEntrada"
             Public Shared Fk_EncargoProduto As String = "Fk_EncargoProduto"
+            Public Shared Fk_MovimentoProgramaExterno As String = "Fk_MovimentoProgramaExterno"
+            Public Shared QuantidadeEntrada As String = "QuantidadeEntrada"
         End Structure
     End Class
 

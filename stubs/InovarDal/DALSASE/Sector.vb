@@ -45,6 +45,13 @@ Namespace InovarDal.DALSASE
                 colvarPk_Sector.AutoIncrement = True
                 colvarPk_Sector.IsNullable = False
                 tblSchema.Columns.Add(colvarPk_Sector)
+                Dim colvarAbreviaturaSector As New TableSchema.TableColumn(tblSchema)
+                colvarAbreviaturaSector.ColumnName = "AbreviaturaSector"
+                colvarAbreviaturaSector.DataType = DbType.String
+                colvarAbreviaturaSector.IsPrimaryKey = False
+                colvarAbreviaturaSector.AutoIncrement = False
+                colvarAbreviaturaSector.IsNullable = True
+                tblSchema.Columns.Add(colvarAbreviaturaSector)
                 Dim colvarDescricaoSector As New TableSchema.TableColumn(tblSchema)
                 colvarDescricaoSector.ColumnName = "DescricaoSector"
                 colvarDescricaoSector.DataType = DbType.String
@@ -71,15 +78,24 @@ Namespace InovarDal.DALSASE
             End If
         End Sub
 
+        Public Property AbreviaturaSector() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.AbreviaturaSector)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.AbreviaturaSector, value)
+            End Set
+        End Property
+
         Public Shared ReadOnly Property DescricaoSectorColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(1)
+                Return Schema.Columns(2)
             End Get
         End Property
 
         Public Shared ReadOnly Property GrupoSectorColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(2)
+                Return Schema.Columns(3)
             End Get
         End Property
 
@@ -91,13 +107,14 @@ Namespace InovarDal.DALSASE
 
         Public Shared ReadOnly Property SubSectorColumn() As TableSchema.TableColumn
             Get
-                Return Schema.Columns(3)
+                Return Schema.Columns(4)
             End Get
         End Property
 
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_Sector As String = "Pk_Sector"
+            Public Shared AbreviaturaSector As String = "AbreviaturaSector"
             Public Shared DescricaoSector As String = "DescricaoSector"
             Public Shared GrupoSector As String = "GrupoSector"
             Public Shared SubSector As String = "SubSector"

@@ -52,15 +52,46 @@ Namespace InovarProfissionalDAL.DAL
                 colvarAno.AutoIncrement = False
                 colvarAno.IsNullable = True
                 tblSchema.Columns.Add(colvarAno)
+                Dim colvarNumMinutosTempoLetivo As New TableSchema.TableColumn(tblSchema)
+                colvarNumMinutosTempoLetivo.ColumnName = "NumMinutosTempoLetivo"
+                colvarNumMinutosTempoLetivo.DataType = DbType.Int32
+                colvarNumMinutosTempoLetivo.IsPrimaryKey = False
+                colvarNumMinutosTempoLetivo.AutoIncrement = False
+                colvarNumMinutosTempoLetivo.IsNullable = True
+                tblSchema.Columns.Add(colvarNumMinutosTempoLetivo)
                 BaseSchema = tblSchema
                 DataService.Providers("SubSonicProviderProfissional").AddSchema("AnoLectivo", tblSchema)
             End If
         End Sub
 
+        Public Property NumMinutosTempoLetivo() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.NumMinutosTempoLetivo)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.NumMinutosTempoLetivo, value)
+            End Set
+        End Property
+
+        ''' <summary>False when the column is NULL (then NumMinutosTempoLetivo reads as the type's default); setting False stores NULL.</summary>
+        Public Property NumMinutosTempoLetivoHasValue() As Boolean
+            Get
+                Return GetColumnValue(Of Integer?)(Columns.NumMinutosTempoLetivo).HasValue
+            End Get
+            Set(ByVal value As Boolean)
+                If Not value Then
+                    SetColumnValue(Columns.NumMinutosTempoLetivo, Nothing)
+                ElseIf Not GetColumnValue(Of Integer?)(Columns.NumMinutosTempoLetivo).HasValue Then
+                    SetColumnValue(Columns.NumMinutosTempoLetivo, New Integer())
+                End If
+            End Set
+        End Property
+
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_AnoLectivo As String = "Pk_AnoLectivo"
             Public Shared Ano As String = "Ano"
+            Public Shared NumMinutosTempoLetivo As String = "NumMinutosTempoLetivo"
         End Structure
     End Class
 

@@ -52,15 +52,32 @@ Namespace InovarRecorrenteDAL.DAL
                 colvarFk_Escola.AutoIncrement = False
                 colvarFk_Escola.IsNullable = True
                 tblSchema.Columns.Add(colvarFk_Escola)
+                Dim colvarNumMinutosUmTempo As New TableSchema.TableColumn(tblSchema)
+                colvarNumMinutosUmTempo.ColumnName = "NumMinutosUmTempo"
+                colvarNumMinutosUmTempo.DataType = DbType.Int32
+                colvarNumMinutosUmTempo.IsPrimaryKey = False
+                colvarNumMinutosUmTempo.AutoIncrement = False
+                colvarNumMinutosUmTempo.IsNullable = True
+                tblSchema.Columns.Add(colvarNumMinutosUmTempo)
                 BaseSchema = tblSchema
                 DataService.Providers("SubSonicProviderRecorrente").AddSchema("Configuracao", tblSchema)
             End If
         End Sub
 
+        Public Property NumMinutosUmTempo() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.NumMinutosUmTempo)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.NumMinutosUmTempo, value)
+            End Set
+        End Property
+
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_Configuracao As String = "Pk_Configuracao"
             Public Shared Fk_Escola As String = "Fk_Escola"
+            Public Shared NumMinutosUmTempo As String = "NumMinutosUmTempo"
         End Structure
     End Class
 

@@ -2,6 +2,10 @@
 Namespace InovarServices.DALDTOs
 
     Public Class DTOFolhaVencDescrRubricas
+        Public Property FK_Rubrica As Integer
+        Public Property Rubrica As String
+        Public Property Rubrica_Material As Boolean
+        Public Property Sigla_Rubrica As String
         Public Property Valor_Total As Double
     End Class
 

@@ -2,6 +2,7 @@
 Namespace InovarServices.DALDTOs
 
     Public Class DTOFolhaVencimentosDescontos
+        Public Property FK_FolhaVencimentosDescricao As Integer
         Public Property Data_Pagamento As String
         Public Property Descricao_Folha As String
         Public Property PK_FolhasVencimentosDescricao As Integer

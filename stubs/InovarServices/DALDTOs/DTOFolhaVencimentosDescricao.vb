@@ -3,6 +3,10 @@ Namespace InovarServices.DALDTOs
 
     Public Class DTOFolhaVencimentosDescricao
         Public Property Data_Pagamento As String
+        Public Property EntidadePatronal_ADSE As Boolean
+        Public Property EntidadePatronal_CGA As Boolean
+        Public Property EntidadePatronal_SS As Boolean
+        Public Property FK_Vinculo As Integer
         Public Property FolhaVencDescr_Rubricas As List(Of DTOFolhaVencDescrRubricas)
         Public Property Numero_Folha As Integer
         Public Property PK_FolhaVencDescricao As Integer

@@ -26,6 +26,9 @@ Namespace InovarServices.DALDTOs
         Public Property Validade_Financas As String
         Public Property Validade_SS As String
 
+        Public Sub New()
+        End Sub
+
         Public Sub New(ByVal PK_Fornecedor_ As Object, ByVal Tipo_Fornecedor_ As Object, ByVal Fornecedor_Activo_ As Object, ByVal Nome_Fornecedor_ As Object, ByVal NIF_Fornecedor_ As Object, ByVal Morada_Fornecedor_ As Object, ByVal FK_CodigoPostal_ As Object, ByVal CodigoPostal_CP4_ As Object, ByVal CodigoPostal_CP3_ As Object, ByVal CodigoPostal_Localidade_ As Object, ByVal NIB_Fornecedor_ As Object, ByVal Numero_Telemovel_ As Object, ByVal Numero_Telefone_ As Object, ByVal Numero_Fax_ As Object, ByVal Email_Fornecedor_ As Object, ByVal Validade_SS_ As Object, ByVal Validade_Financas_ As Object, ByVal Observacoes_Fornecedor_ As Object, ByVal NISS_Fornecedor_ As Object, ByVal IBAN_ As Object, ByVal SWIFT_BIC_ As Object, ByVal FKPessoal_ As Object, ByVal CodigoFornecedor_ As Object)
             PK_Fornecedor = PK_Fornecedor_
             Tipo_Fornecedor = Tipo_Fornecedor_

@@ -8,6 +8,7 @@ Namespace InovarServices.DALDTOs
         Public Property Data_Efeito As String
         Public Property Fonte_Financiamento As String
         Public Property PKPessoal As Integer
+        Public Property FK_Pessoal As Integer
     End Class
 
 End Namespace

@@ -2,6 +2,7 @@
 Namespace InovarServices.DALDTOs
 
     Public Class DTOLinhaFicheiroSS
+        Public Property FK_Pessoal As Integer
         Public Property AnoMes_Referencia As String
         Public Property Fonte_Financiamento As String
         Public Property PKPessoal As Integer

@@ -3,7 +3,7 @@ Namespace InovarServices.DALDTOs
 
     Public Class DTOListaPessoal
         Public Property _FuncionarioAtivo As Boolean
-        Public Property Docente As Boolean
+        Public Property Docente As String
         Public Property NIF_Funcionario As String
         Public Property Nome As String
         Public Property NumProcesso As Integer

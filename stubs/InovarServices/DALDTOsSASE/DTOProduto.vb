@@ -2,6 +2,7 @@
 Namespace InovarServices.DALDTOsSASE
 
     Public Class DTOProduto
+        Public Property PK_Produto As Integer
         Public Property Codigo_Produto As String
         Public Property CodigoCPV As String
         Public Property FK_IvaCompra As Integer

@@ -19,6 +19,18 @@ Namespace Global.MilaLia.Core.Extensions.Data
             Return ColumnAsList(Of T)(table, column).Distinct().ToList()
         End Function
 
+        ''' <summary>The distinct whole-number values of the first column.</summary>
+        <Extension>
+        Public Function Distinct(table As DataTable) As List(Of Integer)
+            Return Distinct(Of Integer)(table, table.Columns(0).ColumnName)
+        End Function
+
+        ''' <summary>The distinct values of a column of the rows converted to T, in order of first appearance.</summary>
+        <Extension>
+        Public Function Distinct(Of T)(rows As DataRow(), column As String) As List(Of T)
+            Return rows.Select(Function(r) DataRows.Converte(Of T)(r(column), Nothing)).Distinct().ToList()
+        End Function
+
         ''' <summary>The distinct values of the first column of the rows.</summary>
         Public Function Distinct(Of T)(rows As DataRow()) As List(Of T)
             Return rows.Select(Function(r) DataRows.Converte(Of T)(r(0), Nothing)).Distinct().ToList()
@@ -43,6 +55,7 @@ Namespace Global.MilaLia.Core.Extensions.Data
         End Function
 
         ''' <summary>A dictionary of the first column (key) to the second (value).</summary>
+        <Extension>
         Public Function ToDictionary(table As DataTable) As Dictionary(Of Integer, String)
             Return ToDictionary(Of Integer, String)(table, table.Columns(0).ColumnName, table.Columns(1).ColumnName)
         End Function

@@ -36,16 +36,16 @@ Namespace Global.MilaLia.Core.Extensions
                 Return novo
             End If
 
-            Dim copia As Object = FormatterServices.GetUninitializedObject(tipo)
-            If Not tipo.IsValueType Then copiados(original) = copia
+            Dim novoObjeto As Object = FormatterServices.GetUninitializedObject(tipo)
+            If Not tipo.IsValueType Then copiados(original) = novoObjeto
             Dim t As Type = tipo
             While t IsNot Nothing
                 For Each campo As FieldInfo In t.GetFields(BindingFlags.Instance Or BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.DeclaredOnly)
-                    campo.SetValue(copia, Copia(campo.GetValue(original), copiados))
+                    campo.SetValue(novoObjeto, Copia(campo.GetValue(original), copiados))
                 Next
                 t = t.BaseType
             End While
-            Return copia
+            Return novoObjeto
         End Function
 
         Private Sub CopiaElementos(origem As Array, destino As Array, dimensao As Integer, indices() As Integer, copiados As Dictionary(Of Object, Object))

@@ -32,6 +32,7 @@ Namespace Global.MilaLia.Core.Extensions.Collections
         End Function
 
         ''' <summary>The distinct values of the named property of the items, as TValue.</summary>
+        <Extension>
         Public Function Distinct(Of T, TValue)(items As IEnumerable(Of T), propertyName As String) As List(Of TValue)
             Dim res As New List(Of TValue)
             For Each item As T In items
@@ -40,6 +41,28 @@ Namespace Global.MilaLia.Core.Extensions.Collections
                 If prop Is Nothing Then Throw New ArgumentException("No property " & propertyName & " in " & item.GetType().Name, NameOf(propertyName))
                 Dim v As TValue = Data.DataRows.Converte(Of TValue)(prop.GetValue(item, Nothing), Nothing)
                 If Not res.Contains(v) Then res.Add(v)
+            Next
+            Return res
+        End Function
+
+        ''' <summary>The distinct values that the selector gives for the items, in order of first appearance.</summary>
+        <Extension>
+        Public Function Distinct(Of T, TValue)(items As IEnumerable(Of T), selector As Func(Of T, TValue)) As List(Of TValue)
+            Return items.Select(selector).Distinct().ToList()
+        End Function
+
+        ''' <summary>
+        ''' The items by the whole-number value of their named property (a record's column); when keys
+        ''' repeat, the last item wins.
+        ''' </summary>
+        <Extension>
+        Public Function ToDictionary(Of T)(items As IEnumerable(Of T), propertyName As String) As Dictionary(Of Integer, T)
+            Dim res As New Dictionary(Of Integer, T)
+            For Each item As T In items
+                If item Is Nothing Then Continue For
+                Dim prop As PropertyInfo = item.GetType().GetProperty(propertyName, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
+                If prop Is Nothing Then Throw New ArgumentException("No property " & propertyName & " in " & item.GetType().Name, NameOf(propertyName))
+                res(Data.DataRows.Converte(Of Integer)(prop.GetValue(item, Nothing), 0)) = item
             Next
             Return res
         End Function
