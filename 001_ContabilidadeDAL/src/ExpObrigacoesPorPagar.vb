@@ -84,7 +84,7 @@ Public Class ExpObrigacoesPorPagar
         If lIdAluno.Count = 0 Then Return res
 
         Dim dt = SQL.Q(SubsonicProviderHelpers.Ident,
-                  "SELECT PK_IdentAluno, NFiscal FROM I_IdentAluno WHERE PK_IdentAluno IN (-1," & lIdAluno.ToCsv & ")",
+                  "SELECT PK_IdentAluno, NFiscal FROM I_IdentAluno WHERE PK_IdentAluno IN (-1," & lIdAluno.ToCsv.Replace(";", ",") & ")",
                   SQL.EmptyParam)
         For Each row As DataRow In dt.Rows
             ' A repeated id keeps the last value. A missing NFiscal is stored as 0, and that 0
@@ -98,7 +98,7 @@ Public Class ExpObrigacoesPorPagar
         If lIdPessoal.Count = 0 Then Return res
 
         Dim dt = SQL.Q(SubsonicProviderHelpers.Pessoal,
-                  "SELECT PK_Pessoal, CF FROM Pessoal WHERE PK_Pessoal IN (-1," & lIdPessoal.ToCsv & ")",
+                  "SELECT PK_Pessoal, CF FROM Pessoal WHERE PK_Pessoal IN (-1," & lIdPessoal.ToCsv.Replace(";", ",") & ")",
                   SQL.EmptyParam)
         For Each row As DataRow In dt.Rows
             res(Data.DataRows.Try(row, "PK_Pessoal", 0)) = Data.DataRows.Try(row, "CF", 0)

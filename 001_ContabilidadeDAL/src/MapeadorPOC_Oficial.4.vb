@@ -172,12 +172,12 @@ Partial Public Class MapeadorPOC_Oficial
 
         ' Primeiro, tentar encontrar uma ClassificacaoPoce versão Synchro (a aceitar n/3 dígitos na Classif3)
         '
-        retValue = _ListaClassificacoesContasPOCE.FirstOrDefault(Function(x) x._Classif1 + "." + x._Classif2 + "." + Left(x._Classif3, 2) + x._ClassifAlinea + x._ClassifSubAlinea = oTabelaCentral.Codigo)
+        retValue = _ListaClassificacoesContasPOCE.FirstOrDefault(Function(x) x._Classif1 + "." + x._Classif2 + "." + Left(x._Classif3, 2) + x._ClassifAlinea + x._ClassifSubAlinea = oTabelaCentral.Classificacao)
 
         ' Depois, tentar encontrar uma ClassificacaoPoce versão Standard (a não aceitar dígitos para além de 2 na Classif3)
         '
         If retValue Is Nothing Then
-            retValue = _ListaClassificacoesContasPOCE.FirstOrDefault(Function(x) x._Classif1 + "." + x._Classif2 + "." + x._Classif3 + x._ClassifAlinea + x._ClassifSubAlinea = oTabelaCentral.Codigo)
+            retValue = _ListaClassificacoesContasPOCE.FirstOrDefault(Function(x) x._Classif1 + "." + x._Classif2 + "." + x._Classif3 + x._ClassifAlinea + x._ClassifSubAlinea = oTabelaCentral.Classificacao)
         End If
 
         ' On no match, a blank LClassifPOCE is returned instead of Nothing, so callers never
@@ -320,16 +320,16 @@ Partial Public Class MapeadorPOC_Oficial
             If ListaContasElegiveis.Count > 0 Then
                 ' Restringir a PoCE
                 '
-                ListaContasElegiveis = ListaContasElegiveis.FindAll(Function(x) x._ContaPOCE = ClassificacaoSemPontosOuEspacos)
+                ListaContasElegiveis = ListaContasElegiveis.FindAll(Function(x) x._Classificacao = ClassificacaoSemPontosOuEspacos)
             End If
-            ListaContasElegiveis = ListaContasElegiveis.FindAll(Function(x) x._NumFF = NumFF)
+            ListaContasElegiveis = ListaContasElegiveis.FindAll(Function(x) x._FonteFinanc = NumFF)
 
             If ListaContasElegiveis.Count = 0 Then
 
                 ' When the given list yields nothing, the search falls back to the full official
                 ' plan for the year, under the same PoCE and FF conditions.
                 Dim DCixm As PlanoDeContas = MapeadorPOC_Oficial.GetMapeadorContasOficial(Ano)
-                ContaParametrizada = EncontraContaNoPlano(DCixm, Ano, New List(Of String) From {ContaInicial(0)}, Function(x) x._ContaPOCE = ClassificacaoSemPontosOuEspacos AndAlso x._NumFF = NumFF)
+                ContaParametrizada = EncontraContaNoPlano(DCixm, Ano, New List(Of String) From {ContaInicial(0)}, Function(x) x._Classificacao = ClassificacaoSemPontosOuEspacos AndAlso x._FonteFinanc = NumFF)
                 If ContaParametrizada IsNot Nothing Then
                     ListaContasElegiveis.Add(ContaParametrizada)
 
@@ -346,8 +346,8 @@ Partial Public Class MapeadorPOC_Oficial
 
         Else
 
-            ListaContasElegiveis = ListaContasPlano.FindAll(Function(x) x._ContaPOCE = ClassificacaoSemPontosOuEspacos _
-                                                            AndAlso x._NumFF = NumFF)
+            ListaContasElegiveis = ListaContasPlano.FindAll(Function(x) x._Classificacao = ClassificacaoSemPontosOuEspacos _
+                                                            AndAlso x._FonteFinanc = NumFF)
 
         End If
 
@@ -387,21 +387,21 @@ Partial Public Class MapeadorPOC_Oficial
         Dim ClassificacaoSemPontosOuEspacos As String = UCase(Replace(Replace(Classificacao, " ", ""), ".", ""))
 
         ' This overload switches to the prefix path from 2017, one year earlier than the overload
-        ' without an activity. Matches must also agree on _Atividade.
+        ' without an activity. Matches must also agree on _Actividade.
         If Ano >= 2017 AndAlso ContaInicial IsNot Nothing Then
 
             ListaContasElegiveis = ListaContasPlano.FindAll(Function(x) x._CodigoConta.StartsWith(ContaInicial(0)))
             If ListaContasElegiveis.Count > 0 Then
                 ' Restringir a PoCE
                 '
-                ListaContasElegiveis = ListaContasElegiveis.FindAll(Function(x) x._ContaPOCE = ClassificacaoSemPontosOuEspacos)
+                ListaContasElegiveis = ListaContasElegiveis.FindAll(Function(x) x._Classificacao = ClassificacaoSemPontosOuEspacos)
             End If
-            ListaContasElegiveis = ListaContasElegiveis.FindAll(Function(x) x._NumFF = NumFF AndAlso x._Atividade = NumAtividade)
+            ListaContasElegiveis = ListaContasElegiveis.FindAll(Function(x) x._FonteFinanc = NumFF AndAlso x._Actividade = NumAtividade)
 
             If ListaContasElegiveis.Count = 0 Then
 
                 Dim DCixm As PlanoDeContas = MapeadorPOC_Oficial.GetMapeadorContasOficial(Ano)
-                ContaParametrizada = EncontraContaNoPlano(DCixm, Ano, New List(Of String) From {ContaInicial(0)}, Function(x) x._ContaPOCE = ClassificacaoSemPontosOuEspacos AndAlso x._NumFF = NumFF AndAlso x._Atividade = NumAtividade)
+                ContaParametrizada = EncontraContaNoPlano(DCixm, Ano, New List(Of String) From {ContaInicial(0)}, Function(x) x._Classificacao = ClassificacaoSemPontosOuEspacos AndAlso x._FonteFinanc = NumFF AndAlso x._Actividade = NumAtividade)
                 If ContaParametrizada IsNot Nothing Then
                     ListaContasElegiveis.Add(ContaParametrizada)
 
@@ -418,8 +418,8 @@ Partial Public Class MapeadorPOC_Oficial
 
         Else
 
-            ListaContasElegiveis = ListaContasPlano.FindAll(Function(x) x._ContaPOCE = ClassificacaoSemPontosOuEspacos _
-                                                            AndAlso x._NumFF = NumFF AndAlso x._Atividade = NumAtividade)
+            ListaContasElegiveis = ListaContasPlano.FindAll(Function(x) x._Classificacao = ClassificacaoSemPontosOuEspacos _
+                                                            AndAlso x._FonteFinanc = NumFF AndAlso x._Actividade = NumAtividade)
 
         End If
 
@@ -461,11 +461,10 @@ Partial Public Class MapeadorPOC_Oficial
 
             'Query para verificar se já existe uma conta com os mesmos dados
             Dim V_classificacao = k._Classificacao
-            ' Within one account code, only the first entry per classification is kept. Equality
-            ' is decided by the = operator of DTOContas built from the classification.
+            ' Within one account code, only the first entry per classification is kept.
             If DC. _
                             Item(k._CodigoConta). _
-                            Exists(Function(x) New DTOContas(x._Classificacao) = New DTOContas(V_classificacao)) = False Then
+                            Exists(Function(x) x._Classificacao = V_classificacao) = False Then
 
                 DC.Item(k._CodigoConta).Add(k)
             End If

@@ -198,18 +198,18 @@ Partial Public Class ActualizacoesFuncoes
     SQlstring = "SELECT re.PK_ReceitaEstado FROM D_ReceitasEstado re INNER JOIN d_fonteFinanciamento ON pk_fonteFinanciamento=re.fk_fonteFinanciamento WHERE re.AnoEconomico=" & anoEconomico & " AND re.rubrica = '" & rubrica.EscapeToSql &
         "' AND numFonteFinanciamento IN " & UtilService.BuildIN(lstFF, "")
 
-    Dim dt As DataTable = Q(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
+    Dim dt As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
     For Each row As DataRow In dt.Rows
       Dim pk = DataRows.Try(Of Integer)(row, "PK_ReceitaEstado", 0)
       ' Deactivation negates keys and year with -ABS rather than deleting. For example, 2019
       ' becomes -2019, so lookups by the positive year or by a positive heading key no longer
       ' match. Running it again leaves the values negative.
       SQlstring = "UPDATE D_rubricasorcamentais SET FK_ReceitaEstado = -ABS(FK_ReceitaEstado), FK_Escola = -ABS(FK_Escola), AnoEconomico = -ABS(AnoEconomico), ModifiedON = GETDATE(), ModifiedBy = '" & utilizadorLog.EscapeToSql & "' WHERE (FK_ReceitaEstado = " & pk & ")"
-      X(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
+      MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
       ' Negating FK_FonteFinanciamento also breaks the join to D_FonteFinanciamento. A deactivated
       ' heading is therefore never selected again by the query above.
       SQlstring = "UPDATE D_ReceitasEstado SET FK_Escola = -ABS(FK_Escola), AnoEconomico = -ABS(AnoEconomico), FK_FonteFinanciamento = -ABS(FK_FonteFinanciamento), ModifiedON = GETDATE(), ModifiedBy = '" & utilizadorLog.EscapeToSql & "' WHERE (PK_ReceitaEstado = " & pk & ")"
-      X(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
+      MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
     Next
   End Sub
   Public Shared Sub DesativaRegistoTabelaReceitasEstadoRub(ByVal anoEconomico As Integer, ff As Integer, lstRubrica As List(Of String), utilizadorLog As String)
@@ -220,14 +220,14 @@ Partial Public Class ActualizacoesFuncoes
     SQlstring = "SELECT re.PK_ReceitaEstado FROM D_ReceitasEstado re INNER JOIN d_fonteFinanciamento ON pk_fonteFinanciamento=re.fk_fonteFinanciamento WHERE re.AnoEconomico=" & anoEconomico & " AND re.rubrica IN " & UtilService.BuildIN(lstRubrica) &
         " AND numFonteFinanciamento = " & ff
 
-    Dim dt As DataTable = Q(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
+    Dim dt As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
     For Each row As DataRow In dt.Rows
       Dim pk = DataRows.Try(Of Integer)(row, "PK_ReceitaEstado", 0)
       ' The same deactivation as above, applied to every listed code of one fund.
       SQlstring = "UPDATE D_rubricasorcamentais SET FK_ReceitaEstado = -ABS(FK_ReceitaEstado), FK_Escola = -ABS(FK_Escola), AnoEconomico = -ABS(AnoEconomico), ModifiedON = GETDATE(), ModifiedBy = '" & utilizadorLog.EscapeToSql & "' WHERE (FK_ReceitaEstado = " & pk & ")"
-      X(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
+      MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
       SQlstring = "UPDATE D_ReceitasEstado SET FK_Escola = -ABS(FK_Escola), AnoEconomico = -ABS(AnoEconomico), FK_FonteFinanciamento = -ABS(FK_FonteFinanciamento), ModifiedON = GETDATE(), ModifiedBy = '" & utilizadorLog.EscapeToSql & "' WHERE (PK_ReceitaEstado = " & pk & ")"
-      X(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
+      MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, SQlstring, SQL.EmptyParam)
     Next
   End Sub
 
@@ -240,7 +240,7 @@ Partial Public Class ActualizacoesFuncoes
     SQLstring &= "D_FonteFinanciamento ON D_ReceitasEstado.FK_FonteFinanciamento = D_FonteFinanciamento.PK_FonteFinanciamento "
     SQLstring &= "WHERE (D_ReceitasEstado.AnoEconomico = " & anoEconomico & ") AND (D_FonteFinanciamento.NumFonteFinanciamento IN(311017,311019,311095,311096)) "
 
-    Dim dtRE311 As DataTable = Q(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
+    Dim dtRE311 As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
     ' With no active heading for these funds there is nothing to map to, so an empty dictionary is
     ' returned.
     If dtRE311.Rows.Count = 0 Then Return d
@@ -248,7 +248,7 @@ Partial Public Class ActualizacoesFuncoes
     ' Only entries still pointing at a deactivated heading (negative key) are mapped, and only for
     ' these four funds.
     SQLstring = "SELECT DISTINCT v.fk_receitaEstado, v.rubrica, f.numFonteFinanciamento FROM e_orcamentoReceitaValores v INNER JOIN e_orcamentoReceita o ON o.Pk_orcamentoReceita=v.fk_orcamentoReceita INNER JOIN D_fonteFinanciamento f ON f.Pk_fonteFinanciamento=o.Fk_FonteFinanciamento WHERE o.anoEconomico=" & anoEconomico & " AND v.fk_receitaEstado<0 AND f.numFonteFinanciamento IN(311017,311019,311095,311096)"
-    Dim dtReceitasOrcamento As DataTable = Q(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
+    Dim dtReceitasOrcamento As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
 
     For Each r As DataRow In dtReceitasOrcamento.Rows
       Dim nf = DataRows.Try(Of Integer)(r, "numFonteFinanciamento", 0)
@@ -280,7 +280,7 @@ Partial Public Class ActualizacoesFuncoes
 
     'ah l nesta validacao tb ve receitas Parao Orcamento Aprovado
     Dim SQLstring As String = "SELECT DISTINCT Fk_ReceitaEstado FROM D_RubricasOrcamentais WHERE AnoEconomico=" & anoEconomico & " AND CodigoInternoCol6>0 AND Fk_ReceitaEstado>0"
-    Dim dt As DataTable = Q(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
+    Dim dt As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
     If dt.Rows.Count > 0 Then
       Dim lstPkRe As List(Of Integer) = dt.ColumnAsList(Of Integer)("Fk_ReceitaEstado")
       ' Headings referenced with CodigoInternoCol6 > 0 are always protected, even when
@@ -296,7 +296,7 @@ Partial Public Class ActualizacoesFuncoes
       ' already existed.
       dataInicio += 10
       SQLstring = "SELECT PK_FonteFinanciamento FROM D_FonteFinanciamento WHERE (AnoEconomico = " & anoEconomico & ") AND (NumFonteFinanciamento = '" & FF.EscapeToSql & "') GROUP BY PK_FonteFinanciamento"
-      Dim dt2 As DataTable = Q(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
+      Dim dt2 As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
       If dt2.Rows.Count = 0 Then
         ' A fund missing for the year is created first, so the headings below have a fund to join
         ' to.
@@ -314,7 +314,7 @@ Partial Public Class ActualizacoesFuncoes
 
       ' This table is read before any new heading is created, so headings added in the loop below
       ' never reach the deactivation pass that follows.
-      Dim dtblselect As DataTable = Q(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
+      Dim dtblselect As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
       For Each row2019 In DtoRecEstado.Where(Function(r) r._NumFonteFinanciamento = ffParaFiltro)
         Dim dr() As DataRow = dtblselect.Select("NumFonteFinanciamento = '" & ffParaFiltro.EscapeToSql & "' AND Rubrica = '" & row2019._RubricaParaMenus.EscapeToSql & "'")
         If dr Is Nothing OrElse dr.Count = 0 Then
@@ -329,11 +329,11 @@ Partial Public Class ActualizacoesFuncoes
             Dim sqlstr As String = "UPDATE D_ReceitasEstado SET Abreviatura = '" & abreviatura & "', " &
                                 "Designacao = '" & row2019._Descricao.EscapeToSql & "', " &
                                 "ModifiedOn = GETDATE(), ModifiedBy = '" & utilizadorLog.EscapeToSql & "' WHERE PK_ReceitaEstado=" & pkr
-            X(SubsonicProviderHelpers.Contabilidade, sqlstr, SQL.EmptyParam)
+            MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, sqlstr, SQL.EmptyParam)
 
             ' The budget line's description takes the abbreviation, not the full description.
             sqlstr = "UPDATE D_rubricasorcamentais SET Descricao='" & abreviatura & "', ModifiedON = GETDATE(), ModifiedBy = '" & utilizadorLog.EscapeToSql & "' WHERE (FK_ReceitaEstado = " & pkr & ")"
-            X(SubsonicProviderHelpers.Contabilidade, sqlstr, SQL.EmptyParam)
+            MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, sqlstr, SQL.EmptyParam)
 
             ' This also renames the matching revenue budget entries for the same year, fund and
             ' code.
@@ -357,12 +357,12 @@ Partial Public Class ActualizacoesFuncoes
           Dim sqlUpdate As String = "UPDATE D_rubricasorcamentais SET FK_ReceitaEstado = -ABS(FK_ReceitaEstado), " &
                         "FK_Escola = -ABS(FK_Escola), AnoEconomico = -ABS(AnoEconomico), " &
                         "ModifiedON = GETDATE(), ModifiedBy = '" & utilizadorLog.EscapeToSql & "' WHERE (FK_ReceitaEstado = " & pk & ")"
-          X(SubsonicProviderHelpers.Contabilidade, sqlUpdate, SQL.EmptyParam)
+          MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, sqlUpdate, SQL.EmptyParam)
 
           sqlUpdate = "UPDATE D_ReceitasEstado SET FK_Escola = -ABS(FK_Escola), AnoEconomico = -ABS(AnoEconomico), " &
               "FK_FonteFinanciamento = -ABS(FK_FonteFinanciamento), ModifiedON = GETDATE(), " &
               "ModifiedBY = '" & utilizadorLog.EscapeToSql & "' WHERE (PK_ReceitaEstado = " & pk & ")"
-          X(SubsonicProviderHelpers.Contabilidade, sqlUpdate, SQL.EmptyParam)
+          MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, sqlUpdate, SQL.EmptyParam)
 
           ' Revenue budget entries with this code and fund are deactivated too, so they follow the
           ' heading.
@@ -377,7 +377,7 @@ Partial Public Class ActualizacoesFuncoes
     ' This renames every revenue budget entry of that year, fund and code. The placeholders are
     ' user, description, year, fund and code, in that order.
     Dim SQLstring As String = "update e_orcamentoReceitaValores set e_orcamentoReceitaValores.modifiedon=getdate(), e_orcamentoReceitaValores.modifiedby='{0}', e_orcamentoReceitaValores.descricao='{1}' from e_orcamentoReceitaValores inner join e_orcamentoReceita o on o.pk_orcamentoReceita=e_orcamentoReceitaValores.fk_orcamentoReceita inner join d_fonteFinanciamento on pk_fonteFinanciamento=o.Fk_fonteFinanciamento where o.anoEconomico={2} and numFonteFinanciamento = '{3}' and e_orcamentoReceitaValores.rubrica='{4}'".FormatWith(utilizadorLog.EscapeToSql, descricao.EscapeToSql, anoEconomico, ff.EscapeToSql, rubrica.EscapeToSql)
-    X(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
+    MilaLia.Core.SQL.X(SubsonicProviderHelpers.Contabilidade, SQLstring, SQL.EmptyParam)
   End Sub
 End Class
 End Namespace

@@ -178,7 +178,7 @@ Namespace DAL
 
         Private Function GetLancamentosPOCAnalitica_Vencimentos(IdEscola As Integer, AnoEconomico As Integer) As Dictionary(Of Integer, List(Of DTOLancamentoContaPOC))
             ' The entries table name depends on the economic year.
-            Dim TabPoc = SNCService.UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
+            Dim TabPoc = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
             Dim DictLanc As New Dictionary(Of Integer, List(Of DTOLancamentoContaPOC))
             Dim StrSql = "SELECT " & TabPoc._NomeTabela & ".* "
             StrSql &= "FROM " & TabPoc._NomeTabela & " "
@@ -194,7 +194,7 @@ Namespace DAL
                            SQL.Parameter(Of Integer)("AnoEconomico", AnoEconomico),
                            {SQL.Parameter(Of Integer)("IdEscola", IdEscola)})
             'Descartar Pks anuladas
-            SNCService.UtilsSNCService.RemovePksAnulacoesFromDataTable(Dt, AnoEconomico, SNCService.UtilsSNCService.TiposRegistosParaAnulacao.tipoReg_CodigoLancamento, "ANALIVENC", "")
+            UtilsSNCService.RemovePksAnulacoesFromDataTable(Dt, AnoEconomico, UtilsSNCService.TiposRegistosParaAnulacao.tipoReg_CodigoLancamento, "ANALIVENC", "")
 
             Dim oContasService As New ContasService
             Dim DictContas = oContasService.GetContas(IdEscola, True, AnoEconomico)

@@ -44,6 +44,121 @@ Public Class DTOLancamentoContaPOC
     Public Property _AnoEncerrAnalitica As Int32
     Public Property _TipoEncerrAbertura As String
 
+    ' Read by the budget, cash-flow and export callers beside the columns above.
+    Public Property FF As String
+    Public Property CodigoClasse As String
+    Public Property CodigoMedida As String
+    Public Property TipoLancamento As String
+    Public Property FK_OrigemLancamento As Int32
+    Public Property FK_OrdemProcessamento As Int32?
+    Public Property _Construtor As String
+    Public Property _CodigoClassificacao As String
+    Public Property _Conta00 As String
+    Public Property _Conta01 As String
+    Public Property _ContaCabimento As String
+    Public Property _ContaCabimentoCod As String
+    Public Property _ContaCompromisso As String
+    Public Property _ContaCompromissoCod As String
+    Public Property _FKContaCabimentoDespesa As String
+    Public Property _FKDespesaCorrenteAnaliticaVencimento As Int32
+    Public Property _FKLancASEID As Int32
+    Public Property _FKNivelCodigo As Int32
+    Public Property _FKOrcamento As Int32
+    Public Property _FKOrcReceitaEstado As Int32
+    Public Property _FonteFinanc As String
+    Public Property _MovimentoAtivo As Boolean
+    Public Property _MovimentoNaoEfetivado As Boolean
+    Public Property _Observacoes As String
+    Public Property _PKOrcamentoReceita As Int32
+    Public Property _PKOrigem As Int32
+    Public Property _PkOrcVal As Int32
+    Public Property _PK_OrcamentoValor As Int32
+    Public Property _PKPlanoOrcamental As Int32
+    Public Property _PkPOC_conta As String
+    Public Property _RefSaldoInicial As Int32
+
+    ' The same values under the other names the callers read them by.
+    Public ReadOnly Property PK_LancamentoPOC As Int32
+        Get
+            Return _PKLancamentoConta
+        End Get
+    End Property
+    Public ReadOnly Property PK_LancamentoContaPOC As Int32
+        Get
+            Return _PKLancamentoConta
+        End Get
+    End Property
+    Public ReadOnly Property _PK As Int32
+        Get
+            Return _PKLancamentoConta
+        End Get
+    End Property
+    Public ReadOnly Property _PKLancamentoPOC As Int32
+        Get
+            Return _PKLancamentoConta
+        End Get
+    End Property
+    Public ReadOnly Property ContaPOC As String
+        Get
+            Return _ContaPOC
+        End Get
+    End Property
+    Public ReadOnly Property ValorDebito As Double
+        Get
+            Return _ValorDebito
+        End Get
+    End Property
+    Public ReadOnly Property _Debito As Double
+        Get
+            Return _ValorDebito
+        End Get
+    End Property
+    Public ReadOnly Property ValorCredito As Double
+        Get
+            Return _ValorCredito
+        End Get
+    End Property
+    Public ReadOnly Property _Credito As Double
+        Get
+            Return _ValorCredito
+        End Get
+    End Property
+    Public ReadOnly Property DataLancamento As Date
+        Get
+            Return _DataLancamento
+        End Get
+    End Property
+    Public ReadOnly Property _Data As Date
+        Get
+            Return _DataLancamento
+        End Get
+    End Property
+    Public ReadOnly Property _NumLancamento As Int32
+        Get
+            Return _NumeroLancamento
+        End Get
+    End Property
+    Public ReadOnly Property _Descricao As String
+        Get
+            Return _DescricaoLancamento
+        End Get
+    End Property
+    Public ReadOnly Property _FKLancamentoAnulacao As Int32
+        Get
+            Return _AnulacaoDePK
+        End Get
+    End Property
+    Public ReadOnly Property _AnulaPK As Int32
+        Get
+            Return _AnulacaoDePK
+        End Get
+    End Property
+    Public ReadOnly Property FK_Orcamento_Receita_Valor As Int32
+        Get
+            Return _FKOrcamentoReceitaValor
+        End Get
+    End Property
+
     Public Sub New(ByVal PK_LancamentoPOC As Int32, _
                    ByVal FK_Encargo As Int32, _
                    ByVal DataLancamento As Date, _

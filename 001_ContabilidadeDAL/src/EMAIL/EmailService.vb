@@ -9,15 +9,15 @@ Imports ContabilidadeDAL.DALDTOs
 
 Namespace EMAIL
 ''' <summary>
-''' Sends mail through SMTP. Empty settings fall back to the constants below, and sent mail with
+''' Sends mail through SMTP. Empty settings fall back to the defaults below, and sent mail with
 ''' attachments is logged.
 ''' </summary>
 Public Class EmailService
 
-#Region "Constantes envio por SMTP Gmail"
-    Const _smtp As String = "smtp.gmail.com"
-    Const _login As String = "noreply.remetente@mail.example"
-    Const _pass As String = "<SMTP_PASSWORD>"
+#Region "Valores por omissão do envio por SMTP (appSettings SMTPServidor, SMTPLogin, SMTPPassword)"
+    Shared ReadOnly _smtp As String = System.Configuration.ConfigurationManager.AppSettings("SMTPServidor")
+    Shared ReadOnly _login As String = System.Configuration.ConfigurationManager.AppSettings("SMTPLogin")
+    Shared ReadOnly _pass As String = System.Configuration.ConfigurationManager.AppSettings("SMTPPassword")
     Const _port As Integer = 587
     ''' <summary>
     ''' Boolean 1 converts to True.
