@@ -19,5 +19,36 @@ Partial Public Class EncargosService
         Return dt.Rows(0).Try("Ultimo", 0)
     End Function
 
+    ''' <summary>
+    ''' The PKs of the commitments of the folio.
+    ''' </summary>
+    Public Function GetEncargosDoFolio(IDFolio As Integer) As List(Of Integer)
+        Dim sSQL As String = "SELECT " & M_Encargo.Columns.PK_Encargo & " FROM " & Tables.M_Encargo & " WHERE " & M_Encargo.Columns.FK_Folio & " = @IDFolio"
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IDFolio", IDFolio))
+        Return (From r As DataRow In dt.Rows Select r.Try(M_Encargo.Columns.PK_Encargo, 0)).ToList()
+    End Function
+
+    ''' <summary>
+    ''' The PKs of the commitments of the year on the given economic classifications (the school
+    ''' building ones, ClassificacaoEconomicaService.GetPkClassifEconomicaParqueEscolar).
+    ''' </summary>
+    Public Function GetEncargosParqueEscolar(AnoEconomico As Integer, LPKsClassifParqueEscolar As List(Of Integer)) As List(Of Integer)
+        If LPKsClassifParqueEscolar Is Nothing OrElse LPKsClassifParqueEscolar.Count = 0 Then Return New List(Of Integer)
+        Dim sSQL As String = "SELECT " & M_Encargo.Columns.PK_Encargo & " FROM " & Tables.M_Encargo & " "
+        sSQL &= "WHERE " & M_Encargo.Columns.AnoEconomico & " = @AnoEconomico AND " & M_Encargo.Columns.FK_ClassificacaoEconomica & " IN " & UtilService.BuildIN(LPKsClassifParqueEscolar, "")
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("AnoEconomico", AnoEconomico))
+        Return (From r As DataRow In dt.Rows Select r.Try(M_Encargo.Columns.PK_Encargo, 0)).ToList()
+    End Function
+
+    ''' <summary>
+    ''' True when the commitment is paid by a cash sheet (M_Encargo.FK_FolhaCofre set).
+    ''' </summary>
+    Public Function CheckCompromissoPagoFolhaCofre(PKEncargo As Integer) As Boolean
+        Dim sSQL As String = "SELECT " & M_Encargo.Columns.FK_FolhaCofre & " FROM " & Tables.M_Encargo & " WHERE " & M_Encargo.Columns.PK_Encargo & " = @PKEncargo"
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("PKEncargo", PKEncargo))
+        If dt.Rows.Count = 0 Then Return False
+        Return dt.Rows(0).Try(M_Encargo.Columns.FK_FolhaCofre, 0) > 0
+    End Function
+
 End Class
 End Namespace

@@ -19,7 +19,7 @@ Namespace DAL
             Dim lstRubricasReceita = (New AnoEconomicoConfService2).GetListaRubricasReceita2019(AnoEconomico)
             ' Only the dates are compared, so guides on both DataInicio and DataFim are included
             ' whatever their time.
-            Dim lstGuias = gSvc.GetListaGuiasDCR(AnoEconomico).FindAll(Function(x) x.Data_Guia.Date >= DataInicio.Date AndAlso x.Data_Guia.Date <= DataFim.Date)
+            Dim lstGuias = gSvc.GetListaGuiasDCR(AnoEconomico).FindAll(Function(x) UtilService.CDateMinha(x.Data_Guia).Date >= DataInicio.Date AndAlso UtilService.CDateMinha(x.Data_Guia).Date <= DataFim.Date)
             For Each g In lstGuias
                 Dim lstGD = gSvc.GetListaGuiaDescriminada(g.PK_NGuia, AnoEconomico, IdEscola, g.FK_FF, UtilService.CDateMinha(g.Data_Guia), Nothing)
                 For Each gd In lstGD

@@ -98,7 +98,7 @@ Partial Public Class ExpMovimentos
         ' CodAnulacao, Notas and CodAnulada into ndocesp, dtdocesp and ndocaft.
         LP_PVRB.Add(Get_PVRB(LMov, NumLanc, Fase, NumLanc, Diario, tpDoc, Datadoc, Mntdoc, "", "", "", "", "", 0, LC, "", LD, LP, "", "", "", "", "", "", "", "", 0, "", "", "", "", "", 0, NBalanco, "", "", "", If(FKAnulacao <> 0, "A", ""), CodAnulacao, Notas, CodAnulada, "", ""))
         ' The record's NumRef is NVrb, and its Datadoc is the same string given to the document.
-        Dim Expor_PExp As New EXP_POCE.PExp(AnoLetivoExpPOCE:=AnoLetivo, AnoExpPOCE:=Ano, NumRef:=NVrb, Datadoc:=Datadoc, tpexp:=tpexp, _pverb:=LP_PVRB)
+        Dim Expor_PExp As New EXP_POCE.PExp(AnoLetivo, Ano, NVrb, Datadoc, tpexp, LP_PVRB)
         Return Expor_PExp
     End Function
 
@@ -167,7 +167,7 @@ Partial Public Class ExpMovimentos
         ' later value in its slot.
         LP_PVRB.Add(Get_PVRB(LMov, NumLanc, LC, NumLanc, LD, LP, Datadoc, Mnt, Tituloincial, Tituloatual, NProc, RefFatura, DataFatura, mntdocterc, Nif, "", TpEntParc, CondPag, "", NAutoPag, DtAutoPag, NPag, "", DtPag, PrdCmpl, "", MntPago, "", "", "", "", "", 0, NReq, "", "", "", If(R._AnulacaoDePK <> 0, "A", ""), CodAnulacao, Notas, CodAnulada, "", ""))
 
-        Dim Expor_PExp As New EXP_POCE.PExp(AnoLetivoExpPOCE:=AnoLetivo, AnoExpPOCE:=Ano, NumRef:=NVrb, Datadoc:=Datadoc, tpexp:=tpexp, _pverb:=LP_PVRB)
+        Dim Expor_PExp As New EXP_POCE.PExp(AnoLetivo, Ano, NVrb, Datadoc, tpexp, LP_PVRB)
         Return Expor_PExp
     End Function
 
@@ -229,7 +229,7 @@ Partial Public Class ExpMovimentos
 
         LP_PVRB.Add(Get_PVRB(LMov, NumLanc, LC, NumLanc, LD, LP, Datadoc, Mnt, Tituloincial, Tituloatual, NProc, RefFatura, DataFatura, mntdocterc, Nif, "", TpEntParc, CondPag, "", NAutoPag, DtAutoPag, NPag, "", DtPag, PrdCmpl, "", MntPago, "", "", "", "", "", 0, NReq, "", "", "", If(R._AnulacaoDePK <> 0, "A", ""), CodAnulacao, Notas, CodAnulada, "", ""))
 
-        Dim Expor_PExp As New EXP_POCE.PExp(AnoLetivoExpPOCE:=AnoLetivo, AnoExpPOCE:=Ano, NumRef:=NVrb, Datadoc:=Datadoc, tpexp:=tpexp, _pverb:=LP_PVRB)
+        Dim Expor_PExp As New EXP_POCE.PExp(AnoLetivo, Ano, NVrb, Datadoc, tpexp, LP_PVRB)
         Return Expor_PExp
     End Function
 
@@ -290,7 +290,7 @@ Partial Public Class ExpMovimentos
 
         LP_PVRB.Add(Get_PVRB(LMov, NumLanc, LC, NumLanc, LD, LP, Datadoc, Mnt, Tituloincial, Tituloatual, NProc, RefFatura, DataFatura, mntdocterc, Nif, "", TpEntParc, CondPag, "", NAutoPag, DtAutoPag, NPag, "", DtPag, PrdCmpl, "", MntPago, "", "", "", "", "", 0, NReq, "", "", "", If(R._AnulacaoDePK <> 0, "A", ""), CodAnulacao, Notas, CodAnulada, "", ""))
 
-        Dim Expor_PExp As New EXP_POCE.PExp(AnoLetivoExpPOCE:=AnoLetivo, AnoExpPOCE:=Ano, NumRef:=NVrb, Datadoc:=Datadoc, tpexp:=tpexp, _pverb:=LP_PVRB)
+        Dim Expor_PExp As New EXP_POCE.PExp(AnoLetivo, Ano, NVrb, Datadoc, tpexp, LP_PVRB)
         Return Expor_PExp
     End Function
 
@@ -349,7 +349,7 @@ Partial Public Class ExpMovimentos
 
         LP_PVRB.Add(Get_PVRB(LMov, NumLanc, LC, NumLanc, LD, LP, Datadoc, Mnt, Tituloincial, Tituloatual, NProc, RefFatura, DataFatura, mntdocterc, Nif, "", TpEntParc, CondPag, "", NAutoPag, DtAutoPag, NPag, "", DtPag, PrdCmpl, "", MntPago, "", "", "", "", "", 0, NReq, "", "", "", If(R._AnulacaoDePK <> 0, "A", ""), CodAnulacao, Notas, CodAnulada, "", ""))
 
-        Dim Expor_PExp As New EXP_POCE.PExp(AnoLetivoExpPOCE:=AnoLetivo, AnoExpPOCE:=Ano, NumRef:=NVrb, Datadoc:=Datadoc, tpexp:=tpexp, _pverb:=LP_PVRB)
+        Dim Expor_PExp As New EXP_POCE.PExp(AnoLetivo, Ano, NVrb, Datadoc, tpexp, LP_PVRB)
         Return Expor_PExp
     End Function
 

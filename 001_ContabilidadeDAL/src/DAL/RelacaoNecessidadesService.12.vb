@@ -15,11 +15,11 @@ Namespace DAL
         Public Function GetListaSaldoAtualRelacaoNecessidades(LstIDRelacaoNecessValor As List(Of Integer)) As List(Of DTORelacaoNecessidadesValor)
             Dim Saldos = New List(Of DTORelacaoNecessidadesValor) ' Lista de saldo do valores da relação de necessidades
             If LstIDRelacaoNecessValor.Count = 0 Then Return Saldos
-            Dim sqlQuery As String = DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).From(M_RelacaoNecessidadesValores.Schema).BuildSqlStatement
-            sqlQuery += "WHERE " & M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor & " IN " + BuildIN(LstIDRelacaoNecessValor)
+            Dim sqlQuery As String = DALContab.DB.Select(DALContab.M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, DALContab.M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).From(DALContab.M_RelacaoNecessidadesValores.Schema).BuildSqlStatement
+            sqlQuery += "WHERE " & DALContab.M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor & " IN " + BuildIN(LstIDRelacaoNecessValor)
             Dim ValoresRelNec As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sqlQuery)
             If ValoresRelNec.Rows.Count = 0 Then Return Saldos
-            Dim LstRelNec = ValoresRelNec.Distinct(M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).ToList()
+            Dim LstRelNec = ValoresRelNec.Distinct(DALContab.M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).ToList()
             For Each RelNec In LstRelNec
                 Dim Listagem = GetListaRelacaoNecessidadesValores(RelNec)
                 Saldos.AddRange(Listagem)
@@ -38,11 +38,11 @@ Namespace DAL
         Public Function CheckRelNecComSaldoParaEncerrarEncargo(LstIDRelacaoNecessValor As List(Of Integer)) As Boolean
             Dim Devolve As Boolean = False
             If LstIDRelacaoNecessValor.Count = 0 Then Return Devolve
-            Dim sqlQuery As String = DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).From(M_RelacaoNecessidadesValores.Schema).BuildSqlStatement
-            sqlQuery += "WHERE " & M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor & " IN " + BuildIN(LstIDRelacaoNecessValor)
+            Dim sqlQuery As String = DALContab.DB.Select(DALContab.M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, DALContab.M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).From(DALContab.M_RelacaoNecessidadesValores.Schema).BuildSqlStatement
+            sqlQuery += "WHERE " & DALContab.M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor & " IN " + BuildIN(LstIDRelacaoNecessValor)
             Dim ValoresRelNec As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sqlQuery)
             If ValoresRelNec.Rows.Count = 0 Then Return Devolve
-            Dim LstRelNec = ValoresRelNec.Distinct(M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).ToList()
+            Dim LstRelNec = ValoresRelNec.Distinct(DALContab.M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).ToList()
             For Each RelNec In LstRelNec
                 Dim Listagem = GetListaRelacaoNecessidadesValores(RelNec)
                 ' Checks every line of the parent request, not only the lines passed in. Exit For
@@ -116,7 +116,7 @@ Namespace DAL
                 ' several match.
                 Devolve = Dados.Rows(0).Try(Of Double)("ValorAcertoIvaEncargo", 0)
             Else
-                Dim Dados As DataTable = DB.Select(M_EncargoProdutoRelNecessidadesValor.ValorAcertoIvaEncargoColumn.QualifiedName).From(M_EncargoProdutoRelNecessidadesValor.Schema).Where(M_EncargoProdutoRelNecessidadesValor.Columns.FK_EncargoProduto).IsEqualTo(FKEncargoProduto).And(M_EncargoProdutoRelNecessidadesValor.Columns.FK_RelacaoNecessidadesValor).IsEqualTo(FKRelNecProduto).ExecuteDataSet().Tables(0)
+                Dim Dados As DataTable = DALContab.DB.Select(DALContab.M_EncargoProdutoRelNecessidadesValor.ValorAcertoIvaEncargoColumn.QualifiedName).From(DALContab.M_EncargoProdutoRelNecessidadesValor.Schema).Where(DALContab.M_EncargoProdutoRelNecessidadesValor.Columns.FK_EncargoProduto).IsEqualTo(FKEncargoProduto).And(DALContab.M_EncargoProdutoRelNecessidadesValor.Columns.FK_RelacaoNecessidadesValor).IsEqualTo(FKRelNecProduto).ExecuteDataSet().Tables(0)
                 If Dados.Rows.Count = 0 Then Return Devolve
                 Devolve = Dados.Rows(0).Try(Of Double)("ValorAcertoIvaEncargo", 0)
             End If
@@ -140,7 +140,7 @@ Namespace DAL
                 ' spelling and the one in the other branch both resolve.
                 Return Dados.Rows(0).Try(Of Integer)("Fk_EncargoProduto", 0)
             Else
-                Dim Dados As DataTable = DB.Select(M_EncargoProdutoRelNecessidadesValor.FK_EncargoProdutoColumn.QualifiedName).From(M_EncargoProdutoRelNecessidadesValor.Schema).Where(M_EncargoProdutoRelNecessidadesValor.Columns.FK_RelacaoNecessidadesValor).IsEqualTo(PKRelNecProduto).OrderDesc(M_EncargoProdutoRelNecessidadesValor.Columns.FK_EncargoProduto).ExecuteDataSet().Tables(0)
+                Dim Dados As DataTable = DALContab.DB.Select(DALContab.M_EncargoProdutoRelNecessidadesValor.FK_EncargoProdutoColumn.QualifiedName).From(DALContab.M_EncargoProdutoRelNecessidadesValor.Schema).Where(DALContab.M_EncargoProdutoRelNecessidadesValor.Columns.FK_RelacaoNecessidadesValor).IsEqualTo(PKRelNecProduto).OrderDesc(DALContab.M_EncargoProdutoRelNecessidadesValor.Columns.FK_EncargoProduto).ExecuteDataSet().Tables(0)
                 If Dados.Rows.Count = 0 Then Return 0
                 Return Dados.Rows(0).Try(Of Integer)("FK_EncargoProduto", 0)
             End If
@@ -168,15 +168,15 @@ Namespace DAL
             '-----------------------------------------------
             ' IR BUSCAR OS CABIMENTOS RN SEM ASE 
             '-----------------------------------------------
-            Dim SqlQuery As String = DB.Select.From(M_RelacaoContratoCabimento.Schema).BuildSqlStatement
-            SqlQuery += "WHERE " & M_RelacaoContratoCabimento.Columns.Fk_RelacaoNecessidadeValor & " IN " + BuildIN(LstRNFK) & " "
+            Dim SqlQuery As String = DALContab.DB.Select.From(DALContab.M_RelacaoContratoCabimento.Schema).BuildSqlStatement
+            SqlQuery += "WHERE " & DALContab.M_RelacaoContratoCabimento.Columns.Fk_RelacaoNecessidadeValor & " IN " + BuildIN(LstRNFK) & " "
             ' ISNULL makes rows with no flag count as non-social-services links.
-            SqlQuery += "AND  ISNULL(" & M_RelacaoContratoCabimento.Columns.RegistoASE & ",0)=0"
+            SqlQuery += "AND  ISNULL(" & DALContab.M_RelacaoContratoCabimento.Columns.RegistoASE & ",0)=0"
             Dim DadosCab As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, SqlQuery)
             Dim Dic As New Dictionary(Of Integer, Integer) ' NOVO DICIONARIO, PK DA RN, ID DO CONTRATO FK
             For Each Row As DataRow In DadosCab.Rows
-                Dim IDContrato As Integer = Row.Try(M_RelacaoContratoCabimento.Columns.FK_ContratoValores, 0)
-                Dim PKRNValor As Integer = Row.Try(M_RelacaoContratoCabimento.Columns.Fk_RelacaoNecessidadeValor, 0)
+                Dim IDContrato As Integer = Row.Try(DALContab.M_RelacaoContratoCabimento.Columns.FK_ContratoValores, 0)
+                Dim PKRNValor As Integer = Row.Try(DALContab.M_RelacaoContratoCabimento.Columns.Fk_RelacaoNecessidadeValor, 0)
                 ' Only the first link row per line is kept. With no ORDER BY, which contract wins
                 ' among several is not fixed.
                 If Dic.ContainsKey(PKRNValor) = False Then Dic.Add(PKRNValor, IDContrato)
@@ -219,15 +219,15 @@ Namespace DAL
             '-----------------------------------------------
             ' IR BUSCAR OS CABIMENTOS RN COM ASE 
             '-----------------------------------------------
-            Dim SqlQuery As String = DB.Select.From(M_RelacaoContratoCabimento.Schema).BuildSqlStatement
-            SqlQuery += "WHERE " & M_RelacaoContratoCabimento.Columns.Fk_RelacaoNecessidadeValor & " IN " + BuildIN(LstRNFK) & " "
+            Dim SqlQuery As String = DALContab.DB.Select.From(DALContab.M_RelacaoContratoCabimento.Schema).BuildSqlStatement
+            SqlQuery += "WHERE " & DALContab.M_RelacaoContratoCabimento.Columns.Fk_RelacaoNecessidadeValor & " IN " + BuildIN(LstRNFK) & " "
             ' Only rows flagged 1 match here. A null flag is treated as 0 and is excluded.
-            SqlQuery += "AND  ISNULL(" & M_RelacaoContratoCabimento.Columns.RegistoASE & ",0)=1"
+            SqlQuery += "AND  ISNULL(" & DALContab.M_RelacaoContratoCabimento.Columns.RegistoASE & ",0)=1"
             Dim DadosCab As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, SqlQuery)
             Dim Dic As New Dictionary(Of Integer, Integer) ' NOVO DICIONARIO, PK DA RN, ID DO CONTRATO FK
             For Each Row As DataRow In DadosCab.Rows
-                Dim IDContrato As Integer = Row.Try(M_RelacaoContratoCabimento.Columns.FK_ContratoValores, 0)
-                Dim PKRNValor As Integer = Row.Try(M_RelacaoContratoCabimento.Columns.Fk_RelacaoNecessidadeValor, 0)
+                Dim IDContrato As Integer = Row.Try(DALContab.M_RelacaoContratoCabimento.Columns.FK_ContratoValores, 0)
+                Dim PKRNValor As Integer = Row.Try(DALContab.M_RelacaoContratoCabimento.Columns.Fk_RelacaoNecessidadeValor, 0)
                 If Dic.ContainsKey(PKRNValor) = False Then Dic.Add(PKRNValor, IDContrato)
             Next
             '-----------------------
@@ -276,21 +276,21 @@ Namespace DAL
         Public Function GetListaCabimentoRelacaoNec(AnoEconomico As Integer, LstNumCabimento As List(Of Integer)) As List(Of DTODadosCabimento)
             Dim LstDados As New List(Of DTODadosCabimento)
             If LstNumCabimento.Count = 0 Then Return LstDados
-            Dim SqlQuery As String = DB.Select.From(M_CabimentosRelNecessidades.Schema).BuildSqlStatement
-            SqlQuery += "WHERE " & M_CabimentosRelNecessidades.Columns.AnoEconomico & " = @AnoEconomico AND " & M_CabimentosRelNecessidades.Columns.NumeroCabimento & " IN " + BuildIN(LstNumCabimento)
+            Dim SqlQuery As String = DALContab.DB.Select.From(DALContab.M_CabimentosRelNecessidades.Schema).BuildSqlStatement
+            SqlQuery += "WHERE " & DALContab.M_CabimentosRelNecessidades.Columns.AnoEconomico & " = @AnoEconomico AND " & DALContab.M_CabimentosRelNecessidades.Columns.NumeroCabimento & " IN " + BuildIN(LstNumCabimento)
             Dim Dados As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, SqlQuery, SQL.Parameter(Of Integer)("AnoEconomico", AnoEconomico))
             For Each Row As DataRow In Dados.Rows
-                Dim NumCabimento As Integer = Row.Try(M_CabimentosRelNecessidades.Columns.NumeroCabimento, 0)
+                Dim NumCabimento As Integer = Row.Try(DALContab.M_CabimentosRelNecessidades.Columns.NumeroCabimento, 0)
                 ' Rows whose number is zero or unreadable are skipped, even if 0 was in the input
                 ' list.
                 If NumCabimento = 0 Then
                     Continue For
                 End If
-                Dim PKCabimentoRelNec As Integer = Row.Try(M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades, 0)
-                Dim PKRelNec As Integer = Row.Try(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades, 0)
+                Dim PKCabimentoRelNec As Integer = Row.Try(DALContab.M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades, 0)
+                Dim PKRelNec As Integer = Row.Try(DALContab.M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades, 0)
                 ' Either request key may come back as 0 when the row is not linked to that kind of
                 ' request.
-                Dim PKRelNecSase As Integer = Row.Try(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE, 0)
+                Dim PKRelNecSase As Integer = Row.Try(DALContab.M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE, 0)
                 Dim NewObj = New DTODadosCabimento(PKCabimentoRelNec, PKRelNec, PKRelNecSase, AnoEconomico, NumCabimento)
                 LstDados.Add(NewObj)
             Next

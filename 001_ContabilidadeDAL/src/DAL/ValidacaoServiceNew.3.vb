@@ -19,7 +19,7 @@ Namespace DAL
             Dim lista As New List(Of DALDTOs.DTOValidadorDadosGerais)
 
             'Obter todos os lancamentos da despesa faturada sem estorno
-            Dim _TabLp As TabMLancPoc = ContabilidadeDAL.UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
+            Dim _TabLp As TabMLancPoc = ContabilidadeDAL.DAL.UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
             ' Debit and credit are added into one Total, so a line posted on either side gives the
             ' same Total.
             Dim _sqlLp As String = "SELECT " & _TabLp._NomeTabelaPCampos & "PK_LancamentoPOC, " & _TabLp._NomeTabelaPCampos & "FK_Encargo, " &
@@ -98,7 +98,7 @@ Namespace DAL
         ''' uncollected-revenue record of the same year.
         ''' </summary>
         Public Function Check_MovimentosRNCSemRegistoOrigem(ByVal IdEscola As Integer, ByVal AnoEconomico As Integer, ByVal _DcContas As Dictionary(Of String, String)) As List(Of DALDTOs.DTOLancamentoContaPOC)
-            Dim _TabLp As TabMLancPoc = ContabilidadeDAL.UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
+            Dim _TabLp As TabMLancPoc = ContabilidadeDAL.DAL.UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
             Dim lista As New List(Of DALDTOs.DTOLancamentoContaPOC)
             Dim _contasService As New ContasService
 
@@ -136,7 +136,7 @@ Namespace DAL
         Public Function Check_CompromissosExtraOrcComAutPagamento(ByVal IdEscola As Integer, ByVal AnoEconomico As Integer, ByVal UsaSase As Boolean, ByVal _DcContas As Dictionary(Of String, String)) As List(Of DALDTOs.DTOLancamentoContaPOC)
             Dim lista As New List(Of DALDTOs.DTOLancamentoContaPOC)
             Dim _contasService As New ContasService
-            Dim _TabLp As TabMLancPoc = ContabilidadeDAL.UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
+            Dim _TabLp As TabMLancPoc = ContabilidadeDAL.DAL.UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
 
             'Obter os compromissos extra-orcamentais
             Dim _sql As String = DALContab.DB.Select(DALContab.M_Encargo.PK_EncargoColumn.QualifiedName) _
@@ -199,7 +199,7 @@ Namespace DAL
             Dim lista As New List(Of DALDTOs.DTOValidadorDadosGerais)
 
             'Obter RDFs sem conta do fornecedor
-            Dim _TabGrp As TabMLancPoc = ContabilidadeDAL.UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
+            Dim _TabGrp As TabMLancPoc = ContabilidadeDAL.DAL.UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
             ' DigitosConta, the first two characters of the account, is what the supplier test
             ' reads. The LEFT(...,1) = '2' filter keeps class-2 lines only.
             Dim _sqlGrp As String = "SELECT DISTINCT " & _TabGrp._NomeTabelaPCampos & "PK_LancamentoPOC, " & _TabGrp._NomeTabelaPCampos & "FK_Encargo, " & _TabGrp._NomeTabelaPCampos & "FK_EncargoSASE, " &

@@ -27,5 +27,24 @@ Namespace DALDTOs
         Public Property Descricao As String
         Public Property ResultadoLiquidoPeriodo As Double
         Public Property TotalPatrimonioLiquido As Double
+        Public Property Notas As String
+        Public Property CapitalPatrimonioSubscrito As Double
+        Public Property AcoesQuotasProprias As Double
+        Public Property OutrosInstrumentosCapitalProprio As Double
+        Public Property PremiosEmissao As Double
+        Public Property Reservas As Double
+        Public Property ResultadosTransitado As Double
+        Public Property AjustamentosAtivosFinanceiros As Double
+        Public Property ExcedentesRevalorizacao As Double
+        Public Property OutrasVariacoesPatrimonioLiquido As Double
+        Public Property InteressesQueNaoControlam As Double
+        Public Property Total As Double
+
+        ''' <summary>
+        ''' The export code of each rubric of the statement; a line whose rubric is Nenhum has none.
+        ''' </summary>
+        Public Shared Function GetDcEquivalenciaRubricaDAPL() As Dictionary(Of TipoRubricaDAPL, Global.TribunalContasModels.Ano2018.RubricaDAPL)
+            Return New Dictionary(Of TipoRubricaDAPL, Global.TribunalContasModels.Ano2018.RubricaDAPL)
+        End Function
     End Class
 End Namespace

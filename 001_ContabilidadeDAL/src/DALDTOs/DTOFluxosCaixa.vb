@@ -56,7 +56,7 @@ Public Class DTOFluxosCaixa
         ''' Callers using named arguments must spell the parameter TipeReg. Without it the line is
         ''' SemTipo, and without FF it gets an empty string.
         ''' </summary>
-        Public Sub New(ClEconomica As String, Descricao As String, Valor1 As String, Valor2 As String, Valor3 As String, DescricaoNegrito As Boolean, Optional TipeReg As TipoRegisto = TipoRegisto.SemTipo, Optional FF As String = "")
+        Public Sub New(ClEconomica As String, Descricao As String, Valor1 As String, Valor2 As String, Optional Valor3 As String = "", Optional DescricaoNegrito As Boolean = False, Optional TipeReg As TipoRegisto = TipoRegisto.SemTipo, Optional FF As String = "")
             Me.ClEconomica = ClEconomica
             Me.Descricao = Descricao
             Me.Valor1 = Valor1

@@ -16,7 +16,7 @@ Public Class DTOGuiaDescSaldos
     ''' whatever the caller gave. Setting Fundos_Recebidos or Valor_Pagamento later never updates
     ''' it.
     ''' </summary>
-    Public Sub New(PKGuiaDescriminada As Integer, FKRubrica As Integer, Rubrica As String, RubricaMaterial As Boolean, FKAtividade As Integer, Actividade As String, FKFonteFinanc As Integer, NumFF As String, FundosRecebidos As Double, ValorPagamento As Double, Saldo As Double, FKClassificacaoEconomica As Integer)
+    Public Sub New(PKGuiaDescriminada As Integer, FKRubrica As Integer, Rubrica As String, RubricaMaterial As Boolean, FKAtividade As Integer, Actividade As String, FKFonteFinanc As Integer, NumFF As String, FundosRecebidos As Double, ValorPagamento As Double, Saldo As Double, Optional FKClassificacaoEconomica As Integer = 0)
         _PK_NGuiaDescriminada = PKGuiaDescriminada
         _FK_Rubrica = FKRubrica
         _Rubrica = Rubrica

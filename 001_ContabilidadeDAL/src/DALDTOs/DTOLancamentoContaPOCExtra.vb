@@ -36,6 +36,12 @@ Public Class DTOLancamentoContaPOCExtra
         End Get
     End Property
 
+    Public ReadOnly Property _NumLanc As Int32
+        Get
+            Return _NumeroLancamentoPOC
+        End Get
+    End Property
+
     Public Sub New(ByVal PK_LancamentoPOCDadosExtra As Int32, _
                    ByVal NumeroLancamentoPOC As Int32, _
                    ByVal NumeroCabimento As Int32, _

@@ -13,7 +13,7 @@ Namespace DALDTOs
         Public Property _ValorMovimento As Double
         Public Property _FonteFinanc As String
 
-        Public Sub New(PKTribunalContasRecebPagam As Integer, ClassificacaoEconomica As String, CodigoRegistoPai As String, CodigoRegisto As String, DescricaoRegisto As String, ValorMovimento As Double, FonteFinanc As String)
+        Public Sub New(PKTribunalContasRecebPagam As Integer, ClassificacaoEconomica As String, CodigoRegistoPai As String, CodigoRegisto As String, DescricaoRegisto As String, ValorMovimento As Double, Optional FonteFinanc As String = "")
             Me._PKTribunalContasRecebPagam = PKTribunalContasRecebPagam
             Me._ClassificacaoEconomica = ClassificacaoEconomica
             Me._CodigoRegistoPai = CodigoRegistoPai

@@ -239,11 +239,16 @@ Namespace DALDTOs
 
         Public Property _ValidadorContabilidade As DTOValidadorContabilidade
         Public Property _TextoAjuda As String
+        ''' <summary>
+        ''' True for the checks the callers run only for one kind of user.
+        ''' </summary>
+        Public Property _Exclusivo As Boolean
 
-        Public Sub New(TipoErro As TipoErroValidacao, DescricaoErro As String, TemErro As Boolean, ListaLancamentos As List(Of DTOLancamentoContaPOC), ListaDadosGerais As List(Of DTOValidadorDadosGerais), ListaCargaHoraria As Dictionary(Of Integer, Dictionary(Of String, List(Of DTOCargaHoraria.Linha))), TipoAccao As ValidadorTipoAccao, Optional ValidadorContabilidade As DTOValidadorContabilidade = Nothing, Optional TextoAjuda As String = "")
+        Public Sub New(TipoErro As TipoErroValidacao, DescricaoErro As String, TemErro As Boolean, ListaLancamentos As List(Of DTOLancamentoContaPOC), ListaDadosGerais As List(Of DTOValidadorDadosGerais), ListaCargaHoraria As Dictionary(Of Integer, Dictionary(Of String, List(Of DTOCargaHoraria.Linha))), TipoAccao As ValidadorTipoAccao, Optional ValidadorContabilidade As DTOValidadorContabilidade = Nothing, Optional TextoAjuda As String = "", Optional Exclusivo As Boolean = False)
             MyBase.New(TipoErro, DescricaoErro, TemErro, ListaLancamentos, ListaDadosGerais, ListaCargaHoraria, TipoAccao)
             _ValidadorContabilidade = ValidadorContabilidade
             _TextoAjuda = TextoAjuda
+            _Exclusivo = Exclusivo
         End Sub
     End Class
 End Namespace

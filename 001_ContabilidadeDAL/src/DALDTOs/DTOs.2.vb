@@ -90,7 +90,7 @@ Namespace DALDTOs
         ''' The constructor never sets this, so it stays Nothing until assigned.
         ''' </summary>
         Public Property Tag As Object
-        Public Sub New(PKGuiaDescriminada As Integer, FKGuia As Integer, FKReceitaEstado As Integer, ClassEc As String, Descricao As String, Valor As Double, SaldoAnterior As Double, ValorEntradas As Double, ValorSaidas As Double, Saldo As Double, ListaDocs As List(Of DTOGuiaCompRecDocs))
+        Public Sub New(PKGuiaDescriminada As Integer, FKGuia As Integer, FKReceitaEstado As Integer, ClassEc As String, Descricao As String, Optional Valor As Double = 0, Optional SaldoAnterior As Double = 0, Optional ValorEntradas As Double = 0, Optional ValorSaidas As Double = 0, Optional Saldo As Double = 0, Optional ListaDocs As List(Of DTOGuiaCompRecDocs) = Nothing)
 
             _PK_NGuiaDescriminiada = PKGuiaDescriminada
             _FK_Guia = FKGuia
@@ -119,7 +119,7 @@ Namespace DALDTOs
             Public Property GuiaReceita As Double
             Public Property Aplicavel As Boolean
             Public Sub New(infoRub As DTOGuiasDescriminadas, posseTesouroSI As Double, posseTesouroSF As Double,
-                       notaReceita As Double, guiaReceita As Double, aplicavel As Boolean)
+                       notaReceita As Double, Optional guiaReceita As Double = 0, Optional aplicavel As Boolean = True)
                 InfoRubrica = infoRub
                 Me.PosseTesouroSI = posseTesouroSI
                 Me.PosseTesouroSF = posseTesouroSF

@@ -64,6 +64,24 @@ Namespace InovarDal.DALIDENT
             End If
         End Sub
 
+        Public Property Fk_Professor() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_Professor)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_Professor, value)
+            End Set
+        End Property
+
+        Public Property Fk_Utilizador() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Fk_Utilizador)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Fk_Utilizador, value)
+            End Set
+        End Property
+
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_LigacaoUtilizadorProfessor As String = "Pk_LigacaoUtilizadorProfessor"

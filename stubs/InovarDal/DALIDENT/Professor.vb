@@ -45,14 +45,40 @@ Namespace InovarDal.DALIDENT
                 colvarPk_Professor.AutoIncrement = True
                 colvarPk_Professor.IsNullable = False
                 tblSchema.Columns.Add(colvarPk_Professor)
+                Dim colvarNome As New TableSchema.TableColumn(tblSchema)
+                colvarNome.ColumnName = "Nome"
+                colvarNome.DataType = DbType.String
+                colvarNome.IsPrimaryKey = False
+                colvarNome.AutoIncrement = False
+                colvarNome.IsNullable = True
+                tblSchema.Columns.Add(colvarNome)
                 BaseSchema = tblSchema
                 DataService.Providers("SubSonicProviderIdent").AddSchema("D_Professor", tblSchema)
             End If
         End Sub
 
+        Public Property Pk_Professor() As Integer
+            Get
+                Return GetColumnValue(Of Integer)(Columns.Pk_Professor)
+            End Get
+            Set(ByVal value As Integer)
+                SetColumnValue(Columns.Pk_Professor, value)
+            End Set
+        End Property
+
+        Public Property Nome() As String
+            Get
+                Return GetColumnValue(Of String)(Columns.Nome)
+            End Get
+            Set(ByVal value As String)
+                SetColumnValue(Columns.Nome, value)
+            End Set
+        End Property
+
         Public Structure Columns
             Dim x As Integer
             Public Shared Pk_Professor As String = "Pk_Professor"
+            Public Shared Nome As String = "Nome"
         End Structure
     End Class
 

@@ -25,6 +25,12 @@ Namespace Global.MilaLia.Core.Extensions.Data
             Return Distinct(Of Integer)(table, table.Columns(0).ColumnName)
         End Function
 
+        ''' <summary>The distinct whole-number values of a column of the rows, in order of first appearance.</summary>
+        <Extension>
+        Public Function Distinct(rows As DataRow(), column As String) As List(Of Integer)
+            Return Distinct(Of Integer)(rows, column)
+        End Function
+
         ''' <summary>The distinct values of a column of the rows converted to T, in order of first appearance.</summary>
         <Extension>
         Public Function Distinct(Of T)(rows As DataRow(), column As String) As List(Of T)
@@ -115,9 +121,13 @@ Namespace Global.MilaLia.Core.Extensions.Data
             Return Nothing
         End Function
 
-        ''' <summary>Sorts the table's default view on a column and returns that view.</summary>
+        ''' <summary>
+        ''' Sorts the table's default view on a column (or several, separated by commas, each in the
+        ''' same direction) and returns that view.
+        ''' </summary>
+        <Extension>
         Public Function Sort(table As DataTable, column As String, Optional ascending As Boolean = True) As DataView
-            table.DefaultView.Sort = "[" & column & "]" & If(ascending, " ASC", " DESC")
+            table.DefaultView.Sort = String.Join(", ", column.Split(","c).Select(Function(c) "[" & c.Trim() & "]" & If(ascending, " ASC", " DESC")))
             Return table.DefaultView
         End Function
 

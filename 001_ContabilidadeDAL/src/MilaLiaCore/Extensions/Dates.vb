@@ -29,6 +29,12 @@ Namespace Global.MilaLia.Core.Extensions
             Return value.ToString("yyyy-MM-ddTHH:mm:ss", Globalization.CultureInfo.InvariantCulture)
         End Function
 
+        ''' <summary>True when the date lies from start to end, both included.</summary>
+        <Extension>
+        Public Function IsBetween(value As Date, start As Date, [end] As Date) As Boolean
+            Return value >= start AndAlso value <= [end]
+        End Function
+
     End Module
 
 End Namespace

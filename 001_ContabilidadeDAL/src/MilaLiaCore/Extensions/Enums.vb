@@ -13,6 +13,15 @@ Namespace Global.MilaLia.Core.Extensions
             Return [Enum].GetValues(GetType(T)).Cast(Of Object)().Select(Function(v) [Enum].GetName(GetType(T), v)).ToArray()
         End Function
 
+        ''' <summary>The text of the value's Description attribute, or its name when it has none.</summary>
+        <System.Runtime.CompilerServices.Extension()>
+        Public Function GetDescription(value As [Enum]) As String
+            Dim campo = value.GetType().GetField(value.ToString())
+            Dim atributo As System.ComponentModel.DescriptionAttribute = Nothing
+            If campo IsNot Nothing Then atributo = CType(Attribute.GetCustomAttribute(campo, GetType(System.ComponentModel.DescriptionAttribute)), System.ComponentModel.DescriptionAttribute)
+            Return If(atributo Is Nothing, value.ToString(), atributo.Description)
+        End Function
+
     End Module
 
 End Namespace

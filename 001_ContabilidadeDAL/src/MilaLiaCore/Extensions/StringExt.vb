@@ -44,6 +44,12 @@ Namespace Global.MilaLia.Core.Extensions
             Return beginnings.Any(Function(b) b IsNot Nothing AndAlso text.StartsWith(b))
         End Function
 
+        ''' <summary>True when the text starts with any of the beginnings (as StartsWith1).</summary>
+        <Extension>
+        Public Function StartsWithAny(text As String, beginnings As IEnumerable(Of String)) As Boolean
+            Return StartsWith1(text, beginnings)
+        End Function
+
     End Module
 
 End Namespace

@@ -13,6 +13,18 @@ Namespace Global.MilaLia.Core.Extensions.Collections
             Return valor
         End Function
 
+        ''' <summary>
+        ''' Adds the pairs of source to the dictionary. A key it already holds keeps its value, unless
+        ''' overwrite is True, when the value of source replaces it.
+        ''' </summary>
+        <Extension>
+        Public Sub Merge(Of TKey, TValue)(dictionary As IDictionary(Of TKey, TValue), source As IDictionary(Of TKey, TValue), overwrite As Boolean)
+            If source Is Nothing Then Return
+            For Each par As KeyValuePair(Of TKey, TValue) In source
+                If overwrite OrElse Not dictionary.ContainsKey(par.Key) Then dictionary(par.Key) = par.Value
+            Next
+        End Sub
+
     End Module
 
 End Namespace

@@ -21,9 +21,16 @@ Namespace Global.MilaLia.Core.Extensions.Collections
         End Function
 
         ''' <summary>A new list with the same items.</summary>
+        <Extension>
         Public Function Clone(Of T)(list As List(Of T)) As List(Of T)
             If list Is Nothing Then Return Nothing
             Return New List(Of T)(list)
+        End Function
+
+        ''' <summary>The items as text, joined by ";".</summary>
+        <Extension>
+        Public Function ToCsv(Of T)(items As IEnumerable(Of T)) As String
+            Return String.Join(";", items)
         End Function
 
         ''' <summary>The distinct values of the named property of the items, in order of first appearance.</summary>

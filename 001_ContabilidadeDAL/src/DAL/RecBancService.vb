@@ -1,0 +1,46 @@
+' Stands in for RecBancService, the bank-reconciliation service its callers use and no first-commit file declares.
+Imports ContabilidadeDAL.DALContab
+Imports ContabilidadeDAL.DALDTOs
+Imports ContabilidadeDAL.SubSonicHelper.ConnString
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions.Data
+
+Namespace DAL
+    Public Class RecBancService
+
+        ''' <summary>
+        ''' PK do registo de reconciliação bancária (R_RecMes) da escola, ano e mês; 0 quando o mês ainda não tem registo.
+        ''' </summary>
+        Public Function GetPKReconciliacaoBancaria(IDEscola As Integer, AnoEconomico As Integer, Mes As Integer) As Integer
+            Dim sSQL As String = "SELECT TOP 1 PK_RecMes FROM R_RecMes WHERE FK_Escola = @IDEscola AND AnoEconomico = @Ano AND Mes = @Mes ORDER BY PK_RecMes"
+            Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", AnoEconomico), SQL.Parameter("Mes", Mes))
+            If dt.Rows.Count = 0 Then Return 0
+            Return dt.Rows(0).Try("PK_RecMes", 0)
+        End Function
+
+        ''' <summary>
+        ''' O registo de reconciliação bancária (R_RecMes) do mês, ano e escola, ou Nothing quando não existe.
+        ''' </summary>
+        Public Function JaExisteMesAno(Mes As Integer, AnoEconomico As Integer, IDEscola As Integer) As R_RecMes
+            Dim PK As Integer = GetPKReconciliacaoBancaria(IDEscola, AnoEconomico, Mes)
+            If PK = 0 Then Return Nothing
+            Return New R_RecMes(PK)
+        End Function
+
+        ''' <summary>
+        ''' Depósitos por identificar (R_Deposito) do registo de reconciliação bancária indicado.
+        ''' </summary>
+        Public Function GetListaDepositos(PKRecMes As Integer, AnoEconomico As Integer, Mes As Integer) As List(Of DTODeposito)
+            Dim lista As New List(Of DTODeposito)
+            If PKRecMes = 0 Then Return lista
+            Dim sSQL As String = "SELECT PK_Deposito, Descricao, Valor, FK_RecMes, ContaPOCBanco, DescricaoBanco, ComissoesBanco FROM R_Deposito WHERE FK_RecMes = @PKRecMes ORDER BY PK_Deposito"
+            Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("PKRecMes", PKRecMes))
+            For Each dr As DataRow In dt.Rows
+                lista.Add(New DTODeposito(dr.Try("PK_Deposito", 0), dr.Try("Descricao", ""), dr.Try("Valor", 0.0), dr.Try("FK_RecMes", 0),
+                                          dr.Try("ContaPOCBanco", ""), False, dr.Try("DescricaoBanco", ""), dr.Try("ComissoesBanco", 0.0)))
+            Next
+            Return lista
+        End Function
+
+    End Class
+End Namespace

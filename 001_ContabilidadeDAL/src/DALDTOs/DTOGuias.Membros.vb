@@ -1,0 +1,7 @@
+' Stands in for the DTOGuias members its callers use that the first commit does not hold.
+Namespace DALDTOs
+Partial Public Class DTOGuias
+    Public Property FFN As String
+    Public Property DataEntrada As Date
+End Class
+End Namespace

@@ -1,0 +1,15 @@
+' Stands in for the DTOGuiasDescriminadas members its callers use that the first commit does not hold.
+Namespace DALDTOs
+Partial Public Class DTOGuiasDescriminadas
+
+    Public ReadOnly Property PKGuia As Integer
+        Get
+            Return FK_Guia
+        End Get
+    End Property
+
+    Public Property FF As String
+    Public Property CodigoFonte As String
+    Public Property IDContaTC As String
+End Class
+End Namespace
