@@ -5,7 +5,7 @@ Imports System.Data.SqlClient
 Namespace InovarServices
 
     ''' <summary>
-    ''' The databases of the other product ("InovarAse", "Pessoal", "Ident", "Utilizadores"), each
+    ''' The databases of the other product ("InovarAse", "Pessoal", "Ident", "Utilizadores", "Imagens", "MISI"), each
     ''' read from the connectionStrings entry of that name. Values go as parameters given in
     ''' name/value pairs: "@IDEscola", IDEscola, ...
     ''' </summary>
@@ -15,6 +15,8 @@ Namespace InovarServices
         Friend Const Pessoal As String = "Pessoal"
         Friend Const Ident As String = "Ident"
         Friend Const Utilizadores As String = "Utilizadores"
+        Friend Const Imagens As String = "Imagens"
+        Friend Const MISI As String = "MISI"
 
         Friend Function Ligacao(nome As String) As SqlConnection
             Dim entrada As ConnectionStringSettings = ConfigurationManager.ConnectionStrings(nome)

@@ -17,7 +17,7 @@ Partial Public Class ContaGerenciaService
         'adicionar só despesas com pessoal
         For Each item In LBalancete
             Select Case item.Tipo_Rubrica
-                Case contab.TipoRubrica.Pessoal
+                Case TipoRubrica.Pessoal
                     Dim Debito As Double = item.Dispendido_Acumulado
                     Dim Credito As Double = 0
                     ' Rubrics with nothing requested and nothing spent add no line.

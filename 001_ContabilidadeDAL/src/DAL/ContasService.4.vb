@@ -2,6 +2,7 @@ Imports ContabilidadeDAL.SubSonicHelper.ConnString
 Imports ContabilidadeDAL.DALDTOs
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
+Imports DB = ContabilidadeDAL.DALContab.DB
 
 Namespace DAL
 Partial Public Class ContasService

@@ -50,5 +50,27 @@ Partial Public Class EncargosService
         Return dt.Rows(0).Try(M_Encargo.Columns.FK_FolhaCofre, 0) > 0
     End Function
 
+    ''' <summary>
+    ''' Records the payment of a commitment by the cash-sheet entry IDFolhaCofre: its sheet, payment
+    ''' date and payment type. With PKEncargo 0 the commitments paid by that entry are updated
+    ''' instead; an empty date clears the payment (no sheet, no date).
+    ''' </summary>
+    Public Sub UpdatePagamentoEncargo(PKEncargo As Integer, IDFolhaCofre As Integer, DataPagamento As String, TipoPagamento As Integer, UtilizadorLOG As String)
+        Dim sSQL As String = "UPDATE " & Tables.M_Encargo & " SET " & M_Encargo.Columns.FK_FolhaCofre & " = @FKFolhaCofre, " & M_Encargo.Columns.DataPagamento & " = @DataPagamento, "
+        sSQL &= M_Encargo.Columns.FK_TipoPagamento & " = @TipoPagamento, ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG "
+        If PKEncargo <> 0 Then
+            sSQL &= "WHERE " & M_Encargo.Columns.PK_Encargo & " = @PKEncargo"
+        Else
+            sSQL &= "WHERE " & M_Encargo.Columns.FK_FolhaCofre & " = @IDFolhaCofre"
+        End If
+
+        Dim ParamData As SqlClient.SqlParameter = New SqlClient.SqlParameter("DataPagamento", DBNull.Value)
+        If DataPagamento <> "" Then ParamData = SQL.Parameter(Of Date)("DataPagamento", UtilService.CDateMinha(DataPagamento))
+
+        SQL.X(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("FKFolhaCofre", If(DataPagamento = "", 0, IDFolhaCofre)), ParamData,
+              SQL.Parameter("TipoPagamento", TipoPagamento), SQL.Parameter("UtilizadorLOG", UtilizadorLOG),
+              SQL.Parameter("PKEncargo", PKEncargo), SQL.Parameter("IDFolhaCofre", IDFolhaCofre))
+    End Sub
+
 End Class
 End Namespace

@@ -6,7 +6,7 @@ Imports MilaLia.Core
 Imports MilaLia.Core.SQL
 Imports MilaLia.Core.Extensions.Data
 Imports MilaLia.Core.Extensions.Collections
-Imports InovarDal.DALIDENT
+Imports D_EscolasAgrupamento = InovarDal.DALIDENT.EscolasAgrupamento
 
 Namespace DAL
     ''' <summary>

@@ -11,7 +11,7 @@ Imports InovarDal.DALPESSOAL
 Imports InovarDal.PessoalIntegration
 Imports InovarServices.GalmelioServicePessoal
 Imports MilaLia.Core.Extensions
-Imports InovarServices.GalmelioService.TabelasService
+Imports ContabilidadeDAL.DAL.TabelasService
 Imports ContabilidadeDAL.DAL.NT
 
 Namespace DAL

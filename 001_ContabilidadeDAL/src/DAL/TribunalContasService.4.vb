@@ -107,7 +107,7 @@ Namespace DAL
                         Dotacoes_Inicial += LinhaOrc._ValorOrcamentado
 
                         ''Receitas Não Cobradas a Liquidar
-                        Dim MLNC As List(Of DALDTOs.DTOReceitaNaoCobrada) = LNC.Where(Function(x) x._ClassificacaoOrc = _ClassificOrc And x._FF = _FF).ToList
+                        Dim MLNC As List(Of DALDTOs.DTOReceitaNaoCobrada) = LNC.Where(Function(x) x._ClassificacaoReceita = _ClassificOrc And x._FonteFinanciamento = _FF).ToList
 
                         If MLNC IsNot Nothing AndAlso MLNC.Count > 0 Then
                             Rececitas_Nao_Cobradas += MLNC.Sum(Function(x) x._Valor)

@@ -82,8 +82,7 @@ Public Module UiExtensions
     End Function
 
     ''' <summary>
-    ''' Personnel rubric code in dotted format: "010101 01 02" gives "01.01.0101 02" without the
-    ''' spaces, that is "01.01.010102".
+    ''' Personnel rubric code in dotted format: "010101 01 02" gives "01.01.010102".
     ''' </summary>
     <System.Runtime.CompilerServices.Extension()>
     Public Function RubricaPessoalToDotFormat_C1C2C3ALSA(ByVal rubrica As String) As String

@@ -265,7 +265,7 @@ Public Class UtilService
         Morada = ds.Rows(0).Try(DALPESSOAL.Pessoal.MoradaColumn.PropertyName, "")
 
         If Cod_Post > 0 Then
-            Dim DadosCp As DTOCodigoPostal = New DAL.UtilService().DaDadosCodigoPostal(Cod_Post)
+            Dim DadosCp As DTOCodigoPostal = New InovarServices.GLOBAL_.UtilService().DaDadosCodigoPostal(Cod_Post)
             If DadosCp.Localidade <> "" Then
                 If Trim(Morada) = "" Then
                     Morada = DadosCp.CP4 & "-" & DadosCp.CP3 & " " & DadosCp.Localidade
@@ -2357,7 +2357,7 @@ TryAgain:
         Return wordDocument
 
     End Function
-    Public Shared Function DaLogotiposRelatoriosASE_Byte(ByVal Escola As Integer) As DALDTOs.DTOLogotiposRelatoriosByte
+    Public Shared Function DaLogotiposRelatoriosASE_Byte(ByVal Escola As Integer) As DTOLogotiposRelatoriosByte
         Dim Svc As New EnsinoBasico.ImagensService
         Return Svc.DaLogotiposRelatoriosByte(Escola)
     End Function

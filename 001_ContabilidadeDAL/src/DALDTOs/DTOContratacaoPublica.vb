@@ -630,7 +630,7 @@ Namespace DALDTOs
                 Next
                 Return lista
             End Function
-            Public Shared Function CreateFromRNProdutosASE(DtoRel As DTORelacaoNecessidades, FkContratoValor As Integer, LstRNValores As List(Of DTORelacaoNecessidadesProdutos)) As List(Of LinhasContratoValoresRN)
+            Public Shared Function CreateFromRNProdutosASE(DtoRel As InovarServices.DALDTOsSASE.DTORelacaoNecessidades, FkContratoValor As Integer, LstRNValores As List(Of DTORelacaoNecessidadesProdutos)) As List(Of LinhasContratoValoresRN)
                 Dim lista As New List(Of LinhasContratoValoresRN)
                 For Each rn In LstRNValores
                     ' Maps an ASE product onto a DTORelacaoNecessidadesValor, taking

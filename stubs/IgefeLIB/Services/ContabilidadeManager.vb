@@ -130,6 +130,15 @@ Namespace IgefeLIB.Services
             Return Ler(Of DadosDisponibilidades)(pedido, "Disponibilidades", testes)
         End Function
 
+        ''' <summary>The commitment requests of the unit uo for the school year anoLetivo.</summary>
+        Public Function GetPedidosCompromissos(uo As String, nif As String, anoLetivo As Integer, testes As Boolean) As Resultado(Of PedidosCompromissos)
+            Dim pedido As New RestRequest("PedidosCompromissos", Method.GET)
+            pedido.AddQueryParameter("uo", uo)
+            pedido.AddQueryParameter("nif", nif)
+            pedido.AddQueryParameter("ano_letivo", CStr(anoLetivo))
+            Return Ler(Of PedidosCompromissos)(pedido, "PedidosCompromissos", testes)
+        End Function
+
         Private Shared Function Ler(Of T As New)(pedido As RestRequest, tipo As String, testes As Boolean) As Resultado(Of T)
             Dim res As New Resultado(Of T)
             Dim resposta As IRestResponse(Of T) = Cliente(testes).Execute(Of T)(pedido)
