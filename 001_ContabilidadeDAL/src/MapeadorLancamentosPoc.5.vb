@@ -70,7 +70,7 @@ Partial Public Class MapeadorLancamentosPoc
         Dim guiasReceita As List(Of DTOGuiaReceita) = New DAL.RequisicaoFundosService().GetGuiasReceitaDaRequisicao(reqFunDado.FK_Escola, reqFunDado.AnoEconomico, reqFunDado.NumeroRequisicao).Where(Function(x) x._Valor <> 0).ToList()
 
         If ValidarFF_NasGuias AndAlso guiasReceita IsNot Nothing AndAlso guiasReceita.Count > 0 Then
-            guiasReceita.RemoveAll(Function(r) Not FFs_Rubricas.Contains(r._Nome_FF))
+            guiasReceita.RemoveAll(Function(r) Not FFs_Rubricas.Contains(r._FF))
         End If
 
 

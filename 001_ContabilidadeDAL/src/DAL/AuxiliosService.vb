@@ -19,7 +19,8 @@ Namespace DAL
                     ' The headings are updated before the FF is created, and the FF is created
                     ' before the heading is linked to it. Linking needs the FF row to exist.
                     ActualizacoesFuncoes.UpdateRubricasReceitaEstado_2014("INOVAR ATUALIZACAO 2012.51")
-                    PKFF = ActualizacoesFuncoes.CriaNovaFonteFinanciamento("129", 2014, "INOVAR ATUALIZACAO 2012.51", 0)
+                    ActualizacoesFuncoes.CriaNovaFonteFinanciamento("129", 2014, "INOVAR ATUALIZACAO 2012.51", 0)
+                    PKFF = ActualizacoesFuncoes.GetPKFonteFinanciamento("129", 2014)
                     ActualizacoesFuncoes.UpdateFFRubricaReceitaEstado("06.05.01.01.12", "129", 2014)
                 End If
             End If

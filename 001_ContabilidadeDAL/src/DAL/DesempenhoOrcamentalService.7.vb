@@ -13,7 +13,7 @@ Partial Public Class DesempenhoOrcamentalService
 			Return
 		End If
 		' Rows match on rubric code alone. With no match every column below sums to 0.
-		Dim LstConsigo = Lst.FindAll(Function(x) LstCodRubricas.Contains(x.ValoresRubrica.cod_rubr))
+		Dim LstConsigo = Lst.FindAll(Function(x) LstCodRubricas.Contains(x.Codigo))
 
 
 		Linha.RG = UtilService.Arredonda(LstConsigo.Sum(Function(x) x.RG), 2)

@@ -72,5 +72,21 @@ Partial Public Class EncargosService
               SQL.Parameter("PKEncargo", PKEncargo), SQL.Parameter("IDFolhaCofre", IDFolhaCofre))
     End Sub
 
+    ''' <summary>
+    ''' Deletes the commitment PKEncargo: its product lines (DeleteProdutoEncargo, which frees their
+    ''' needs-list values), its IRS type B record and the M_Encargo row, after writing Motivo to the log.
+    ''' </summary>
+    Public Sub DeleteEncargo(PKEncargo As Integer, Motivo As String, UtilizadorLOG As String)
+        Dim rec As New M_Encargo(PKEncargo)
+        If rec.IsNew Then Return
+        Dim UtilS As New UtilService
+        UtilS.SaveRegistoLOG(rec.AnoEconomico, Motivo, "PK_Encargo: " & PKEncargo & "; Compromisso Nº " & rec.NumeroCompromisso & "; RDF Nº " & rec.NumeroRDF, Nothing, UtilizadorLOG)
+        For Each Produto As DALDTOs.DTOEncargoProduto In GetProdutosEncargo(PKEncargo)
+            DeleteProdutoEncargo(Produto.PK_EncargoProduto, UtilizadorLOG)
+        Next
+        DeleteEncargoIRSTipoB(PKEncargo)
+        SubSonic.ActiveRecord(Of M_Encargo).Delete(PKEncargo)
+    End Sub
+
 End Class
 End Namespace

@@ -172,7 +172,7 @@ Namespace DAL
                 Dim Modulos = GetModulosIniciaisGuiaReceita().FindAll(Function(x) x.Codigo = "1" Or x.Codigo = "2" Or x.Codigo = "3" Or x.Codigo = "4" Or x.Codigo = "5" Or x.Codigo = "6" Or x.Codigo = "7" Or x.Codigo = "8" Or x.Codigo = "9")
                 For Each item In Modulos
                     Dim codigo = item.Codigo
-                    Dim POCH = L.Find(Function(x) x.Codigo = codigo)
+                    Dim POCH = L.Find(Function(x) x._CodigoPOCH = codigo)
                     If POCH Is Nothing Then
                         L.Add(New DALDTOs.DTOGuiaReceitaPOCH(0, codigo, item.Descricao, 0))
                     End If

@@ -85,7 +85,7 @@ Namespace DAL
 
 
 
-            Dim SVOD As New RequisicaoFundosService
+            Dim SVOD As New InovarServices.Pessoal.RequisicaoFundosService
 
             Dim LDadosRQF As New List(Of DTORequisicaoFundos)
 
@@ -132,7 +132,7 @@ Namespace DAL
 
                 ' Em vez de irmos ao histórico, devemos ir à Requisição por razões que em 2019 isso já não é verdadeiro
 
-                Dim QueryRubricas As IEnumerable(Of DTORequisicaoFundosRubrica) = LReqsMes.SelectMany(Function(x) x.ReqFundos_Rubricas).Where(Function(x) x.FK_Rubrica = PK_Rubrica)
+                Dim QueryRubricas As IEnumerable(Of DTORequisicaoFundos.Rubrica) = LReqsMes.SelectMany(Function(x) x.ReqFundos_Rubricas).Where(Function(x) x.FK_Rubrica = PK_Rubrica)
                 ' Requisition values for the report month only, kept per activity because each one
                 ' feeds its own group of rows.
                 For Each Rubrica In QueryRubricas
@@ -307,7 +307,7 @@ Namespace DAL
                 ' FormatWith runs over the whole statement, so no text added before this may
                 ' contain braces. Quotes are doubled because NIF and name go inside SQL string
                 ' literals.
-                SQL = SQL.FormatWith(If(DTDES.NIF, "").Replace("'", "''"), If(DTDES.NomeEscola, "").Replace("'", "''"), AnoCivil, IDEscola)
+                SQL = SQL.FormatWith(CStr(DTDES.NIF).Replace("'", "''"), If(DTDES.NomeEscola, "").Replace("'", "''"), AnoCivil, IDEscola)
 
             Else
                 ' Without the union the sort casts FF to INT, so every funding source value must

@@ -249,7 +249,7 @@ Partial Public Class ImpressoesServiceNew
                 End If
 
                 Dim Bloco As String = ""
-                Dim ObjCE As DALDTOs.DTOClassificacaoEconomica = ListaCE.FirstOrDefault(Function(o) o.PK_CE = CE)
+                Dim ObjCE As DALDTOs.DTOClassificacaoEconomica = ListaCE.FirstOrDefault(Function(o) o.PK_ClassificacaoEconomica = CE)
                 If Not ObjCE Is Nothing Then
                     Bloco = ObjCE.Classif_Bloco
                 End If

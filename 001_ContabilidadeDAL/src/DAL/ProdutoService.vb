@@ -520,7 +520,7 @@ Public Class ProdutoService
         If pksProdutos Is Nothing OrElse pksProdutos.Count = 0 Then Return sel
 
         Dim UtilServ As New DAL.UtilService
-        Dim llpks As List(Of List(Of Integer)) = UtilServ.GetSplittedList(pksProdutos, 2000)
+        Dim llpks As List(Of List(Of Integer)) = UtilServ.GetSplittedList(pksProdutos.ToList, 2000)
         For Each tk In llpks
             Dim Sql As String = DALContab.DB.Select(
                 DALContab.P_ProdutoClEc.Columns.PK_ProdutoClEc,

@@ -42,5 +42,28 @@ Namespace DAL
             Return lista
         End Function
 
+        ''' <summary>
+        ''' Diferenças (R_Diferenca) das reconciliações bancárias da escola até ao mês e ano indicados (uma diferença
+        ''' mantém-se até ser anulada). Com IncluirAnuladas = False ficam de fora as anuladas antes do primeiro dia do
+        ''' mês seguinte.
+        ''' </summary>
+        Public Function GetListaDiferencas(Mes As Integer, AnoEconomico As Integer, IDEscola As Integer, IncluirAnuladas As Boolean) As List(Of DTODiferenca)
+            Dim lista As New List(Of DTODiferenca)
+            Dim sSQL As String = "SELECT D.PK_Diferenca, D.DataDiferenca, D.Diferenca, D.Tipo, D.Valor, D.DataAnulacaoDiferenca, D.FK_RecMes, D.ContaPOCDoBanco "
+            sSQL &= "FROM R_Diferenca AS D INNER JOIN R_RecMes AS M ON M.PK_RecMes = D.FK_RecMes "
+            sSQL &= "WHERE M.FK_Escola = @IDEscola AND (M.AnoEconomico < @Ano OR (M.AnoEconomico = @Ano AND M.Mes <= @Mes))"
+            If Not IncluirAnuladas Then sSQL &= " AND (D.DataAnulacaoDiferenca IS NULL OR D.DataAnulacaoDiferenca >= @DataLimite)"
+            sSQL &= " ORDER BY D.PK_Diferenca"
+            Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", AnoEconomico), SQL.Parameter("Mes", Mes),
+                                        SQL.Parameter("DataLimite", New Date(AnoEconomico, Mes, 1).AddMonths(1)))
+            For Each dr As DataRow In dt.Rows
+                Dim DataDif As String = If(IsDBNull(dr("DataDiferenca")), "", CDate(dr("DataDiferenca")).ToString("dd-MM-yyyy"))
+                Dim DataAnul As String = If(IsDBNull(dr("DataAnulacaoDiferenca")), "", CDate(dr("DataAnulacaoDiferenca")).ToString("dd-MM-yyyy"))
+                lista.Add(New DTODiferenca(dr.Try("PK_Diferenca", 0), DataDif, dr.Try("Diferenca", ""), dr.Try("Tipo", ""), dr.Try("Valor", 0.0), DataAnul,
+                                           dr.Try("FK_RecMes", 0), dr.Try("ContaPOCDoBanco", ""), False))
+            Next
+            Return lista
+        End Function
+
     End Class
 End Namespace

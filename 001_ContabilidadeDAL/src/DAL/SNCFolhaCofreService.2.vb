@@ -43,7 +43,7 @@ Partial Public Class SNCFolhaCofreService
             ' slip takes its lines from the discriminated list of that revenue slip. Every other
             ' slip reads the repayment-slip balances.
             If (guia._GuiaAnosAnteriores_Ano <> 0) AndAlso (guia._GuiaAnosAnteriores_Ano < dataLancamento.Year) AndAlso (guia.FK_GuiaRepSaldos = 0) AndAlso (guia.FK_GuiaCompRec <> 0) Then
-                Dim LGDesc = GService.GetListaGuiaDescriminada(guia.FK_GuiaCompRec, ReqFundos.AnoEconomico, ReqFundos.FK_Escola, guia.FK_FonteFinanciamento, dataLancamento)
+                Dim LGDesc = GService.GetListaGuiaDescriminada(guia.FK_GuiaCompRec, ReqFundos.AnoEconomico, ReqFundos.FK_Escola, guia.FK_FonteFinanciamento, dataLancamento, Nothing)
                 For Each G In LGDesc
                     LGuiasDesc.Add(New DTOGuiaDescSaldos(G.PK_NGuiaDescriminiada, G.FK_ReceitaEstado, G.ClassEc, True, 0, "", guia.FK_FonteFinanciamento, guia.Nome_FF, 0, 0, G.Valor))
                 Next

@@ -447,7 +447,7 @@ Public Class UtilizadoresService
     Public Function GetTipoAcessos() As List(Of DTOTipoAcessoUtilizador)
         Dim lst As New List(Of DTOTipoAcessoUtilizador)
 
-        Dim dt As DataTable = DB.Select(D_TipoAcesso.Columns.PK_TipoAcesso, D_TipoAcesso.Columns.Codigo, D_TipoAcesso.Columns.Descricao) _
+        Dim dt As DataTable = DALContab.DB.Select(D_TipoAcesso.Columns.PK_TipoAcesso, D_TipoAcesso.Columns.Codigo, D_TipoAcesso.Columns.Descricao) _
                                .From(D_TipoAcesso.Schema) _
                                .ExecuteDataSet.Tables(0)
 
@@ -466,7 +466,7 @@ Public Class UtilizadoresService
     ''' Each access type id appears once. A user with none gets an empty list, never Nothing.
     ''' </summary>
     Public Function GetLstPkTipoAcessosUtilizador(ByVal IdUtilizador As Integer) As List(Of Integer)
-        Dim dt As DataTable = DB.Select(D_TipoAcessoUtilizador.Columns.Fk_TipoAcesso) _
+        Dim dt As DataTable = DALContab.DB.Select(D_TipoAcessoUtilizador.Columns.Fk_TipoAcesso) _
                                 .From(D_TipoAcessoUtilizador.Schema) _
                                 .Where(D_TipoAcessoUtilizador.Fk_UtilizadorColumn.QualifiedName).IsEqualTo(IdUtilizador) _
                                 .ExecuteDataSet.Tables(0)
@@ -512,7 +512,7 @@ Public Class UtilizadoresService
     ''' access type with the given code; a null code is sent as an empty string.
     ''' </summary>
     Public Shared Function TemAcessoTipoMenu(ByVal IdUtilizador As Integer, ByVal TipoAc As TipoAcesso) As Boolean
-        Dim sqlQuery As String = DB.Select("TOP 1 " & D_TipoAcessoUtilizador.Columns.Fk_TipoAcesso) _
+        Dim sqlQuery As String = DALContab.DB.Select("TOP 1 " & D_TipoAcessoUtilizador.Columns.Fk_TipoAcesso) _
                                .From(D_TipoAcessoUtilizador.Schema) _
                                .InnerJoin(D_TipoAcesso.PK_TipoAcessoColumn, D_TipoAcessoUtilizador.Fk_TipoAcessoColumn) _
                                .BuildSqlStatement

@@ -360,7 +360,7 @@ Partial Public Class ValidacaoServiceNew
 
         For Each pkFolio In FKFolios.Distinct
             ' Folios in the column 6 list are never reported.
-            If LstFolioC6.Exists(Function(x) x._Numero = pkFolio) Then Continue For
+            If LstFolioC6.Exists(Function(x) x.PK_Folio = pkFolio) Then Continue For
             'nao pode ter folio em C6, mas sem orcamento
             If FKFoliosC6.Contains(pkFolio) Then Continue For
             ' Folio keys with no matching record (IsNew) are skipped silently.

@@ -848,14 +848,14 @@ Public Class DTOProdutoFamiliaFornecedores
 
     Public Property Codigo As String
 
-    Public Property DtoProdASE As DTOProduto
+    Public Property DtoProdASE As InovarServices.DALDTOsSASE.DTOProduto
 #End Region
 
 #Region "Construtor"
     ''' <summary>
     ''' Fornecedores may be passed as Nothing, but FornecedoresTexto then throws when it is read.
     ''' </summary>
-    Sub New(ByVal pkProduto As Integer, ByVal nome As String, ByVal pk_iva As Integer, ByVal iva As String, ByVal ProdutoAtivo As Boolean, ByVal pkFamilia As Integer, ByVal nomeFamilia As String, ByVal fornecedores As List(Of DTOProdutoFornecedor), ByVal CodigoCPVPrincipal As String, ByVal codigo As String, ByVal prodASE As DTOProduto)
+    Sub New(ByVal pkProduto As Integer, ByVal nome As String, ByVal pk_iva As Integer, ByVal iva As String, ByVal ProdutoAtivo As Boolean, ByVal pkFamilia As Integer, ByVal nomeFamilia As String, ByVal fornecedores As List(Of DTOProdutoFornecedor), ByVal CodigoCPVPrincipal As String, ByVal codigo As String, ByVal prodASE As InovarServices.DALDTOsSASE.DTOProduto)
         Me._PK_Produto = pkProduto
         Me._Nome = nome
         Me._PK_IVA = pk_iva

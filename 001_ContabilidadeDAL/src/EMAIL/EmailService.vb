@@ -142,7 +142,7 @@ Public Class EmailService
         Dim ErroExcecao As String = ""
 
         Try
-            Dim DalService As New UtilService()
+            Dim DalService As New DAL.UtilService()
 
             'ENVIAR O EMAIL
             Dim smtpParaUsar As String = Get_SMTP(smtp)
@@ -215,7 +215,7 @@ Public Class EmailService
         Dim ListaPKUtilizador = DataTables.Distinct(DTEmails, "FK_Utilizador").ToList()
         Dim DictNomeUtilByID As New Dictionary(Of Integer, String)
         If ListaPKUtilizador.Count > 0 Then
-            StrSql = "SELECT FK_Utilizador, Nome FROM NomesUtilizadores WHERE (FK_Utilizador IN " + UtilService.BuildIN(ListaPKUtilizador, "") + ")"
+            StrSql = "SELECT FK_Utilizador, Nome FROM NomesUtilizadores WHERE (FK_Utilizador IN " + DAL.UtilService.BuildIN(ListaPKUtilizador, "") + ")"
             Dim dtNomesUtil = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.BuildConnectionUtilizadores(), StrSql, SQL.EmptyParam)
             For Each dr As DataRow In dtNomesUtil.Rows
                 Dim FK_Utilizador As Integer = DataRows.Try(dr, "FK_Utilizador", 0)

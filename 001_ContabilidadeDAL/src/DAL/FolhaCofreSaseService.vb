@@ -1,0 +1,25 @@
+' Stands in for FolhaCofreSaseService, the SASE cash-sheet service, with the members its callers here use.
+Imports InovarDal
+Imports MilaLia.Core
+Imports MilaLia.Core.Extensions.Data
+Imports ContabilidadeDAL.SubSonicHelper.ConnString
+
+Namespace DAL
+Partial Public Class FolhaCofreSaseService
+
+    ''' <summary>
+    ''' SASE counterpart of FolhaCofreService.GetFolhaCofreParqueEscolar: the SASE cash sheets
+    ''' (Fk_FolhaCofre) that pay the year's SASE charges with one of the given economic
+    ''' classifications.
+    ''' </summary>
+    Public Function GetFolhaCofreSaseParqueEscolar(AnoEconomico As Integer, LpksClassif As List(Of Integer)) As List(Of Integer)
+        If LpksClassif Is Nothing OrElse LpksClassif.Count = 0 Then Return New List(Of Integer)
+        Dim sSQL As String = "SELECT DISTINCT " & DALSASE.Tables.Encargo & "." & DALSASE.Encargo.Columns.Fk_FolhaCofre & " FROM " & DALSASE.Tables.Encargo & " "
+        sSQL &= "WHERE (" & DALSASE.Encargo.AnoEconomicoColumn.QualifiedName & " = @AnoEconomico) AND (" & DALSASE.Tables.Encargo & "." & DALSASE.Encargo.Columns.Fk_FolhaCofre & " <> 0) "
+        sSQL &= "AND (" & DALSASE.Encargo.Fk_ClEconomicaColumn.QualifiedName & " IN " & UtilService.BuildIN(LpksClassif, "") & ") "
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.InovarAse, sSQL, SQL.Parameter(Of Integer)("AnoEconomico", AnoEconomico))
+        Return (From r As DataRow In dt.Rows Select r.Try(DALSASE.Encargo.Columns.Fk_FolhaCofre, 0)).ToList()
+    End Function
+
+End Class
+End Namespace

@@ -1,0 +1,11 @@
+' Stands in for the DTOMesAnoEconomico member its callers use and the first commit does not hold.
+Namespace DALDTOs
+Partial Public Class DTOMesAnoEconomico
+
+    ''' <summary>
+    ''' True when the month's POC trial balance has already been calculated.
+    ''' </summary>
+    Public Property Calculado As Boolean
+
+End Class
+End Namespace
