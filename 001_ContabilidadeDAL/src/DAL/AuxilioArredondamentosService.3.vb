@@ -143,7 +143,7 @@ Namespace DAL
         End Sub
 
         Private Sub FazAcertoLancamentosVencimentos(ByRef Linhas As List(Of DadosArredondamento), Conta As String, ValorTotal As Double, FkCargaHora As Integer)
-            Dim LinhasConta = Linhas.FindAll(Function(x) x.ContaContabilidade = Conta AndAlso x.FK_CargaHoraria = FkCargaHora)
+            Dim LinhasConta = Linhas.FindAll(Function(x) x.Conta = Conta AndAlso x.FkCargaHorar = FkCargaHora)
             Dim LinhasContaComValor = LinhasConta.FindAll(Function(x) x.Valor <> 0)
             ' Zero-valued lines never absorb the difference. If every line is zero, nothing is
             ' adjusted.

@@ -254,7 +254,7 @@ Namespace DAL
         ''' <returns></returns>
         Public Function GetAmortizacoesNaoCorrigidos(ByVal AnoEconomico As Integer) As List(Of String)
 
-            Dim dt As DataTable = DB.Select(D_LOG.Columns.RegistoLOG) _
+            Dim dt As DataTable = DALContab.DB.Select(D_LOG.Columns.RegistoLOG) _
                         .From(D_LOG.Schema) _
                         .Where(D_LOG.Columns.TipoLOG).Like(TipoRegLOG_Amortizacoes) _
                         .And(D_LOG.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
@@ -274,7 +274,7 @@ Namespace DAL
             ' Returns early so no IN clause is built from an empty list.
             If LstAmortizacoes.Count = 0 Then Return New List(Of String)
 
-            Dim strSQL = DB.Select(D_POCEAmortizacoes.Columns.Ano, D_POCEAmortizacoes.Columns.Mes).From(D_POCEAmortizacoes.Schema).BuildSqlStatement()
+            Dim strSQL = DALContab.DB.Select(D_POCEAmortizacoes.Columns.Ano, D_POCEAmortizacoes.Columns.Mes).From(D_POCEAmortizacoes.Schema).BuildSqlStatement()
 
             ' The ids are put straight into the SQL text. They come from a list of Integer, not
             ' from free text.
@@ -341,7 +341,7 @@ Namespace DAL
 
                 ' FormatWith fills {0} and {1} in the SQL text with the two write-off entry codes.
                 ' Any other braces added to this text would be read as placeholders.
-                strSQL = strSQL.FormatWith(NT.OrigemLancamento.ABATEBENS.NomeReduzido, NT.OrigemLancamento.ABATEBENSANALITICA.NomeReduzido)
+                strSQL = strSQL.FormatWith(OrigemLancamento.ABATEBENS.NomeReduzido, OrigemLancamento.ABATEBENSANALITICA.NomeReduzido)
 
                 SQL.X(SubsonicProviderHelpers.Contabilidade, strSQL, _
                       SQL.Parameter("IdEscola", IdEscola), _

@@ -105,7 +105,7 @@ Namespace DAL
 
             Dim ListaFKEncargos = dtLanc.Distinct("FK_EncargoSASE").ToList()
 
-            Dim Service As New EncargosService()
+            Dim Service As New InovarServices.SASE.EncargosService()
             Dim Encargos = Service.GetEncargo(IdEscola, ListaFKEncargos)
 
             ' ToDictionary throws if two returned charges share a PK_Encargo.

@@ -288,8 +288,8 @@ Namespace DAL
 
                 ' A missing month reads as 0. A missing ModifiedOn becomes Date.MinValue, which is
                 ' shown below as empty text.
-                Dim pmes As Integer = _Row.Try(D_POCEAmortizacoes.Columns.Mes, 0)
-                Dim DataGravacao As DateTime = _Row.Try(D_POCEAmortizacoes.Columns.ModifiedOn, Date.MinValue)
+                Dim pmes As Integer = _Row.Try(DALContab.D_POCEAmortizacoes.Columns.Mes, 0)
+                Dim DataGravacao As DateTime = _Row.Try(DALContab.D_POCEAmortizacoes.Columns.ModifiedOn, Date.MinValue)
 
                 Dim DataGravacao_String As String = If(DataGravacao = Date.MinValue, "", DataGravacao.To_ddmmyyyyhhmmss)
 

@@ -548,7 +548,7 @@ Namespace DAL
                             If Linha2017.Nome_Rubrica = "Coluna 5" Then
                                 ' Column 5 figures are matched to the line by
                                 ' FK_FonteFinanciamento, after the January remap at 272.
-                                Dim ValorColuna5 As DTOValoresColunaBalancete = ValoresColuna5.FirstOrDefault(Function(x) x.FK_FonteFinanciamento = Linha2017.FK_FonteFinanciamento)
+                                Dim ValorColuna5 As DTOValoresColunaBalancete = ValoresColuna5.FirstOrDefault(Function(x) x.Fk_FonteFianciamento = Linha2017.FK_FonteFinanciamento)
                                 If ValorColuna5 IsNot Nothing Then
                                     Requisitado_Mes = ValorColuna5.Requisitado
                                     Dispendido_Mes = ValorColuna5.Dispendido

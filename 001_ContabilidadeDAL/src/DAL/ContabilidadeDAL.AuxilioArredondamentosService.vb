@@ -216,7 +216,7 @@ Namespace DAL
         Public Function GetSaldosIniciaisNaoCorrigidos(AnoEconomico As Integer) As List(Of String)
 
             Dim dt As DataTable = _
-                DB.Select(D_LOG.Columns.RegistoLOG _
+                DALContab.DB.Select(D_LOG.Columns.RegistoLOG _
                         ).From(D_LOG.Schema _
                         ).Where(D_LOG.Columns.TipoLOG).Like(TipoRegLOG_SaldosIniciais) _
                         .And(D_LOG.Columns.AnoEconomico).IsEqualTo(AnoEconomico _

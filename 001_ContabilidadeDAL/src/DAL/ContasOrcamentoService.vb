@@ -1,4 +1,5 @@
 ' Stands in for ContasOrcamentoService, the budget-postings service its callers use and no first-commit file declares.
+Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
 Imports MilaLia.Core
@@ -39,6 +40,149 @@ Namespace DAL
             End If
             sSQL &= "ORDER BY " & T._NomeTabelaPCampos & "NumeroLancamento, " & T._NomeTabelaPCampos & "PK_LancamentoPOC"
             Return SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, Parametros.ToArray())
+        End Function
+
+        ''' <summary>
+        ''' Lançamentos de orçamento da despesa da escola e do ano, dos tipos indicados, com data entre DataInicio e
+        ''' DataFim, das linhas (E_OrcamentoValores) indicadas. _PKOrigem e _PkOrcVal levam FK_OrcamentoDespesaValor.
+        ''' </summary>
+        Public Function GetLancamentosPOCOrcamentoDespesas(IDEscola As Integer, AnoEconomico As Integer, LPKsOrcamentoValor As List(Of Integer), LTiposLancamentos As List(Of String),
+                                                           LContas As List(Of DTOContas), DataInicio As Date, DataFim As Date) As List(Of DTOLancamentoContaPOC)
+            Dim T As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
+            Dim Parametros As New List(Of SqlClient.SqlParameter)
+            Parametros.Add(SQL.Parameter("IDEscola", IDEscola))
+            Parametros.Add(SQL.Parameter("AnoEconomico", AnoEconomico))
+            Parametros.Add(SQL.Parameter("DataInicio", DataInicio.Date))
+            Parametros.Add(SQL.Parameter("DataFim", DataFim.Date))
+            Dim sSQL As String = "SELECT " & T._NomeTabela & ".* FROM " & T._NomeTabela & " "
+            sSQL &= "WHERE " & T._NomeTabelaPCampos & "FK_Escola = @IDEscola AND " & T._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico "
+            sSQL &= "AND " & T._NomeTabelaPCampos & "FK_OrcamentoDespesaValor > 0 "
+            sSQL &= "AND CAST(" & T._NomeTabelaPCampos & "DataLancamento AS DATE) BETWEEN @DataInicio AND @DataFim "
+            sSQL &= FiltroTipos(T, LTiposLancamentos, Parametros)
+            sSQL &= "ORDER BY " & T._NomeTabelaPCampos & "NumeroLancamento, " & T._NomeTabelaPCampos & "PK_LancamentoPOC"
+            Dim DT As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, Parametros.ToArray())
+
+            Dim DcContas As New Dictionary(Of String, String)
+            If LContas IsNot Nothing Then
+                For Each c As DTOContas In LContas
+                    Dim k As String = Replace(c._CodigoConta, ".", "")
+                    If k IsNot Nothing AndAlso Not DcContas.ContainsKey(k) Then DcContas.Add(k, c._DescricaoConta)
+                Next
+            End If
+            Dim PKs As New HashSet(Of Integer)(LPKsOrcamentoValor)
+            Return BuildLancamentosOrcamento(DcContas, DT).FindAll(Function(x) PKs.Contains(x._FKOrcamentoDespesaValor))
+        End Function
+
+        ''' <summary>
+        ''' Lançamentos de orçamento da despesa das linhas (E_OrcamentoValores) do orçamento IDOrcamento, com data entre
+        ''' DataInicio e DataFim (tabela do ano de DataInicio).
+        ''' </summary>
+        Public Function GetLancamentosPOCOrcamentoDespesas(IDOrcamento As Integer, DataInicio As Date, DataFim As Date) As List(Of DTOLancamentoContaPOC)
+            Dim T As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(DataInicio.Year)
+            Dim sSQL As String = "SELECT " & T._NomeTabela & ".* FROM " & T._NomeTabela & " "
+            sSQL &= "WHERE " & T._NomeTabelaPCampos & "FK_OrcamentoDespesaValor IN (SELECT " & E_OrcamentoValores.Columns.PK_OrcamentoValor & " FROM " & Tables.E_OrcamentoValores & " "
+            sSQL &= "WHERE " & E_OrcamentoValores.Columns.FK_Orcamento & " = @IDOrcamento) "
+            sSQL &= "AND CAST(" & T._NomeTabelaPCampos & "DataLancamento AS DATE) BETWEEN @DataInicio AND @DataFim "
+            sSQL &= "ORDER BY " & T._NomeTabelaPCampos & "NumeroLancamento, " & T._NomeTabelaPCampos & "PK_LancamentoPOC"
+            Dim DT As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IDOrcamento", IDOrcamento),
+                                        {SQL.Parameter("DataInicio", DataInicio.Date), SQL.Parameter("DataFim", DataFim.Date)})
+            Return BuildLancamentosOrcamento(Nothing, DT)
+        End Function
+
+        ''' <summary>
+        ''' Lançamentos POC dos tipos indicados (folhas de vencimento e folha de cofre) com data entre DataInicio e DataFim,
+        ''' lidos por GetLancamentoContaPOC_ParaOrcamentos, com a descrição da conta de DcContas.
+        ''' </summary>
+        Public Function GetLancamentoContaPOC_ParaOrcamentosPessoal(DcContas As Dictionary(Of String, String), ListaTiposMovimentos As List(Of String), DataInicio As Date, DataFim As Date, AnoEconomico As Integer) As List(Of DTOLancamentoContaPOC)
+            Dim DT As DataTable = GetLancamentoContaPOC_ParaOrcamentos(ListaTiposMovimentos, DataInicio, DataFim, AnoEconomico)
+            Dim CS As New ContasService
+            Dim Res As New List(Of DTOLancamentoContaPOC)
+            For Each r As DataRow In DT.Rows
+                Res.Add(CS.BuildDTOLancamentoPOC(DcContas, r))
+            Next
+            Return Res
+        End Function
+
+        ''' <summary>
+        ''' Lançamentos de orçamento da receita do ano, das linhas (E_OrcamentoReceitaValores) do orçamento da receita
+        ''' FKOrcamentoReceita. _PKOrigem e _PkOrcVal levam FK_OrcamentoReceitaValor. Nenhum chamador mostra o que o
+        ''' terceiro argumento seleciona: lê sempre todos os lançamentos dessas linhas.
+        ''' </summary>
+        Public Function GetLancamentosPOCOrcamentoReceitas(AnoEconomico As Integer, FKOrcamentoReceita As Integer, Flag As Boolean) As List(Of DTOLancamentoContaPOC)
+            Dim T As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
+            Dim sSQL As String = "SELECT " & T._NomeTabela & ".* FROM " & T._NomeTabela & " "
+            sSQL &= "WHERE " & T._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico "
+            sSQL &= "AND " & T._NomeTabelaPCampos & "FK_OrcamentoReceitaValor IN (SELECT " & E_OrcamentoReceitaValores.Columns.PK_OrcamentoReceitaValor & " FROM " & Tables.E_OrcamentoReceitaValores & " "
+            sSQL &= "WHERE " & E_OrcamentoReceitaValores.Columns.FK_OrcamentoReceita & " = @FKOrcamentoReceita) "
+            sSQL &= "ORDER BY " & T._NomeTabelaPCampos & "NumeroLancamento, " & T._NomeTabelaPCampos & "PK_LancamentoPOC"
+            Dim DT As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("AnoEconomico", AnoEconomico),
+                                        {SQL.Parameter("FKOrcamentoReceita", FKOrcamentoReceita)})
+            Dim Res As List(Of DTOLancamentoContaPOC) = BuildLancamentosOrcamento(Nothing, DT)
+            For Each L As DTOLancamentoContaPOC In Res
+                L._PKOrcamentoReceita = FKOrcamentoReceita
+            Next
+            Return Res
+        End Function
+
+        ''' <summary>
+        ''' Lançamentos de orçamento da receita da escola e do ano, do tipo indicado, das linhas (E_OrcamentoReceitaValores)
+        ''' indicadas. _PKOrigem e _PkOrcVal levam FK_OrcamentoReceitaValor.
+        ''' </summary>
+        Public Function GetLancamentosPOCOrcamentoReceitas(IDEscola As Integer, AnoEconomico As Integer, LPKsOrcamentoReceitaValor As List(Of Integer), CodigoTipoLancamento As String) As List(Of DTOLancamentoContaPOC)
+            Dim T As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
+            Dim sSQL As String = "SELECT " & T._NomeTabela & ".* FROM " & T._NomeTabela & " "
+            sSQL &= "WHERE " & T._NomeTabelaPCampos & "FK_Escola = @IDEscola AND " & T._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico "
+            sSQL &= "AND " & T._NomeTabelaPCampos & "CodigoTipoLancamento = @CodigoTipoLancamento AND " & T._NomeTabelaPCampos & "FK_OrcamentoReceitaValor > 0 "
+            sSQL &= "ORDER BY " & T._NomeTabelaPCampos & "NumeroLancamento, " & T._NomeTabelaPCampos & "PK_LancamentoPOC"
+            Dim DT As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IDEscola", IDEscola),
+                                        {SQL.Parameter("AnoEconomico", AnoEconomico), SQL.Parameter("CodigoTipoLancamento", CodigoTipoLancamento)})
+            Dim PKs As New HashSet(Of Integer)(LPKsOrcamentoReceitaValor)
+            Return BuildLancamentosOrcamento(Nothing, DT).FindAll(Function(x) PKs.Contains(x._FKOrcamentoReceitaValor))
+        End Function
+
+        ''' <summary>
+        ''' Se a linha da receita é a de pessoal: a receita do Estado -1007 ("Receitas Correntes - Pessoal",
+        ''' "06.03.01.DP.00"), que SNCOrcamentoService.CheckRubricasEmFalta_OrcReceita_FF111 junta para a FF 111 nos anos.
+        ''' </summary>
+        Public Function CheckRubricaOrcamentoReceitaPessoal(AnoEconomico As Integer, NumFF As String, FKReceitaEstado As Integer, Rubrica As String) As Boolean
+            Return FKReceitaEstado = -1007
+        End Function
+
+        ''' <summary>
+        ''' Lançamentos POC da escola com data entre DataInicio e DataFim (ContasService.GetLancamentoContaPOC); o mapa
+        ''' POCE005 escolhe deles as contas mapeadas.
+        ''' </summary>
+        Public Function getMovimentosPOC_POCE005(IDEscola As Integer, DataInicio As Date, DataFim As Date) As List(Of DTOLancamentoContaPOC)
+            Return New ContasService().GetLancamentoContaPOC(IDEscola, DataInicio, DataFim)
+        End Function
+
+        Private Shared Function FiltroTipos(T As TabMLancPoc, LTipos As List(Of String), Parametros As List(Of SqlClient.SqlParameter)) As String
+            If LTipos Is Nothing OrElse LTipos.Count = 0 Then Return "AND 1 = 0 "
+            Dim Nomes As New List(Of String)
+            For i As Integer = 0 To LTipos.Count - 1
+                Nomes.Add("@Tipo" & i)
+                Parametros.Add(SQL.Parameter("Tipo" & i, LTipos(i)))
+            Next
+            Return "AND " & T._NomeTabelaPCampos & "CodigoTipoLancamento IN (" & String.Join(", ", Nomes) & ") "
+        End Function
+
+        ''' <summary>
+        ''' Linhas de lançamentos de orçamento como DTOs (ContasService.BuildDTOLancamentoPOC), com a linha de orçamento
+        ''' (FK_OrcamentoDespesaValor ou FK_OrcamentoReceitaValor) em _PKOrigem e _PkOrcVal, a natureza (D/C) e o tipo.
+        ''' </summary>
+        Private Shared Function BuildLancamentosOrcamento(DcContas As Dictionary(Of String, String), DT As DataTable) As List(Of DTOLancamentoContaPOC)
+            Dim CS As New ContasService
+            Dim Res As New List(Of DTOLancamentoContaPOC)
+            For Each r As DataRow In DT.Rows
+                Dim L As DTOLancamentoContaPOC = CS.BuildDTOLancamentoPOC(DcContas, r)
+                L._PKOrigem = If(L._FKOrcamentoDespesaValor <> 0, L._FKOrcamentoDespesaValor, L._FKOrcamentoReceitaValor)
+                L._PkOrcVal = L._PKOrigem
+                L._MovimentoAtivo = True
+                L._Natureza = If(L._ValorDebito <> 0, "D", "C")
+                L.TipoLancamento = L._CodigoTipoLancamento
+                Res.Add(L)
+            Next
+            Return Res
         End Function
 
     End Class

@@ -1,15 +1,24 @@
-' Stands in for ContasSNCService.InsertPlanoContasSNCBaseDados, whose source (the official SNC chart of accounts) is not in this repository.
+' Stands in for ContasSNCService.InsertPlanoContasSNCBaseDados, the insert of the official SNC chart of the year into D_ContasPOC.
 Imports MilaLia.Core.[Shared]
+Imports ContabilidadeDAL.DALDTOs
 
 Namespace DAL
     Partial Public Class ContasSNCService
 
         ''' <summary>
-        ''' Would insert the official SNC chart of accounts of the year for the school. The official
-        ''' chart it reads is not in this repository, so it raises NotSupportedException.
+        ''' Inserts the official SNC chart of the year (the embedded "&lt;ano&gt;.zip" that
+        ''' MapeadorPOC_Oficial reads, 2016 for earlier years) into D_ContasPOC, TamanhoBloco accounts
+        ''' at a time, through UtilsSNCService.CriaNovoRegistoTabela_ContasSNC_Atualizacoes, which
+        ''' skips a code the year already has. Flag True inserts only the active accounts.
         ''' </summary>
         Public Sub InsertPlanoContasSNCBaseDados(IDEscola As Integer, Ano As Integer, Flag As Boolean, UtilizadorLOG As String, PBar As ProgressReporter, TamanhoBloco As Integer)
-            Throw New NotSupportedException("InsertPlanoContasSNCBaseDados: o plano oficial de contas SNC não está neste repositório.")
+            Dim Contas As List(Of DTOContas) = MapeadorPOC_Oficial.LoadEmbeddedZipPlanoContas($"{Math.Max(Ano, 2016)}.zip", System.Text.Encoding.UTF8, Flag, "", Ano)
+            Dim nBlocos As Integer = CInt(Math.Ceiling(Contas.Count / TamanhoBloco))
+            If PBar IsNot Nothing Then PBar.SetMinMaxProgressBar(0, nBlocos)
+            For b As Integer = 0 To nBlocos - 1
+                UtilsSNCService.CriaNovoRegistoTabela_ContasSNC_Atualizacoes(IDEscola, Ano, Contas.Skip(b * TamanhoBloco).Take(TamanhoBloco).ToList(), UtilizadorLOG)
+                If PBar IsNot Nothing Then PBar.ReportProgress(b + 1, "", "Plano de contas SNC " & Ano)
+            Next
         End Sub
 
     End Class

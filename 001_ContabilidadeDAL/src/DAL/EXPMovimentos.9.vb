@@ -235,7 +235,7 @@ Partial Public Class ExpMovimentos
     ''' nothing matches.
     ''' </summary>
     Private Function GetQTImputacaoAnalitica(ByVal CodigoLancamento As String, ByVal ContaPOC As String, ByVal NumLancPoc As Integer) As Integer
-        Dim dto = _LValoresImputacaoAnalitica.FirstOrDefault(Function(d) d.CodigoLancamento = CodigoLancamento AndAlso d.ContaPOC = ContaPOC AndAlso d.NumLancPoc = NumLancPoc)
+        Dim dto = _LValoresImputacaoAnalitica.FirstOrDefault(Function(d) d.CodigoOrigemLancamento = CodigoLancamento AndAlso d.ContaPOC9 = ContaPOC AndAlso d.NumLancamento = NumLancPoc)
 
         If dto IsNot Nothing Then
             dto.JaTratado = True
@@ -250,7 +250,7 @@ Partial Public Class ExpMovimentos
     ''' that annuls PKLancamento. Gives the number and dd/mm/yyyy date of the first match, or two
     ''' empty strings.
     ''' </summary>
-    Public Function GetDadosAnulacao(LMov As List(Of DTOLancamentoContaPOC), PKLancamento As Integer, FKAnulacao As Integer) As Tuple(Of String, String)
+    Public Function GetDadosAnulacao(LMov As List(Of DTOLancamentoContaPOC), PKLancamento As Integer, Optional FKAnulacao As Integer = 0) As Tuple(Of String, String)
         Dim r = Tuple.Create("", "")
 
         If FKAnulacao <> 0 Then

@@ -271,7 +271,7 @@ Namespace DAL
         ''' </summary>
         Public Function CheckNumeroCompromissoJaExiste(PKEncargo As Integer, AnoEconomico As Integer, NumeroCompromisso As Integer) As Boolean
             Dim dSet As DataSet
-            dSet = DB.Select(M_Encargo.Columns.PK_Encargo) _
+            dSet = DALContab.DB.Select(M_Encargo.Columns.PK_Encargo) _
                 .From(M_Encargo.Schema) _
                  .Where(M_Encargo.Columns.AnoEconomico).IsEqualTo(AnoEconomico) _
                 .And(M_Encargo.Columns.NumeroCompromisso).IsEqualTo(NumeroCompromisso) _
@@ -293,7 +293,7 @@ Namespace DAL
             Dim NumeroRequisicao As Integer = 0
 
             Dim dSet As DataSet
-            dSet = DB.Select(M_Encargo.Columns.NumeroRequisicao) _
+            dSet = DALContab.DB.Select(M_Encargo.Columns.NumeroRequisicao) _
                 .From(M_Encargo.Schema) _
                  .Where(M_Encargo.Columns.AnoEconomico).IsEqualTo(AnoEconomico) _
                  .OrderDesc(M_Encargo.Columns.NumeroRequisicao) _
@@ -314,7 +314,7 @@ Namespace DAL
         ''' </summary>
         Public Function CheckNumeroRequisicaoJaExiste(AnoEconomico As Integer, NumeroReq As Integer) As Boolean
             Dim dSet As DataSet
-            dSet = DB.Select(M_Encargo.Columns.PK_Encargo) _
+            dSet = DALContab.DB.Select(M_Encargo.Columns.PK_Encargo) _
                 .From(M_Encargo.Schema) _
                  .Where(M_Encargo.Columns.AnoEconomico).IsEqualTo(AnoEconomico) _
                 .And(M_Encargo.Columns.NumeroRequisicao).IsEqualTo(NumeroReq) _
@@ -339,7 +339,7 @@ Namespace DAL
                 Return False
             Else
                 Dim dSet As DataSet
-                dSet = DB.Select(M_Encargo.Columns.FK_EncargoSASE) _
+                dSet = DALContab.DB.Select(M_Encargo.Columns.FK_EncargoSASE) _
                     .From(M_Encargo.Schema) _
                      .Where(M_Encargo.Columns.FK_EncargoSASE).IsEqualTo(PkEncargoSASE) _
                       .ExecuteDataSet
@@ -369,7 +369,7 @@ Namespace DAL
             Dim dataReq As DateTime = Nothing
 
             Dim dSet As DataSet
-            dSet = DB.Select(M_Encargo.Columns.DataRequisicao) _
+            dSet = DALContab.DB.Select(M_Encargo.Columns.DataRequisicao) _
                 .From(M_Encargo.Schema) _
                 .Where(M_Encargo.Columns.FK_Escola).IsEqualTo(IDEscola) _
                 .And(M_Encargo.Columns.AnoEconomico).IsEqualTo(AnoEconomico) _
@@ -407,7 +407,7 @@ Namespace DAL
             Dim dataReq As DateTime = Nothing
 
             Dim dSet As DataSet
-            dSet = DB.Select(M_Encargo.Columns.DataCompromisso) _
+            dSet = DALContab.DB.Select(M_Encargo.Columns.DataCompromisso) _
                 .From(M_Encargo.Schema) _
                 .Where(M_Encargo.Columns.FK_Escola).IsEqualTo(IDEscola) _
                 .And(M_Encargo.Columns.AnoEconomico).IsEqualTo(AnoEconomico) _
@@ -443,7 +443,7 @@ Namespace DAL
             Dim NumeroRDF As Integer = 0
 
             Dim dSet As DataSet
-            dSet = DB.Select(M_Encargo.Columns.NumeroRDF) _
+            dSet = DALContab.DB.Select(M_Encargo.Columns.NumeroRDF) _
                 .From(M_Encargo.Schema) _
                  .Where(M_Encargo.Columns.AnoEconomico).IsEqualTo(AnoEconomico) _
                  .OrderDesc(M_Encargo.Columns.NumeroRDF) _
@@ -465,7 +465,7 @@ Namespace DAL
         ''' </summary>
         Public Function CheckNumeroRDFJaExiste(AnoEconomico As Integer, NumeroRDF As Integer, PKEncargo As Integer) As Boolean
             Dim dSet As DataSet
-            dSet = DB.Select(M_Encargo.Columns.PK_Encargo) _
+            dSet = DALContab.DB.Select(M_Encargo.Columns.PK_Encargo) _
                 .From(M_Encargo.Schema) _
                  .Where(M_Encargo.Columns.AnoEconomico).IsEqualTo(AnoEconomico) _
                 .And(M_Encargo.Columns.NumeroRDF).IsEqualTo(NumeroRDF) _
@@ -490,7 +490,7 @@ Namespace DAL
             Dim dataRDFAnterior As DateTime = Nothing
 
             Dim dSet As DataSet
-            dSet = DB.Select(M_Encargo.Columns.DataRDF) _
+            dSet = DALContab.DB.Select(M_Encargo.Columns.DataRDF) _
                 .From(M_Encargo.Schema) _
                 .Where(M_Encargo.Columns.FK_Escola).IsEqualTo(IDEscola) _
                 .And(M_Encargo.Columns.AnoEconomico).IsEqualTo(AnoEconomico) _

@@ -19,7 +19,7 @@ Namespace DAL
 
                 If (AnoEconomico < 2018) Then Return
 
-                Dim lstlancamentos = GetLancamentosSemAnulacoes(LstLancamPOC)
+                Dim lstlancamentos = Global.ContabilidadeDAL.DAL.ContasService.GetLancamentosSemAnulacoes(LstLancamPOC)
                 If lstlancamentos.Count = 0 Then Return
 
                 Dim lancPoc = lstlancamentos.Find(Function(x) x._ContaPOC.StartsWith("2"))

@@ -588,9 +588,9 @@ Partial Public Class EncargosService
                     'Novo Copia Analitica
                     If ListaLancamentosContasPOCEncargos.Exists(Function(x) x._ContaPOC.StartsWith("6")) Then 'tem analitica
                         ' Old analytic rows are matched to the charge through
-                        ' PKAdiantamentoFornecedor holding the old charge key. Rows linked to SASE
+                        ' FkEncargo holding the old charge key. Rows linked to SASE
                         ' were already removed when the list was loaded.
-                        Dim Found = ListaAnalitica.FindAll(Function(x) x.PKAdiantamentoFornecedor = pkEncargo)
+                        Dim Found = ListaAnalitica.FindAll(Function(x) x.FkEncargo = pkEncargo)
 
                         If Found.Count > 0 Then
 

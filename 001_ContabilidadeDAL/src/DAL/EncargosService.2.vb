@@ -234,11 +234,11 @@ Namespace DAL
                 ' own key. Off-budget budget lines are attached only to unlinked commitments.
                 If FK_EncargoSASE > 0 Then
 
-                    FKsEncargo = ListaCentroCusto.FindAll(Function(x) x.FKEncargoSASE = FK_EncargoSASE)
+                    FKsEncargo = ListaCentroCusto.FindAll(Function(x) x.FK_EncargoASE = FK_EncargoSASE)
 
                 Else
 
-                    FKsEncargo = ListaCentroCusto.FindAll(Function(x) x.FKEncargo = PK_Encargo)
+                    FKsEncargo = ListaCentroCusto.FindAll(Function(x) x.Fk_Encargo = PK_Encargo)
 
                     If DictEncRubr.ContainsKey(PK_Encargo) Then
                         listaExtraO = DictEncRubr(PK_Encargo)

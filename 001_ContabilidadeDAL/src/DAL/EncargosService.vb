@@ -207,9 +207,8 @@ Partial Public Class EncargosService
         For Each dr As System.Data.DataRow In dt.Rows
             Dim DataCompromisso As Date = Data.DataRows.Try(dr, "DataCompromisso", New Date(1900, 1, 1)).Date
 
-            ' The match uses exact equality with DTOMesAnoEconomico.Data, compared against a date
-            ' with the time removed.
-            If RecordMeses.Exists(Function(x) x.Data = DataCompromisso) AndAlso DataCompromisso > DataDefault Then
+            ' The date counts only when its month is a month of the year that is not locked.
+            If RecordMeses.Exists(Function(x) x.Mes = DataCompromisso.Month AndAlso Not x.Bloqueado) AndAlso DataCompromisso > DataDefault Then
                 Return DataCompromisso
             End If
         Next

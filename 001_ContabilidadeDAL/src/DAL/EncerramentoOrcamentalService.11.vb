@@ -78,7 +78,7 @@ Namespace DAL
                 SVCContas.AnulaLancamentosApuramentoApuramentoResultados(idEscola, anoEconomico, dataMovimento, utilizadorLOG, dataInicio, dataFim)
 
                 pBar.ReportProgress(50, "", "")
-                SVCContas0.SaveLancamentoContasPOC(idEscola, anoEconomico, lancamentosBase, True, utilizadorLOG)
+                SVCContas0.SaveLancamentoContasPOC(idEscola, anoEconomico, lancamentosBase, True, utilizadorLOG, Nothing)
                 pBar.ReportProgress(100, "", "")
             Catch ex As Exception
                 errosProcessamento.Add("Erro: Apuramentos de resultados")

@@ -107,7 +107,7 @@ Partial Public Class ExpMovimentos
     ''' Only reversals carry a negative number. -42 looks up the receipt numbered 42, and zero or
     ''' positive returns ("", "").
     ''' </summary>
-    Private Function GetNumLancamentoOrigemEstornoReceitaNC(Ano As Integer, NumeroReceitaNCEstorno As Integer, FKFolhaCofre As Integer) As Tuple(Of String, String)
+    Private Function GetNumLancamentoOrigemEstornoReceitaNC(Ano As Integer, NumeroReceitaNCEstorno As Integer, Optional FKFolhaCofre As Integer = 0) As Tuple(Of String, String)
         If NumeroReceitaNCEstorno >= 0 Then Return Tuple.Create(Of String, String)("", "")
 
         Dim DtLancamento As New DataTable
@@ -386,7 +386,7 @@ Partial Public Class ExpMovimentos
             Dim FKClassif As Integer = DataRows.Try(Of Integer)(Dt.Rows(0), "FKClassif", 0)
             ' A non-empty mapped classification overrides the stored one. A missing FKClassif is
             ' passed as 0.
-            Dim NewClassifEcon As String = GetMapClassifEcon(FKClassif)
+            Dim NewClassifEcon As String = MapeadorPOC_Oficial.GetMapClassifEcon(FKClassif)
             If NewClassifEcon = "" Then
                 Classif = DataRows.Try(Of String)(Dt.Rows(0), "Classif", "")
             Else

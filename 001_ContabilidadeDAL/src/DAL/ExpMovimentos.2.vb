@@ -133,7 +133,7 @@ Namespace DAL
             LEncargos.AddRange(SvcSase.GetEncargoASE(IDEscola, LPKsEncargosASE))
 
             ' This is loaded once per call and shared by every RDF-based builder in the loop.
-            Dim DictMovimentos As List(Of JS_Movimento) = GetDictMovimentos(Ano, Mes)
+            Dim DictMovimentos As List(Of JS_Movimento) = MovimentosSearcherHelper.GetDictMovimentos(Ano, Mes)
             Dim T As DataTable = New UtilsExpMovimentos().BuilDataTableEncApagados(Ano, LPKsEncargosASE.Count > 0, "ExpMovimentos")
 
             Dim DictNIFSFornecedores As Dictionary(Of String, Dictionary(Of Integer, String)) = svcFornecedor.GetNIFSFornecedores_ExportacaoIGEFE(LEncargos)

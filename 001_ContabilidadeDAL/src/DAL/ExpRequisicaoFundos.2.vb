@@ -21,7 +21,7 @@ Partial Public Class ExpRequisicaoFundos
     Private Function ExReqFundosPessoal(ByVal IdEscola As Integer, ByVal AnoEconomico As Integer, ByVal Mes As Integer, ByVal LdtoVencExpReqFPessoal As dtoVencExpReqFundosPessoal, Optional CnnPessoal As String = "", Optional cnnContab As String = "") As System.Collections.Generic.List(Of EXP_POCE.JS_ReqFundos.PReq)
 
         Dim InovarRequisicaoFundosService As New InovarServices.Pessoal.RequisicaoFundosService
-        Dim ReqsFundosService As New InovarServices.RequisicaoFundosService
+        Dim ReqsFundosService As New RequisicaoFundosService
 
 
         Dim ListaPReq As New List(Of EXP_POCE.JS_ReqFundos.PReq)

@@ -214,7 +214,7 @@ Namespace DAL
                                                 ' Zero amounts and rubric/activity pairs already
                                                 ' present are not added, so a line from the salary
                                                 ' rows keeps its value over the pension/other value.
-                                                If iitem.Item4 = 0 OrElse LinhasLocais.Exists(Function(fx) fx.cod_rub = RubricaTratada AndAlso fx.cod_ativ = Ativ) Then
+                                                If iitem.Item4 = 0 OrElse LinhasLocais.Exists(Function(fx) fx.ce = RubricaTratada AndAlso fx.ativ = Ativ) Then
                                                 Else
                                                     LinhasLocais.Add(New JS_DetalheReqFundosPessoal.DReqLinha(RubricaTratada, Ativ, iitem.Item4))
                                                 End If

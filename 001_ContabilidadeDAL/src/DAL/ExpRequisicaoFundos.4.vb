@@ -195,7 +195,7 @@ Partial Public Class ExpRequisicaoFundos
 
         Dim LValor As New List(Of EXP_POCE.JS_DetalheReqFundosPessoal.LinAboDesc)
 
-        Dim LdtoDadosVencFuncMesFF = LdtoDadosVencFunc.Where(Function(x) x._MesFunc = Mes AndAlso x._FFFunc = FF AndAlso x._FKPessoal = FKPessoal).ToList()
+        Dim LdtoDadosVencFuncMesFF = LdtoDadosVencFunc.Where(Function(x) x._FKPessoal = FKPessoal AndAlso x._Detalhe.Exists(Function(d) d._Mes = Mes AndAlso d._FF = FF)).ToList()
 
         ' With no rows for this employee, month and FF, the only possible line is the manual
         ' pension, and only if it is nonzero.
@@ -214,7 +214,7 @@ Partial Public Class ExpRequisicaoFundos
 
         End If
 
-        Dim LDetalhe As List(Of dtoVencFuncFF) = LdtoDadosVencFuncMesFF.SelectMany(Function(x) x._Detalhe).ToList()
+        Dim LDetalhe As List(Of dtoVencFuncFF) = LdtoDadosVencFuncMesFF.SelectMany(Function(x) x._Detalhe).Where(Function(d) d._Mes = Mes AndAlso d._FF = FF).ToList()
 
         If LDetalhe Is Nothing OrElse LDetalhe.Count = 0 Then
             ' Here, unlike the branch above, the manual pension line is not added.
@@ -239,12 +239,12 @@ Partial Public Class ExpRequisicaoFundos
         'Linhas de cabimento não existentes nos desconatos do funcionário nem nos abonos - Vai à lista do IGEFE buscar todas as cabimentações
         If ValorOutrasPensoesManual <> 0 Then
 
-            ' The duplicate check compares fonte_cab, or_cab and subor_cab joined together against
+            ' The duplicate check compares each line's tp_abo_desc against
             ' this code. It only sees allowance lines, because discounts are added afterwards.
             Dim LinhaCab As String = "122"
 
             'Só coloca o outras pensões registo manual se ainda não existir registo com o mesmo código
-            If Not LValor.Exists(Function(x) x.fonte_cab + x.or_cab + x.subor_cab = LinhaCab) Then
+            If Not LValor.Exists(Function(x) x.tp_abo_desc = LinhaCab) Then
                 LValor.Add(New EXP_POCE.JS_DetalheReqFundosPessoal.LinAboDesc(LinhaCab, ValorOutrasPensoesManual))
             End If
 

@@ -97,7 +97,7 @@ Partial Public Class ExpRequisicaoFundos
 
         For m As Integer = 0 To lMeses.Count - 1
 
-            Dim pmz = reqFService.GetRequisicaoFundos(IdEscola, AnoEconomico, lMeses(m))
+            Dim pmz = reqFService.GetRequisicaoFundos(IdEscola, AnoEconomico, lMeses(m), 0, Nothing)
 
             ' A key of 0 means no request exists for this month code.
             If pmz.PK_RequisicaoFundos = 0 Then Continue For

@@ -157,7 +157,7 @@ Public Class FFService
     ''' Before 2021 this returns "0". Later years delegate to the InovarServices FFService
     ''' GetFF_123, which also takes the month.
     ''' </summary>
-    Public Shared Function GetFF_123_ExtraPessoal(Ano As Integer, Mes As Integer, Medida As String) As String
+    Public Shared Function GetFF_123_ExtraPessoal(Ano As Integer, Mes As Integer, Optional Medida As String = "") As String
         Select Case Ano
             Case < 2021
                 Return "0"

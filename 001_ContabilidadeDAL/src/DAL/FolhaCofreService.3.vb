@@ -173,7 +173,7 @@ Namespace DAL
 
         Public Function ExistePkFolhaCofreSASE(PkFolhaCofreSASE As Integer) As Boolean
             ' True when at least one row matches the given key.
-            Dim t = DB.Select(D_RegistoFolhaCofreMovimentoASE.Columns.FK_FolhaCofreMovimentoASE) _
+            Dim t = DALContab.DB.Select(D_RegistoFolhaCofreMovimentoASE.Columns.FK_FolhaCofreMovimentoASE) _
                           .From(M_FolhaCofre.Schema) _
                           .Where(D_RegistoFolhaCofreMovimentoASE.Columns.FK_FolhaCofreMovimentoASE).IsEqualTo(PkFolhaCofreSASE) _
                           .ExecuteDataSet().Tables(0)

@@ -292,7 +292,7 @@ Namespace DAL
                     Dim ls As New List(Of Integer)
                     ' The requisition value keys are collected before their link rows are deleted.
                     ' This lets the payment dates be cleared on those values afterwards.
-                    Dim dsReqFEntradas = DB.Select(M_FolhaCofreEntradaReqFundos.Columns.PK_FolhaCofreEntradaReqFundos, M_FolhaCofreEntradaReqFundos.Columns.FK_RequisicaoFundosValor) _
+                    Dim dsReqFEntradas = DALContab.DB.Select(M_FolhaCofreEntradaReqFundos.Columns.PK_FolhaCofreEntradaReqFundos, M_FolhaCofreEntradaReqFundos.Columns.FK_RequisicaoFundosValor) _
                                         .From(M_FolhaCofreEntradaReqFundos.Schema) _
                                         .Where(M_FolhaCofreEntradaReqFundos.Columns.FK_FolhaCofreEntrada).IsEqualTo(PKFCE).ExecuteDataSet
                     For Each r As DataRow In dsReqFEntradas.Tables(0).Rows
@@ -311,7 +311,7 @@ Namespace DAL
                     ' This reads the same link table by the same entry as the accounting block.
                     ' When both requisition keys are set, those rows were already deleted above,
                     ' so this list is empty.
-                    Dim dsReqFEntradas = DB.Select(M_FolhaCofreEntradaReqFundos.Columns.PK_FolhaCofreEntradaReqFundos, M_FolhaCofreEntradaReqFundos.Columns.FK_RequisicaoFundosValor) _
+                    Dim dsReqFEntradas = DALContab.DB.Select(M_FolhaCofreEntradaReqFundos.Columns.PK_FolhaCofreEntradaReqFundos, M_FolhaCofreEntradaReqFundos.Columns.FK_RequisicaoFundosValor) _
                                         .From(M_FolhaCofreEntradaReqFundos.Schema) _
                                         .Where(M_FolhaCofreEntradaReqFundos.Columns.FK_FolhaCofreEntrada).IsEqualTo(PKFCE).ExecuteDataSet
                     For Each r As DataRow In dsReqFEntradas.Tables(0).Rows
@@ -358,7 +358,7 @@ Namespace DAL
 
             ' Receipts tied to this ledger entry are kept. They are only unlinked and have their
             ' liquidation date cleared.
-            Dim dsReceitasNaoCobradas As DataSet = DB.Select(M_ReceitasNaoCobradas.Columns.PK_ReceitaNaoCobrada) _
+            Dim dsReceitasNaoCobradas As DataSet = DALContab.DB.Select(M_ReceitasNaoCobradas.Columns.PK_ReceitaNaoCobrada) _
                         .From(M_ReceitasNaoCobradas.Schema) _
                         .Where(M_ReceitasNaoCobradas.Columns.FK_FolhaCofre).IsEqualTo(IDFolhaCofre).ExecuteDataSet()
 

@@ -424,26 +424,22 @@ Public Class IntegracaoMEGAService
         Dim TipoFolio As String = CStr(oFolio.TipoFolio)
         For Each oProduto As DTOEncargoProduto In LEncProdutos
             ' Relação de necessidades values are always positive: a Preco_SemIva of -3600 is
-            ' posted as 3600. IVA is 0 and TConsumoNSTP equals the value.
+            ' posted as 3600. IVA is 0 and ValorTotalComIva equals the value.
             Dim ValorPositivo As Double = oProduto.Preco_SemIva
             If ValorPositivo < 0 Then ValorPositivo = -1.0 * ValorPositivo
-            Dim Valor As New DTORelacaoNecessidadesValor(PK_Relacao_NecessidadesProduto:=0,
-                                                         Fk_Relacao_Necessidades:=0,
-                                                         Codigo:="",
-                                                         Quantidade:=oProduto.Quantidade_Requisitada,
-                                                         Valor:=ValorPositivo,
-                                                         FK_Iva:=oProduto.FK_Iva,
-                                                         DescricaoIva:="",
-                                                         TConsumoNSTP:=ValorPositivo,
-                                                         Iva:=0.0,
-                                                         FK_ClassificacaoEconomicaAD:=Encargo.FK_ClassificacaoEconomica,
-                                                         DescricaoClassificacaoEconomica:=Encargo.Classificacao_Economica,
-                                                         FKFolioNS:=Encargo.FK_Folio, TipoFolioNomeMapa:=TipoFolio,
-                                                         NumeroCabimento:="",
-                                                         FKFonteFinanciamento:=Encargo.Numero_FonteFinanc,
-                                                         Atividade:=Encargo.Numero_Atividade, Disponivel:=True,
-                                                         ContabilizarClassecaoAnalitica:=True, CodigoProduto:="",
-                                                         DescricaoProduto:="", Codigo_CCusto:=0, Codigo_CCustoInventario:=0, pEcoVal:=0, EcoCod:="", EcoNom:="", ExisteEncargoDiverso:=False, Select_Obs:=Nothing, CreatedOn:=Nothing, CreatedBy:="")
+            Dim Valor As New DTORelacaoNecessidadesValor(PKRelacaoNecessidadesValor:=0, FKProduto:=0, NomeProduto:="",
+                                                         QuantidadeNecessaria:=oProduto.Quantidade_Requisitada,
+                                                         ValorUnitario:=ValorPositivo,
+                                                         FKIva:=oProduto.FK_Iva,
+                                                         ValorIVA:="",
+                                                         ValorTotalComIva:=ValorPositivo, StockExistente:=0,
+                                                         FKClassificacaoEconomica:=Encargo.FK_ClassificacaoEconomica,
+                                                         NomeClassificacaoEconomica:=Encargo.Classificacao_Economica,
+                                                         FKFolio:=Encargo.FK_Folio, TipoFolio:=TipoFolio, DescricaoFolio:="",
+                                                         NomeFonteFinanciamento:=Encargo.Numero_FonteFinanc,
+                                                         NomeAtividade:=Encargo.Numero_Atividade, CabimentacaoAceite:=True, AutorizacaoAceite:=True,
+                                                         NumeroRequisicao:="", NumeroRDF:="", FKRDF:=0, FKRequisicao:=0, SaldoFinal:=0, AlineaClassifEcon:="", SubAlineaClassifEcon:="",
+                                                         Economato:=False, DadosEconomato:=Nothing, dataEconomato:=Nothing, obsEconomato:="")
             LValoresRel.Add(Valor)
         Next
         LstRet = oRelacaoNecessidadesService.CreateLancamentoPOC_RelNecessidades(AnoEconomico, IdEscola, 0, DataMovimento, LValoresRel, "")

@@ -70,15 +70,15 @@ Partial Public Class OrcamentoService
             Dim DC_CONVERSAO = GetDcConversaoClassificacaoEconomica(AnoEconomico - 1, AnoEconomico)
             Dim DcValoresOrc = GetDcClEconomica_ValoresOrcamentoDespesa(FkOrcamento)
             ' Budget values are keyed by economic classification translated to AnoEconomico. These
-            ' keys are what DSP_INI is compared against below.
+            ' keys are what CE2 is compared against below.
             Dim DcValores = ConverteRubricasOrcamentoParaAno(AnoEconomico, DcValoresOrc)
             Dim LValores = GetValoresPropostaOrcamento(AnoEconomico, FkOrcamento)
 
             LOG = New StringBuilder
             For Each cl In DcValores.Keys
-                ' Proposal lines are matched on DSP_INI equal to the converted key. Find returns
+                ' Proposal lines are matched on CE2 equal to the converted key. Find returns
                 ' only the first match, and keys with no proposal line are skipped.
-                Dim vp = LValores.Find(Function(p) p.Proposta.DSP_INI = cl)
+                Dim vp = LValores.Find(Function(p) p.Proposta.CE2 = cl)
                 If vp Is Nothing Then Continue For
 
                 'VALOR REGISTADO ANO ANTERIOR
@@ -127,7 +127,7 @@ Partial Public Class OrcamentoService
 
         LOG = New StringBuilder
         For Each cl In DcValores.Keys
-            Dim vp = LValores.Find(Function(p) p.Proposta.DSP_INI = cl)
+            Dim vp = LValores.Find(Function(p) p.Proposta.CE2 = cl)
             If vp Is Nothing Then Continue For
 
             'VALOR REGISTADO ANO ANTERIOR

@@ -234,12 +234,12 @@ Partial Public Class OrcamentoService
         If AnoEconomico >= 2021 Then FF = Left(FF, 3)
 
         'VALOR FF
-        Dim lsOrcAtribFF111 As List(Of LinhasOrcamentoAtribuido) = LstInfo.FindAll(Function(x) x.CodigoFF.Contains(FF))
+        Dim lsOrcAtribFF111 As List(Of LinhasOrcamentoAtribuido) = LstInfo.FindAll(Function(x) x.FOFI.Contains(FF))
         ' Totals are rounded to 2 decimals before they become budgeted values and postings.
         Dim TotalFF111 As Double = UtilService.Arredonda(lsOrcAtribFF111.Sum(Function(x) x.ATRIB), 2)
 
         'VALOR FF019
-        Dim lsOrcAtribFF019 As List(Of LinhasOrcamentoAtribuido) = LstInfo.FindAll(Function(x) x.CodigoFF.Contains(FFService.GetFF_111(AnoEconomico, "019")))
+        Dim lsOrcAtribFF019 As List(Of LinhasOrcamentoAtribuido) = LstInfo.FindAll(Function(x) x.FOFI.Contains(FFService.GetFF_111(AnoEconomico, "019")))
         Dim TotalFF019 As Double = UtilService.Arredonda(lsOrcAtribFF019.Sum(Function(x) x.ATRIB), 2)
 
         Dim OrcSrv As New ContasOrcamentoService

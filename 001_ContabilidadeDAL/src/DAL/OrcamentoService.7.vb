@@ -124,7 +124,7 @@ Namespace DAL
                 ' back to an empty string.
                 Dim Pk_PropostaOrcamValor As Integer = DataRows.Try(Row, E_PropOrcamentoValores.Columns.PK_PropOrcamentoValores, 0)
                 Dim Fk_Orcamento As Integer = DataRows.Try(Row, E_PropOrcamentoValores.Columns.FK_Orcamento, 0)
-                Dim Proposta As New OLINHA
+                Dim Proposta As New JS_ControloOrcamental.OLINHA
                 Proposta.ACT = DataRows.Try(Row, E_PropOrcamentoValores.Columns.Atividade, "")
                 Proposta.BLC = DataRows.Try(Row, E_PropOrcamentoValores.Columns.Bloco, "")
                 Proposta.CE1 = DataRows.Try(Row, E_PropOrcamentoValores.Columns.ClEconomica1, "")
@@ -157,7 +157,7 @@ Namespace DAL
             For Each Row As DataRow In Dt.Rows
                 Dim Pk_PropostaOrcamValor As Integer = DataRows.Try(Row, E_PropOrcamentoValores.Columns.PK_PropOrcamentoValores, 0)
                 Dim FIPk_Orcamento As Integer = DataRows.Try(Row, E_PropOrcamentoValores.Columns.FK_Orcamento, 0)
-                Dim Proposta As New OLINHA
+                Dim Proposta As New JS_ControloOrcamental.OLINHA
                 Proposta.ACT = DataRows.Try(Row, E_PropOrcamentoValores.Columns.Atividade, "")
                 Proposta.BLC = DataRows.Try(Row, E_PropOrcamentoValores.Columns.Bloco, "")
                 Proposta.CE1 = DataRows.Try(Row, E_PropOrcamentoValores.Columns.ClEconomica1, "")

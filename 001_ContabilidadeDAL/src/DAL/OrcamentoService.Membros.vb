@@ -29,5 +29,114 @@ Namespace DAL
             Return New SNCOrcamentoService().GetValorOrcamentoReceitaParaGravar_2018(dtoOrcamentoLinha, Ano)
         End Function
 
+        ''' <summary>
+        ''' Payroll charges of a budget line: one charge per payroll sheet in LFolhasVenc whose rubric
+        ''' (Item1) is the line's classification and whose sheet (Item5) has an entry of the given origin
+        ''' in L. The charge carries the sheet's value (Item4).
+        ''' </summary>
+        Public Function GetOrcamentoDespesaLinhaPessoal(L As List(Of DTOLancamentoContaPOC), FKClassif As Integer, LFolhasVenc As List(Of Tuple(Of Integer, String, String, Double, Integer, String)), Origem As OrigemLancamento) As List(Of DTOEncargo)
+            Dim LEncargos As New List(Of DTOEncargo)
+            For Each Folha In LFolhasVenc.Where(Function(x) x.Item1 = FKClassif)
+                If Not L.Exists(Function(x) x._FKFolhaVencimento = Folha.Item5 AndAlso x._CodigoTipoLancamento = Origem.NomeReduzido) Then Continue For
+                Dim sDescricao As String = "Folha de Vencimentos " & Folha.Item6 & " » " & Folha.Item2 & " " & Folha.Item3
+                LEncargos.Add(New DTOEncargo(0, 0, "", 0, "", 0, "", "", "", 0, sDescricao, 0, 0, 0, 0, UtilService.Arredonda(Folha.Item4, 2), 0, "", "", "", FKClassif, Folha.Item2, 0, 0, "", "", 0, "", "", "", 0, 0, 0, Nothing, "", "", False, 0, 0, 0, 0, 0, Nothing, 0, "", 0, "", "", New DTOEncargo.DTOEncargoGuiaExtraOrc("", "", "", "", "", "", "", New List(Of DTOEncargo.DTOEncargoGuiaExtraOrc.Rubricas))))
+            Next
+            Return LEncargos
+        End Function
+
+        ''' <summary>
+        ''' Net value of payroll entries: debits minus credits when Debito is True, credits minus debits
+        ''' otherwise.
+        ''' </summary>
+        Public Function GetOrcamentoDespesaLinhaPessoal(L As List(Of DTOLancamentoContaPOC), Debito As Boolean) As Double
+            Dim Valor As Double = L.Sum(Function(x) x._ValorDebito) - L.Sum(Function(x) x._ValorCredito)
+            Return If(Debito, Valor, -Valor)
+        End Function
+
+        ''' <summary>
+        ''' Cabimento total, computed as GetOrcamentoDespesaLinha_Autorizacoes does: credits of original
+        ''' entries, minus debits of annulling entries, minus debits on original entries.
+        ''' </summary>
+        Private Function GetOrcamentoDespesaLinha_Cabimento(L As List(Of DTOLancamentoContaPOC)) As Double
+            Return GetOrcamentoDespesaLinha_Autorizacoes(L)
+        End Function
+
+        ''' <summary>
+        ''' Entries whose POC account starts with the line's 027 account: the folio's own account (when
+        ''' the classification has one) and each official code (prefixed with "027." before 2017).
+        ''' </summary>
+        Private Function GetOrcamentoDespesaLinha_Compromisso(Ano As Integer, DictClassifFolio As Dictionary(Of String, String), Classif As String, FKClassif As Integer, LPKsClassifPQEscolar As List(Of Integer), LPocEnc As List(Of DTOLancamentoContaPOC), CcOficial As List(Of String)) As List(Of DTOLancamentoContaPOC)
+            Dim L As New List(Of DTOLancamentoContaPOC)
+            If DictClassifFolio.ContainsKey(Classif) Then
+                Dim ccAux As String = Replace("027." & DictClassifFolio(Classif) & "." & Classif, ".", "")
+                L.AddRange(LPocEnc.Where(Function(x) x._ContaPOC.StartsWith(ccAux)))
+            End If
+            For Each OC As String In CcOficial
+                Dim ccOficialLimpo = Replace(If(Ano >= 2017, OC, "027." & OC), ".", "")
+                If Not LPKsClassifPQEscolar.Contains(FKClassif) Then ccOficialLimpo = ccOficialLimpo.Replace(" ", "")
+                L.AddRange(LPocEnc.Where(Function(x) x._ContaPOC.StartsWith(ccOficialLimpo)))
+            Next
+            Return L
+        End Function
+
+        ''' <summary>
+        ''' Compromisso total, computed as the cabimento total.
+        ''' </summary>
+        Private Function GetOrcamentoDespesaLinha_Compromisso(L As List(Of DTOLancamentoContaPOC)) As Double
+            Return GetOrcamentoDespesaLinha_Autorizacoes(L)
+        End Function
+
+        ''' <summary>
+        ''' Classification codes of AnoDe mapped to the codes of AnoPara that carry them over (the
+        ''' prior-year link of AnoPara's classifications), both without dots or spaces and padded to 10.
+        ''' </summary>
+        Public Function GetDcConversaoClassificacaoEconomica(AnoDe As Integer, AnoPara As Integer) As Dictionary(Of String, String)
+            Dim Dc As New Dictionary(Of String, String)
+            Dim DcAnoAA As Dictionary(Of String, String) = MapeadorPOC_Oficial.GetDictClassifAno_AnoAA(AnoPara)
+            For Each Classif As String In DcAnoAA.Keys
+                If DcAnoAA(Classif) = "" Then Continue For
+                Dim ClassifDe As String = ChaveClassificacaoProposta(DcAnoAA(Classif))
+                If Not Dc.ContainsKey(ClassifDe) Then Dc.Add(ClassifDe, ChaveClassificacaoProposta(Classif))
+            Next
+            Return Dc
+        End Function
+
+        ''' <summary>
+        ''' Budgeted values of the expense budget, summed per economic classification as stored on its
+        ''' value lines.
+        ''' </summary>
+        Public Function GetDcClEconomica_ValoresOrcamentoDespesa(FkOrcamento As Integer) As Dictionary(Of String, Double)
+            Dim Dc As New Dictionary(Of String, Double)
+            Dim dt As DataTable = DALContab.DB.Select(DALContab.E_OrcamentoValores.Columns.ClassificacaoEconomica, DALContab.E_OrcamentoValores.Columns.Valor) _
+                .From(DALContab.E_OrcamentoValores.Schema) _
+                .Where(DALContab.E_OrcamentoValores.Columns.FK_Orcamento).IsEqualTo(FkOrcamento).ExecuteDataSet().Tables(0)
+            For Each Rw As DataRow In dt.Rows
+                Dim Classif As String = MilaLia.Core.Extensions.Data.DataRows.Try(Of String)(Rw, "ClassificacaoEconomica", "")
+                Dim Valor As Double = MilaLia.Core.Extensions.Data.DataRows.Try(Of Double)(Rw, "Valor", 0)
+                If Dc.ContainsKey(Classif) Then Dc(Classif) += Valor Else Dc.Add(Classif, Valor)
+            Next
+            Return Dc
+        End Function
+
+        ''' <summary>
+        ''' Re-keys budget values of the year before Ano to Ano's classifications, in the proposal's form
+        ''' (no dots or spaces, padded to 10). Codes without a conversion keep their own code. Values
+        ''' that land on the same code are summed.
+        ''' </summary>
+        Public Function ConverteRubricasOrcamentoParaAno(Ano As Integer, DcValores As Dictionary(Of String, Double)) As Dictionary(Of String, Double)
+            Dim DcConversao As Dictionary(Of String, String) = GetDcConversaoClassificacaoEconomica(Ano - 1, Ano)
+            Dim Dc As New Dictionary(Of String, Double)
+            For Each Classif As String In DcValores.Keys
+                Dim Chave As String = ChaveClassificacaoProposta(Classif)
+                If DcConversao.ContainsKey(Chave) Then Chave = DcConversao(Chave)
+                If Dc.ContainsKey(Chave) Then Dc(Chave) += DcValores(Classif) Else Dc.Add(Chave, DcValores(Classif))
+            Next
+            Return Dc
+        End Function
+
+        Private Shared Function ChaveClassificacaoProposta(Classif As String) As String
+            Return Classif.Replace(".", "").Replace(" ", "").PadRight(10, "0"c)
+        End Function
+
     End Class
 End Namespace

@@ -26,7 +26,7 @@ Namespace DAL
             ' list.
             If LPksRelValores.Count = 0 Then Return DCRes
 
-            Dim DT As DataTable = DB.Select("DISTINCT " & RelacaoNecessidadesProduto.Columns.Pk_RelacaoNecessidadeProduto, RelacaoNecessidade.Columns.Encerrada).From(RelacaoNecessidade.Schema).InnerJoin(RelacaoNecessidadesProduto.Fk_RelacaoNecessidadeColumn, RelacaoNecessidade.Pk_RelacaoNecessidadeColumn).Where(RelacaoNecessidadesProduto.Columns.Pk_RelacaoNecessidadeProduto).In(LPksRelValores).ExecuteDataSet().Tables(0)
+            Dim DT As DataTable = InovarDal.DALSASE.DB.Select("DISTINCT " & RelacaoNecessidadesProduto.Columns.Pk_RelacaoNecessidadeProduto, RelacaoNecessidade.Columns.Encerrada).From(RelacaoNecessidade.Schema).InnerJoin(RelacaoNecessidadesProduto.Fk_RelacaoNecessidadeColumn, RelacaoNecessidade.Pk_RelacaoNecessidadeColumn).Where(RelacaoNecessidadesProduto.Columns.Pk_RelacaoNecessidadeProduto).In(LPksRelValores).ExecuteDataSet().Tables(0)
 
             DCRes = DT.ToDictionary(Of Integer, Boolean)(RelacaoNecessidadesProduto.Columns.Pk_RelacaoNecessidadeProduto, RelacaoNecessidade.Columns.Encerrada)
 
@@ -78,7 +78,7 @@ Namespace DAL
             Dim UltimoNumero = 0
 
             Dim Sql = "MAX(" & M_CabimentosRelNecessidades.Columns.NumeroCabimento & ") AS Numero"
-            Dim DT = DB.Select(Sql).From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select(Sql).From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
             ' MAX yields one row even when the year has no commitments, so this check alone does
             ' not catch the empty year. That case depends on the fallback value passed to Try.
             If DT.Rows.Count <> 0 Then
@@ -108,7 +108,7 @@ Namespace DAL
 
             StrSql = "SELECT DISTINCT " & M_CabimentosRelNecessidades.FK_RelacaoNecessidadesColumn.QualifiedName & ", " _
                                     & M_CabimentosRelNecessidades.FK_RelacaoNecessidadesSASEColumn.QualifiedName & " "
-            StrSql &= "FROM " & Tables.M_CabimentosRelNecessidades & " "
+            StrSql &= "FROM " & DALContab.Tables.M_CabimentosRelNecessidades & " "
             StrSql &= "WHERE (" & M_CabimentosRelNecessidades.AnoEconomicoColumn.QualifiedName & " = @Ano) AND (" & M_CabimentosRelNecessidades.NumeroCabimentoColumn.QualifiedName & " = @NumeroCabimento) "
 
             Dim DT = SQL.Q(ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, StrSql, SQL.Parameter(Of Integer)("Ano", Ano), {SQL.Parameter(Of Integer)("NumeroCabimento", NumeroCabimento)})
@@ -135,7 +135,7 @@ Namespace DAL
         ''' passed as 0. Returns 0 when no commitment exists.
         ''' </summary>
         Function GetPkCabimento(ByVal FkRelacaoNecessidade As Integer, ByVal FkRelacaoNecessidadeSASE As Integer, ByVal AnoEconomico As Integer) As Integer
-            Dim DT = DB.Select(M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades).From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsEqualTo(FkRelacaoNecessidade).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsEqualTo(FkRelacaoNecessidadeSASE).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select(M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades).From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsEqualTo(FkRelacaoNecessidade).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsEqualTo(FkRelacaoNecessidadeSASE).ExecuteDataSet().Tables(0)
             If DT.Rows.Count = 0 Then Return 0
 
             Return DT.Rows(0).Try(M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades, 0)
@@ -148,7 +148,7 @@ Namespace DAL
         Function GetCabimento(ByVal FkRelacaoNecessidade As Integer, ByVal FkRelacaoNecessidadeSASE As Integer, ByVal AnoEconomico As Integer) As DTODadosCabimento
             Dim res As New DTODadosCabimento(0, 0, 0, 0, 0)
 
-            Dim DT = DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsEqualTo(FkRelacaoNecessidade).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsEqualTo(FkRelacaoNecessidadeSASE).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsEqualTo(FkRelacaoNecessidade).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsEqualTo(FkRelacaoNecessidadeSASE).ExecuteDataSet().Tables(0)
             If DT.Rows.Count = 0 Then Return res
 
             Dim R As DataRow = DT.Rows(0)
@@ -187,7 +187,7 @@ Namespace DAL
         Function GetListaCabimentos(ByVal AnoEconomico As Integer) As List(Of DTODadosCabimento)
             Dim res As New List(Of DTODadosCabimento)
 
-            Dim DT = DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
             For Each R As DataRow In DT.Rows
                 Dim PkCab = R.Try(M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades, 0)
                 Dim FkRelacaoNecessidade = R.Try(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades, 0)
@@ -206,7 +206,7 @@ Namespace DAL
         Function GetListaCabimentos() As List(Of DTODadosCabimento)
             Dim res As New List(Of DTODadosCabimento)
 
-            Dim DT = DB.Select.From(M_CabimentosRelNecessidades.Schema).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select.From(M_CabimentosRelNecessidades.Schema).ExecuteDataSet().Tables(0)
             For Each R As DataRow In DT.Rows
                 Dim PkCab = R.Try(M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades, 0)
                 Dim FkRelacaoNecessidade = R.Try(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades, 0)
@@ -230,7 +230,7 @@ Namespace DAL
         Function GetDcCabimentosContabilidade(ByVal AnoEconomico As Integer) As Dictionary(Of Integer, DTODadosCabimento)
             Dim res As New Dictionary(Of Integer, DTODadosCabimento)
 
-            Dim DT = DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsGreaterThan(0).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsEqualTo(0).And(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsGreaterThan(0).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsEqualTo(0).And(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
             For Each R As DataRow In DT.Rows
                 Dim PkCab = R.Try(M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades, 0)
                 Dim FkRelacaoNecessidade = R.Try(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades, 0)
@@ -252,7 +252,7 @@ Namespace DAL
         Function GetDcCabimentosContabilidade() As Dictionary(Of Integer, DTODadosCabimento)
             Dim res As New Dictionary(Of Integer, DTODadosCabimento)
 
-            Dim DT = DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsGreaterThan(0).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsEqualTo(0).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsGreaterThan(0).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsEqualTo(0).ExecuteDataSet().Tables(0)
             For Each R As DataRow In DT.Rows
                 Dim PkCab = R.Try(M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades, 0)
                 Dim FkRelacaoNecessidade = R.Try(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades, 0)
@@ -275,7 +275,7 @@ Namespace DAL
         Function GetDcCabimentosSASE(ByVal AnoEconomico As Integer) As Dictionary(Of Integer, DTODadosCabimento)
             Dim res As New Dictionary(Of Integer, DTODadosCabimento)
 
-            Dim DT = DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsEqualTo(0).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsGreaterThan(0).And(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsEqualTo(0).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsGreaterThan(0).And(M_CabimentosRelNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
             For Each R As DataRow In DT.Rows
                 Dim PkCab = R.Try(M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades, 0)
                 Dim FkRelacaoNecessidade = R.Try(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades, 0)
@@ -296,7 +296,7 @@ Namespace DAL
         Function GetDcCabimentosSASE() As Dictionary(Of Integer, DTODadosCabimento)
             Dim res As New Dictionary(Of Integer, DTODadosCabimento)
 
-            Dim DT = DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsEqualTo(0).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsGreaterThan(0).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select.From(M_CabimentosRelNecessidades.Schema).Where(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades).IsEqualTo(0).And(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidadesSASE).IsGreaterThan(0).ExecuteDataSet().Tables(0)
             For Each R As DataRow In DT.Rows
                 Dim PkCab = R.Try(M_CabimentosRelNecessidades.Columns.PK_CabimentosRelNecessidades, 0)
                 Dim FkRelacaoNecessidade = R.Try(M_CabimentosRelNecessidades.Columns.FK_RelacaoNecessidades, 0)
@@ -357,7 +357,7 @@ Namespace DAL
         ''' </summary>
         Function GetDcPkValoresPkRelacao(ByVal AnoEconomico As Integer) As Dictionary(Of Integer, Integer)
             Dim DcRes As New Dictionary(Of Integer, Integer)
-            Dim DT = DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).From(M_RelacaoNecessidadesValores.Schema).InnerJoin(M_RelacaoNecessidades.PK_RelacaoNecessidadesColumn, M_RelacaoNecessidadesValores.FK_RelacaoNecessidadesColumn).Where(M_RelacaoNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).From(M_RelacaoNecessidadesValores.Schema).InnerJoin(M_RelacaoNecessidades.PK_RelacaoNecessidadesColumn, M_RelacaoNecessidadesValores.FK_RelacaoNecessidadesColumn).Where(M_RelacaoNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).ExecuteDataSet().Tables(0)
 
             For Each R As DataRow In DT.Rows
                 Dim PkLinha = R.Try(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, 0)
@@ -376,7 +376,7 @@ Namespace DAL
             Dim DCRes As New Dictionary(Of Integer, Double)
             If Lpks.Count = 0 Then Return DCRes
 
-            Dim DT = DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, M_RelacaoNecessidadesValores.Columns.ValorTotalComIva).From(M_RelacaoNecessidadesValores.Schema).Where(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor).In(Lpks).ExecuteDataSet().Tables(0)
+            Dim DT = DALContab.DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, M_RelacaoNecessidadesValores.Columns.ValorTotalComIva).From(M_RelacaoNecessidadesValores.Schema).Where(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor).In(Lpks).ExecuteDataSet().Tables(0)
 
             ' The column names are literal strings here and must match the table's column names.
             DCRes = DT.ToDictionary(Of Integer, Double)("PK_RelacaoNecessidadesValor", "ValorTotalComIva")
@@ -391,7 +391,7 @@ Namespace DAL
             Dim DCRes As New Dictionary(Of Integer, Double)
             If Lpks.Count = 0 Then Return DCRes
 
-            Dim DT = DB.Select(RelacaoNecessidadesProduto.Columns.Pk_RelacaoNecessidadeProduto, RelacaoNecessidadesProduto.Columns.ValorTotalComIva).From(RelacaoNecessidadesProduto.Schema).Where(RelacaoNecessidadesProduto.Columns.Pk_RelacaoNecessidadeProduto).In(Lpks).ExecuteDataSet().Tables(0)
+            Dim DT = InovarDal.DALSASE.DB.Select(RelacaoNecessidadesProduto.Columns.Pk_RelacaoNecessidadeProduto, RelacaoNecessidadesProduto.Columns.ValorTotalComIva).From(RelacaoNecessidadesProduto.Schema).Where(RelacaoNecessidadesProduto.Columns.Pk_RelacaoNecessidadeProduto).In(Lpks).ExecuteDataSet().Tables(0)
 
             DCRes = DT.ToDictionary(Of Integer, Double)(RelacaoNecessidadesProduto.Columns.Pk_RelacaoNecessidadeProduto, RelacaoNecessidadesProduto.Columns.ValorTotalComIva)
 

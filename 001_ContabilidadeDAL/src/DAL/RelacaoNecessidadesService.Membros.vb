@@ -19,5 +19,252 @@ Namespace DAL
             Return L.Distinct.ToList
         End Function
 
+            ''' <summary>
+        ''' Distinct SASE commitments (Fk_Encargo) whose products are linked to the products of the SASE
+        ''' relation of needs IdRelacaoNecessidades; empty when ASE is not in use.
+        ''' </summary>
+        Public Function GetLstPkCompromissosAssociadosSASE(ByVal IdRelacaoNecessidades As Integer, UsaASE As Boolean) As List(Of Integer)
+            Dim L As New List(Of Integer)
+            If IdRelacaoNecessidades = 0 OrElse Not UsaASE Then Return L
+
+            Dim dt = InovarDal.DALSASE.DB.Select("DISTINCT " & InovarDal.DALSASE.EncargoProduto.Columns.Fk_Encargo).From(InovarDal.DALSASE.RelacaoNecessidadesProduto.Schema).InnerJoin(InovarDal.DALSASE.EncargoProdutoRelNecessidadesProduto.Fk_RelacaoNecessidadesValorColumn, InovarDal.DALSASE.RelacaoNecessidadesProduto.Pk_RelacaoNecessidadeProdutoColumn).InnerJoin(InovarDal.DALSASE.EncargoProduto.Pk_EncargoProdutoColumn, InovarDal.DALSASE.EncargoProdutoRelNecessidadesProduto.Fk_EncargoProdutoColumn).Where(InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.Fk_RelacaoNecessidade).IsEqualTo(IdRelacaoNecessidades).ExecuteDataSet.Tables(0)
+            For Each rw As DataRow In dt.Rows
+                L.Add(DataRows.Try(rw, InovarDal.DALSASE.EncargoProduto.Columns.Fk_Encargo, 0))
+            Next
+            Return L.Distinct.ToList
+        End Function
+
+        ''' <summary>
+        ''' Cancels the open posting packages of the school linked to the relation of needs (column
+        ''' FK_RelacaoNecessidade of the postings table of DataPOC's year), dated DataPOC.
+        ''' </summary>
+        Public Sub AnulaLancamentosPOCERelacaoNecessidade(IDRelacaoNec As Integer, IdEscola As Integer, UtilizadorLOG As String, DataPOC As Date)
+            AnulaLancamentosPOCPorColuna("FK_RelacaoNecessidade", IDRelacaoNec, IdEscola, UtilizadorLOG, DataPOC)
+        End Sub
+
+        ''' <summary>
+        ''' As AnulaLancamentosPOCERelacaoNecessidade, for the SASE relation of needs (column FK_RelacaoNecessidadeSASE).
+        ''' </summary>
+        Public Sub AnulaLancamentosPOCERelacaoNecessidade_Sase(IDRelacaoNecSase As Integer, IdEscola As Integer, UtilizadorLOG As String, DataPOC As Date)
+            AnulaLancamentosPOCPorColuna("FK_RelacaoNecessidadeSASE", IDRelacaoNecSase, IdEscola, UtilizadorLOG, DataPOC)
+        End Sub
+
+        Private Sub AnulaLancamentosPOCPorColuna(Coluna As String, ID As Integer, IdEscola As Integer, UtilizadorLOG As String, DataPOC As Date)
+            If ID = 0 Then Exit Sub
+
+            Dim TabPOC As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(DataPOC.Year)
+            Dim strCmd As String = "SELECT " & TabPOC._NomeTabelaPCampos & "NumeroLancamento, " & TabPOC._NomeTabelaPCampos & "AnoEconomico FROM " & TabPOC._NomeTabela & " "
+            strCmd &= "WHERE " & TabPOC._NomeTabelaPCampos & Coluna & " = @ID AND " & TabPOC._NomeTabelaPCampos & "FK_Escola = @IdEscola "
+            strCmd &= "AND " & TabPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL "
+            strCmd &= "GROUP BY " & TabPOC._NomeTabelaPCampos & "NumeroLancamento, " & TabPOC._NomeTabelaPCampos & "AnoEconomico"
+
+            Dim dt As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strCmd,
+                                                     MilaLia.Core.SQL.Parameter("ID", ID), MilaLia.Core.SQL.Parameter("IdEscola", IdEscola))
+            Dim ContasService As New ContasService
+            For Each dr As DataRow In dt.Rows
+                Dim NumeroLancamento As Integer = DataRows.Try(dr, "NumeroLancamento", 0)
+                Dim AnoEconomico As Integer = DataRows.Try(dr, "AnoEconomico", 0)
+                If NumeroLancamento = 0 OrElse AnoEconomico = 0 Then Continue For
+                ContasService.AnularPacoteLancamentos(DataPOC, AnoEconomico, IdEscola, NumeroLancamento, UtilizadorLOG, Nothing)
+            Next
+        End Sub
+
+            ''' <summary>
+        ''' The products of the SASE relation of needs RN as needs-list values (keyed by the SASE product PK),
+        ''' with the classification, folio, FF and activity of RN.
+        ''' </summary>
+        Public Function GetListaRelacaoNecessidadesValores_SASE(RN As InovarServices.DALDTOsSASE.DTORelacaoNecessidades) As List(Of DALDTOs.DTORelacaoNecessidadesValor)
+            Dim ServSASE As New InovarServices.SASE.RelacaoNecessidadesService
+            Dim Lprods = ServSASE.GetRelacoesNecessidadesProdutosByIDRelacaoNecessidade(RN.PK_RelacaoNecessidade, True)
+            Return DALDTOs.DTOContratacaoPublica.LinhasContratoValoresRN.ToDTORelacaoNecessidadesValor(DALDTOs.DTOContratacaoPublica.LinhasContratoValoresRN.CreateFromRNProdutosASE(RN, 0, Lprods))
+        End Function
+
+        ''' <summary>
+        ''' Saves one line (M_RelacaoNecessidadesValores) of the relation of needs PKRelacaoNecessidades, its
+        ''' cabimento and autorizacao flags set from whether the relation has those dates; links it to its
+        ''' public contract value (M_RelacaoContratoCabimento) when it has one, and writes it to the log
+        ''' version NewVer (none with NewVer 0).
+        ''' </summary>
+        Public Sub SaveLinhaRelacaoNecessidades(Linha As DALDTOs.DTOContratacaoPublica.LinhasContratoValoresRN, PKRelacaoNecessidades As Integer, LogUtilizadorIP As String, NewVer As Integer, TemDataCabimento As Boolean, TemDataAutorizacao As Boolean)
+            Dim v As DALDTOs.DTORelacaoNecessidadesValor = Linha.RNValor
+            Dim rec As New DALContab.M_RelacaoNecessidadesValores(v.PK_RelacaoNecessidadesValor)
+            rec.FK_RelacaoNecessidades = PKRelacaoNecessidades
+            rec.FK_Produto = v.FK_Produto
+            rec.Quantidade = v.Quantidade_Necessaria
+            rec.ValorUnitario = v.Valor_Unitario
+            rec.StockExistente = v.Stock_Existente
+            rec.FK_ClassificacaoEconomica = v.FK_ClassificacaoEconomica
+            rec.FK_Folio = v.FK_Folio
+            rec.FK_Iva = v.FK_Iva
+            rec.ValorTotalComIva = v.ValorTotal_ComIva
+            rec.Cabimentacao = TemDataCabimento
+            rec.Autorizacao = TemDataAutorizacao
+            rec.Economato = v.Economato
+            rec.ObsEconomato = v.ObsEconomato
+            If v.DataEconomato <> Date.MinValue AndAlso v.DataEconomato <> Nothing Then rec.DataEcon = v.DataEconomato
+            rec.Save(LogUtilizadorIP)
+            v.PK_RelacaoNecessidadesValor = rec.PK_RelacaoNecessidadesValor
+
+            If Linha.Fk_ContratoValor > 0 Then
+                Dim Contratos As New ContratacaoPublicaService
+                Contratos.RemoveRelacaoContratoRNValor(rec.PK_RelacaoNecessidadesValor, Linha.RegistoASE)
+                Dim recC As New DALContab.M_RelacaoContratoCabimento()
+                recC.Fk_RelacaoNecessidadeValor = rec.PK_RelacaoNecessidadesValor
+                recC.FK_ContratoValores = Linha.Fk_ContratoValor
+                recC.RegistoASE = Linha.RegistoASE
+                recC.Save(LogUtilizadorIP)
+            End If
+
+            If NewVer = 0 Then Exit Sub
+            Dim ServLOG As New RelNecessidadesLOGService
+            ServLOG.SaveRelacaoNecessidadesValoresLOG(NewVer, False, v, Nothing, LogUtilizadorIP)
+        End Sub
+
+            ''' <summary>
+        ''' As CriaDataTableRelacaoNecComNumeroCabimento, for the SASE relations of needs: a copy of the rows
+        ''' with a NumCabimento column (from GetDcCabimentosSASE of the year before AnoNovo), sorted by
+        ''' NumCabimento and Numero. Without a PK column the input is returned unchanged.
+        ''' </summary>
+        Private Function CriaDataTableRelacaoNecSASEComNumeroCabimento(DTRelacaoNecessidades As DataTable, AnoNovo As Integer) As DataTable
+            Dim ColPK As String = InovarDal.DALSASE.RelacaoNecessidade.Columns.Pk_RelacaoNecessidade
+            If Not DTRelacaoNecessidades.Columns.Contains(ColPK) Then Return DTRelacaoNecessidades
+            Dim dcNumerosCabimento As Dictionary(Of Integer, DALDTOs.DTODadosCabimento) = GetDcCabimentosSASE(AnoNovo - 1)
+            Dim DTCopia As New DataTable
+            For Each col As DataColumn In DTRelacaoNecessidades.Columns
+                DTCopia.Columns.Add(New DataColumn(col.ColumnName, col.DataType))
+            Next
+            If Not DTCopia.Columns.Contains("NumCabimento") Then DTCopia.Columns.Add("NumCabimento", GetType(Integer))
+            DTCopia.AcceptChanges()
+            For Each rnRow As DataRow In DTRelacaoNecessidades.Rows
+                Dim PkRelNec As Integer = DataRows.Try(rnRow, ColPK, 0)
+                Dim NumeroCabimento As Integer = 0
+                If dcNumerosCabimento.ContainsKey(PkRelNec) Then NumeroCabimento = dcNumerosCabimento.Item(PkRelNec).NumeroCabimento
+                DTCopia.ImportRow(rnRow)
+                DTCopia.Rows(DTCopia.Rows.Count - 1).Item("NumCabimento") = NumeroCabimento
+            Next
+            DTCopia = DTCopia.Sort("NumCabimento," & InovarDal.DALSASE.RelacaoNecessidade.Columns.Numero, True).ToTable
+            DTCopia.AcceptChanges()
+            Return DTCopia
+        End Function
+
+        ''' <summary>
+        ''' As the posting copy of CopiaRelacaoNecessidadesContabilidade, for a SASE relation of needs: copies
+        ''' the postings of IDRelacaoNecOrigem (FK_RelacaoNecessidadeSASE, in the postings table of the year
+        ''' before AnoNovo) to the new relation, leaving out annulled and annulling postings; postings that
+        ''' shared a number keep sharing the next number after UltimoNumeroMovimentoPOC, which is advanced.
+        ''' </summary>
+        Private Sub CopiaLancamentosRelNecSASE(AnoNovo As Integer, IDRelacaoNecOrigem As Integer, ByRef UltimoNumeroMovimentoPOC As Integer, IDRelacaoNecNova As Integer, NumeroRelacaoNova As Integer, UtilizadorLOG As String)
+            Dim ObjTabLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(AnoNovo - 1)
+            Dim dtMovimentos As DataTable = DALContab.DB.Select().From(ObjTabLancPoc._NomeTabela) _
+                .Where(ObjTabLancPoc._NomeTabelaPCampos & "[FK_RelacaoNecessidadeSASE]").IsEqualTo(IDRelacaoNecOrigem) _
+                .OrderAsc(ObjTabLancPoc._NomeTabelaPCampos & "[NumeroLancamento]").ExecuteDataSet.Tables(0)
+            If dtMovimentos.Rows.Count = 0 Then Exit Sub
+
+            Dim PksAnulados As List(Of Integer) = dtMovimentos.Distinct("AnulacaoDePK_LancamentoPOC").ToList
+            Dim NumLancamento As Integer = -1
+            For Each Rowx As DataRow In dtMovimentos.Rows
+                Dim PK_Lancamento As Integer = DataRows.Try(Rowx, "PK_LancamentoPOC", 0)
+                Dim NumeroLancamento As Integer = DataRows.Try(Rowx, "NumeroLancamento", 0)
+                If DataRows.Try(Rowx, "AnulacaoDePK_LancamentoPOC", 0) > 0 OrElse PksAnulados.Contains(PK_Lancamento) Then Continue For
+                If NumeroLancamento <> NumLancamento Then
+                    UltimoNumeroMovimentoPOC += 1
+                    NumLancamento = NumeroLancamento
+                End If
+                SaveInGetFromTableLancPocService.SaveLancPoc_CopiaRelNec_Sase(Rowx, AnoNovo, UltimoNumeroMovimentoPOC, NumeroRelacaoNova, IDRelacaoNecNova, UtilizadorLOG)
+            Next
+        End Sub
+
+            ''' <summary>
+        ''' Creates, for a simplified commitment, an accounting relation of needs dated DataMovimento with the
+        ''' next number and the next cabimento number, already cabimentada and autorizada, with one value per
+        ''' product line (on the given classification and folio); each product line is pointed at its new
+        ''' value (FK_RelacaoNecessidadesValor) so that saving the commitment links them; the given postings
+        ''' are saved linked to the new relation. Gives the PK of the new relation.
+        ''' </summary>
+        Public Function CreateRelacaoNecessidadesEncargoSimplificado(LstEncProd As List(Of DALDTOs.DTOEncargoProduto), LancamentoContasPOC As List(Of DALDTOs.DTOLancamentoContaPOC), FKClasseificacaoEconomica As Integer, FK_Folio As Integer, FKRequisitante As Integer, DataMovimento As Date, IdEscola As Integer, AnoEconomico As Integer, UtilizadorLOG As String) As Integer
+            Dim Rel As New DALContab.M_RelacaoNecessidades(0)
+            Rel.FK_Escola = IdEscola
+            Rel.AnoEconomico = AnoEconomico
+            Rel.NumeroRelacao = GetUltimoNumeroRelacao(AnoEconomico) + 1
+            Rel.CodigoRelacao = ""
+            Rel.FK_Requisitante = FKRequisitante
+            Rel.DataRelacao = DataMovimento.Date
+            Rel.DataCabimento = DataMovimento.Date
+            Rel.DataAutorizacao = DataMovimento.Date
+            Rel.Encerrada = False
+            Rel.Save(UtilizadorLOG)
+
+            GuardaCabimento(Rel.PK_RelacaoNecessidades, 0, AnoEconomico, GetUltimoNumeroCabimento(AnoEconomico) + 1, UtilizadorLOG)
+
+            For Each oProduto As DALDTOs.DTOEncargoProduto In LstEncProd
+                Dim Valor As New DALContab.M_RelacaoNecessidadesValores(0)
+                Valor.FK_RelacaoNecessidades = Rel.PK_RelacaoNecessidades
+                Valor.FK_Produto = oProduto.FK_Produto
+                Valor.Quantidade = oProduto.Quantidade_Requisitada
+                Valor.ValorUnitario = oProduto.Preco_SemIva
+                Valor.StockExistente = 0
+                Valor.FK_ClassificacaoEconomica = FKClasseificacaoEconomica
+                Valor.FK_Folio = FK_Folio
+                Valor.Cabimentacao = True
+                Valor.Autorizacao = True
+                Valor.FK_Iva = oProduto.FK_Iva
+                Valor.ValorTotalComIva = Math.Round(oProduto.Quantidade_Requisitada * oProduto.Preco_SemIva, 2)
+                Valor.Save(UtilizadorLOG)
+                oProduto.FK_RelacaoNecessidadesValor = Valor.PK_RelacaoNecessidadesValor
+                oProduto.Numero_RelacaoNecessidades = Rel.NumeroRelacao
+            Next
+
+            If LancamentoContasPOC IsNot Nothing AndAlso LancamentoContasPOC.Count > 0 Then
+                For Each Lanc As DALDTOs.DTOLancamentoContaPOC In LancamentoContasPOC
+                    Lanc._FKRelacaoNecessidades = Rel.PK_RelacaoNecessidades
+                    If String.IsNullOrEmpty(Lanc._DescricaoLancamento) Then Lanc._DescricaoLancamento = "Relação Necess. Nº " & Rel.NumeroRelacao
+                Next
+                Dim ServContas As New ContasService
+                ServContas.SaveLancamentoPOC(IdEscola, AnoEconomico, LancamentoContasPOC, True, UtilizadorLOG, Nothing)
+            End If
+            Return Rel.PK_RelacaoNecessidades
+        End Function
+
+            ''' <summary>
+        ''' The save of a relation of needs for years up to 2018 (no log versions): the header as the later
+        ''' overload saves it, its cabimento number, and its lines (SaveLinhaRelacaoNecessidades without a
+        ''' version). Gives the PK of the relation.
+        ''' </summary>
+        Public Function SaveRelacaoNecessidades(dto As DALDTOs.DTORelacaoNecessidades, dtov As List(Of DALDTOs.DTORelacaoNecessidadesValor), IDEscola As Integer, AnoEconomico As Integer, LogUtilizadorIP As String) As Integer
+            Dim m As New DALContab.M_RelacaoNecessidades(dto.PK_RelacaoNecessidades)
+            m.FK_Escola = IDEscola
+            m.AnoEconomico = AnoEconomico
+            m.NumeroRelacao = dto.Numero_Relacao
+            m.CodigoRelacao = dto.Codigo_Relacao
+            m.FK_Requisitante = dto.FK_Requisitante
+            m.DataRelacao = UtilService.CDateMinha(dto.Data_Relacao)
+            m.Observacoes = dto.Observacoes_Relacao
+            If dto.Data_Economato = "" Then m.DataEconomatoHasValue = False Else m.DataEconomato = UtilService.CDateMinha(dto.Data_Economato)
+            m.ObservacoesEconomato = dto.Observacoes_Economato
+            If dto.Data_Cabimento = "" Then m.DataCabimentoHasValue = False Else m.DataCabimento = UtilService.CDateMinha(dto.Data_Cabimento)
+            m.ObservacoesCabimento = dto.Observacoes_Cabimento
+            If dto.Data_Autorizacao = "" Then m.DataAutorizacaoHasValue = False Else m.DataAutorizacao = UtilService.CDateMinha(dto.Data_Autorizacao)
+            m.ObservacoesAutorizacao = dto.Observacoes_Autorizacao
+            m.Encerrada = dto._RelacaoEncerrada
+            m.FK_TipoRelacaoNecessidades = dto._FKTipoRelacaoNecessidades
+            m.DescricaoTipoRelacaoNecessidades = dto._DescricaoTipoRelacaoNecessidades
+            m.FK_RelacaoNecessidadeSASE = dto.FK_RelacaoNecessidadesSASE
+            m.FK_DestinatarioSaida = dto.IdDestinatarioSaida
+            m.RelacaoSemProdutos = dto._RelacaoSemProdutos
+            m.Medida = dto.Medida
+            m.Save(LogUtilizadorIP)
+
+            If dto.FK_RelacaoNecessidadesSASE > 0 Then
+                GuardaCabimento(0, dto.FK_RelacaoNecessidadesSASE, m.AnoEconomico, dto.NumeroCabimento, LogUtilizadorIP)
+            Else
+                GuardaCabimento(m.PK_RelacaoNecessidades, 0, m.AnoEconomico, dto.NumeroCabimento, LogUtilizadorIP)
+            End If
+
+            For Each v As DALDTOs.DTORelacaoNecessidadesValor In dtov
+                SaveLinhaRelacaoNecessidades(New DALDTOs.DTOContratacaoPublica.LinhasContratoValoresRN(0, False, v), m.PK_RelacaoNecessidades, LogUtilizadorIP, 0, dto.Data_Cabimento <> "", dto.Data_Autorizacao <> "")
+            Next
+            Return m.PK_RelacaoNecessidades
+        End Function
+
     End Class
 End Namespace

@@ -25,7 +25,7 @@ Namespace DAL
         Public Function CheckPodeApagarRelacaoNecessidades(IDRelacaoNec As Integer) As Boolean
             Dim ds As DataSet
 
-            ds = DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor).From(M_RelacaoNecessidadesValores.Schema).Where(M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).IsEqualTo(IDRelacaoNec).And(M_RelacaoNecessidadesValores.Columns.FK_RequisicaoProduto).IsNotEqualTo(0).ExecuteDataSet()
+            ds = DALContab.DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor).From(M_RelacaoNecessidadesValores.Schema).Where(M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).IsEqualTo(IDRelacaoNec).And(M_RelacaoNecessidadesValores.Columns.FK_RequisicaoProduto).IsNotEqualTo(0).ExecuteDataSet()
             ' se não tiver requisições associadas então já pode apagar a Relação de Necessidades
             Return ds.Tables(0).Rows.Count = 0
         End Function
@@ -36,7 +36,7 @@ Namespace DAL
         Public Function CheckPodeApagarLinhaRelacaoNecessidades(IDRelacaoNecValor As Integer) As Boolean
             Dim ds As DataSet
 
-            ds = DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor).From(M_RelacaoNecessidadesValores.Schema).Where(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor).IsEqualTo(IDRelacaoNecValor).And(M_RelacaoNecessidadesValores.Columns.FK_RequisicaoProduto).IsNotEqualTo(0).ExecuteDataSet()
+            ds = DALContab.DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor).From(M_RelacaoNecessidadesValores.Schema).Where(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor).IsEqualTo(IDRelacaoNecValor).And(M_RelacaoNecessidadesValores.Columns.FK_RequisicaoProduto).IsNotEqualTo(0).ExecuteDataSet()
             ' se não tiver requisições associadas então já pode apagar a Relação de Necessidades
             Return ds.Tables(0).Rows.Count = 0
         End Function
@@ -50,7 +50,7 @@ Namespace DAL
         Function CheckNumeroRelacaoNecessidadesJaExiste(IDRelacao As Integer, NumeroRelacao As Integer, AnoEconomico As Integer) As Boolean
             Dim ds As DataSet
 
-            ds = DB.Select(M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades).From(M_RelacaoNecessidades.Schema).Where(M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades).IsNotEqualTo(IDRelacao).And(M_RelacaoNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_RelacaoNecessidades.Columns.NumeroRelacao).IsEqualTo(NumeroRelacao).ExecuteDataSet()
+            ds = DALContab.DB.Select(M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades).From(M_RelacaoNecessidades.Schema).Where(M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades).IsNotEqualTo(IDRelacao).And(M_RelacaoNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_RelacaoNecessidades.Columns.NumeroRelacao).IsEqualTo(NumeroRelacao).ExecuteDataSet()
             Return ds.Tables(0).Rows.Count > 0
         End Function
 
@@ -60,7 +60,7 @@ Namespace DAL
         Function CheckNumeroRelacaoJaExiste(AnoEconomico As Integer, Numero As Integer) As Boolean
             Dim ds As DataSet
 
-            ds = DB.Select(M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades).From(M_RelacaoNecessidades.Schema).Where(M_RelacaoNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_RelacaoNecessidades.Columns.NumeroRelacao).IsEqualTo(Numero).ExecuteDataSet()
+            ds = DALContab.DB.Select(M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades).From(M_RelacaoNecessidades.Schema).Where(M_RelacaoNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_RelacaoNecessidades.Columns.NumeroRelacao).IsEqualTo(Numero).ExecuteDataSet()
             Return ds.Tables(0).Rows.Count > 0
         End Function
 
@@ -72,7 +72,7 @@ Namespace DAL
         Public Overloads Function GetPkRelacaoNecessidades(NumeroRelacao As Integer, AnoEconomico As Integer) As Integer
             Dim ds As DataSet
 
-            ds = DB.Select(M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades).From(M_RelacaoNecessidades.Schema).Where(M_RelacaoNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_RelacaoNecessidades.Columns.NumeroRelacao).IsEqualTo(NumeroRelacao).ExecuteDataSet()
+            ds = DALContab.DB.Select(M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades).From(M_RelacaoNecessidades.Schema).Where(M_RelacaoNecessidades.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_RelacaoNecessidades.Columns.NumeroRelacao).IsEqualTo(NumeroRelacao).ExecuteDataSet()
             If ds.Tables(0).Rows.Count = 0 Then
                 Return 0
             ElseIf ds.Tables(0).Rows(0)(0) Is DBNull.Value Then
@@ -86,7 +86,7 @@ Namespace DAL
             Dim ds As DataSet
 
             ' Only rows with FK_Escola -1 count.
-            ds = DB.Select(M_RelacaoNecessidades.Columns.FK_RelacaoNecessidadeSASE).From(M_RelacaoNecessidades.Schema).Where(M_RelacaoNecessidades.Columns.FK_Escola).IsEqualTo(-1).And(M_RelacaoNecessidades.Columns.FK_RelacaoNecessidadeSASE).IsEqualTo(PkRelacaoNecessidadesSASE).ExecuteDataSet()
+            ds = DALContab.DB.Select(M_RelacaoNecessidades.Columns.FK_RelacaoNecessidadeSASE).From(M_RelacaoNecessidades.Schema).Where(M_RelacaoNecessidades.Columns.FK_Escola).IsEqualTo(-1).And(M_RelacaoNecessidades.Columns.FK_RelacaoNecessidadeSASE).IsEqualTo(PkRelacaoNecessidadesSASE).ExecuteDataSet()
             Return ds.Tables(0).Rows.Count > 0
         End Function
 
@@ -108,7 +108,7 @@ Namespace DAL
             End If
 
             ' tenta apagar os carimbos de cabimentação e autorização
-            ds = DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor).From(M_RelacaoNecessidadesValores.Schema).Where(M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).IsEqualTo(IDRelacaoNec).ExecuteDataSet()
+            ds = DALContab.DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor).From(M_RelacaoNecessidadesValores.Schema).Where(M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).IsEqualTo(IDRelacaoNec).ExecuteDataSet()
             For Each row As DataRow In ds.Tables(0).Rows
                 DeleteLinhaRelacaoNecessidades(CInt(row("PK_RelacaoNecessidadesValor")))
             Next
@@ -120,7 +120,7 @@ Namespace DAL
             TabPOC = UtilsSNCService.GetTableNameLancamentosPOC(DataPOC.Year)
             ' Only the postings table for DataPOC.Year is searched. Postings held in another
             ' year's table do not stop the hard delete.
-            ds = DB.Select(TabPOC._NomeTabelaPCampos & "PK_LancamentoPOC").From(TabPOC._NomeTabela).Where(TabPOC._NomeTabelaPCampos & "[FK_RelacaoNecessidade]").IsEqualTo(IDRelacaoNec).ExecuteDataSet()
+            ds = DALContab.DB.Select(TabPOC._NomeTabelaPCampos & "PK_LancamentoPOC").From(TabPOC._NomeTabela).Where(TabPOC._NomeTabelaPCampos & "[FK_RelacaoNecessidade]").IsEqualTo(IDRelacaoNec).ExecuteDataSet()
             ' With no postings the record is removed. Otherwise it is kept, cleared and its
             ' postings are voided, so FK_RelacaoNecessidade in those postings still points to a
             ' row.
@@ -218,7 +218,7 @@ Namespace DAL
             ' The joins through the encargo link tables return one row per linked encargo, so one
             ' line can come back several times. The inner join on P_Produto leaves out lines whose
             ' product row is missing. Rows are ordered by product name.
-            sqlText = DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, M_RelacaoNecessidadesValores.Columns.FK_Produto, P_Produto.Columns.Nome, M_RelacaoNecessidadesValores.Columns.Quantidade, M_RelacaoNecessidadesValores.Columns.ValorUnitario,
+            sqlText = DALContab.DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, M_RelacaoNecessidadesValores.Columns.FK_Produto, P_Produto.Columns.Nome, M_RelacaoNecessidadesValores.Columns.Quantidade, M_RelacaoNecessidadesValores.Columns.ValorUnitario,
                                      M_RelacaoNecessidadesValores.Columns.StockExistente, M_RelacaoNecessidadesValores.Columns.FK_ClassificacaoEconomica, D_ClassificacaoEconomica.ClassificacaoColumn.QualifiedName & " AS NomeClassificacao",
                                              M_RelacaoNecessidadesValores.Columns.FK_Folio, D_Folio.Columns.TipoFolio, D_Folio.DescricaoColumn.QualifiedName & " AS NomeFolio",
                                              D_FonteFinanciamento.DescricaoColumn.QualifiedName & " AS NomeFF", D_Atividade.NumAtividadeColumn.QualifiedName & " AS NomeAtividade", M_RelacaoNecessidadesValores.Columns.Cabimentacao, M_RelacaoNecessidadesValores.Columns.Autorizacao,
@@ -349,7 +349,7 @@ Namespace DAL
             Dim dic As Dictionary(Of Integer, Tuple(Of List(Of Integer), List(Of Integer))) = New Dictionary(Of Integer, Tuple(Of List(Of Integer), List(Of Integer)))
             Dim ds As DataTable
             Dim sqlText As String
-            sqlText = DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, M_RelacaoNecessidadesValores.Columns.FK_RequisicaoProduto, M_RelacaoNecessidadesValores.Columns.FK_RegistoDiarioFaturas, M_Encargo.Columns.NumeroRequisicao, M_Encargo.Columns.NumeroRDF, M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).
+            sqlText = DALContab.DB.Select(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, M_RelacaoNecessidadesValores.Columns.FK_RequisicaoProduto, M_RelacaoNecessidadesValores.Columns.FK_RegistoDiarioFaturas, M_Encargo.Columns.NumeroRequisicao, M_Encargo.Columns.NumeroRDF, M_RelacaoNecessidadesValores.Columns.FK_RelacaoNecessidades).
                                              From(M_RelacaoNecessidadesValores.Schema).
                                                 LeftOuterJoin(M_EncargoProdutoRelNecessidadesValor.FK_RelacaoNecessidadesValorColumn, M_RelacaoNecessidadesValores.PK_RelacaoNecessidadesValorColumn).
                                                 LeftOuterJoin(M_EncargoProduto.PK_EncargoProdutoColumn, M_EncargoProdutoRelNecessidadesValor.FK_EncargoProdutoColumn).

@@ -1,4 +1,6 @@
-' Stands in for the missing GetValorGuiasRPS_ParaLinhasPagamento_2015 of TribunalContasService: the amount already booked on 2015 payment guides.
+' Stands in for the TribunalContasService members its callers use that the first commit does not hold.
+Imports ContabilidadeDAL.DALDTOs
+
 Namespace DAL
 Partial Public Class TribunalContasService
 
@@ -9,6 +11,28 @@ Partial Public Class TribunalContasService
     ''' </summary>
     Private Function GetValorGuiasRPS_ParaLinhasPagamento_2015(ListaNumeroFF_Valor As List(Of Tuple(Of String, String, Double)), Optional Rubrica As String = "", Optional FF As String = "") As Double
         Return UtilService.Arredonda(ListaNumeroFF_Valor.Where(Function(x) (Rubrica = "" OrElse x.Item1 = Rubrica) AndAlso (FF = "" OrElse x.Item2 = FF)).Sum(Function(x) x.Item3), 2)
+    End Function
+
+    ''' <summary>
+    ''' The classification code in the form the XML codes take ("01.02.03"): its first three groups, each
+    ''' of two digits, with missing groups as "00". Receita tells a revenue code from an expense code;
+    ''' both take the same form.
+    ''' </summary>
+    Private Function GetClassifParaXML(Classificacao As String, Receita As Boolean) As String
+        Dim Grupos As New List(Of String)(Split(Trim(Classificacao), "."))
+        Grupos.RemoveAll(Function(x) x = "")
+        While Grupos.Count < 3
+            Grupos.Add("00")
+        End While
+        Return String.Join(".", Grupos.Take(3).Select(Function(x) x.PadLeft(2, "0"c)))
+    End Function
+
+    ''' <summary>
+    ''' The expense lines of the report from 2014 on: the lines of the management account
+    ''' (GetTribunalContas_Despesas) of the school and economic year.
+    ''' </summary>
+    Public Function GetTribunalContas_Despesas_Apartir2014(PKTribunalContas As Integer, IDEscola As Integer, FKAnoEconomico As Integer, AnoEconomico As Integer, UsaSase As Boolean) As List(Of DTOTribunalContasDespesas)
+        Return GetTribunalContas_Despesas(PKTribunalContas, IDEscola, FKAnoEconomico, UsaSase)
     End Function
 
 End Class

@@ -99,7 +99,7 @@ Namespace DAL
                     DataPrimeiroPagamento = LstCabComp.Select(Function(x) x.DataPagamento).Min
                 End If
 
-                Dim LstAnosPagamento As List(Of String) = LstCabComp.Select(Function(x) x.AnoPagamento).Distinct.ToList
+                Dim LstAnosPagamento As List(Of String) = LstCabComp.Select(Function(x) x.FF).Distinct.ToList
 
                 For Each AnoPagamento As String In LstAnosPagamento
                     If AnoPagamento = "" Then

@@ -241,12 +241,14 @@ Public Class UtilsSNCService
     End Sub
 
     ''' <summary>
-    ''' Called when the years 2021 and 2022 are opened. Neither the callers nor any other code of the
-    ''' project show which table this deletes and rebuilds, so it is not written: it throws rather
-    ''' than guess at a destructive change of the database.
+    ''' Rebuilds the official accounts of the year in D_ContasPOC, as the 2018 opening and
+    ''' MigracaoSNC_V1.InsereNovoPlano do: the rows the school never changed are deleted and the
+    ''' official chart of the year is inserted again around the rows it changed.
     ''' </summary>
     Public Shared Sub DeleteAndCreateContas_Tabela(Ano As Integer, UtilizadorLOG As String)
-        Throw New NotSupportedException("DeleteAndCreateContas_Tabela(" & Ano & "): the table it rebuilds is not known.")
+        Dim strSQL As String = "DELETE FROM " & Tables.D_ContasPOC & " WHERE (AnoCivil = @Ano) AND (ISNULL(AlteracaoEscola,0) = 0)"
+        SQL.X(SubsonicProviderHelpers.Contabilidade, strSQL, SQL.Parameter("Ano", Ano))
+        Call New ContasSNCService().InsertPlanoContasSNCBaseDados(1, Ano, False, UtilizadorLOG, Nothing, 5000)
     End Sub
 
     ''' <summary>

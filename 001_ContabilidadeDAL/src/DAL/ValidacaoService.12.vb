@@ -99,7 +99,7 @@ Partial Public Class ValidacaoService
               Dim escolaCredito As Double = itemRowAP.Try(Of Double)("EscolaCredito", 0)
 
               'Só adiciona se ainda não está na lista (é suposto estar...)
-              If Not list.Exists(Function(x) x.DescricaoLinha1 = "Folha Nº: " & NumeroFolha & "") Then
+              If Not list.Exists(Function(x) x.Descricao_Registo = "Folha Nº: " & NumeroFolha & "") Then
                 ' The record key is the sheet being checked, not the deleted sheet, so several
                 ' lines can share one key.
                 list.Add(New DTOValidadorDadosGerais(_itemFolha, "Folha Nº: " & NumeroFolha & "", "Valor: " & escolaCredito))

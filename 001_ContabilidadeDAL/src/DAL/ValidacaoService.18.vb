@@ -79,7 +79,7 @@ Partial Public Class ValidacaoService
       ' "252.1#511_07_9" it is "511". Rows with no "#", or a blank, non-numeric or unlisted
       ' source, are skipped rather than reported.
       If ("" = fcClassificador_AUT) OrElse Not IsNumeric(fcClassificador_AUT) Then Continue For
-      If Not fontes.Exists(Function(x) x.FONTE = fcClassificador_AUT) Then Continue For
+      If Not fontes.Exists(Function(x) x.Numero_FonteFianciamento = fcClassificador_AUT) Then Continue For
 
       ' A nonzero FK_Encargo takes precedence. A row carrying both keys is checked only against
       ' the accounting charge, never the SASE one.

@@ -19,7 +19,7 @@ Partial Public Class ValidacaoService
         sqlMovimentos &= "SELECT " & tn._NomeTabelaPCampos & "PK_LancamentoPOC, " & tn._NomeTabelaPCampos & "DescricaoLancamento, " & tn._NomeTabelaPCampos & "NumeroLancamento, " & M_FolhaCofre.DataColumn.QualifiedName & ", " & M_FolhaCofre.DescricaoColumn.QualifiedName & ", " & M_FolhaCofre.NumeroDocumentoColumn.QualifiedName & ", " & M_FolhaCofre.PK_FolhaCofreColumn.QualifiedName & " "
         sqlMovimentos &= "FROM " & tn._NomeTabela & " "
         sqlMovimentos &= "INNER JOIN "
-        sqlMovimentos &= Tables.M_FolhaCofre & " ON " & tn._NomeTabelaPCampos & "FK_FolhaCofre = " & M_FolhaCofre.PK_FolhaCofreColumn.QualifiedName & " "
+        sqlMovimentos &= DALContab.Tables.M_FolhaCofre & " ON " & tn._NomeTabelaPCampos & "FK_FolhaCofre = " & M_FolhaCofre.PK_FolhaCofreColumn.QualifiedName & " "
         sqlMovimentos &= "WHERE  (" & tn._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & tn._NomeTabelaPCampos & "CodigoTipoLancamento IN ('" & OrigemLancamento.FCRECCOL5.NomeReduzido & "', '" & OrigemLancamento.FCRECCOL6.NomeReduzido & "')) "
         sqlMovimentos &= "AND (" & tn._NomeTabelaPCampos & "FK_FolhaCofre > 0) AND (LEFT(" & tn._NomeTabelaPCampos & "ContaPOC,2) = '12') "
         sqlMovimentos &= "AND (" & tn._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL)"
@@ -33,7 +33,7 @@ Partial Public Class ValidacaoService
         If allFkFolhasCofreFromMovimentos.Count = 0 Then Return toReturn
 
         sqlMovimentos = "SELECT " & M_ReceitasNaoCobradas.FK_FolhaCofreColumn.QualifiedName & " "
-        sqlMovimentos &= "FROM " & Tables.M_ReceitasNaoCobradas & " "
+        sqlMovimentos &= "FROM " & DALContab.Tables.M_ReceitasNaoCobradas & " "
         ' A receipt only counts when RegistoASE is nonzero and its movement type is 1; the sheet
         ' keys are inlined as integers through BuildIN.
         sqlMovimentos &= "WHERE  (" & M_ReceitasNaoCobradas.FK_FolhaCofreColumn.QualifiedName & " IN " & UtilService.BuildIN(allFkFolhasCofreFromMovimentos, "") & ") AND (" & M_ReceitasNaoCobradas.RegistoASEColumn.QualifiedName & " <> 0 ) AND (" & M_ReceitasNaoCobradas.FK_TipoMovimentoFolhaCofreASEColumn.QualifiedName & " = 1) "
@@ -79,7 +79,7 @@ Partial Public Class ValidacaoService
         ' The entry's FK_FolhaCofre is matched against FK_FolhaCofreInicial, so an entry can
         ' appear once per sheet sharing that initial sheet; the check before the branches keeps
         ' such repeats from adding another error.
-        sqlMovimentos &= Tables.M_FolhaCofre & " ON " & tn._NomeTabelaPCampos & "FK_FolhaCofre = " & M_FolhaCofre.FK_FolhaCofreInicialColumn.QualifiedName & " "
+        sqlMovimentos &= DALContab.Tables.M_FolhaCofre & " ON " & tn._NomeTabelaPCampos & "FK_FolhaCofre = " & M_FolhaCofre.FK_FolhaCofreInicialColumn.QualifiedName & " "
         sqlMovimentos &= "WHERE  (" & tn._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) "
         ' Only sheets with a positive cash debit or credit are examined.
         sqlMovimentos &= "AND ((" & M_FolhaCofre.CaixaDebitoColumn.QualifiedName & " > 0) OR (" & M_FolhaCofre.CaixaCreditoColumn.QualifiedName & " > 0)) AND (" & tn._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL) "
@@ -266,7 +266,7 @@ Partial Public Class ValidacaoService
         ' Total adds the four columns; for example 100 + 0 + 0 + (-150) gives -50, and that
         ' sheet's entries are skipped.
         sqlMovimentos = "SELECT " & M_FolhaCofre.PK_FolhaCofreColumn.QualifiedName & ", (" & M_FolhaCofre.EscolaDebitoColumn.QualifiedName & " + " & M_FolhaCofre.EscolaCreditoColumn.QualifiedName & " + " & M_FolhaCofre.CaixaDebitoColumn.QualifiedName & " + " & M_FolhaCofre.CaixaCreditoColumn.QualifiedName & ") AS Total "
-        sqlMovimentos &= "FROM " & Tables.M_FolhaCofre & " "
+        sqlMovimentos &= "FROM " & DALContab.Tables.M_FolhaCofre & " "
         sqlMovimentos &= "WHERE (" & M_FolhaCofre.PK_FolhaCofreColumn.QualifiedName & " IN " & UtilService.BuildIN(allFkFolhasCofre, "") & ") "
 
         Dim dtValoresFc As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sqlMovimentos, MilaLia.Core.SQL.EmptyParam)

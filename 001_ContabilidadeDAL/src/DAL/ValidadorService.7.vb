@@ -60,7 +60,7 @@ Partial Public Class ValidadorService
             '** Rubricas
             '****************************************************************************
 
-            Dim lstRubricas As List(Of DTORequisicaoFundosRubrica) = RequisicaoFundosService.GetRequisicaoFundosRubricas(IDRequisicao, IDEscola, AnoCivil, Mes)
+            Dim lstRubricas As List(Of DTORequisicaoFundosRubrica) = RequisicaoFundosService.GetRequisicaoFundosRubricas(IDRequisicao, IDEscola, AnoCivil, Mes, Nothing)
             Dim lstGuias As List(Of DTORequisicaoFundosGuia) = RequisicaoFundosService.GetRequisicaoFundosGuias(IDRequisicao)
 
             '****************************************************************************

@@ -177,7 +177,7 @@ Partial Public Class VencimentosService
     ''' safe-batch sheet. It returns the distinct sheet numbers joined by "_", or an empty string
     ''' when there are none. With no ORDER BY, the order is whatever the database returns.
     ''' </summary>
-    Function GetNumerosFolhasVencimentos_ParaIGEFE(FKFolhaVenc As Int32, FKFolhaVencDescricao As Int32, FKFolhaCofre As Int32) As String
+    Function GetNumerosFolhasVencimentos_ParaIGEFE(Optional FKFolhaVenc As Int32 = 0, Optional FKFolhaVencDescricao As Int32 = 0, Optional FKFolhaCofre As Int32 = 0) As String
 
         Dim Resultado As String = ""
 

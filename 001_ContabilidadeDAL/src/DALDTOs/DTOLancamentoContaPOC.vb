@@ -76,6 +76,7 @@ Public Class DTOLancamentoContaPOC
     Public Property _PKPlanoOrcamental As Int32
     Public Property _PkPOC_conta As String
     Public Property _RefSaldoInicial As Int32
+    Public Property _Natureza As String
 
     ' The same values under the other names the callers read them by.
     Public ReadOnly Property PK_LancamentoPOC As Int32

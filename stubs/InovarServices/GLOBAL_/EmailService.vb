@@ -8,9 +8,9 @@ Namespace InovarServices.GLOBAL_
 
         ''' <summary>
         ''' Sends an HTML message to every address in destinatarios; the non-empty entries of
-        ''' anexos are paths of files to attach.
+        ''' anexos are paths of files to attach. True once the message is sent.
         ''' </summary>
-        Public Sub Send(servidorSMTP As String, loginSMTP As String, passwordSMTP As String, portaSMTP As Integer, enableSSL As Boolean, assunto As String, corpo As String, destinatarios As String(), anexos As String())
+        Public Function Send(servidorSMTP As String, loginSMTP As String, passwordSMTP As String, portaSMTP As Integer, enableSSL As Boolean, assunto As String, corpo As String, destinatarios As String(), anexos As String()) As Boolean
             Using message As New MailMessage()
                 message.From = New MailAddress(loginSMTP)
                 For Each d In destinatarios
@@ -30,7 +30,8 @@ Namespace InovarServices.GLOBAL_
                     smtp.Send(message)
                 End Using
             End Using
-        End Sub
+            Return True
+        End Function
 
         ''' <summary>
         ''' True when email is a well-formed address; with verificarFormato False only a non-empty
