@@ -107,7 +107,7 @@ Public Class AseService
     Private Function GetAseSetorGravados(ByVal CodigoPocSegundoNivel As String, ByVal AnoLetivo As Integer) As List(Of DTOPOCEAseSetor)
 
         Dim ret As New List(Of DTOPOCEAseSetor)
-        Dim q As SqlQuery = DB.Select.From(D_POCEASESetor.Schema) _
+        Dim q As SqlQuery = DALContab.DB.Select.From(D_POCEASESetor.Schema) _
             .Where(D_POCEASESetor.Columns.CodigoPOCESeguncoNivel).IsEqualTo(CodigoPocSegundoNivel) _
             .And(D_POCEASESetor.Columns.AnoLetivo).IsEqualTo(AnoLetivo)
         Dim dt As DataSet = q.ExecuteDataSet
@@ -165,7 +165,7 @@ Public Class AseService
     Private Function GetAseSetorCustosGravados(ByVal CodigoPocSegundoNivel As String, ByVal IDSetor As Integer, ByVal AnoLetivo As Integer) As List(Of DTOPOCETipoEnsinoCustos)
 
         Dim ret As New List(Of DTOPOCETipoEnsinoCustos)
-        Dim q As SqlQuery = DB.Select(D_POCEASESetorCusto.Columns.PK_PoceAseSetorCusto,
+        Dim q As SqlQuery = DALContab.DB.Select(D_POCEASESetorCusto.Columns.PK_PoceAseSetorCusto,
                                       D_POCEASESetorCusto.Columns.TipoCusto,
                                       D_POCEASESetorCusto.Columns.NomeCusto,
                                       D_POCEASESetorCusto.Columns.CodigoPOCCusto) _
@@ -291,7 +291,7 @@ Public Class AseService
         D_POCEASESetorEscola.Delete(PK_POCEASESetorEscola)
     End Sub
     Public Function getLogAseSetorCustos(ByVal AnoLetivo As Integer) As String
-        Dim ds As DataSet = DB.Select("MAX (" & D_POCEASESetorCusto.ModifiedOnColumn.QualifiedName & ") AS Ultimo ").From(D_POCEASESetorCusto.Schema) _
+        Dim ds As DataSet = DALContab.DB.Select("MAX (" & D_POCEASESetorCusto.ModifiedOnColumn.QualifiedName & ") AS Ultimo ").From(D_POCEASESetorCusto.Schema) _
              .InnerJoin(D_POCEASESetor.PK_PoceAseSetorColumn, D_POCEASESetorCusto.FK_PoceAseSetorColumn) _
              .Where(D_POCEASESetor.Columns.AnoLetivo).IsEqualTo(AnoLetivo).ExecuteDataSet()
         ' MAX over no rows gives one row holding NULL, which is handled by the next check. In both
@@ -309,7 +309,7 @@ Public Class AseService
         ' The overloads differ only in the filter: sector id and year, sector account code and
         ' year, or year alone. With year alone every sector's schools are listed, so a school can
         ' appear once per sector.
-        Dim ds As DataSet = DB.Select(D_POCEASESetorEscola.Columns.PK_POCEASESetorEscola,
+        Dim ds As DataSet = DALContab.DB.Select(D_POCEASESetorEscola.Columns.PK_POCEASESetorEscola,
                                 D_POCEASESetorEscola.Columns.FK_EscolaAgrupamento,
                                 D_POCEASESetorEscola.Columns.NomeEscola,
                                 D_POCEASESetorEscola.Columns.CodigoEscola,
@@ -340,7 +340,7 @@ Public Class AseService
 
         Dim ret As New List(Of DTOPOCEAseSetorEscola)
 
-        Dim ds As DataSet = DB.Select(D_POCEASESetorEscola.Columns.PK_POCEASESetorEscola,
+        Dim ds As DataSet = DALContab.DB.Select(D_POCEASESetorEscola.Columns.PK_POCEASESetorEscola,
                                 D_POCEASESetorEscola.Columns.FK_EscolaAgrupamento,
                                 D_POCEASESetorEscola.Columns.NomeEscola,
                                 D_POCEASESetorEscola.Columns.CodigoEscola,
@@ -370,7 +370,7 @@ Public Class AseService
 
         Dim ret As New List(Of DTOPOCEAseSetorEscola)
 
-        Dim ds As DataSet = DB.Select(D_POCEASESetorEscola.Columns.PK_POCEASESetorEscola,
+        Dim ds As DataSet = DALContab.DB.Select(D_POCEASESetorEscola.Columns.PK_POCEASESetorEscola,
                                 D_POCEASESetorEscola.Columns.FK_EscolaAgrupamento,
                                 D_POCEASESetorEscola.Columns.NomeEscola,
                                 D_POCEASESetorEscola.Columns.CodigoEscola,

@@ -27,7 +27,7 @@ Public Class ConfiguracoesService
         DTO._EndPointCIBE = srvUtil.TryGetValue(Of String)(D.EndPointCIBE, "")
 
         ' An unset value counts as using the app, while municipality access stays off unless set.
-        DTO.EscolaUsaAplicacaoAlunos = srvUtil.TryGetValue(Of Boolean)(D.UsaAplicacaoGalmelioAlunos, True)
+        DTO.EscolaUsaAplicacaoAlunos = srvUtil.TryGetValue(Of Boolean)(D.UsaAplicacaoInovarAlunos, True)
 
         DTO._PermiteAcessoMunicipio = srvUtil.TryGetValue(Of Boolean)(D.PermiteAcessoMunicipio, False)
 
@@ -46,7 +46,7 @@ Public Class ConfiguracoesService
 
         D.EndPointCIBE = DTO._EndPointCIBE
 
-        D.UsaAplicacaoGalmelioAlunos = DTO.EscolaUsaAplicacaoAlunos
+        D.UsaAplicacaoInovarAlunos = DTO.EscolaUsaAplicacaoAlunos
 
         D.PermiteAcessoMunicipio = DTO._PermiteAcessoMunicipio
 

@@ -117,9 +117,11 @@ Namespace DAL
             sSQL &= "ORDER BY " & T._NomeTabelaPCampos & "NumeroLancamento, " & T._NomeTabelaPCampos & "PK_LancamentoPOC"
             Dim DT As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("AnoEconomico", AnoEconomico),
                                         {SQL.Parameter("FKOrcamentoReceita", FKOrcamentoReceita)})
+            Dim FKFonteFinanc As Integer = New E_OrcamentoReceita(FKOrcamentoReceita).FK_FonteFinanciamento
             Dim Res As List(Of DTOLancamentoContaPOC) = BuildLancamentosOrcamento(Nothing, DT)
             For Each L As DTOLancamentoContaPOC In Res
                 L._PKOrcamentoReceita = FKOrcamentoReceita
+                L.FKFonteFinanciamento = FKFonteFinanc
             Next
             Return Res
         End Function

@@ -34,5 +34,29 @@ Namespace DAL
             Return Dic
         End Function
 
+        ''' <summary>
+        ''' True quando o compromisso (PKEncargo, ou o da SASE PKEncargoSASE com PKEncargo 0) tem lançamentos de
+        ''' autorização de pagamento (RDFAUT) no ano que não são anulações nem foram anulados.
+        ''' </summary>
+        Public Function checkCompromissoComAutorizacaoPagamento(PKEncargo As Integer, PKEncargoSASE As Integer, AnoEconomico As Integer) As Boolean
+            Dim T As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
+            Dim P As String = T._NomeTabelaPCampos
+            Dim sSQL As String = "SELECT COUNT(*) AS Total FROM " & T._NomeTabela & " "
+            sSQL &= "WHERE (" & P & "CodigoTipoLancamento = @CodigoTipoLancamento) AND (" & P & "AnoEconomico = @AnoEconomico) "
+            If PKEncargo <> 0 Then
+                sSQL &= "AND (" & P & "FK_Encargo = @PKEncargo) "
+            Else
+                sSQL &= "AND (" & P & "FK_EncargoSASE = @PKEncargoSASE) "
+            End If
+            sSQL &= "AND (" & P & "AnulacaoDePK_LancamentoPOC IS NULL) "
+            sSQL &= "AND (" & P & "PK_LancamentoPOC NOT IN (SELECT A.AnulacaoDePK_LancamentoPOC FROM " & T._NomeTabela & " AS A WHERE A.AnulacaoDePK_LancamentoPOC IS NOT NULL))"
+            Dim dt As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sSQL,
+                                                     MilaLia.Core.SQL.Parameter("CodigoTipoLancamento", OrigemLancamento.RDFAUT.NomeReduzido),
+                                                     MilaLia.Core.SQL.Parameter("AnoEconomico", AnoEconomico),
+                                                     MilaLia.Core.SQL.Parameter("PKEncargo", PKEncargo),
+                                                     MilaLia.Core.SQL.Parameter("PKEncargoSASE", PKEncargoSASE))
+            Return dt.Rows.Count > 0 AndAlso CInt(dt.Rows(0)("Total")) > 0
+        End Function
+
     End Class
 End Namespace

@@ -116,7 +116,7 @@ Public Class EstatisticaFornecedorService
             'P/ fornecedores Ases.
             If ID_Fornecedor < 0 Then
                 ' The ID is stored negated, so it is flipped back before the lookup.
-                Dim rFornAse As DTOFornecedor = d.GetDadosFornecedor(-1 * ID_Fornecedor, 0)
+                Dim rFornAse As InovarServices.DALDTOs.DTOFornecedor = d.GetDadosFornecedor(-1 * ID_Fornecedor, 0)
                 Nome_Fornecedor = rFornAse.Nome_Fornecedor
             Else 'P/ Fornecedores Cont.
                 Dim rFornCont As New DALContab.F_Fornecedor(ID_Fornecedor)
@@ -152,7 +152,7 @@ Public Class EstatisticaFornecedorService
                 End If
             ElseIf Item < 0 Then
                 'Verifico o NIF.
-                Dim fAse As DTOFornecedor = d.GetDadosFornecedor(-1 * Item, 0)
+                Dim fAse As InovarServices.DALDTOs.DTOFornecedor = d.GetDadosFornecedor(-1 * Item, 0)
                 If fAse.NIF_Fornecedor.Length >= 9 Then
                     Dim fCont As New DALContab.F_Fornecedor(DALContab.F_Fornecedor.Columns.NIF, fAse.NIF_Fornecedor)
                     If Not fCont.IsNew Then

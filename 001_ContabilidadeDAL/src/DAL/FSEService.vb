@@ -654,7 +654,7 @@ Public Class FSEService
     ''' Returns 0 when the funding source is not found for the year.
     ''' </summary>
     Public Function DaIDFF(ByVal AnoCivil As Integer, ByVal FonteFinanc As String) As Integer
-        Dim objFF As D_FonteFinanciamento = DB.Select().From(D_FonteFinanciamento.Schema).Where(D_FonteFinanciamento.Columns.AnoEconomico).IsEqualTo(AnoCivil).And(D_FonteFinanciamento.Columns.NumFonteFinanciamento).IsEqualTo(FonteFinanc).ExecuteSingle(Of D_FonteFinanciamento)
+        Dim objFF As D_FonteFinanciamento = DALContab.DB.Select().From(D_FonteFinanciamento.Schema).Where(D_FonteFinanciamento.Columns.AnoEconomico).IsEqualTo(AnoCivil).And(D_FonteFinanciamento.Columns.NumFonteFinanciamento).IsEqualTo(FonteFinanc).ExecuteSingle(Of D_FonteFinanciamento)
         If objFF Is Nothing Then
             Return 0
         Else
@@ -667,7 +667,7 @@ Public Class FSEService
     ''' Returns 0 when the activity is not found for the year.
     ''' </summary>
     Public Function DaIDActividade(ByVal AnoCivil As Integer, ByVal Atividade As String) As Integer
-        Dim objAtvid As D_Atividade = DB.Select().From(D_Atividade.Schema).Where(D_Atividade.Columns.AnoEconomico).IsEqualTo(AnoCivil).And(D_Atividade.Columns.NumAtividade).IsEqualTo(Atividade).ExecuteSingle(Of D_Atividade)
+        Dim objAtvid As D_Atividade = DALContab.DB.Select().From(D_Atividade.Schema).Where(D_Atividade.Columns.AnoEconomico).IsEqualTo(AnoCivil).And(D_Atividade.Columns.NumAtividade).IsEqualTo(Atividade).ExecuteSingle(Of D_Atividade)
 
         If objAtvid Is Nothing Then
             Return 0
@@ -681,7 +681,7 @@ Public Class FSEService
     Public Function DaDadosEscolaCybeLioilidade() As DataTable
         Dim strSql As String = ""
         strSql = "SELECT NomeImpressao AS Escola, Telefone, Fax, Email, Morada, LocalidadeImpressao AS Localidade, FK_CodigoPostal AS ID_CODIGO_POSTAL, '' AS LOCAL, NIB, NIF, IBAN, BICSWIFT "
-        strSql += "FROM " & Tables.D_Escola
+        strSql += "FROM " & DALContab.Tables.D_Escola
         Dim x = SQL.Q(SubsonicProviderHelpers.Contabilidade, strSql, SQL.EmptyParam)
         Return x
     End Function
@@ -701,7 +701,7 @@ Public Class FSEService
             Codigo = -2
         End If
 
-        Dim objFornecedor As F_Fornecedor = DB.Select().From(F_Fornecedor.Schema).Where(F_Fornecedor.Columns.TipoFornecedor).IsEqualTo(Tipo).And(F_Fornecedor.Columns.CodigoInterno).IsEqualTo(Codigo).ExecuteSingle(Of F_Fornecedor)
+        Dim objFornecedor As F_Fornecedor = DALContab.DB.Select().From(F_Fornecedor.Schema).Where(F_Fornecedor.Columns.TipoFornecedor).IsEqualTo(Tipo).And(F_Fornecedor.Columns.CodigoInterno).IsEqualTo(Codigo).ExecuteSingle(Of F_Fornecedor)
         If objFornecedor Is Nothing Then
             Return 0
         Else
@@ -870,7 +870,7 @@ Public Class FSEService
         Dim Contas As Dictionary(Of String, DTOContas) = objService.GetContas(1, False, AnoEconomico)
         Dim ListaOriginem = {OrigemLancamento.RDF.NomeReduzido, OrigemLancamento.RDFRELNEC.NomeReduzido}.ToList
 
-        Dim ds = DB.Select(TName._NomeTabelaPCampos & "*").From(TName._NomeTabela).Where(TName._NomeTabelaPCampos & "[FK_Encargo]").IsEqualTo(FKEncargo) _
+        Dim ds = DALContab.DB.Select(TName._NomeTabelaPCampos & "*").From(TName._NomeTabela).Where(TName._NomeTabelaPCampos & "[FK_Encargo]").IsEqualTo(FKEncargo) _
             .And(TName._NomeTabelaPCampos & "[CodigoTipoLancamento]").In(ListaOriginem) _
             .OrderAsc(TName._NomeTabelaPCampos & "[PK_LancamentoPOC]") _
             .ExecuteDataSet

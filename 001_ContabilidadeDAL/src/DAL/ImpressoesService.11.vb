@@ -347,7 +347,7 @@ Partial Public Class ImpressoesService
 
             Dim PKFolio As Integer = 0
             Dim drF As DTOFolio
-            drF = ldtFolios.FirstOrDefault(Function(x) x.FK_Atividade = IDAtividade AndAlso x.FK_FonteFinanciamento = FF AndAlso x.ClassificacaoEconomica = Rubrica AndAlso x.Alinea = Alinea)
+            drF = ldtFolios.FirstOrDefault(Function(x) x.FK_Atividade = IDAtividade AndAlso x.FK_FonteFinanciamento = FF AndAlso x.Classificacao_Folio = Rubrica AndAlso x.ClassifAlinea_Folio = Alinea)
             ' When no folio matches, PKFolio stays 0 and the budget lookup filters on IDFolio = 0.
             If drF IsNot Nothing Then PKFolio = drF.PK_Folio
 

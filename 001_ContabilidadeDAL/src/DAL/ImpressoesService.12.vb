@@ -237,7 +237,7 @@ Partial Public Class ImpressoesService
                     Continue For
                 End If
                 Dim FkFolio As Integer = DataRows.Try(Row, "Fk_Folio", 0)
-                Dim DReducaoFolio = FolioList.FirstOrDefault(Of DTOFolio)(Function(Item) Item.ID_Folio = FkFolio)
+                Dim DReducaoFolio = FolioList.FirstOrDefault(Function(Item) Item.PK_Folio = FkFolio)
                 ' ASE rows are kept only when their folio appears in the start year's folio list
                 ' and that folio's classification equals ClassifEcon.
                 If DReducaoFolio Is Nothing OrElse Not DReducaoFolio.Classificacao_Folio = ClassifEcon Then

@@ -83,9 +83,9 @@ Partial Public Class ImpressoesService
                 If DicRegulMenos.ContainsKey(Conta) Then ativonc.Regularizacoes = Arredonda(DicRegulMenos(Conta), 2)
 
                 ' Entry types outside these two groups still create the row but change no amount.
-                If IsIn(rec._CodigoTipoLancamento, New String() {OrigemLancamento.SALDOSINICIASV2.NomeReduzido, OrigemLancamento.SALDOSINICIAS.NomeReduzido}) Then
+                If rec._CodigoTipoLancamento.IsIn(New String() {OrigemLancamento.SALDOSINICIASV2.NomeReduzido, OrigemLancamento.SALDOSINICIAS.NomeReduzido}) Then
                     ativonc.SaldoInicial = Arredonda(rec._ValorDebito - rec._ValorCredito, 2)
-                ElseIf IsIn(rec._CodigoTipoLancamento, New String() {OrigemLancamento.AQUISICAOBENS.NomeReduzido, OrigemLancamento.RDF.NomeReduzido, OrigemLancamento.REGMANUAL.NomeReduzido}) Then
+                ElseIf rec._CodigoTipoLancamento.IsIn(New String() {OrigemLancamento.AQUISICAOBENS.NomeReduzido, OrigemLancamento.RDF.NomeReduzido, OrigemLancamento.REGMANUAL.NomeReduzido}) Then
                     ativonc.Reforcos = Arredonda(rec._ValorDebito - rec._ValorCredito, 2)
                 Else
                 End If
@@ -97,10 +97,10 @@ Partial Public Class ImpressoesService
             Else
                 Dim ativonc As DTOAmortizacoesProvisoes = DICAtivosNaoCorrentes(Conta)
 
-                If IsIn(rec._CodigoTipoLancamento, New String() {OrigemLancamento.SALDOSINICIASV2.NomeReduzido, OrigemLancamento.SALDOSINICIAS.NomeReduzido}) Then
+                If rec._CodigoTipoLancamento.IsIn(New String() {OrigemLancamento.SALDOSINICIASV2.NomeReduzido, OrigemLancamento.SALDOSINICIAS.NomeReduzido}) Then
                     ativonc.SaldoInicial += (rec._ValorDebito - rec._ValorCredito)
                     ativonc.SaldoInicial = Arredonda(ativonc.SaldoInicial, 2)
-                ElseIf IsIn(rec._CodigoTipoLancamento, New String() {OrigemLancamento.AQUISICAOBENS.NomeReduzido, OrigemLancamento.RDF.NomeReduzido, OrigemLancamento.REGMANUAL.NomeReduzido}) Then
+                ElseIf rec._CodigoTipoLancamento.IsIn(New String() {OrigemLancamento.AQUISICAOBENS.NomeReduzido, OrigemLancamento.RDF.NomeReduzido, OrigemLancamento.REGMANUAL.NomeReduzido}) Then
                     ativonc.Reforcos += (rec._ValorDebito - rec._ValorCredito)
                     ativonc.Reforcos = Arredonda(ativonc.Reforcos, 2)
                 Else

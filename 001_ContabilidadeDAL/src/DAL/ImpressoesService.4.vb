@@ -83,7 +83,7 @@ Namespace DAL
                 ' dataStr is the first of the month as dd-MM-yyyy text. For example, Mes 3 gives
                 ' "01-03-" followed by the year, and months 10 to 12 need no leading zero.
                 dataStr = "01-" & If(Mes < 10, "0", "") & Mes & "-" & AnoEconomico
-                Dim DTOcolunas As DTOFolhaCofre = folhaCofreManager.GetSaldoAnteriorFolhaCofreColunas(IDEscola, AnoEconomico, dataStr)
+                Dim DTOcolunas As DTOSaldosAnoEconomico = folhaCofreManager.GetSaldoAnteriorFolhaCofreColunas(IDEscola, AnoEconomico, dataStr)
                 Dim DTOFolha As DTOFolhaCofre = folhaCofreManager.GetSaldoAnteriorFolhaCofre(IDEscola, AnoEconomico, dataStr, False)
 
                 ' The opening row's Total is the rounded sum of the five column balances, e.g.

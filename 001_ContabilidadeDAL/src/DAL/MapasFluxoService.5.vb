@@ -44,7 +44,7 @@ Partial Public Class MapasFluxoService
                           End Function)
             ' Rows whose four amounts add up to zero are left out.
             LstGuiasDescriminadas.AddRange(LstGD.Where(Function(x) Not (x.Saldo_Anterior + x.Valor_Saidas + x.Valor_Entradas + x.Saldo = 0)))
-            For Each Guia As DTOGuiaReceita In LstGuiasReceita.Where(Function(x) x.TabelaOrigem = NumFF)
+            For Each Guia As DTOGuiaReceita In LstGuiasReceita.Where(Function(x) x._FF = NumFF)
                 ' Guides with no _NReqFundos are skipped, so their refund rows are never read.
                 If Guia._NReqFundos = 0 Then Continue For
                 Dim LstGDCR As List(Of DTOGuiasDescriminadas) = New GuiasService().GetListaGuiaReceitaDescriminada(Guia._PKGuia, AnoEconomico, IdEscola, NumFF, DataFinalPesquisa)
@@ -58,7 +58,7 @@ Partial Public Class MapasFluxoService
 #End Region
         ' The key is Tag and classification joined by "#", so each source and classification pair
         ' is totalled on its own.
-        Dim ListClassEcFF As List(Of String) = LstGuiasDescriminadas.Select(Function(x) x.Tag & "#" & x.ClassEc).Distinct.ToList
+        Dim ListClassEcFF As List(Of String) = LstGuiasDescriminadas.Select(Function(x) CStr(x.Tag) & "#" & x.ClassEc).Distinct.ToList
 
 #Region "FF de receita"
         Dim DadosGerais As New List(Of DadosGeraisRubrica)
@@ -100,7 +100,7 @@ Partial Public Class MapasFluxoService
 
 #End Region
 #Region "Devoluções"
-        Dim ListClassEcFFDevo As List(Of String) = LstGuiasDescriminadasCR.Select(Function(x) x.Tag & "#" & x.ClassEc).Distinct.ToList
+        Dim ListClassEcFFDevo As List(Of String) = LstGuiasDescriminadasCR.Select(Function(x) CStr(x.Tag) & "#" & x.ClassEc).Distinct.ToList
         ' Keys already used for a guide line are skipped so their refunds are not counted twice.
         For Each ClassEc_ As String In ListClassEcFFDevo.Where(Function(x) Not LstFFReceitasPropias.Contains(x))
             Dim Guias As List(Of DTOGuiasDescriminadas) = LstGuiasDescriminadasCR.FindAll(Function(x) x.Tag & "#" & x.ClassEc = ClassEc_)

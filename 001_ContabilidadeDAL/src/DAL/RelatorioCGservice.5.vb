@@ -324,7 +324,7 @@ Partial Public Class RelatorioCGservice
     Private Function GetValoresBalanco(lst As List(Of SNCMapaBalanco.Dados), linha As SNCMapaBalanco.DescricaoLinha) As Tuple(Of Double, Double)
         ' Only the first entry with the matching line type is used. If there is none, both values
         ' are 0.
-        Dim entry = lst.Find(Function(x) x.descricao = linha)
+        Dim entry = lst.Find(Function(x) x.CodigoLinha = linha.Codigo)
 
         If entry Is nothing Then return Tuple.Create(0R, 0R)
 

@@ -80,7 +80,7 @@ Partial Public Class RelatorioCGservice
 
         Dim l As SNCMapaDemoResultadosService.Dados
 
-        l = lst.Find(Function(x) x.RendimentosGastos = linha)
+        l = lst.Find(Function(x) x.CodDescricaoLinha = linha.Codigo)
 
 
         ' If no line matches, both periods come back as zero. The placeholders then receive zero
@@ -227,7 +227,7 @@ Partial Public Class RelatorioCGservice
 
         Dim l As DTODesempenhoOrcamental
 
-        l = lst.Find(Function(x) x.TipoReceitaDespesa = DesempenhoOrcamentalService.TipoReceitaDespesa.Nenhum AndAlso x.CodRubrica = linha)
+        l = lst.Find(Function(x) x.TipoReceitaDespesa = SNCOrcamentoService.TipoReceitaDespesa.Nenhum AndAlso x.Codigo = linha.NomeReduzido)
 
 
         If l Is Nothing Then
@@ -242,7 +242,7 @@ Partial Public Class RelatorioCGservice
 
         Dim l As DTODesempenhoOrcamental
 
-        l = lst.Find(Function(x) x.TipoReceitaDespesa = DesempenhoOrcamentalService.TipoReceitaDespesa.Nenhum AndAlso x.CodRubrica = linha)
+        l = lst.Find(Function(x) x.TipoReceitaDespesa = SNCOrcamentoService.TipoReceitaDespesa.Nenhum AndAlso x.Codigo = linha.NomeReduzido)
 
         ' A missing row gives 0, so the placeholder is filled with zero.
         Return If(l Is Nothing, 0, l.FundosAlheios)

@@ -39,7 +39,7 @@ Partial Public Class RelatorioCGservice
 
 
         ' The header is the first row, so the formatting loop below also applies to it.
-        Dim newTable As Table = RelatorioCGservice.CriaTabela(d, listaDados, Xceed.Words.NET.AutoFit.Contents)
+        Dim newTable As Table = CriaTabela(d, listaDados, Xceed.Words.NET.AutoFit.Contents)
 
 
         For Each Row As Row In newTable.Rows
@@ -101,7 +101,7 @@ Partial Public Class RelatorioCGservice
         ' The totals row is added unconditionally here.
         listaDados.Add(New String() {"", "", Totais.Orcamento.ToString("n") & "€", Totais.Receitas.ToString("n") & "€", Totais.Despesas.ToString("n") & "€", Totais.Saldo.ToString("n") & "€"})
 
-        Dim newTable As Table = RelatorioCGservice.CriaTabela(d, listaDados, Xceed.Words.NET.AutoFit.Contents)
+        Dim newTable As Table = CriaTabela(d, listaDados, Xceed.Words.NET.AutoFit.Contents)
 
         For Each Row As Row In newTable.Rows
 
@@ -145,7 +145,7 @@ Partial Public Class RelatorioCGservice
         listaDados.Add(New String() {"", "", Totais.Receitas.ToString("n") & "€", Totais.Despesas.ToString("n") & "€", Totais.Saldo.ToString("n") & "€"})
 
 
-        Dim newTable As Table = RelatorioCGservice.CriaTabela(d, listaDados, Xceed.Words.NET.AutoFit.Contents)
+        Dim newTable As Table = CriaTabela(d, listaDados, Xceed.Words.NET.AutoFit.Contents)
 
         For Each Row As Row In newTable.Rows
 
@@ -199,7 +199,7 @@ Partial Public Class RelatorioCGservice
         Sql &= Tables.VencimentosAbono & " ON " & Vencimento.Pk_VencimentoColumn.QualifiedName & " = " & VencimentosAbono.Fk_VencimentoColumn.QualifiedName & " INNER JOIN "
         Sql &= Tables.TabelaRubrica & " ON " & VencimentosAbono.Fk_AbonoColumn.QualifiedName & " = " & TabelaRubrica.Pk_TabelaRubricaColumn.QualifiedName & " "
         Sql &= "WHERE (" & Vencimento.AnoColumn.QualifiedName & " = @_AnoEconomico) AND (" & Vencimento.Fk_EscolaColumn.QualifiedName & " = 1) "
-        Sql &= "AND (" & Vencimento.MesColumn.QualifiedName & " IN " & UtilService.BuildIN(Of Integer)(ListMeses, "") & ") "
+        Sql &= "AND (" & Vencimento.MesColumn.QualifiedName & " IN " & UtilService.BuildIN(ListMeses, "") & ") "
 
         ' The Aposentacao CASE must stay identical to the one in the SELECT, because the grouping
         ' is on that expression.
@@ -219,7 +219,7 @@ Partial Public Class RelatorioCGservice
         Sql &= "WHERE (" & Vencimento.AnoColumn.QualifiedName & " = @_AnoEconomico) AND (" & Vencimento.Fk_EscolaColumn.QualifiedName & " = 1) "
         ' This month list must match the first query's, so that people counted there are excluded
         ' here and nobody is counted in both halves.
-        Sql &= "AND (" & Vencimento.MesColumn.QualifiedName & " IN " & UtilService.BuildIN(Of Integer)(ListMeses, "") & ") "
+        Sql &= "AND (" & Vencimento.MesColumn.QualifiedName & " IN " & UtilService.BuildIN(ListMeses, "") & ") "
         Sql &= ")) AND (" & Pessoal.DeletedColumn.QualifiedName & " = 0) "
         ' Grouping by Pk_Pessoal makes each row here count exactly one person.
         Sql &= "GROUP BY " & Pessoal.DocenteColumn.QualifiedName & ", " & Pessoal.Id_CategoriaColumn.QualifiedName & ", " & Pessoal.Pk_PessoalColumn.QualifiedName & ", " & Pessoal.VinculoColumn.QualifiedName & " "

@@ -114,7 +114,7 @@ Public Class SNCLiquidacaoService
             If Conta7Usar <> "" Then
                 ' Only the first 14 characters of the rubric are used for mapping. An activity of
                 ' "000" is passed as empty.
-                ContaContabilisticaDTO = MapeadorPOC_Oficial.GetContaPocOficial(DataLancamento.Year, , Mid(Rubrica, 1, 14), FF, IIf(Atividade = "000", "", Atividade), New List(Of String)({Conta7Usar}))
+                ContaContabilisticaDTO = MapeadorPOC_Oficial.GetContaPocOficial(DataLancamento.Year, 0, Mid(Rubrica, 1, 14), FF, IIf(Atividade = "000", "", Atividade), New List(Of String)({Conta7Usar}))
                 'Caso a conta não exista no PL mas seja controlada pelo sistema a forma de palarra tem de ser atribuida manualmente
                 If ContaContabilisticaDTO._CodigoConta = "" Then
                     ContaContabilisticaDTO._CodigoConta = Conta7Usar
@@ -123,7 +123,7 @@ Public Class SNCLiquidacaoService
 
                 ' With no explicit class 7 account, the mapper is restricted to accounts starting
                 ' with "7".
-                ContaContabilisticaDTO = MapeadorPOC_Oficial.GetContaPocOficial(DataLancamento.Year, , Mid(Rubrica, 1, 14), FF, IIf(Atividade = "000", "", Atividade), New List(Of String)({"7"}))
+                ContaContabilisticaDTO = MapeadorPOC_Oficial.GetContaPocOficial(DataLancamento.Year, 0, Mid(Rubrica, 1, 14), FF, IIf(Atividade = "000", "", Atividade), New List(Of String)({"7"}))
             End If
 
             Dim des As String = New ContasService().GetDescricaoContaPOCE(ContaContabilisticaDTO._CodigoConta, DataLancamento.Year)
@@ -141,7 +141,7 @@ Public Class SNCLiquidacaoService
         ' credit side, each for the full amount. It is added after the financial entries, so the
         ' negative-amount swap also applies to it.
         Dim ContaContabilisticaDTO1 As DTOContas
-        ContaContabilisticaDTO1 = MapeadorPOC_Oficial.GetContaPocOficial(DataLancamento.Year, , Mid(Rubrica, 1, 14), FF, IIf(Atividade = "000", "", Atividade), New List(Of String)({"0152"}))
+        ContaContabilisticaDTO1 = MapeadorPOC_Oficial.GetContaPocOficial(DataLancamento.Year, 0, Mid(Rubrica, 1, 14), FF, IIf(Atividade = "000", "", Atividade), New List(Of String)({"0152"}))
         Dim des1 As String = New ContasService().GetDescricaoContaPOCE(ContaContabilisticaDTO1._CodigoConta, DataLancamento.Year)
         ListDTOLCP.Add(New DTOLancamentoContaPOC(
                                   0, 0,
@@ -153,7 +153,7 @@ Public Class SNCLiquidacaoService
                                   Valor, 0, "", False, 0, 0, 0, 0, 0, 0, 0, des1, 0, 0, 0, 0, 0, 0, 0, PKReceitaNC, 0, 0, 0, 0, 0, 0, Date.Now, 0, ""))
 
         Dim ContaContabilisticaDTO2 As DTOContas
-        ContaContabilisticaDTO2 = MapeadorPOC_Oficial.GetContaPocOficial(DataLancamento.Year, , Mid(Rubrica, 1, 14), FF, IIf(Atividade = "000", "", Atividade), New List(Of String)({"014"}))
+        ContaContabilisticaDTO2 = MapeadorPOC_Oficial.GetContaPocOficial(DataLancamento.Year, 0, Mid(Rubrica, 1, 14), FF, IIf(Atividade = "000", "", Atividade), New List(Of String)({"014"}))
         Dim des2 As String = New ContasService().GetDescricaoContaPOCE(ContaContabilisticaDTO2._CodigoConta, DataLancamento.Year)
         ListDTOLCP.Add(New DTOLancamentoContaPOC(
                                   0, 0,

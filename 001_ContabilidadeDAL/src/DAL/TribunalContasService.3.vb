@@ -413,7 +413,7 @@ Namespace DAL
                 ListaPKOrcamentoReceitaValor.Add(-99)
             End If
             ' Only initial revenue budget postings with a nonzero PKOrigem are kept.
-            Dim LDTOContaPOCOrcamentoEstado = cSer.GetLancamentosPOCOrcamentoReceitas(IDEscola, AnoTC, ListaPKOrcamentoReceitaValor, OrigemLancamento.ORCRECINIC.NomeReduzido).FindAll(Function(x) x.DRead("PKOrigem") <> 0)
+            Dim LDTOContaPOCOrcamentoEstado = cSer.GetLancamentosPOCOrcamentoReceitas(IDEscola, AnoTC, ListaPKOrcamentoReceitaValor, OrigemLancamento.ORCRECINIC.NomeReduzido).FindAll(Function(x) x._PKOrigem <> 0)
 
             ' Fills ListaTCReceita in place; nothing is returned from this call.
             TribunalContas_Receitas_CriaLinhas(IDEscola, AnoTC, ListaTCReceita, LDistinctRubricaEstado, ListaParasPreenherTodaAsContasLancadasParaaFFSuperior, ListaOrcamentosReceitaLinha, LDTOContaPOCOrcamentoEstado, dictMapeadorReceitasEstado, ListaMovimentosPOC_POCE005, ConsiderarReceitaComoRepSaldos)

@@ -82,7 +82,7 @@ Public Class UtilService
     ''' <param name="NumeroCasas">Numero de casas decimais</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function Arredonda(ByVal Valor As Double, ByVal NumeroCasas As Integer) As Double
+    Public Shared Function Arredonda(ByVal Valor As Double, Optional ByVal NumeroCasas As Integer = 2) As Double
         If Valor < 0D Then
             Return Math.Round(Valor - 1E-10, NumeroCasas, MidpointRounding.AwayFromZero)
         Else
@@ -97,7 +97,7 @@ Public Class UtilService
     ''' <param name="NumeroCasas">Numero de casas decimais</param>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Shared Function Arredonda(ByVal Valor As Decimal, ByVal NumeroCasas As Integer) As Decimal
+    Public Shared Function Arredonda(ByVal Valor As Decimal, Optional ByVal NumeroCasas As Integer = 2) As Decimal
         If Valor < 0D Then
             Return Math.Round(Valor - 1E-10, NumeroCasas, MidpointRounding.AwayFromZero)
         Else

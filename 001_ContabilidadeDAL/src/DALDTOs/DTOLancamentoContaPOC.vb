@@ -77,6 +77,7 @@ Public Class DTOLancamentoContaPOC
     Public Property _PkPOC_conta As String
     Public Property _RefSaldoInicial As Int32
     Public Property _Natureza As String
+    Public Property FKFonteFinanciamento As Int32
 
     ' The same values under the other names the callers read them by.
     Public ReadOnly Property PK_LancamentoPOC As Int32

@@ -3,6 +3,7 @@ Namespace InovarServices.DALDTOs
 
     Public Class DTOGuiaDescontoVencimento
         Public Property Data_Guia As String
+        Public Property Data_Pagamento As String
         Public Property Descricao_Guia As String
         Public Property Tipo_Desconto As Integer
         Public Property Valor_Guia As Double
