@@ -1,6 +1,11 @@
 ' Stands in for the ContasService members its callers use that the first commit does not hold.
 Imports ContabilidadeDAL.DALDTOs
 Imports MilaLia.Core.[Shared]
+Imports ContabilidadeDAL.SubSonicHelper.ConnString
+Imports MilaLia.Core
+Imports ContabilidadeDAL.DALContab
+Imports ContabilidadeDAL.SubSonicHelper
+Imports MilaLia.Core.Extensions.Data
 
 Namespace DAL
 Partial Public Class ContasService
@@ -38,6 +43,208 @@ Partial Public Class ContasService
     Public Sub RegistarLancamentosPOC_Generica(anoEconomico As Integer, idEscola As Integer, movimentos As List(Of DTOLancamentoContaPOC), LdtoExtra As List(Of DTOLancamentoContaPOCExtra), utilizador As String)
         SaveInGetFromTableLancPocService.SaveLancPoc_RegistarLancamentosPOC_Generica(anoEconomico, idEscola, movimentos, LdtoExtra, utilizador)
     End Sub
+
+End Class
+End Namespace
+
+Namespace DAL
+Partial Public Class ContasService
+
+    ''' <summary>
+    ''' Saldo credor (créditos menos débitos) da conta POC nos lançamentos do ano de Data até essa data, inclusive.
+    ''' </summary>
+    Public Function GetSaldoContaPocAte(ContaPOC As String, Data As Date) As Double
+        Dim T As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(Data.Year)
+        Dim sSQL As String = "SELECT ISNULL(SUM(" & T._NomeTabelaPCampos & "ValorCredito - " & T._NomeTabelaPCampos & "ValorDebito), 0) AS Saldo FROM " & T._NomeTabela & " "
+        sSQL &= "WHERE " & T._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico AND " & T._NomeTabelaPCampos & "ContaPOC = @ContaPOC "
+        sSQL &= "AND CAST(" & T._NomeTabelaPCampos & "DataLancamento AS DATE) <= @Data"
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("AnoEconomico", Data.Year), SQL.Parameter("ContaPOC", ContaPOC), SQL.Parameter("Data", Data.Date))
+        If dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)("Saldo")) Then Return 0
+        Return UtilService.Arredonda(CDbl(dt.Rows(0)("Saldo")), 2)
+    End Function
+
+End Class
+End Namespace
+
+Namespace DAL
+Partial Public Class ContasService
+
+#Region "Cancel"
+
+    ''' <summary>
+    ''' Annuls the postings of origin Origem for the given origin keys, dated DataPOC. The key
+    ''' column follows the origin as the postings are written: the cash-sheet origins (FC*) carry
+    ''' the cash sheet in FK_FolhaCofre, the material guide origins the guide in FK_GuiaMaterial.
+    ''' </summary>
+    Public Sub CancelLancamentoPOC(Lpks As List(Of Integer), Origem As OrigemLancamento, UtilizadorLOG As String, DataPOC As Date)
+        Dim Coluna As String
+        Select Case Origem.NomeReduzido
+            Case OrigemLancamento.FCDEPB.NomeReduzido, OrigemLancamento.FCDEPT.NomeReduzido, OrigemLancamento.FCLEVC.NomeReduzido, OrigemLancamento.FCLEVT.NomeReduzido,
+                 OrigemLancamento.FCPRDF.NomeReduzido, OrigemLancamento.FCRECCOL5.NomeReduzido, OrigemLancamento.FCRECCOL6.NomeReduzido, OrigemLancamento.FCREQPES.NomeReduzido,
+                 OrigemLancamento.FCGUIASCOMPREC.NomeReduzido, OrigemLancamento.FCGUIASREPSALDO.NomeReduzido
+                Coluna = "FK_FolhaCofre"
+            Case OrigemLancamento.GUIASREPSALDO.NomeReduzido, OrigemLancamento.GUIASMCRAUTPAG.NomeReduzido, OrigemLancamento.GUIASMRPSAUTPAG.NomeReduzido
+                Coluna = "FK_GuiaMaterial"
+            Case Else
+                Throw New ArgumentException("Origem de lançamento sem coluna de origem conhecida: " & Origem.NomeReduzido)
+        End Select
+        AnularLancamentosPOCPorColuna(Coluna, Lpks, {Origem.NomeReduzido}.ToList, UtilizadorLOG, DataPOC)
+    End Sub
+
+    ''' <summary>
+    ''' Annuls the postings of the given origin codes of the SASE commitment IdEncargoSASE
+    ''' (FK_EncargoSASE), dated DataPOC.
+    ''' </summary>
+    Public Sub CancelLancamentoPOC_EncargosSASE(IdEncargoSASE As Integer, DataPOC As Date, LCodigosTipoLancamento As List(Of String), UtilizadorLOG As String)
+        AnularLancamentosPOCPorColuna("FK_EncargoSASE", {IdEncargoSASE}.ToList, LCodigosTipoLancamento, UtilizadorLOG, DataPOC)
+    End Sub
+
+    ''' <summary>
+    ''' Annuls the postings of the given origin codes of the commitment IdEncargo (FK_Encargo),
+    ''' dated DataPOC. What the last flag selects is not shown by its callers; it is not read.
+    ''' </summary>
+    Public Sub CancelLancamentoPOC_Encargos(IdEncargo As Integer, DataPOC As Date, LCodigosTipoLancamento As List(Of String), UtilizadorLOG As String, Flag As Boolean)
+        AnularLancamentosPOCPorColuna("FK_Encargo", {IdEncargo}.ToList, LCodigosTipoLancamento, UtilizadorLOG, DataPOC)
+    End Sub
+
+    ''' <summary>
+    ''' Annuls the FCREQMATE postings of the material requisition IdRequisicao
+    ''' (FK_ReqFundosMaterial) entered on the given cash sheets (FK_FolhaCofre), dated DataPOC.
+    ''' </summary>
+    Public Sub CancelLancamentoPOC_ReqMaterial_EntradaFC(IdRequisicao As Integer, LpksFolhaCofre As List(Of Integer), UtilizadorLOG As String, DataPOC As Date)
+        AnularLancamentosPOCPorColuna("FK_FolhaCofre", LpksFolhaCofre, {OrigemLancamento.FCREQMATE.NomeReduzido}.ToList, UtilizadorLOG, DataPOC, "FK_ReqFundosMaterial", IdRequisicao)
+    End Sub
+
+    ''' <summary>
+    ''' As GuiasService.AnulaLancamentosPOCEGuia, for a list of keys and origin codes: in the
+    ''' postings table of DataPOC's year, finds the posting packages (NumeroLancamento, year,
+    ''' school) whose column Coluna holds one of Lpks, whose origin is one of LCodigos, that are not
+    ''' annulments and not yet annulled (and, when ColunaFiltro is given, whose ColunaFiltro equals
+    ''' ValorFiltro), and annuls each package with AnularPacoteLancamentos, dated DataPOC.
+    ''' </summary>
+    Friend Sub AnularLancamentosPOCPorColuna(Coluna As String, Lpks As List(Of Integer), LCodigos As List(Of String), UtilizadorLOG As String, DataPOC As Date, Optional ColunaFiltro As String = "", Optional ValorFiltro As Integer = 0)
+        If Lpks Is Nothing OrElse LCodigos Is Nothing Then Exit Sub
+        Dim LKeys As List(Of Integer) = Lpks.Where(Function(x) x <> 0).Distinct.ToList
+        If LKeys.Count = 0 OrElse LCodigos.Count = 0 Then Exit Sub
+
+        Dim T As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(DataPOC.Year)
+        Dim P As String = T._NomeTabelaPCampos
+        Dim Parametros As New List(Of System.Data.SqlClient.SqlParameter)
+        Dim NomesKeys As New List(Of String)
+        For i As Integer = 0 To LKeys.Count - 1
+            NomesKeys.Add("@Key" & i)
+            Parametros.Add(SQL.Parameter("Key" & i, LKeys(i)))
+        Next
+        Dim NomesCodigos As New List(Of String)
+        For i As Integer = 0 To LCodigos.Count - 1
+            NomesCodigos.Add("@Codigo" & i)
+            Parametros.Add(SQL.Parameter("Codigo" & i, LCodigos(i)))
+        Next
+
+        Dim strCmd As String = "SELECT " & P & "NumeroLancamento, " & P & "AnoEconomico, " & P & "FK_Escola FROM " & T._NomeTabela & " "
+        strCmd &= "WHERE " & P & Coluna & " IN (" & String.Join(", ", NomesKeys) & ") "
+        strCmd &= "AND " & P & "CodigoTipoLancamento IN (" & String.Join(", ", NomesCodigos) & ") "
+        If ColunaFiltro <> "" Then
+            strCmd &= "AND " & P & ColunaFiltro & " = @ValorFiltro "
+            Parametros.Add(SQL.Parameter("ValorFiltro", ValorFiltro))
+        End If
+        strCmd &= "AND " & P & "AnulacaoDePK_LancamentoPOC IS NULL "
+        strCmd &= "AND " & UtilsSNCService.GetQuerySemAnulacoesLancPoc(DataPOC.Year, "") & " "
+        strCmd &= "GROUP BY " & P & "NumeroLancamento, " & P & "AnoEconomico, " & P & "FK_Escola"
+
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, strCmd, Parametros.ToArray)
+
+        For Each dr As DataRow In dt.Rows
+            Dim NumeroLancamento As Integer = dr.Try("NumeroLancamento", 0)
+            Dim AnoEconomico As Integer = dr.Try("AnoEconomico", 0)
+            If NumeroLancamento = 0 OrElse AnoEconomico = 0 Then Continue For
+            AnularPacoteLancamentos(DataPOC, AnoEconomico, dr.Try("FK_Escola", 0), NumeroLancamento, UtilizadorLOG, Nothing)
+        Next
+    End Sub
+
+#End Region
+
+End Class
+End Namespace
+
+Namespace DAL
+Partial Public Class ContasService
+
+    ''' <summary>
+    ''' One account of the school's whole chart of the year (not only the accounts GetContasEscola
+    ''' loads), or Nothing when the code is not in the chart. The flag is not used.
+    ''' </summary>
+    Public Function CarregaContaNoPlano(IdEscola As Integer, AnoEconomico As Integer, Codigo As String, Flag As Boolean) As DTOContas
+        Dim Lista As List(Of DTOContas) = LerContasDoPlano(IdEscola, AnoEconomico, "(" & D_ContasPOC.Columns.CodigoConta & " = @Codigo)", {SQL.Parameter("Codigo", Codigo)}.ToList)
+        If Lista.Count = 0 Then Return Nothing
+        Return Lista(0)
+    End Function
+
+    ''' <summary>
+    ''' The accounts of the school's whole chart of the year whose code starts with one of the given
+    ''' class digits, ordered by code. The flags are not used.
+    ''' </summary>
+    Public Function CarregaContasNoPlano(IdEscola As Integer, AnoEconomico As Integer, Classes As List(Of String), Flag1 As Boolean, Flag2 As Boolean, Flag3 As Boolean) As List(Of DTOContas)
+        If Classes Is Nothing OrElse Classes.Count = 0 Then Return New List(Of DTOContas)
+        Dim Parametros As New List(Of SqlClient.SqlParameter)
+        Dim Nomes As New List(Of String)
+        For i As Integer = 0 To Classes.Count - 1
+            Nomes.Add("@Classe" & i)
+            Parametros.Add(SQL.Parameter("Classe" & i, Classes(i)))
+        Next
+        Return LerContasDoPlano(IdEscola, AnoEconomico, "(LEFT(" & D_ContasPOC.Columns.CodigoConta & ", 1) IN (" & String.Join(", ", Nomes) & "))", Parametros)
+    End Function
+
+    ''' <summary>
+    ''' Reads the non-deleted accounts of the chart from the same source and columns as
+    ''' GetContasEscola, without its filter on school-changed accounts.
+    ''' </summary>
+    Private Function LerContasDoPlano(IdEscola As Integer, AnoEconomico As Integer, Filtro As String, Parametros As List(Of SqlClient.SqlParameter)) As List(Of DTOContas)
+        Dim Campos As New List(Of String)({D_ContasPOC.Columns.PK_ContaPOC, D_ContasPOC.Columns.CodigoConta, D_ContasPOC.Columns.Descricao, D_ContasPOC.Columns.Ativa,
+                                            D_ContasPOC.Columns.Deleted, D_ContasPOC.Columns.Classificacao, D_ContasPOC.Columns.ClassificacaoAA})
+        If AnoEconomico >= 2017 Then Campos.Add(D_ContasPOC.Columns.VidaUtilInventario)
+        If AnoEconomico >= 2018 Then
+            Campos.AddRange({D_ContasPOC.Columns.TipoContaReceitaDespesa, D_ContasPOC.Columns.BLC_DR1, D_ContasPOC.Columns.BLC_DR2, D_ContasPOC.Columns.SinalNegativo, D_ContasPOC.Columns.ContaIGEFEOficial})
+        End If
+
+        Dim Query As String = "SELECT " & String.Join(",", Campos) & " "
+        If AnoEconomico <= 2016 Then
+            Query &= "FROM D_ContasPOC_Antiga_V4 WHERE (" & D_ContasPOC.Columns.FK_Escola & " = @idEscola) AND (" & D_ContasPOC.Columns.Deleted & " = 0) "
+        Else
+            Query &= "FROM " & Tables.D_ContasPOC & " WHERE (" & D_ContasPOC.Columns.FK_Escola & " = @idEscola) AND (" & D_ContasPOC.Columns.Deleted & " = 0) AND (" & D_ContasPOC.Columns.AnoCivil & " = @Ano) "
+        End If
+        Query &= "AND " & Filtro & " ORDER BY " & D_ContasPOC.Columns.CodigoConta
+
+        Dim Todos As New List(Of SqlClient.SqlParameter)(Parametros)
+        Todos.Add(SQL.Parameter("idEscola", IdEscola))
+        If AnoEconomico > 2016 Then Todos.Add(SQL.Parameter("Ano", AnoEconomico))
+        Dim dt As DataTable = SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, Query, Todos.ToArray())
+
+        Dim Lista As New List(Of DTOContas)
+        For Each Row As DataRow In dt.Rows
+            Dim Descricao As String = DataRows.Try(Row, "Descricao", "")
+            Dim VidaUtilInventario As Double = 0
+            Dim TipoContaReceitaDespesa As String = ""
+            Dim BLC_DR1 As String = ""
+            Dim BLC_DR2 As String = ""
+            Dim SinalNegativo As Boolean = False
+            Dim ContaIGEFEOficial As String = ""
+            If AnoEconomico >= 2017 Then VidaUtilInventario = DataRows.Try(Row, D_ContasPOC.Columns.VidaUtilInventario, 0.0R)
+            If AnoEconomico >= 2018 Then
+                TipoContaReceitaDespesa = DataRows.Try(Row, "TipoContaReceitaDespesa", "")
+                BLC_DR1 = DataRows.Try(Row, "BLC_DR1", "")
+                BLC_DR2 = DataRows.Try(Row, "BLC_DR2", "")
+                SinalNegativo = DataRows.Try(Row, "SinalNegativo", False)
+                ContaIGEFEOficial = DataRows.Try(Row, D_ContasPOC.Columns.ContaIGEFEOficial, "")
+            End If
+            Lista.Add(New DTOContas(DataRows.Try(Row, "PK_ContaPOC", 0), DataRows.Try(Row, "CodigoConta", ""), Descricao,
+                                    DataRows.Try(Row, "Ativa", False), DataRows.Try(Row, "Deleted", False),
+                                    DataRows.Try(Row, "Classificacao", ""), DataRows.Try(Row, "ClassificacaoAA", ""),
+                                    TryGetFonteFinancDaConta(Descricao), TryGetAtividadeDaConta(Descricao),
+                                    VidaUtilInventario, TipoContaReceitaDespesa, BLC_DR1, BLC_DR2, SinalNegativo, ContaIGEFEOficial, False))
+        Next
+        Return Lista
+    End Function
 
 End Class
 End Namespace
