@@ -7,6 +7,7 @@ Namespace InovarServices.Sige3ws36
     <ServiceContract(Namespace:="http://tempuri.org/")>
     Public Interface SIGE3WebServiceSoap
         <OperationContract()> Function GetAllPosto() As WSPosto()
+        <OperationContract()> Function GetVersao() As String
         <OperationContract()> Function GetFechoCaixaByDatasPosto(dataInicio As Date, dataFim As Date, idPosto As Long) As WSFechoCaixa()
         <OperationContract()> Function InovarCarregamentosTotal(dataInicio As Date, dataFim As Date) As Decimal
         <OperationContract()> Function InovarMovimentosPorFamilia(dataInicio As Date, dataFim As Date) As InovarMovimentosPorFamilia()
@@ -23,6 +24,10 @@ Namespace InovarServices.Sige3ws36
 
         Public Function GetAllPosto() As WSPosto() Implements SIGE3WebServiceSoap.GetAllPosto
             Return Channel.GetAllPosto()
+        End Function
+
+        Public Function GetVersao() As String Implements SIGE3WebServiceSoap.GetVersao
+            Return Channel.GetVersao()
         End Function
 
         Public Function GetFechoCaixaByDatasPosto(dataInicio As Date, dataFim As Date, idPosto As Long) As WSFechoCaixa() Implements SIGE3WebServiceSoap.GetFechoCaixaByDatasPosto
