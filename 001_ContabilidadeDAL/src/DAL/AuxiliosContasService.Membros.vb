@@ -110,5 +110,88 @@ Namespace DAL
 
         End Function
 
+        ''' <summary>
+        ''' Returns a valid posting date: DataVerificar itself, or, when its month is blocked, 31 December of a past
+        ''' year or today (the rule of AuxiliosService.GetDataValidaLancamento, which IntegracaoMEGAService calls here).
+        ''' </summary>
+        Public Shared Function GetDataValidaLancamento(IdEscola As Integer, DataVerificar As DateTime) As DateTime
+            Dim USVC As New UtilService
+            If Not USVC.CheckMesesBloqueado(IdEscola, DataVerificar.Year, DataVerificar.Month) Then Return DataVerificar
+            If DataVerificar.Year < DateTime.Now.Year Then Return New DateTime(DataVerificar.Year, 12, 31).Date
+            Return DateTime.Now.Date
+        End Function
+
+        ''' <summary>
+        ''' True for a commitment posting on the wrong side, by the rules of Check_CompromissosComLancamentosPOCInvalidos:
+        ''' before 2018 ValidacaoService's (026/027, 6/4/3/2, 024/025), from 2018 SNCValidacoesService's (0252/0261, 0262/0271, 6/4/3/2).
+        ''' </summary>
+        Private Shared Function IsLancamentoCompromissoInvalido(Ano As Integer, L As DTOLancamentoContaPOC) As Boolean
+            Dim Conta As String = If(L._ContaPOC, "")
+            Dim Cod As String = If(L._CodigoTipoLancamento, "")
+            Dim Deb As Boolean = L._ValorDebito <> 0
+            Dim Cred As Boolean = L._ValorCredito <> 0
+            If Cod = OrigemLancamento.RDF.NomeReduzido Then
+                If Cred AndAlso {"6", "4", "3"}.Contains(Left(Conta, 1)) Then Return True
+                If Deb AndAlso Left(Conta, 1) = "2" Then Return True
+            End If
+            If Ano < 2018 Then
+                If Cod = OrigemLancamento.RDFRELNEC.NomeReduzido Then Return (Cred AndAlso Left(Conta, 3) = "026") OrElse (Deb AndAlso Left(Conta, 3) = "027")
+                If Cod = OrigemLancamento.RDFLIBERTMONT.NomeReduzido Then Return (Cred AndAlso Left(Conta, 3) = "024") OrElse (Deb AndAlso Left(Conta, 3) = "025")
+            Else
+                If Cod = OrigemLancamento.RDFRELNEC.NomeReduzido Then Return (Cred AndAlso Left(Conta, 4) = "0252") OrElse (Deb AndAlso Left(Conta, 4) = "0261")
+                If Cod = OrigemLancamento.RDF.NomeReduzido Then Return (Cred AndAlso Left(Conta, 4) = "0262") OrElse (Deb AndAlso Left(Conta, 4) = "0271")
+            End If
+            Return False
+        End Function
+
+        ''' <summary>
+        ''' Corrects the commitments' postings that Check_CompromissosComLancamentosPOCInvalidos reports: each entry holding a
+        ''' posting on the wrong side is annulled and posted again with that posting's debit and credit swapped, the way
+        ''' RetificaContaFornecedorCompPagamentoSASE annuls and reposts. Sase chooses the SASE commitment keys. Returns one
+        ''' line per entry corrected. The last argument, False at every call, is not read: no caller tells its meaning.
+        ''' </summary>
+        Friend Function RetificaLancamentosPOCInvalidos(IdEscola As Integer, Lpks As List(Of Integer), Ano As Integer, UtilizadorLOG As String, Sase As Boolean) As List(Of String)
+            Dim Res As New List(Of String)
+            If Lpks Is Nothing OrElse Lpks.Count = 0 Then Return Res
+            Dim cService As New ContasService
+            Dim uService As New UtilService
+
+            Dim LLancamentos = If(Sase, cService.GetLancamentoContaPOC_EncargosASE(IdEscola, Ano, Lpks, False), cService.GetLancamentoContaPOC_Encargos(IdEscola, Ano, Lpks, False))
+            LLancamentos = ContasService.GetLancamentosSemAnulacoes(LLancamentos)
+
+            For Each Numero In LLancamentos.Where(Function(x) IsLancamentoCompromissoInvalido(Ano, x)).Select(Function(x) x._NumeroLancamento).Distinct.ToList
+                Dim LEntrada = LLancamentos.Where(Function(x) x._NumeroLancamento = Numero).ToList
+                Dim DataLanc As Date = LEntrada.First._DataLancamento
+                If uService.CheckMesesBloqueado(IdEscola, DataLanc.Year, DataLanc.Month) Then DataLanc = GetDataValidaLancamento(IdEscola, DataLanc)
+                If DataLanc.Year > Ano Then DataLanc = New Date(Ano, 12, 31).Date
+
+                Dim LNovos As New List(Of DTOLancamentoContaPOC)
+                For Each Lancto In LEntrada
+                    Dim Novo = MilaLia.Core.Extensions.Objects.DeepClone(Lancto)
+                    Novo._AnulacaoDePK = 0
+                    Novo._PKLancamentoConta = 0
+                    Novo._DataLancamento = DataLanc
+                    Novo._NumeroLancamento = -1
+                    If IsLancamentoCompromissoInvalido(Ano, Lancto) Then
+                        Novo._ValorDebito = Lancto._ValorCredito
+                        Novo._ValorCredito = Lancto._ValorDebito
+                    End If
+                    LNovos.Add(Novo)
+                Next
+
+                cService.AnularPacoteLancamentos_V2(Ano, IdEscola, Numero, UtilizadorLOG, DataLanc, Nothing, Nothing)
+                cService.SaveLancamentoPOC(IdEscola, Ano, LNovos, True, UtilizadorLOG, Nothing)
+                Res.Add(If(Sase, "SASE - ", "") & "Lançamento Nº " & Numero & " (" & LEntrada.First._DescricaoLancamento & ") anulado e lançado de novo com débito/crédito corrigidos")
+            Next
+            Return Res
+        End Function
+
+        ''' <summary>
+        ''' RetificaLancamentosPOCInvalidos over the (non-SASE) commitments Lpks, as AtualizarPOCTask calls it.
+        ''' </summary>
+        Public Function RetificaLancamentosPOCInvalidosCompromissos(IdEscola As Integer, Lpks As List(Of Integer), Ano As Integer, UtilizadorLOG As String, Opcao As Boolean) As List(Of String)
+            Return RetificaLancamentosPOCInvalidos(IdEscola, Lpks, Ano, UtilizadorLOG, False)
+        End Function
+
     End Class
 End Namespace

@@ -27,6 +27,16 @@ Namespace DAL
             X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, Sql, Parameter(Of Integer)("Ano", Ano), Parameter(Of String)("Utilizador", UtilizadorLog))
         End Sub
 
+        ''' <summary>
+        ''' Corrects the invalid postings of the SASE commitments Lpks (those AtualizarPOCTask finds with
+        ''' Check_CompromissosComLancamentosPOCInvalidos), through AuxiliosContasService's correction. Nothing is done
+        ''' without SASE. The last two arguments, False at every call, are not read: no caller tells their meaning.
+        ''' </summary>
+        Public Function CorrigePOC_AnaliticaCompromissosDoSase(Ano As Integer, IdEscola As Integer, Lpks As List(Of Integer), UsaSase As Boolean, UtilizadorLOG As String, Opcao1 As Boolean, Opcao2 As Boolean) As List(Of String)
+            If Not UsaSase Then Return New List(Of String)
+            Return New AuxiliosContasService().RetificaLancamentosPOCInvalidos(IdEscola, Lpks, Ano, UtilizadorLOG, True)
+        End Function
+
     End Class
 
 End Namespace

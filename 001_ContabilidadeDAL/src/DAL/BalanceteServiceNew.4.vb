@@ -155,18 +155,18 @@ Namespace DAL
                     For i As Integer = 0 To RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Count - 1
                         If AnoKey = FFService.GetFF_111(Ano, "") Then
                             '111
-                            Dim ReqPagas_111 As List(Of DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), FFService.GetFF_111(Ano, ""), True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").ToList
+                            Dim ReqPagas_111 As List(Of DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), FFService.GetFF_111(Ano, ""), True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").Select(AddressOf ParaRubricaRequisicao).ToList
                             ' The removal filters depend on Ano, so the same request can keep
                             ' different rubrics in different years.
                             ReqPagas_111.RemoveAll(Function(x) FiltroRequisicao_111_RemoveRubricas(Ano, x))
                             Requisicoes_111.AddRange(ReqPagas_111)
                         ElseIf AnoKey = FFService.GetFF_243(Ano, "") Then
-                            Dim ReqPagas_123 As List(Of DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), FFService.GetFF_243(Ano, ""), True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").ToList
+                            Dim ReqPagas_123 As List(Of DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), FFService.GetFF_243(Ano, ""), True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").Select(AddressOf ParaRubricaRequisicao).ToList
                             ReqPagas_123.RemoveAll(Function(x) FiltroRequisicao_123_RemoveRubricas(Ano, x))
                             Requisicoes_123.AddRange(ReqPagas_123)
                         Else '123
                             If Ano >= 2021 Then
-                                Dim Req123Extra As List(Of DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), AnoKey, True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").ToList
+                                Dim Req123Extra As List(Of DALDTOs.DTORequisicaoFundosRubrica) = ReqFundosServicePessoal.DaDadosRequisicaoFundos(IDEscola, Ano, RequisicoesAnosDiferentesEfetuadasMesCorrente.Item(AnoKey).Item(i), AnoKey, True, "CybeLioilidade", 0).ReqFundos_Rubricas.Where(Function(x) x.Data_Pagamento <> "").Select(AddressOf ParaRubricaRequisicao).ToList
                                 ' Rubrics with PK 0 are dropped before the extra-personnel filter
                                 ' and before the reformatting.
                                 Req123Extra.RemoveAll(Function(x) x.PK_RequisicaoFundos_Rubrica = 0)

@@ -153,17 +153,17 @@ Namespace DAL
                             ' LidsDisc, where an empty filter means all. Only planned entries
                             ' are kept. NumAlunos is then taken from the selected classes.
                             If rw_LinhasCargosxFoncionario.CodNivel1 = "91" AndAlso Not rw_LinhasCargosxFoncionario.CodNivel5.EndsWith("4") Then
-                                Dim FitroLidsTurmas As String = rw_LinhasCargosxFoncionario.LidsTurmas
-                                Dim FitroLidsDisc As String = rw_LinhasCargosxFoncionario.LidsDisc
+                                Dim FitroLidsTurmas As List(Of Integer) = rw_LinhasCargosxFoncionario.LidsTurmas
+                                Dim FitroLidsDisc As List(Of Integer) = rw_LinhasCargosxFoncionario.LidsDisc
 
                                 Dim whe = Linha_Horaria.Tipo.LstTurmasDisciplinas.FindAll(Function(x)
-                                                                                              Return (FitroLidsTurmas = "" OrElse FitroLidsTurmas = x.IdTurma) AndAlso (FitroLidsDisc = "" OrElse FitroLidsDisc = x.IdDisciplina) _
+                                                                                              Return (FitroLidsTurmas.Count = 0 OrElse FitroLidsTurmas.Contains(x.IdTurma)) AndAlso (FitroLidsDisc.Count = 0 OrElse x.LstDisciplinhas.Exists(Function(d) FitroLidsDisc.Contains(d.IdDisciplina))) _
                                                                                                            AndAlso x.Planificado
                                                                                           End Function)
                                 Dim turmasEdisciplinas = DTORelacaoTurmasDisciplinas.ToDTOturmaDisciplina(whe)
                                 linha.ListaTurmasSel = turmasEdisciplinas.ListaTurmas
                                 linha.ListaDisciplinasSel = turmasEdisciplinas.ListaDisciplinas.FindAll(Function(x)
-                                                                                                            Return (FitroLidsDisc = "" OrElse FitroLidsDisc = x.PkTabela) AndAlso x.Planificado
+                                                                                                            Return (FitroLidsDisc.Count = 0 OrElse FitroLidsDisc.Contains(x.PkTabela)) AndAlso x.Planificado
                                                                                                         End Function)
                                 linha.NumAlunos = turmasEdisciplinas.NumAlunos
 

@@ -158,6 +158,129 @@ Namespace DAL
             Return New ContasService().GetLancamentoContaPOC(IDEscola, DataInicio, DataFim)
         End Function
 
+        ''' <summary>
+        ''' Grava os lançamentos de uma linha do orçamento da despesa pela rotina de 2018
+        ''' (SNCOrcamentoService.SaveLancamentoPOCOrcamentoDespesa_2018, que tem a mesma assinatura).
+        ''' </summary>
+        Public Sub SaveLancamentoPOCOrcamentoDespesa(FKEscola As Integer, AnoEconomico As Integer, FKOrcamentoDespesaValor As Integer, Ldto As List(Of DTOLancamentoContaPOC),
+                                                     UtilizadorLOG As String, LdtoInicialAnulacao As List(Of DTOLancamentoContaPOC))
+            Call New SNCOrcamentoService().SaveLancamentoPOCOrcamentoDespesa_2018(FKEscola, AnoEconomico, FKOrcamentoDespesaValor, Ldto, UtilizadorLOG, LdtoInicialAnulacao)
+        End Sub
+
+        ''' <summary>
+        ''' Grava os lançamentos de uma linha do orçamento da receita pela rotina que a substitui
+        ''' (SNCOrcamentoService.SaveLancamentoPOCOrcamentoReceita_2018, que tem a mesma assinatura).
+        ''' </summary>
+        Public Sub SaveLancamentoPOCOrcamentoReceita(FKEscola As Integer, AnoEconomico As Integer, FKOrcamentoReceitaValor As Integer, Ldto As List(Of DTOLancamentoContaPOC),
+                                                     LdtoInicialAnulacao As List(Of DTOLancamentoContaPOC), UtilizadorLOG As String)
+            Call New SNCOrcamentoService().SaveLancamentoPOCOrcamentoReceita_2018(FKEscola, AnoEconomico, FKOrcamentoReceitaValor, Ldto, LdtoInicialAnulacao, UtilizadorLOG)
+        End Sub
+
+        ''' <summary>
+        ''' Lançamento (por gravar) do valor inicial da despesa, juntado a LRegistos, que é devolvida: D 022 / C 021 e
+        ''' D 021 / C 024 (021 saldada, como pede CheckSaldoConta021_ParaGravarOrcDesp; 022 a débito e 024 a crédito, como lêem
+        ''' GetValorOrcamentoDespesaParaGravar_2018 e GetSaldoConta024_ParaGravarOrcDesp).
+        ''' </summary>
+        Public Function CreateLancamentosPOCOrcamentoDespesaInicial(IDEscola As Integer, Ano As Integer, DataLancamento As Date, Valor As Double, IDFF As Integer, IDAtiv As Integer,
+                                                                    FKClassif As Integer, Classif As String, LRegistos As List(Of DTOLancamentoContaPOC)) As List(Of DTOLancamentoContaPOC)
+            Dim NumFF As String = New D_FonteFinanciamento(IDFF).NumFonteFinanciamento
+            Dim NumAtiv As String = New D_Atividade(IDAtiv).NumAtividade
+            Return CreateLancamentosPOCOrcamentoDespesa(Ano, DataLancamento, Valor, NumFF, NumAtiv, FKClassif, Classif, OrigemLancamento.ORCDESPINIC, "Valor Inicial",
+                                                        {"022", "021", "021", "024"}, LRegistos)
+        End Function
+
+        ''' <summary>
+        ''' Lançamento (por gravar) de reforço da despesa, juntado a LRegistos: D 022 / C 02311 e D 02312 / C 024
+        ''' (AlteracoesOrcamentaisService lê o reforço a crédito na 02311).
+        ''' </summary>
+        Public Function CreateLancamentosPOCOrcamentoDespesaReforco(IDEscola As Integer, Ano As Integer, DataLancamento As Date, Valor As Double, IDFF As Integer, NumFF As String, IDAtiv As Integer, NumAtiv As String,
+                                                                    FKClassif As Integer, Classif As String, LRegistos As List(Of DTOLancamentoContaPOC)) As List(Of DTOLancamentoContaPOC)
+            Return CreateLancamentosPOCOrcamentoDespesa(Ano, DataLancamento, Valor, NumFF, NumAtiv, FKClassif, Classif, OrigemLancamento.ORCDESPREF, "Reforco",
+                                                        {"022", "02311", "02312", "024"}, LRegistos)
+        End Function
+
+        ''' <summary>
+        ''' Lançamento (por gravar) de anulação da despesa, juntado a LRegistos: D 02321 / C 022 e D 024 / C 02322
+        ''' (AlteracoesOrcamentaisService lê a anulação a débito na 02321).
+        ''' </summary>
+        Public Function CreateLancamentosPOCOrcamentoDespesaAnulacao(IDEscola As Integer, Ano As Integer, DataLancamento As Date, Valor As Double, IDFF As Integer, NumFF As String, IDAtiv As Integer, NumAtiv As String,
+                                                                     FKClassif As Integer, Classif As String, LRegistos As List(Of DTOLancamentoContaPOC)) As List(Of DTOLancamentoContaPOC)
+            Return CreateLancamentosPOCOrcamentoDespesa(Ano, DataLancamento, Valor, NumFF, NumAtiv, FKClassif, Classif, OrigemLancamento.ORCDESPANUL, "Anulacao",
+                                                        {"02321", "022", "024", "02322"}, LRegistos)
+        End Function
+
+        ''' <summary>
+        ''' Lançamento (por gravar) do valor inicial da receita, juntado a LRegistos: D 011 / C 012 e D 014 / C 011, as contas e
+        ''' a descrição dos lançamentos "Valor Inicial" de Cont_2012384 (011 saldada, como pede CheckSaldoConta011_ParaGravarOrcRec;
+        ''' 012 a crédito e 014 a débito, como lêem GetValorOrcamentoReceitaParaGravar_2018 e GetSaldoConta014_ParaGravarOrcRec).
+        ''' </summary>
+        Public Function CreateLancamentosPOCOrcamentoReceitaInicial(DataLancamento As Date, Valor As Double, NumFF As String, FKReceitaEstado As Integer, Rubrica As String,
+                                                                    LRegistos As List(Of DTOLancamentoContaPOC)) As List(Of DTOLancamentoContaPOC)
+            Return CreateLancamentosPOCOrcamentoReceita(DataLancamento, Valor, NumFF, Rubrica, OrigemLancamento.ORCRECINIC, "Valor Inicial", {"011", "012", "014", "011"}, LRegistos)
+        End Function
+
+        ''' <summary>
+        ''' Lançamento (por gravar) de reforço da receita, juntado a LRegistos: D 01311 / C 012 e D 014 / C 01312 (contas dos
+        ''' lançamentos "Reforco" de Cont_2012384; AlteracoesOrcamentaisService lê o reforço a débito na 01311).
+        ''' </summary>
+        Public Function CreateLancamentosPOCOrcamentoReceitaReforco(DataLancamento As Date, Valor As Double, NumFF As String, FKReceitaEstado As Integer, Rubrica As String,
+                                                                    LRegistos As List(Of DTOLancamentoContaPOC)) As List(Of DTOLancamentoContaPOC)
+            Return CreateLancamentosPOCOrcamentoReceita(DataLancamento, Valor, NumFF, Rubrica, OrigemLancamento.ORCRECREF, "Reforco", {"01311", "012", "014", "01312"}, LRegistos)
+        End Function
+
+        ''' <summary>
+        ''' Lançamento (por gravar) de anulação da receita, juntado a LRegistos: D 012 / C 01321 e D 01322 / C 014 (contas dos
+        ''' lançamentos "Anulacao" de Cont_2012384; AlteracoesOrcamentaisService lê a anulação a crédito na 01321).
+        ''' </summary>
+        Public Function CreateLancamentosPOCOrcamentoReceitaAnulacao(DataLancamento As Date, Valor As Double, NumFF As String, FKReceitaEstado As Integer, Rubrica As String,
+                                                                     LRegistos As List(Of DTOLancamentoContaPOC)) As List(Of DTOLancamentoContaPOC)
+            Return CreateLancamentosPOCOrcamentoReceita(DataLancamento, Valor, NumFF, Rubrica, OrigemLancamento.ORCRECANUL, "Anulacao", {"012", "01321", "01322", "014"}, LRegistos)
+        End Function
+
+        ''' <summary>
+        ''' Um lançamento de orçamento da despesa: a conta oficial 021 da classificação, FF e atividade
+        ''' (MapeadorPOC_Oficial.GetContaPocOficial) com o prefixo trocado por cada conta de Contas (débito, crédito, débito,
+        ''' crédito), como MapeadorPOC_Oficial.BuildContaPoc(Prefixo, ...) é usado em AuxiliosSNCService.
+        ''' </summary>
+        Private Function CreateLancamentosPOCOrcamentoDespesa(Ano As Integer, DataLancamento As Date, Valor As Double, NumFF As String, NumAtiv As String, FKClassif As Integer, Classif As String,
+                                                              Origem As OrigemLancamento, Tipo As String, Contas As String(), LRegistos As List(Of DTOLancamentoContaPOC)) As List(Of DTOLancamentoContaPOC)
+            If Valor = 0 Then Return LRegistos
+            Dim ContaBase As String = MapeadorPOC_Oficial.BuildContaPoc(Ano, MapeadorPOC_Oficial.GetContaPocOficial(Ano, FKClassif, Classif, NumFF, NumAtiv, {"021"}.ToList), NumFF)
+            Dim Descricao As String = "Orçamento despesa FF " & NumFF & " Atividade " & NumAtiv & " CE " & Classif & " - " & Tipo
+            LancarPares(LRegistos, Origem, ContaBase, Ano, Contas, Valor, DataLancamento, Descricao)
+            Return LRegistos
+        End Function
+
+        ''' <summary>
+        ''' Um lançamento de orçamento da receita: a conta oficial 011 da rubrica e FF com o prefixo trocado por cada conta de
+        ''' Contas; descrição como a dos lançamentos de Cont_2012384 ("Orçamento receita FF ... Atividade 000 CE ... - Tipo").
+        ''' </summary>
+        Private Function CreateLancamentosPOCOrcamentoReceita(DataLancamento As Date, Valor As Double, NumFF As String, Rubrica As String, Origem As OrigemLancamento, Tipo As String,
+                                                              Contas As String(), LRegistos As List(Of DTOLancamentoContaPOC)) As List(Of DTOLancamentoContaPOC)
+            If Valor = 0 Then Return LRegistos
+            Dim Ano As Integer = DataLancamento.Year
+            Dim ContaBase As String = MapeadorPOC_Oficial.BuildContaPoc(Ano, MapeadorPOC_Oficial.GetContaPocOficial(Ano, 0, Rubrica, NumFF, {"011"}.ToList), NumFF)
+            Dim Descricao As String = "Orçamento receita FF " & NumFF & " Atividade 000 CE " & Rubrica & " - " & Tipo
+            LancarPares(LRegistos, Origem, ContaBase, Ano, Contas, Valor, DataLancamento, Descricao)
+            Return LRegistos
+        End Function
+
+        ''' <summary>
+        ''' Junta a LRegistos uma linha por conta de Contas, alternando débito e crédito do mesmo valor; cada conta é a base
+        ''' (de prefixo com 3 dígitos) com o prefixo trocado, no formato "Prefixo.resto".
+        ''' </summary>
+        Private Shared Sub LancarPares(LRegistos As List(Of DTOLancamentoContaPOC), Origem As OrigemLancamento, ContaBase As String, Ano As Integer,
+                                       Contas As String(), Valor As Double, DataLancamento As Date, Descricao As String)
+            For i As Integer = 0 To Contas.Length - 1
+                Dim Conta As String = MapeadorPOC_Oficial.BuildContaPoc(Contas(i) & ".", ContaBase, Ano, 4)
+                If i Mod 2 = 0 Then
+                    LRegistos.Add(MapeadorLancamentosPoc.LancarDebito(0, 0, 0, 0, Origem, Conta, Valor, DataLancamento, Descricao, -1))
+                Else
+                    LRegistos.Add(MapeadorLancamentosPoc.LancarCredito(0, 0, 0, 0, Origem, Conta, Valor, DataLancamento, Descricao, -1))
+                End If
+            Next
+        End Sub
+
         Private Shared Function FiltroTipos(T As TabMLancPoc, LTipos As List(Of String), Parametros As List(Of SqlClient.SqlParameter)) As String
             If LTipos Is Nothing OrElse LTipos.Count = 0 Then Return "AND 1 = 0 "
             Dim Nomes As New List(Of String)

@@ -23,3 +23,30 @@ Namespace DAL
 
     End Class
 End Namespace
+
+Namespace DAL
+    Partial Public Class ContasSNCService
+
+        ''' <summary>
+        ''' The 205 accounts of the year's official SNC chart (MapeadorPOC_Oficial), for the cash-sheet guides:
+        ''' (account code, funding source, description), the source being the one each account is set for.
+        ''' </summary>
+        Public Function GetConta205_GuiasFolhaCofre_2018(Ano As Integer) As List(Of Tuple(Of String, String, String))
+            Return (From c In MapeadorPOC_Oficial.GetMapeadorContasOficial(Ano).Ativas
+                    Where c._CodigoConta IsNot Nothing AndAlso c._CodigoConta.StartsWith("205")
+                    Select Tuple.Create(c._CodigoConta, c._FonteFinanc, c._DescricaoConta)).ToList()
+        End Function
+
+        ''' <summary>
+        ''' The 751 (treasury transfer) accounts of the year's official SNC chart (MapeadorPOC_Oficial), for the
+        ''' material requisitions and cash-sheet guides: (account code, classification, funding source, funding
+        ''' source written as in the SNC accounts).
+        ''' </summary>
+        Public Function GetConta751_ReqMatGuiasFolhaCofre_2018(Ano As Integer) As List(Of Tuple(Of String, String, String, String))
+            Return (From c In MapeadorPOC_Oficial.GetMapeadorContasOficial(Ano).Ativas
+                    Where c._CodigoConta IsNot Nothing AndAlso c._CodigoConta.StartsWith("751")
+                    Select Tuple.Create(c._CodigoConta, c._Classificacao, c._FonteFinanc, MapeadorPOC_Oficial.GetNumFFParaContaSNC(c._FonteFinanc, Ano))).ToList()
+        End Function
+
+    End Class
+End Namespace

@@ -248,3 +248,176 @@ Partial Public Class ContasService
 
 End Class
 End Namespace
+
+Namespace DAL
+Partial Public Class ContasService
+
+#Region "Compromissos"
+
+    ''' <summary>
+    ''' The entries of a commitment, as SNCCompromissoService builds them (the same arguments).
+    ''' </summary>
+    Public Function CreateLancamentoPOC_Encargos(AnoEconomico As Integer, IdEscola As Integer, FKEncargo As Integer, FK_Folio As Integer, FKClasseificacaoEconomica As Integer,
+                                                 DescricaoClassificacaoEconomica As String, DataMovimento As Date, FKFornecedor As Integer, FK_UnidadeOrganica_FornecVendas As Integer,
+                                                 FK_Evento_FornecVendas As Integer, LEncProdutos As List(Of DTOEncargoProduto), ValorTotal As Double, MovDescricao As String,
+                                                 TotalValMovimento As Double, ParecerLancContab As String) As List(Of DTOLancamentoContaPOC)
+        Return New SNCCompromissoService().CreateLancamentoPOC_Encargos(AnoEconomico, IdEscola, FKEncargo, FK_Folio, FKClasseificacaoEconomica, DescricaoClassificacaoEconomica, DataMovimento, FKFornecedor,
+                                                                       FK_UnidadeOrganica_FornecVendas, FK_Evento_FornecVendas, LEncProdutos, ValorTotal, MovDescricao, TotalValMovimento, ParecerLancContab)
+    End Function
+
+    ''' <summary>
+    ''' The entries of a SASE commitment, as SNCCompromissoService builds them; the account names
+    ''' are taken from DcContas where the chart holds the account.
+    ''' </summary>
+    Public Function CreateLancamentoPOC_Encargos_SASE(AnoEconomico As Integer, IdEscola As Integer, FKEncargoSASE As Integer, ClEconomica As String, DataMovimento As Date, FF As String, Atividade As String,
+                                                      MovDescricao As String, ValorTotal As Double, FKSetor As Integer, NIFFornecedor As String, DcContas As Dictionary(Of String, String), FKClEconomica As Integer, Conta3_4_6 As String) As List(Of DTOLancamentoContaPOC)
+        Dim L As List(Of DTOLancamentoContaPOC) = New SNCCompromissoService().CreateLancamentoPOC_Encargos_SASE(AnoEconomico, IdEscola, FKEncargoSASE, ClEconomica, DataMovimento, FF, Atividade, MovDescricao, ValorTotal, FKSetor, NIFFornecedor, FKClEconomica, Conta3_4_6)
+        If DcContas IsNot Nothing Then
+            For Each Lanc In L.Where(Function(x) DcContas.ContainsKey(x._ContaPOC))
+                Lanc._DescricaoContaPOC = DcContas(Lanc._ContaPOC)
+            Next
+        End If
+        Return L
+    End Function
+
+    ''' <summary>
+    ''' The entries of an extra-budget commitment (RDF, no budget accounts): the other debtors and
+    ''' creditors account (the 278911/2789111 of SNCLiquidacaoService), or the supplier advances
+    ''' account 228 when the rubric is a supplier advance, is debited and the supplier (FKFornecedor:
+    ''' supplier, staff or student key) credited. The client and extra-budget number are not part
+    ''' of the entries.
+    ''' </summary>
+    Public Function CreateLancamentoPOC_Encargos_ExtraOrcamental(AnoEconomico As Integer, IdEscola As Integer, FKEncargo As Integer, DataMovimento As Date, FKFornecedor As Integer, ValorTotal As Double,
+                                                                 MovDescricao As String, FKCliente As Integer, NumExtraOrcamental As Integer, FornecedorAdiantamento As Boolean) As List(Of DTOLancamentoContaPOC)
+        Dim NIF As String = New ContasSNCService().GetNIFdoFornecedordoEncargo(FKFornecedor, FKFornecedor, FKFornecedor)
+        Return LancamentosExtraOrcamentais(AnoEconomico, DataMovimento, MovDescricao, NIF, ValorTotal, FornecedorAdiantamento, FKEncargo, 0)
+    End Function
+
+    ''' <summary>
+    ''' CreateLancamentoPOC_Encargos_ExtraOrcamental for a SASE commitment (FK_EncargoSASE), its
+    ''' supplier read from the SASE suppliers.
+    ''' </summary>
+    Public Function CreateLancamentoPOC_Encargos_ExtraOrcamentalSASE(AnoEconomico As Integer, IdEscola As Integer, FKEncargoSASE As Integer, DataMovimento As Date, FKFornecedor As Integer, ValorTotal As Double,
+                                                                     MovDescricao As String) As List(Of DTOLancamentoContaPOC)
+        Dim Forn = New InovarServices.SASE.FornecedoresService().GetDadosFornecedor(FKFornecedor)
+        Return LancamentosExtraOrcamentais(AnoEconomico, DataMovimento, MovDescricao, If(Forn Is Nothing, "", Forn.NIF_Fornecedor), ValorTotal, False, 0, FKEncargoSASE)
+    End Function
+
+    Private Function LancamentosExtraOrcamentais(Ano As Integer, Data As Date, Descricao As String, NIF As String, Valor As Double, FornecedorAdiantamento As Boolean, FKEncargo As Integer, FKEncargoSASE As Integer) As List(Of DTOLancamentoContaPOC)
+        Dim L As New List(Of DTOLancamentoContaPOC)
+        Dim ContaDevedora As String = If(FornecedorAdiantamento, "228", If(Ano >= 2019, "2789111", "278911"))
+        L.Add(SNCCompromissoService.NovaLinha(Ano, Data, OrigemLancamento.RDF, Descricao, ContaDevedora, Valor, 0, FKEncargo, FKEncargoSASE, 0, 0))
+        Dim LForn As DTOLancamentoContaPOC = SNCCompromissoService.NovaLinha(Ano, Data, OrigemLancamento.RDF, Descricao, SNCCompromissoService.ContaFornecedor(Ano, NIF), 0, Valor, FKEncargo, FKEncargoSASE, 0, 0)
+        LForn._DescricaoContaPOC = Descricao
+        L.Add(LForn)
+        SNCCompromissoService.TrocaSinais(L)
+        Return L
+    End Function
+
+    ''' <summary>
+    ''' The payment authorisation entries (RDFAUT) of a commitment: the supplier is debited and the
+    ''' creditors for budget execution (25211 and the classification's official 252 account, the
+    ''' account the cash-sheet payment debits in MapeadorLancamentosPoc) credited.
+    ''' </summary>
+    Public Function CreateLancamentoPOC_AutorizacaoPagamento(AnoEconomico As Integer, IdEscola As Integer, FKEncargo As Integer, DataMovimento As Date, NumeroRDF As Integer, FKFornecedor As Integer, FKPessoal As Integer,
+                                                             FKAluno As Integer, NomeFornecedor As String, FK_Folio As Integer, FKClassificacaoEconomica As Integer, ClassificacaoEconomica As String,
+                                                             LProdutos As List(Of DTOEncargoProduto), ValorTotal As Double) As List(Of DTOLancamentoContaPOC)
+        Dim Folio As DTOFolio = New FolioService().GetDadosFolio(FK_Folio)
+        Dim FF As String = If(Folio Is Nothing, "", Folio.Descricao_FonteFinanciamento)
+        Dim Ativ As String = If(Folio Is Nothing, "", Folio.Descricao_Atividade)
+        Dim NIF As String = New ContasSNCService().GetNIFdoFornecedordoEncargo(FKFornecedor, FKPessoal, FKAluno)
+        Return LancamentosAutorizacao(AnoEconomico, DataMovimento, "RDF Nº " & NumeroRDF & " - " & NomeFornecedor, FKClassificacaoEconomica, ClassificacaoEconomica, FF, Ativ, NIF, ValorTotal, FKEncargo, 0, Nothing)
+    End Function
+
+    ''' <summary>
+    ''' CreateLancamentoPOC_AutorizacaoPagamento for a SASE commitment (FK_EncargoSASE); the account
+    ''' names are taken from DcContas where given.
+    ''' </summary>
+    Public Function CreateLancamentoPOC_AutorizacaoPagamentoSASE(AnoEconomico As Integer, IdEscola As Integer, FKEncargoSASE As Integer, FKSetor As Integer, DataMovimento As Date, NumeroRDF As Integer,
+                                                                 FKFornecedor As Integer, NomeFornecedor As String, ClEconomica As String, FF As String, Atividade As String, NIFFornecedor As String,
+                                                                 ValorTotal As Double, FKClEconomica As Integer, DcContas As Dictionary(Of String, String)) As List(Of DTOLancamentoContaPOC)
+        Return LancamentosAutorizacao(AnoEconomico, DataMovimento, "RDF Nº " & NumeroRDF & " - " & NomeFornecedor, FKClEconomica, ClEconomica, FF, Atividade, NIFFornecedor, ValorTotal, 0, FKEncargoSASE, DcContas)
+    End Function
+
+    Private Function LancamentosAutorizacao(Ano As Integer, Data As Date, Descricao As String, FKClassif As Integer, Classif As String, FF As String, Ativ As String, NIF As String, Valor As Double,
+                                            FKEncargo As Integer, FKEncargoSASE As Integer, DcContas As Dictionary(Of String, String)) As List(Of DTOLancamentoContaPOC)
+        Dim L As New List(Of DTOLancamentoContaPOC)
+        Dim c As DTOContas = MapeadorPOC_Oficial.GetContaPocOficial(Ano, FKClassif, Classif, FF, Ativ, New List(Of String) From {"252"})
+        If c Is Nothing OrElse String.IsNullOrEmpty(c._CodigoConta) Then Return L
+        Dim Conta252 As String = MapeadorPOC_Oficial.BuildContaPoc("25211.", MapeadorPOC_Oficial.BuildContaPoc(Ano, c, If(FF, "")), Ano, 6)
+        L.Add(SNCCompromissoService.NovaLinha(Ano, Data, OrigemLancamento.RDFAUT, Descricao, SNCCompromissoService.ContaFornecedor(Ano, NIF), Valor, 0, FKEncargo, FKEncargoSASE, 0, 0))
+        L.Add(SNCCompromissoService.NovaLinha(Ano, Data, OrigemLancamento.RDFAUT, Descricao, Conta252, 0, Valor, FKEncargo, FKEncargoSASE, 0, 0))
+        If DcContas IsNot Nothing Then
+            For Each Lanc In L.Where(Function(x) DcContas.ContainsKey(x._ContaPOC))
+                Lanc._DescricaoContaPOC = DcContas(Lanc._ContaPOC)
+            Next
+        End If
+        SNCCompromissoService.TrocaSinais(L)
+        Return L
+    End Function
+
+#End Region
+
+#Region "Guias"
+
+    ''' <summary>
+    ''' The entries of a material guide (FK_GuiaMaterial) of the origin code, grouped by entry
+    ''' number (one list per entry), in the postings table of the year; as the other
+    ''' GetLancamentoContaPOC_* reads.
+    ''' </summary>
+    Public Function GetLancamentosPOC_Consultar_GuiasMaterial(IdEscola As Integer, AnoEconomico As Integer, FKGuiaMaterial As Integer, CodigoTipoLancamento As String) As List(Of List(Of DTOLancamentoContaPOC))
+        Dim T As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
+        Dim P As String = T._NomeTabelaPCampos
+        Dim sSQL As String = "SELECT " & T._NomeTabela & ".* FROM " & T._NomeTabela & " "
+        sSQL &= "WHERE " & P & "FK_Escola = @IdEscola AND " & P & "AnoEconomico = @Ano AND " & P & "FK_GuiaMaterial = @FKGuia AND " & P & "CodigoTipoLancamento = @Codigo "
+        sSQL &= "ORDER BY " & P & "NumeroLancamento, " & P & "PK_LancamentoPOC"
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IdEscola", IdEscola), SQL.Parameter("Ano", AnoEconomico), SQL.Parameter("FKGuia", FKGuiaMaterial), SQL.Parameter("Codigo", CodigoTipoLancamento))
+        Dim Nomes As Dictionary(Of String, String) = GetContas(1, False, AnoEconomico).ToDictionary(Function(x) x.Key, Function(y) y.Value._DescricaoConta)
+        Dim L As New List(Of DTOLancamentoContaPOC)
+        For Each r As DataRow In dt.Rows
+            L.Add(BuildDTOLancamentoPOC(Nomes, r))
+        Next
+        Return L.GroupBy(Function(x) x._NumeroLancamento).Select(Function(g) g.ToList).ToList
+    End Function
+
+    ''' <summary>
+    ''' The registration entries (GUIASREPSALDO) of a balance-return guide: per non-zero balance
+    ''' line, the retained results (59) are debited and the liability to the State for the funding
+    ''' source credited (the 2683x accounts of MapeadorLancamentosPoc.ParaEntradaRequisicaoMaterial_GuiasRepSaldos,
+    ''' capital for rubrics 11). Funding sources without such an account are left out.
+    ''' </summary>
+    Public Function CreateLancamentoPOC_GuiasReposicaoSaldo_V2(IdEscola As Integer, NumFF As String, FKGuia As Integer, NumGuia As String, LSaldos As List(Of DTOGuiaDescSaldos), DataLancamento As Date) As List(Of DTOLancamentoContaPOC)
+        Dim L As New List(Of DTOLancamentoContaPOC)
+        Dim Ano As Integer = DataLancamento.Year
+        Dim Origem As OrigemLancamento = OrigemLancamento.GUIASREPSALDO
+        For Each sld As DTOGuiaDescSaldos In LSaldos.Where(Function(x) x.Saldo <> 0)
+            Dim ff As String = If(String.IsNullOrEmpty(sld.Num_FF), NumFF, sld.Num_FF)
+            Dim Digito As String = ""
+            Select Case ff
+                Case FFService.GetFF_111(Ano, ""), "153"
+                    Digito = "1"
+                Case FFService.GetFF_119(Ano, "")
+                    Digito = "7"
+                Case FFService.GetFF_121(Ano, ""), FFService.GetFF_113(Ano, ""), FFService.GetFF_121(Ano, "019")
+                    Digito = "6"
+                Case FFService.GetFF_123(Ano, ""), FFService.GetFF_123(Ano, "019")
+                    Digito = "2"
+                Case FFService.GetFF_129(Ano, ""), FFService.GetFF_129(Ano, "019")
+                    Digito = "5"
+                Case "242", "242019", FFService.GetFF_243(Ano, ""), FFService.GetFF_243(Ano, "019")
+                    Digito = "3"
+            End Select
+            If Digito = "" Then Continue For
+            Dim ContaPassivo As String = "2683" & If(sld.Rubrica.StartsWith("11"), "2", "1") & Digito
+            Dim Descricao As String = "Guia Rep. Saldos Nº " & NumGuia & " - " & sld.Rubrica
+            L.Add(MapeadorLancamentosPoc.LancarDebito(0, 0, 0, FKGuia, Origem, "59", sld.Saldo, DataLancamento, Descricao))
+            L.Add(MapeadorLancamentosPoc.LancarCredito(0, 0, 0, FKGuia, Origem, ContaPassivo, sld.Saldo, DataLancamento, Descricao))
+        Next
+        SNCCompromissoService.TrocaSinais(L)
+        Return L
+    End Function
+
+#End Region
+
+End Class
+End Namespace

@@ -318,3 +318,183 @@ Partial Public Class EncargosService
 
 End Class
 End Namespace
+
+Namespace DAL
+Partial Public Class EncargosService
+
+    ''' <summary>
+    ''' The payment authorisation entries (RDFAUT) of the SASE commitment in the year, read as
+    ''' ContasService.GetLancamentoContaPOC_Encargos_SASE reads its entries.
+    ''' </summary>
+    Public Function GetLancamentosAutorizPagtoSASE(FKEncargoSASE As Integer, AnoEconomico As Integer) As List(Of DALDTOs.DTOLancamentoContaPOC)
+        Return New ContasService().GetLancamentoContaPOC_Encargos_SASE(FKEncargoSASE, AnoEconomico).FindAll(Function(x) x._CodigoTipoLancamento = OrigemLancamento.RDFAUT.NomeReduzido)
+    End Function
+
+    ''' <summary>
+    ''' As UpdatePagamentoEncargo, for the SASE commitment: sets its payment date, payment type and
+    ''' cash-sheet movement in the SASE database.
+    ''' </summary>
+    Public Sub UpdatePagamentoEncargoSASE(FKEncargoSASE As Integer, DataPagamento As Date, TipoPagamento As Integer, FKFolhaCofreMovimento As Integer, UtilizadorLOG As String)
+        Dim Enc As New InovarDal.DALSASE.Encargo(FKEncargoSASE)
+        If Enc.IsNew Then Exit Sub
+        Enc.DataPagamento = DataPagamento
+        Enc.Fk_FormaPagamento = TipoPagamento
+        Enc.Fk_FolhaCofreMovimento = FKFolhaCofreMovimento
+        Enc.Save(UtilizadorLOG)
+    End Sub
+
+    ''' <summary>
+    ''' Records a new SASE commitment in the accounting database: the M_Encargo row that mirrors it
+    ''' (FK_EncargoSASE), with its folio, classification, RDF and amounts, as CorrigeFolioCompomissoEncerradosASE
+    ''' reads it back.
+    ''' </summary>
+    Public Sub ProcessaRegistoNovoASEContabilidade(Encargo As InovarServices.DALDTOsSASE.DTOEncargo, IDEscola As Integer, AnoEconomico As Integer, UtilizadorLOG As String)
+        Dim m As New M_Encargo(M_Encargo.Columns.FK_EncargoSASE, Encargo.PK_Encargo)
+        m.FK_EncargoSASE = Encargo.PK_Encargo
+        m.FK_Escola = IDEscola
+        m.AnoEconomico = AnoEconomico
+        m.FK_Folio = Encargo.FKFolio
+        m.FK_ClassificacaoEconomica = Encargo.FKClEconomica
+        m.NumeroRDF = Encargo.Numero_RDF
+        m.NumeroCompromisso = Encargo.NumeroCompromisso
+        m.ValorTotalSemIva = Encargo.Valor_TotalSemIva
+        m.ValorTotalIva = Encargo.Valor_TotalIva
+        m.ValorTotalComIva = Encargo.Valor_TotalComIva
+        m.ExtraOrcamental = Encargo.ExtraOrcamental
+        m.Save(UtilizadorLOG)
+    End Sub
+
+    ''' <summary>
+    ''' Total (with VAT) of the school's commitments of the year paid between the dates, of the
+    ''' classification and folio (the funding source and activity are those of the folio).
+    ''' </summary>
+    Public Function GetValorTotalEncargosPagos(IDEscola As Integer, AnoEconomico As Integer, DataInicio As Date, DataFim As Date, FKFonteFinanciamento As Integer, FKAtividade As Integer, FKClassificacaoEconomica As Integer, FKFolio As Integer) As Double
+        Dim sSQL As String = "SELECT ISNULL(SUM(" & M_Encargo.Columns.ValorTotalComIva & "), 0) FROM " & Tables.M_Encargo & " "
+        sSQL &= "WHERE " & M_Encargo.Columns.FK_Escola & " = @IDEscola AND " & M_Encargo.Columns.AnoEconomico & " = @Ano AND " & M_Encargo.Columns.FK_ClassificacaoEconomica & " = @FKClassif "
+        sSQL &= "AND " & M_Encargo.Columns.FK_Folio & " = @FKFolio AND CAST(" & M_Encargo.Columns.DataPagamento & " AS DATE) BETWEEN @DataInicio AND @DataFim"
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", AnoEconomico), SQL.Parameter("FKClassif", FKClassificacaoEconomica),
+                                    SQL.Parameter("FKFolio", FKFolio), SQL.Parameter("DataInicio", DataInicio.Date), SQL.Parameter("DataFim", DataFim.Date))
+        If dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)(0)) Then Return 0
+        Return UtilService.Arredonda(CDbl(dt.Rows(0)(0)), 2)
+    End Function
+
+    ''' <summary>
+    ''' The school's commitments of the year on the folio and classification committed between the dates
+    ''' (DataCompromisso), as DTOEncargo (GetEncargo), leaving out those paid by a complementary cash sheet
+    ''' (LPkEncargosComplementares) and those closed at year end (LPkEncerrados by PK, LPkEncerradosASE by
+    ''' their SASE commitment). As GetValorTotalEncargoSASE; funding source and activity are the folio's.
+    ''' </summary>
+    Public Function GetValorTotalEncargo(IDEscola As Integer, AnoEconomico As Integer, DataInicio As Date, DataFim As Date, FKFonteFinanciamento As Integer, FKAtividade As Integer, FKClassificacaoEconomica As Integer, FKFolio As Integer,
+                                         LPkEncargosComplementares As List(Of Integer), LPkEncerrados As HashSet(Of Integer), LPkEncerradosASE As HashSet(Of Integer)) As List(Of DALDTOs.DTOEncargo)
+        Dim sSQL As String = "SELECT " & M_Encargo.Columns.PK_Encargo & ", " & M_Encargo.Columns.FK_EncargoSASE & " FROM " & Tables.M_Encargo & " "
+        sSQL &= "WHERE " & M_Encargo.Columns.FK_Escola & " = @IDEscola AND " & M_Encargo.Columns.AnoEconomico & " = @Ano AND " & M_Encargo.Columns.FK_ClassificacaoEconomica & " = @FKClassif "
+        sSQL &= "AND " & M_Encargo.Columns.FK_Folio & " = @FKFolio AND CAST(" & M_Encargo.Columns.DataCompromisso & " AS DATE) BETWEEN @DataInicio AND @DataFim"
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", AnoEconomico), SQL.Parameter("FKClassif", FKClassificacaoEconomica),
+                                    SQL.Parameter("FKFolio", FKFolio), SQL.Parameter("DataInicio", DataInicio.Date), SQL.Parameter("DataFim", DataFim.Date))
+        Dim LPks As New List(Of Integer)
+        For Each r As DataRow In dt.Rows
+            Dim pk As Integer = r.Try(M_Encargo.Columns.PK_Encargo, 0)
+            Dim pkSase As Integer = r.Try(M_Encargo.Columns.FK_EncargoSASE, 0)
+            If LPkEncargosComplementares IsNot Nothing AndAlso LPkEncargosComplementares.Contains(pk) Then Continue For
+            If LPkEncerrados IsNot Nothing AndAlso LPkEncerrados.Contains(pk) Then Continue For
+            If pkSase > 0 AndAlso LPkEncerradosASE IsNot Nothing AndAlso LPkEncerradosASE.Contains(pkSase) Then Continue For
+            LPks.Add(pk)
+        Next
+        If LPks.Count = 0 Then Return New List(Of DALDTOs.DTOEncargo)
+        Return GetEncargo(LPks, False)
+    End Function
+
+    ''' <summary>
+    ''' The school's commitments of the year paid between the months (with an RDF number when SoComRDF),
+    ''' summed per classification, funding source and activity as DTORequisicaoFundosRubrica (FK_Rubrica and
+    ''' FkClassificacao the classification, Valor_Rubrica the total with VAT), as GetEncargosParaBalancete_Sase.
+    ''' </summary>
+    Public Function GetEncargosParaBalancete(IDEscola As Integer, AnoEconomico As Integer, MesInicio As Integer, MesFim As Integer, SoComRDF As Boolean) As List(Of DALDTOs.DTORequisicaoFundosRubrica)
+        Dim sSQL As String = "SELECT E." & M_Encargo.Columns.FK_ClassificacaoEconomica & " AS FK, C." & D_ClassificacaoEconomica.Columns.Classificacao & " AS Classif, C." & D_ClassificacaoEconomica.Columns.Alinea & " AS Alinea, "
+        sSQL &= "C." & D_ClassificacaoEconomica.Columns.SubAlinea & " AS SubAlinea, FO." & D_Folio.Columns.FK_FonteFinanciamento & " AS FKFF, FF." & D_FonteFinanciamento.Columns.NumFonteFinanciamento & " AS FF, "
+        sSQL &= "FO." & D_Folio.Columns.FK_Atividade & " AS FKAtiv, A." & D_Atividade.Columns.NumAtividade & " AS Ativ, SUM(E." & M_Encargo.Columns.ValorTotalComIva & ") AS Total "
+        sSQL &= "FROM " & Tables.M_Encargo & " E "
+        sSQL &= "INNER JOIN " & Tables.D_ClassificacaoEconomica & " C ON C." & D_ClassificacaoEconomica.Columns.PK_ClassificacaoEconomica & " = E." & M_Encargo.Columns.FK_ClassificacaoEconomica & " "
+        sSQL &= "INNER JOIN " & Tables.D_Folio & " FO ON FO." & D_Folio.Columns.PK_Folio & " = E." & M_Encargo.Columns.FK_Folio & " "
+        sSQL &= "INNER JOIN " & Tables.D_FonteFinanciamento & " FF ON FF." & D_FonteFinanciamento.Columns.PK_FonteFinanciamento & " = FO." & D_Folio.Columns.FK_FonteFinanciamento & " "
+        sSQL &= "INNER JOIN " & Tables.D_Atividade & " A ON A." & D_Atividade.Columns.PK_Atividade & " = FO." & D_Folio.Columns.FK_Atividade & " "
+        sSQL &= "WHERE E." & M_Encargo.Columns.FK_Escola & " = @IDEscola AND E." & M_Encargo.Columns.AnoEconomico & " = @Ano AND E." & M_Encargo.Columns.DataPagamento & " IS NOT NULL "
+        sSQL &= "AND MONTH(E." & M_Encargo.Columns.DataPagamento & ") BETWEEN @MesInicio AND @MesFim "
+        If SoComRDF Then sSQL &= "AND ISNULL(E." & M_Encargo.Columns.NumeroRDF & ", 0) <> 0 "
+        sSQL &= "GROUP BY E." & M_Encargo.Columns.FK_ClassificacaoEconomica & ", C." & D_ClassificacaoEconomica.Columns.Classificacao & ", C." & D_ClassificacaoEconomica.Columns.Alinea & ", C." & D_ClassificacaoEconomica.Columns.SubAlinea & ", "
+        sSQL &= "FO." & D_Folio.Columns.FK_FonteFinanciamento & ", FF." & D_FonteFinanciamento.Columns.NumFonteFinanciamento & ", FO." & D_Folio.Columns.FK_Atividade & ", A." & D_Atividade.Columns.NumAtividade
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", AnoEconomico), SQL.Parameter("MesInicio", MesInicio), SQL.Parameter("MesFim", MesFim))
+        Dim Lista As New List(Of DALDTOs.DTORequisicaoFundosRubrica)
+        For Each r As DataRow In dt.Rows
+            Lista.Add(New DALDTOs.DTORequisicaoFundosRubrica(0, r.Try("FK", 0), r.Try("Classif", ""), r.Try("Alinea", ""), r.Try("SubAlinea", ""), r.Try("FKFF", 0), r.Try("FF", ""), r.Try("FKAtiv", 0), r.Try("Ativ", ""),
+                                                             r.Try("Total", 0.0), 0, 0, 0, 0, 0, "", New List(Of DALDTOs.DTOReceitaNaoCobrada), 0, 0, r.Try("FK", 0)))
+        Next
+        Return Lista
+    End Function
+
+    ''' <summary>
+    ''' Transfers and subsidies granted: the school's commitments of the year committed between the dates on
+    ''' the transfer and subsidy classifications (04 current transfers, 05 subsidies, 08 capital transfers),
+    ''' summed per classification and beneficiary (authorised, paid in the period, authorised not paid); with
+    ''' UsaASE the SASE aid of GetSubsidiosConcedidos is added as paid subsidies. Only lines with values.
+    ''' </summary>
+    Public Function GetTransferenciasSubsidiosConcedidos(IdEscola As Integer, AnoEconomico As Integer, UsaASE As Boolean, DataInicio As Date, DataFim As Date) As List(Of DALDTOs.DTOTransfSubsidiosConcedidos)
+        Dim Lista As New List(Of DALDTOs.DTOTransfSubsidiosConcedidos)
+        Dim sSQL As String = "SELECT C." & D_ClassificacaoEconomica.Columns.Classificacao & " AS Classif, C." & D_ClassificacaoEconomica.Columns.Descricao & " AS DescClassif, F." & F_Fornecedor.Columns.NIF & " AS NIF, F." & F_Fornecedor.Columns.Nome & " AS Nome, "
+        sSQL &= "E." & M_Encargo.Columns.ValorTotalComIva & " AS Valor, E." & M_Encargo.Columns.DataPagamento & " AS DataPag "
+        sSQL &= "FROM " & Tables.M_Encargo & " E "
+        sSQL &= "INNER JOIN " & Tables.D_ClassificacaoEconomica & " C ON C." & D_ClassificacaoEconomica.Columns.PK_ClassificacaoEconomica & " = E." & M_Encargo.Columns.FK_ClassificacaoEconomica & " "
+        sSQL &= "LEFT JOIN " & Tables.F_Fornecedor & " F ON F." & F_Fornecedor.Columns.PK_Fornecedor & " = E." & M_Encargo.Columns.FK_Fornecedor & " "
+        sSQL &= "WHERE E." & M_Encargo.Columns.FK_Escola & " = @IdEscola AND E." & M_Encargo.Columns.AnoEconomico & " = @Ano AND LEFT(REPLACE(C." & D_ClassificacaoEconomica.Columns.Classificacao & ", '.', ''), 2) IN ('04', '05', '08') "
+        sSQL &= "AND CAST(E." & M_Encargo.Columns.DataCompromisso & " AS DATE) BETWEEN @DataInicio AND @DataFim AND ISNULL(E." & M_Encargo.Columns.ValorTotalComIva & ", 0) <> 0 "
+        If UsaASE Then sSQL &= "AND ISNULL(E." & M_Encargo.Columns.FK_EncargoSASE & ", 0) = 0 "
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IdEscola", IdEscola), SQL.Parameter("Ano", AnoEconomico), SQL.Parameter("DataInicio", DataInicio.Date), SQL.Parameter("DataFim", DataFim.Date))
+
+        For Each g In From r As DataRow In dt.Rows Group r By Classif = r.Try("Classif", ""), NIF = r.Try("NIF", ""), Nome = r.Try("Nome", "") Into Linhas = Group
+            Dim Prefixo As String = Left(g.Classif.Replace(".", ""), 2)
+            Dim TipoDespesa As String = If(Prefixo = "05", "Subsídios", If(Prefixo = "08", "Transferências de capital", "Transferências correntes"))
+            Dim Autorizadas As Double = UtilService.Arredonda(g.Linhas.Sum(Function(x) x.Try("Valor", 0.0)), 2)
+            Dim Pagas As Double = UtilService.Arredonda(g.Linhas.Where(Function(x) x.Try("DataPag", Date.MinValue) <> Date.MinValue AndAlso x.Try("DataPag", Date.MinValue).Date >= DataInicio.Date AndAlso x.Try("DataPag", Date.MinValue).Date <= DataFim.Date).Sum(Function(x) x.Try("Valor", 0.0)), 2)
+            Lista.Add(New DALDTOs.DTOTransfSubsidiosConcedidos(TipoDespesa, "", g.Linhas.First.Try("DescClassif", ""), g.Nome, 0, Autorizadas, Pagas, UtilService.Arredonda(Autorizadas - Pagas, 2), 0, "", g.NIF, g.Classif))
+        Next
+
+        If UsaASE Then
+            For Each s As DALDTOs.DTOTranferenciasSubsidios In GetSubsidiosConcedidos(IdEscola, AnoEconomico, True)
+                Dim Valor As Double = UtilService.Arredonda(CDbl(s.Valor), 2)
+                Lista.Add(New DALDTOs.DTOTransfSubsidiosConcedidos("Subsídios", "", "Ação social escolar", s.NomeFornecedor, 0, Valor, Valor, 0, 0, "", "", ""))
+            Next
+        End If
+
+        Return Lista.FindAll(Function(x) x.TemValores())
+    End Function
+
+    ''' <summary>
+    ''' Cancels the commitment IdEncargo dated DataPOC: writes the cancellation to the log (TipoLOG, in the
+    ''' "Anulou o Compromisso PK:..." form the log readers parse, with NumeroCabimento), annuls its commitment
+    ''' postings (CancelLancamentoPOC_Encargos, the origins CorrigeFolioCompomissoEncerrados annuls) and puts
+    ''' its values at 0. Does nothing when the commitment does not exist.
+    ''' </summary>
+    Public Sub CancelEncargo(IdEncargo As Integer, UtilizadorLOG As String, DataPOC As Date, TipoLOG As String, NumeroCabimento As String)
+        Dim rec As New M_Encargo(IdEncargo)
+        If rec.IsNew Then Return
+        Dim NIF As String = ""
+        If rec.FK_Fornecedor <> 0 Then
+            Dim Forn As New F_Fornecedor(rec.FK_Fornecedor)
+            If Not Forn.IsNew Then NIF = Forn.NIF
+        End If
+        Dim Registo As String = "Anulou o Compromisso PK:" & IdEncargo & " Nº Compromisso:" & rec.NumeroCompromisso & ", Nº RDF:" & rec.NumeroRDF & ", Nº Requisicao:" & rec.NumeroRequisicao
+        Registo &= ", Data Requisicao:" & If(rec.DataRequisicaoHasValue, rec.DataRequisicao.ToShortDateString, "") & ", Data Compromisso:" & If(rec.DataCompromissoHasValue, rec.DataCompromisso.ToShortDateString, "")
+        Registo &= ", Data RDF:" & If(rec.DataRDFHasValue, rec.DataRDF.ToShortDateString, "") & ", Nº Cabimento:" & NumeroCabimento & ", NIFFornecedor:" & NIF & ", Fatura:" & rec.NumeroFatura
+        Registo &= ", DataFatura:" & If(rec.DataFaturaHasValue, rec.DataFatura.ToShortDateString, "") & ", Valor:" & rec.ValorTotalComIva
+        Call New UtilService().SaveRegistoLOG(rec.AnoEconomico, TipoLOG, Registo, Nothing, UtilizadorLOG)
+
+        Call New ContasService().CancelLancamentoPOC_Encargos(IdEncargo, DataPOC, {OrigemLancamento.RDF.NomeReduzido, OrigemLancamento.RDFTRANSFARM.NomeReduzido, OrigemLancamento.RDFLIBERTMONT.NomeReduzido, OrigemLancamento.RDFAUT.NomeReduzido, OrigemLancamento.RDFRELNEC.NomeReduzido, OrigemLancamento.ANALITICA.NomeReduzido, OrigemLancamento.COMPROMENCERRAMENTOREQ.NomeReduzido, OrigemLancamento.COMPROMENCERRAMENTO.NomeReduzido}.ToList, UtilizadorLOG, False)
+
+        rec.ValorTotalSemIva = 0
+        rec.ValorTotalIva = 0
+        rec.ValorTotalComIva = 0
+        rec.Save(UtilizadorLOG)
+    End Sub
+
+End Class
+End Namespace

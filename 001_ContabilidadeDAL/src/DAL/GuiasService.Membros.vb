@@ -95,3 +95,29 @@ Partial Public Class GuiasService
 
 End Class
 End Namespace
+
+Namespace DAL
+Partial Public Class GuiasService
+
+    ''' <summary>
+    ''' The lines (GetListaGuiaDescSaldos) of the school's balance-replacement guides of the year paid in
+    ''' month Mes (G_GuiaRepSaldos.Pagamento), or paid up to the end of Mes when AteMes is set.
+    ''' </summary>
+    Public Function GetListaGuiasRepSaldosPagosMes(IDEscola As Integer, Ano As Integer, Mes As Integer, AteMes As Boolean, UsaSase As Boolean) As List(Of DTOGuiaDescSaldos)
+        Dim DataInicio As Date = If(AteMes, New Date(Ano, 1, 1), New Date(Ano, Mes, 1))
+        Dim DataFim As Date = New Date(Ano, Mes, 1).AddMonths(1)
+        Dim SQLStr As String = "SELECT " & G_GuiaRepSaldos.PK_GuiaRepSaldosColumn.QualifiedName & " FROM " & Tables.G_GuiaRepSaldos & " "
+        SQLStr &= "WHERE (" & G_GuiaRepSaldos.FK_EscolaColumn.QualifiedName & " = @IDEscola) AND (" & G_GuiaRepSaldos.AnoEconomicoColumn.QualifiedName & " = @Ano) "
+        SQLStr &= "AND (" & G_GuiaRepSaldos.PagamentoColumn.QualifiedName & " >= @DataInicio) AND (" & G_GuiaRepSaldos.PagamentoColumn.QualifiedName & " < @DataFim) "
+        SQLStr &= "AND (" & G_GuiaRepSaldos.DeletedOnColumn.QualifiedName & " IS NULL) ORDER BY " & G_GuiaRepSaldos.PK_GuiaRepSaldosColumn.QualifiedName
+        Dim dt As DataTable = SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, SQLStr, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", Ano),
+                                    SQL.Parameter("DataInicio", DataInicio), SQL.Parameter("DataFim", DataFim))
+        Dim L As New List(Of DTOGuiaDescSaldos)
+        For Each r As DataRow In dt.Rows
+            L.AddRange(GetListaGuiaDescSaldos(CInt(r(G_GuiaRepSaldos.Columns.PK_GuiaRepSaldos)), IDEscola, Ano, 0, UsaSase))
+        Next
+        Return L
+    End Function
+
+End Class
+End Namespace

@@ -109,8 +109,8 @@ Partial Public Class MapasFluxoService
         'Despesas de fundos proprios                                        
         Dim ValorGuiasSaldoTransitadoColuna6 As Double = 0
         Dim ValorGuiasDotacoesOrcamentaisColuna6 As Double = 0
-        ' Only guides whose Valor_Descricao is an own-fund source for the year are passed.
-        Dim LinhasDotacoesOrcamentais = ProcessaDespesaFundosProprios(FFService.GetFF_111(AnoEconomico), ValorGuiasSaldoTransitadoColuna6, ValorGuiasDotacoesOrcamentaisColuna6, GuiasAdicionaisColuna6.Where(Function(x) FFService.VerificaFFProprios(AnoEconomico, x.Valor_Descricao)).ToList, AnoEconomico)
+        ' Only guides whose FF is an own-fund source for the year are passed.
+        Dim LinhasDotacoesOrcamentais = ProcessaDespesaFundosProprios(FFService.GetFF_111(AnoEconomico), ValorGuiasSaldoTransitadoColuna6, ValorGuiasDotacoesOrcamentaisColuna6, GuiasAdicionaisColuna6.Where(Function(x) FFService.VerificaFFProprios(AnoEconomico, x.FF)).ToList, AnoEconomico)
         lst.AddRange(LinhasDotacoesOrcamentais)
         Dim TotalDespesaPorOE = ValorGuiasSaldoTransitadoColuna6 + ValorGuiasDotacoesOrcamentaisColuna6
         lst.Add(New DTOFluxosCaixa.Linha("", "          I - Total da despesa por c/ OE", "", "", TotalDespesaPorOE.ToString("0.00"), True))

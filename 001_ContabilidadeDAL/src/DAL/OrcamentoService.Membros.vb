@@ -161,3 +161,51 @@ Partial Public Class OrcamentoService
 
 End Class
 End Namespace
+
+Namespace DAL
+Partial Public Class OrcamentoService
+
+    ''' <summary>
+    ''' Anula, com data DataAnulacao, todos os lançamentos vivos de orçamento da despesa (ORCDESP*) da linha
+    ''' PKOrcamentoValor no ano, um pacote por número de lançamento, com o cabeçalho de alteração orçamental
+    ''' DescDocumento ("OD_" &amp; linha), como faz SNCOrcamentoService.SaveLancamentoPOCOrcamentoDespesa_2018.
+    ''' </summary>
+    Public Sub AnularLancamentosOrcDespDaClassificacao(IDEscola As Integer, Ano As Integer, PKOrcamentoValor As Integer, DescDocumento As String, UtilizadorLOG As String, DataAnulacao As Date)
+        Dim LTipos As New List(Of String) From {OrigemLancamento.ORCDESPINIC.NomeReduzido, OrigemLancamento.ORCDESPREF.NomeReduzido, OrigemLancamento.ORCDESPANUL.NomeReduzido,
+                                                OrigemLancamento.ORCDESPCRED.NomeReduzido, OrigemLancamento.ORCDESPDOTCAT.NomeReduzido, OrigemLancamento.ORCDESPDOTDESCAT.NomeReduzido}
+        Dim LLanc As List(Of DTOLancamentoContaPOC) = New ContasOrcamentoService().GetLancamentosPOCOrcamentoDespesas(IDEscola, Ano, New List(Of Integer) From {PKOrcamentoValor}, LTipos, Nothing,
+                                                                                                                    New Date(Ano, 1, 1), New Date(Ano, 12, 31))
+        LLanc = ContasOrcamentoService.GetLancamentosSemAnulacoes(LLanc)
+        Dim svcLancamento As New ContasService
+        For Each id As Integer In LLanc.Select(Function(x) x._NumeroLancamento).Distinct.ToList
+            Dim ultimoNumeroExtra As Integer = New LancPocExtraService().GetUltimoNumeroAlteracaoOrcamental(IDEscola, Ano) + 1
+            Dim Lpoc = LLanc.Where(Function(x) x._NumeroLancamento = id)
+            Dim valor As Double = UtilService.Arredonda(Lpoc.Sum(Function(x) x._ValorCredito) + Lpoc.Sum(Function(x) x._ValorDebito), 2)
+            Dim LCDTOE As New List(Of DTOLancamentoContaPOCExtra) From {New DTOLancamentoContaPOCExtra(0, 0, 0, "", 0, "", 0, "", ultimoNumeroExtra, DescDocumento, "", "", "", valor, "", "", "", "", 0)}
+            svcLancamento.AnularPacoteLancamentos_V2(Ano, IDEscola, id, UtilizadorLOG, DataAnulacao, LCDTOE, Nothing)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Se a rubrica de receita (_FKReceitaEstado) da linha está na coluna 13 do balancete (D_RubricasOrcamentais.Coluna),
+    ''' a tabela que AnoEconomicoConfService.GetListaRubricas lê por coluna.
+    ''' </summary>
+    Public Shared Function IsLinhaOrcamentoColuna13(Linha As DTOOrcamentoReceitaLinha) As Boolean
+        Return IsLinhaOrcamentoColuna(Linha, 13)
+    End Function
+
+    ''' <summary>
+    ''' Se a rubrica de receita (_FKReceitaEstado) da linha está na coluna 14 do balancete (D_RubricasOrcamentais.Coluna).
+    ''' </summary>
+    Public Shared Function IsLinhaOrcamentoColuna14(Linha As DTOOrcamentoReceitaLinha) As Boolean
+        Return IsLinhaOrcamentoColuna(Linha, 14)
+    End Function
+
+    Private Shared Function IsLinhaOrcamentoColuna(Linha As DTOOrcamentoReceitaLinha, Coluna As Integer) As Boolean
+        Dim sSQL As String = "SELECT COUNT(*) AS N FROM " & Tables.D_RubricasOrcamentais & " WHERE " & D_RubricasOrcamentais.Columns.FK_ReceitaEstado & " = @FKReceitaEstado AND " & D_RubricasOrcamentais.Columns.Coluna & " = @Coluna"
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter(Of Integer)("FKReceitaEstado", Linha._FKReceitaEstado), SQL.Parameter(Of Integer)("Coluna", Coluna))
+        Return dt.Rows.Count > 0 AndAlso MilaLia.Core.Extensions.Data.DataRows.Try(Of Integer)(dt.Rows(0), "N", 0) > 0
+    End Function
+
+End Class
+End Namespace

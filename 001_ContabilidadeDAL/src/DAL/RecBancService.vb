@@ -65,5 +65,30 @@ Namespace DAL
             Return lista
         End Function
 
+        ''' <summary>
+        ''' Movimentos bancários da folha de cofre (M_FolhaCofre com EscolaDebito ou EscolaCredito) da escola e ano até ao
+        ''' fim do mês, para a reconciliação: DataMov é a data de levantamento (DataLevantamento), vazia enquanto não houver;
+        ''' a conta é a conta SNC registada do movimento (R_ContasSNCAnosAntigos) ou a conta bancária 12111. Com
+        ''' IncluirLevantados = False ficam só os que ainda não estavam levantados no fim do mês.
+        ''' </summary>
+        Public Function GetListaMovimentosFolhaCofre(Mes As Integer, AnoEconomico As Integer, IDEscola As Integer, IncluirLevantados As Boolean) As List(Of DTOMovRecBank)
+            Dim lista As New List(Of DTOMovRecBank)
+            Dim DataLimite As Date = New Date(AnoEconomico, Mes, 1).AddMonths(1)
+            Dim sSQL As String = "SELECT F.PK_FolhaCofre, F.Descricao, F.Data, F.EscolaDebito, F.EscolaCredito, F.DataLevantamento, C.PK_ContasSNCAnosAntigos, C.ContaSNC "
+            sSQL &= "FROM M_FolhaCofre AS F LEFT JOIN R_ContasSNCAnosAntigos AS C ON C.FK_FolhaCofre = F.PK_FolhaCofre AND C.DeletedOn IS NULL "
+            sSQL &= "WHERE F.FK_Escola = @IDEscola AND F.AnoEconomico = @Ano AND F.Data < @DataLimite AND (ISNULL(F.EscolaDebito, 0) <> 0 OR ISNULL(F.EscolaCredito, 0) <> 0)"
+            If Not IncluirLevantados Then sSQL &= " AND (F.DataLevantamento IS NULL OR F.DataLevantamento >= @DataLimite)"
+            sSQL &= " ORDER BY F.Data, F.PK_FolhaCofre"
+            Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", AnoEconomico), SQL.Parameter("DataLimite", DataLimite))
+            For Each dr As DataRow In dt.Rows
+                Dim Data As String = If(IsDBNull(dr("Data")), "", CDate(dr("Data")).ToString("dd-MM-yyyy"))
+                Dim DataMov As String = If(IsDBNull(dr("DataLevantamento")), "", CDate(dr("DataLevantamento")).ToString("dd-MM-yyyy"))
+                Dim ContaSNC As String = dr.Try("ContaSNC", "")
+                lista.Add(New DTOMovRecBank(dr.Try("PK_FolhaCofre", 0), dr.Try("Descricao", ""), Data, dr.Try("EscolaDebito", 0.0), dr.Try("EscolaCredito", 0.0), DataMov,
+                                            If(ContaSNC = "", "12111", ContaSNC), False, New List(Of String), dr.Try("PK_ContasSNCAnosAntigos", 0)))
+            Next
+            Return lista
+        End Function
+
     End Class
 End Namespace

@@ -376,3 +376,87 @@ Namespace DAL
 
     End Class
 End Namespace
+
+Namespace DAL
+    Partial Public Class RelacaoNecessidadesService
+
+        ''' <summary>
+        ''' Closes needs reports: for each report of Pks still open, its remaining balance (the
+        ''' lines' total less what its commitments took, as GetListaRelacaoNecessidadesValores gives
+        ''' it in _SaldoFinal) is released with closing entries (RELNECENCERR, the reverse of the
+        ''' RELNEC appropriation) dated DataEncerramento, and the report is marked closed. Returns ""
+        ''' or the message of the reports that could not be closed (invalid accounts). The year-end
+        ''' flag only changes the entry text, as in the SASE closing.
+        ''' </summary>
+        Public Function CloseRelacaoNecessidades(AnoEconomico As Integer, IdEscola As Integer, Pks As List(Of Integer), DataEncerramento As Date, UtilizadorLOG As String, EncerramentoOrcamental As Boolean, PBar As MilaLia.Core.[Shared].ProgressReporter) As String
+            Dim Erros As New List(Of String)
+            If Pks Is Nothing Then Return ""
+            Dim ServContas As New ContasService
+            For Each PK As Integer In Pks.Distinct
+                Dim Rel As New M_RelacaoNecessidades(PK)
+                If Rel.IsNew OrElse Rel.Encerrada Then Continue For
+                Dim Numero As Integer = Rel.NumeroRelacao
+                Dim Descricao As String = If(EncerramentoOrcamental, "Encerramento orçamental relação Necess. Nº ", "Encerramento Relação Necess. Nº ") & Numero
+                Dim LValores As List(Of DTORelacaoNecessidadesValor) = GetListaRelacaoNecessidadesValores(PK)
+                Dim LSaldo As List(Of DTORelacaoNecessidadesValor) = LValores.Where(Function(x) x._SaldoFinal <> 0).ToList
+                For Each v In LSaldo
+                    v.ValorTotal_ComIva = -v._SaldoFinal
+                Next
+                Dim LLanc As List(Of DTOLancamentoContaPOC) = New ContasRelNecessidadesService().CreateLancamentoPOC_RelNecessidades(AnoEconomico, IdEscola, PK, DataEncerramento, LSaldo, Descricao)
+                For Each Lanc In LLanc
+                    Lanc._CodigoTipoLancamento = OrigemLancamento.RELNECENCERR.NomeReduzido
+                Next
+                If LLanc.Count > 0 Then
+                    Dim Lerr As List(Of String) = New ValidacaoService().CheckContasPocValidas(AnoEconomico, LLanc.Select(Function(x) x._ContaPOC).Distinct.ToList)
+                    If Lerr.Count > 0 Then
+                        Erros.Add("Contas Inválidas (Relacao PK:" & PK & "; Numero:" & Numero & "): " & vbNewLine & String.Join(vbNewLine, Lerr))
+                        Continue For
+                    End If
+                    ServContas.SaveLancamentoContasPOC(IdEscola, AnoEconomico, LLanc, True, UtilizadorLOG, Nothing, Nothing)
+                End If
+                Rel.Encerrada = True
+                Rel.Save(UtilizadorLOG)
+            Next
+            Return String.Join(vbNewLine, Erros)
+        End Function
+
+        ''' <summary>
+        ''' Saves the header of a SASE needs report (the SASE RelacaoNecessidade record), as
+        ''' SaveRelacaoNecessidades saves the main one; returns the report key and 0 (no log). The value
+        ''' lines are not written here (see the report of this change).
+        ''' </summary>
+        Public Function SaveRelacaoNecessidadesSase(dto As InovarServices.DALDTOsSASE.DTORelacaoNecessidades, Linhas As List(Of DTOContratacaoPublica.LinhasContratoValoresRN), IDEscola As Integer, AnoEconomico As Integer, UtilizadorLOG As String, Flag As Integer) As Tuple(Of Integer, Integer)
+            Dim r As New InovarDal.DALSASE.RelacaoNecessidade(dto.PK_RelacaoNecessidade)
+            r.Fk_Escola = IDEscola
+            r.AnoEconomico = AnoEconomico
+            r.Numero = dto.NumeroRelacaoNecessidade
+            r.Fk_Requisitante = dto.FK_Requisitante
+            r.Ff = dto.FF
+            r.Atividade = dto.Atividade
+            r.ClEconomica = dto.ClEconomica
+            r.Fk_ClEconomica = dto.Fk_ClEconomica
+            r.Fk_Sector = dto.FK_Sector
+            r.Fk_Folio = dto.FkFolio
+            r.Save(UtilizadorLOG)
+            Return New Tuple(Of Integer, Integer)(r.Pk_RelacaoNecessidade, 0)
+        End Function
+
+    End Class
+
+    ''' <summary>
+    ''' The state a needs report is created in (passed as its measure). Only EncargoRequisicao is
+    ''' used, for a report created from a commitment; nothing in the callers gives its stored value,
+    ''' so it is 0 (no measure).
+    ''' </summary>
+    Public Enum EstadoRelacaoNecessidades
+        EncargoRequisicao = 0
+    End Enum
+
+    ''' <summary>
+    ''' Where the closing of an appropriation goes (passed to CloseRelacaoNecessidades in the school
+    ''' slot). Only Real is used; it stands for the school's own (real) accounts, school 1.
+    ''' </summary>
+    Public Enum TipoDestinoCabimentoValor
+        Real = 1
+    End Enum
+End Namespace

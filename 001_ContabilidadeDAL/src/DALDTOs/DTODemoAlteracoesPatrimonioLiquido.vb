@@ -29,6 +29,10 @@ Namespace DALDTOs
         Public Property TotalPatrimonioLiquido As Double
         Public Property Notas As String
         Public Property CapitalPatrimonioSubscrito As Double
+        Public Property CapitalPatrimonioRealizado As Double
+        Public Property ReservasLegais As Double
+        Public Property ReservasDecorrentesTransfAtivos As Double
+        Public Property OutrasReservas As Double
         Public Property AcoesQuotasProprias As Double
         Public Property OutrosInstrumentosCapitalProprio As Double
         Public Property PremiosEmissao As Double

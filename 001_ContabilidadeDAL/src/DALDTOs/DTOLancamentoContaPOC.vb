@@ -145,6 +145,11 @@ Public Class DTOLancamentoContaPOC
             Return _DescricaoLancamento
         End Get
     End Property
+    Public ReadOnly Property Descricao As String
+        Get
+            Return _DescricaoLancamento
+        End Get
+    End Property
     Public ReadOnly Property _FKLancamentoAnulacao As Int32
         Get
             Return _AnulacaoDePK

@@ -546,7 +546,7 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
 
     Private Function GetFFEnumRecebimentos() As Dictionary(Of String, TribunalContasDtos.Ano2017.Recebimentos.c1002485)
         Dim DicReturn As New Dictionary(Of String, TribunalContasDtos.Ano2017.Recebimentos.c1002485)
-        For Each val In [Enum].GetValues(GetType(TribunalContasDtos.Ano2017.Recebimentos.c1002485))
+        For Each val As Object In [Enum].GetValues(GetType(TribunalContasDtos.Ano2017.Recebimentos.c1002485))
             Dim ValorEnum As Integer = val
 
             Dim EnumVal = CType(CInt(val), TribunalContasDtos.Ano2017.Recebimentos.c1002485)
@@ -565,7 +565,7 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
     Private Function GetClassfEnumRecebimentos() As Dictionary(Of String, TribunalContasDtos.Ano2017.Recebimentos.c1473)
 
         Dim DicReturn As New Dictionary(Of String, TribunalContasDtos.Ano2017.Recebimentos.c1473)
-        For Each val In [Enum].GetValues(GetType(TribunalContasDtos.Ano2017.Recebimentos.c1473))
+        For Each val As Object In [Enum].GetValues(GetType(TribunalContasDtos.Ano2017.Recebimentos.c1473))
             Dim ValorEnum As Integer = val
 
             Dim EnumVal = CType(CInt(val), TribunalContasDtos.Ano2017.Recebimentos.c1473)
@@ -726,7 +726,7 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
     ''' </summary>
     Private Function GetFFEnumPagamentos() As Dictionary(Of String, TribunalContasDtos.Ano2017.Pagamentos.c1002485)
         Dim DicReturn As New Dictionary(Of String, TribunalContasDtos.Ano2017.Pagamentos.c1002485)
-        For Each val In [Enum].GetValues(GetType(TribunalContasDtos.Ano2017.Pagamentos.c1002485))
+        For Each val As Object In [Enum].GetValues(GetType(TribunalContasDtos.Ano2017.Pagamentos.c1002485))
             Dim ValorEnum As Integer = val
 
             Dim EnumVal = CType(CInt(val), TribunalContasDtos.Ano2017.Pagamentos.c1002485)
@@ -740,7 +740,7 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
     Private Function GetClassfEnumPagamentos() As Dictionary(Of String, TribunalContasDtos.Ano2017.Pagamentos.c1484)
 
         Dim DicReturn As New Dictionary(Of String, TribunalContasDtos.Ano2017.Pagamentos.c1484)
-        For Each val In [Enum].GetValues(GetType(TribunalContasDtos.Ano2017.Pagamentos.c1484))
+        For Each val As Object In [Enum].GetValues(GetType(TribunalContasDtos.Ano2017.Pagamentos.c1484))
             Dim ValorEnum As Integer = val
 
             Dim EnumVal = CType(CInt(val), TribunalContasDtos.Ano2017.Pagamentos.c1484)

@@ -1,0 +1,66 @@
+' Stands in for SNCFolhaCofrePagamentosService, the SNC (2018 on) postings of the cash-sheet payments of documents that MapeadorLancamentosPoc hands on.
+Imports ContabilidadeDAL.DALDTOs
+
+Namespace DAL
+Public Class SNCFolhaCofrePagamentosService
+
+    ''' <summary>
+    ''' SNC counterpart of MapeadorLancamentosPoc.ParaPagamentoPorCheque: one creditor entry per document
+    ''' and one settling entry on the bank account (12111, or 12118 when extra-budget) for the net total.
+    ''' </summary>
+    Public Function ParaPagamentoPorCheque(idFolhaCofre As Integer, documentos As List(Of DTOEncargo), numeroCheque As String, dataLancamento As Date, ExtraOrcamental As Boolean, Descricao As String) As List(Of DTOLancamentoContaPOC)
+        Return LancarPagamento(idFolhaCofre, documentos, dataLancamento, ExtraOrcamental, If(ExtraOrcamental, "12118", "12111"), "Cheque Nº " & numeroCheque & Descricao)
+    End Function
+
+    ''' <summary>
+    ''' SNC counterpart of MapeadorLancamentosPoc.ParaPagamentoEmNumerario: as the cheque payment, settled
+    ''' on the cash account 118 that the earlier years use, extra-budget or not.
+    ''' </summary>
+    Public Function ParaPagamentoEmNumerario(idFolhaCofre As Integer, documentos As List(Of DTOEncargo), dataLancamento As Date, ExtraOrcamental As Boolean, Descricao As String) As List(Of DTOLancamentoContaPOC)
+        Return LancarPagamento(idFolhaCofre, documentos, dataLancamento, ExtraOrcamental, "118", "Numerário" & Descricao)
+    End Function
+
+    ''' <summary>
+    ''' SNC counterpart of MapeadorLancamentosPoc.ParaPagamentoPorTransferencia: as the cheque payment,
+    ''' described as a bank transfer.
+    ''' </summary>
+    Public Function ParaPagamentoPorTransferencia(idFolhaCofre As Integer, documentos As List(Of DTOEncargo), dataLancamento As Date, ExtraOrcamental As Boolean, Descricao As String) As List(Of DTOLancamentoContaPOC)
+        Return LancarPagamento(idFolhaCofre, documentos, dataLancamento, ExtraOrcamental, If(ExtraOrcamental, "12118", "12111"), "Transferencia Bancária" & Descricao)
+    End Function
+
+    ''' <summary>
+    ''' The entries of MapeadorLancamentosPoc's payments: each document on its creditor account (the
+    ''' official 252 account of its classification and funding source, or 25272199 when extra-budget),
+    ''' debited (credited when negative), then the net total on contaABater (a negative net is debited).
+    ''' </summary>
+    Private Function LancarPagamento(idFolhaCofre As Integer, documentos As List(Of DTOEncargo), dataLancamento As Date, ExtraOrcamental As Boolean, contaABater As String, descricao As String) As List(Of DTOLancamentoContaPOC)
+        Dim lista As New List(Of DTOLancamentoContaPOC)
+
+        For Each doc In documentos
+            Dim contaOrd As String = "25272199"
+            If Not ExtraOrcamental Then
+                Dim contaPocOficial = MapeadorPOC_Oficial.GetContaPocOficial(dataLancamento.Year, doc.FK_ClassificacaoEconomica, doc.Classificacao_Economica, doc.Numero_FonteFinanc,
+                                                                             doc.Numero_Atividade, New List(Of String) From {"252"})
+                Dim conta = MapeadorPOC_Oficial.BuildContaPoc(dataLancamento.Year, contaPocOficial, doc.Numero_FonteFinanc)
+                contaOrd = MapeadorPOC_Oficial.BuildContaPoc("25211.", conta, dataLancamento.Year, 6)
+            End If
+
+            If doc.Valor_TotalComIva < 0 Then
+                lista.Add(MapeadorLancamentosPoc.LancarCredito(doc.PK_Encargo, idFolhaCofre, 0, 0, OrigemLancamento.FCPRDF, contaOrd, -1 * doc.Valor_TotalComIva, dataLancamento, doc.Nome_Fornecedor))
+            Else
+                lista.Add(MapeadorLancamentosPoc.LancarDebito(doc.PK_Encargo, idFolhaCofre, 0, 0, OrigemLancamento.FCPRDF, contaOrd, doc.Valor_TotalComIva, dataLancamento, doc.Nome_Fornecedor))
+            End If
+        Next
+
+        Dim valorDocs = (From d As DTOEncargo In documentos Select d.Valor_TotalComIva).Sum
+        If valorDocs < 0 Then
+            lista.Add(MapeadorLancamentosPoc.LancarDebito(0, idFolhaCofre, 0, 0, OrigemLancamento.FCPRDF, contaABater, (valorDocs * -1), dataLancamento, descricao))
+        Else
+            lista.Add(MapeadorLancamentosPoc.LancarCredito(0, idFolhaCofre, 0, 0, OrigemLancamento.FCPRDF, contaABater, valorDocs, dataLancamento, descricao))
+        End If
+
+        Return lista
+    End Function
+
+End Class
+End Namespace
