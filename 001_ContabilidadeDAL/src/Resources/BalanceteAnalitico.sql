@@ -1,0 +1,8 @@
+SELECT M_BalancetePOCValores.ContaPOC, M_BalancetePOCValores.SaldoDebito, M_BalancetePOCValores.SaldoCredito,
+       M_BalancetePOCValores.AcumuladoDebito, M_BalancetePOCValores.AcumuladoCredito,
+       M_BalancetePOCValores.AtualDebito, M_BalancetePOCValores.AtualCredito
+FROM M_BalancetePOCValores
+INNER JOIN M_BalancetePOC ON M_BalancetePOC.PK_BalancetePOC = M_BalancetePOCValores.FK_BalancetePOC
+INNER JOIN D_AnoEconomico ON D_AnoEconomico.PK_AnoEconomico = M_BalancetePOC.FK_AnoEconomico
+WHERE D_AnoEconomico.Ano = {0} AND M_BalancetePOC.Mes = {1} AND M_BalancetePOCValores.ContaPOC LIKE '9%'
+ORDER BY M_BalancetePOCValores.ContaPOC

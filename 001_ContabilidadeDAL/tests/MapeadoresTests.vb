@@ -1,0 +1,57 @@
+Imports System.Linq
+Imports Xunit
+Imports ContabilidadeDAL
+Imports ContabilidadeDAL.DAL
+Imports ContabilidadeDAL.DALDTOs
+
+Public Class MapeadoresTests
+
+    ' An official account of the plan with the fields the code builders read.
+    Private Shared Function Conta(codigo As String, classif As String, ff As String, ativ As String) As DTOContas
+        Return New DTOContas(0, codigo, "", True, False, classif, classif, ff, ativ, 0, "", "", "", False, "", False)
+    End Function
+
+    <Fact>
+    Public Sub Conta024_025FollowsRevenueOrExpenseAndTheYearsFundingSourceCodes()
+        ' The budget account of a funding source and activity: a classification below 7 is revenue.
+        Assert.Equal("P21#111_A1", MapeadorLancamentosPoc.BuildConta_024_025("P", "111", "A1", "04.01.01", 2020))
+        Assert.Equal("P71#111_A1", MapeadorLancamentosPoc.BuildConta_024_025("P", "111", "A1", "07.01", 2020))
+        Assert.Equal("P73#242_A1", MapeadorLancamentosPoc.BuildConta_024_025("P", "242", "A1", "07.01", 2022))
+        ' From 2021 the state budget source is 311017; the old code maps to no account.
+        Assert.Equal("P21#311017_A1", MapeadorLancamentosPoc.BuildConta_024_025("P", "311017", "A1", "04.01.01", 2022))
+        Assert.Equal("", MapeadorLancamentosPoc.BuildConta_024_025("P", "111", "A1", "04.01.01", 2022))
+    End Sub
+
+    <Fact>
+    Public Sub ContaPocJoinsAccountSourceActivityClassAndFolioType()
+        ' The posting account built from an official account (MapeadorPOC_Oficial.BuildContaPoc).
+        Dim l = Conta("62123", "02", "123", "")
+        Assert.Equal("62123#123_000_02_X", MapeadorPOC_Oficial.BuildContaPoc(2019, l, "X", "123"))
+        ' Before 2018 there is no folio type segment.
+        Assert.Equal("62123#123_000_02", MapeadorPOC_Oficial.BuildContaPoc(2017, l, "X", "123"))
+        ' A measure 095/096 origin replaces the account's source; a missing source is 000.
+        Assert.Equal("62123#123095_000_02_X", MapeadorPOC_Oficial.BuildContaPoc(2019, l, "X", "123095"))
+        Assert.Equal("62123#000_000_02_X", MapeadorPOC_Oficial.BuildContaPoc(2019, Conta("62123", "02", "", ""), "X", ""))
+
+        ' A prefix replaces the account's first digits (its length less the dot) from 2017 on.
+        Assert.Equal("25211.23#111_000_02", MapeadorPOC_Oficial.BuildContaPoc("25211.", "2521123#111_000_02", 2019, 6))
+        Assert.Equal("25211.#111_000_02", MapeadorPOC_Oficial.BuildContaPoc("25211.", "#111_000_02", 2019, 6))
+        Assert.Equal("25211.2521123", MapeadorPOC_Oficial.BuildContaPoc("25211.", "2521123", 2016, 6))
+    End Sub
+
+    <Fact>
+    Public Sub PlanAccountCodeIsBaseClassActivityAndSourceAndAPrefixSplitsBackIntoThoseParts()
+        ' The chart of accounts' generated codes (UtilsPlanoContas): activity padded to 5, source cut to 3,
+        ' dots dropped from a full classification.
+        Assert.Equal("0252010103000000001311", UtilsPlanoContas.BuildContaBase("0252", "01.01.03.00.00", "1", "311017"))
+        Assert.Equal("012.34.567800007123", UtilsPlanoContas.BuildContaBase("0", "12.34.5678", "7", "1234"))
+
+        ' A searched prefix past the base account filters classification, then activity, then source.
+        Dim f = UtilsPlanoContas.GetFiltrosContaFiltrar("0252", "0252010103000000001" & "31")
+        Assert.Equal({"0101030000", "00001", "31"}, {f.IniciaisClassif, f.IniciaisAtiv, f.IniciaisFF})
+        f = UtilsPlanoContas.GetFiltrosContaFiltrar("0252", "02")
+        Assert.Equal({"", "", ""}, {f.IniciaisClassif, f.IniciaisAtiv, f.IniciaisFF})
+        ' A prefix of another account filters nothing of this one.
+        Assert.Null(UtilsPlanoContas.GetFiltrosContaFiltrar("0252", "0261"))
+    End Sub
+End Class
