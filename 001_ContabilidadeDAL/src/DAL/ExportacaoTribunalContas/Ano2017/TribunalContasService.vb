@@ -312,7 +312,7 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
         x.s4275.c2240 = Service.GetTotalBalancoAtivoAmortProvisoesAno(Balanco, "218")
 
 
-        x.s4276 = New TribunalContasDtos.Ano2017.m3108S4276
+        x.s4276 = New TribunalContasDtos.m3108S4276
         x.s4276.c1698 = Service.GetTotalBalancoAtivoLiquido(Balanco, "451", False)
         x.s4276.c1699 = Service.GetTotalBalancoAtivoLiquido(Balanco, "452", False)
         x.s4276.c1700 = Service.GetTotalBalancoAtivoLiquido(Balanco, "453", False)
@@ -373,7 +373,7 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
 
 
         ' Queries the same accounts as s4276 with the last argument True.
-        x.s4277 = New TribunalContasDtos.Ano2017.m3108S4277
+        x.s4277 = New TribunalContasDtos.m3108S4277
         x.s4277.c1000132 = Service.GetTotalBalancoAtivoLiquido(Balanco, "218", True)
 
 
@@ -462,9 +462,9 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
         NumeroLinhasParaErrosXML = 10
 
 
-        Dim x As New TribunalContasDtos.Ano2017.m3109
+        Dim x As New TribunalContasDtos.m3109
 
-        x.s4286 = New TribunalContasDtos.Ano2017.m3109S4286
+        x.s4286 = New TribunalContasDtos.m3109S4286
         x.s4286.c1536 = Service.GetTotalBalancoPassivoDoAno(Balanco, "51")
         x.s4286.c1537 = Service.GetTotalBalancoPassivoDoAno(Balanco, "55")
         x.s4286.c1538 = Service.GetTotalBalancoPassivoDoAno(Balanco, "576")
@@ -495,7 +495,7 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
         x.s4286.c2244 = Service.GetTotalBalancoPassivoDoAno(Balanco, "219")
 
 
-        x.s4287 = New TribunalContasDtos.Ano2017.m3109S4287
+        x.s4287 = New TribunalContasDtos.m3109S4287
         ' Same accounts as s4286, read for the previous year. The two lists must stay aligned
         ' field by field.
         x.s4287.c1536 = Service.GetTotalBalancoPassivoDoAnoAnteriror(Balanco, "51")
@@ -526,7 +526,7 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
         x.s4287.c2243 = Service.GetTotalBalancoPassivoDoAnoAnteriror(Balanco, "26")
         x.s4287.c2244 = Service.GetTotalBalancoPassivoDoAnoAnteriror(Balanco, "219")
 
-        Dim s As XmlSerializer = New XmlSerializer(GetType(TribunalContasDtos.Ano2017.m3109))
+        Dim s As XmlSerializer = New XmlSerializer(GetType(TribunalContasDtos.m3109))
         Using xmlstream As StreamWriter = New StreamWriter(CaminhoFicheiro)
             s.Serialize(xmlstream, x)
         End Using
