@@ -178,7 +178,7 @@ Public Module FicheiroContabilidade
         ListaErros.Add(e.Message)
 
         Dim Linha As Integer = Reader.LineNumber
-        Dim LinhaIni As Integer = Linha
+        Dim LinhaIni As Integer = 0
         If Linha - 30 >= 0 Then LinhaIni = Linha - 30
 
         ' The whole file is read again for every reported error.

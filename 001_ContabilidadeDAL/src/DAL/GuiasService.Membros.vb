@@ -11,10 +11,10 @@ Namespace DAL
         ''' <summary>
         ''' The lines of the balance-replacement guide PKGuia (G_GuiaRepSaldosDiscriminada), with the
         ''' activity and funding source numbers; only the lines of funding source FKFF when FKFF is
-        ''' not 0. The balances of a guide not yet saved (PKGuia 0) are not computed here.
+        ''' not 0. For a guide not yet saved (PKGuia 0) the lines are recalculated (GetListaGuiaDescSaldosCalculados).
         ''' </summary>
         Public Function GetListaGuiaDescSaldos(PKGuia As Integer, IDEscola As Integer, AnoEconomico As Integer, FKFF As Integer, UsaSase As Boolean) As List(Of DTOGuiaDescSaldos)
-            If PKGuia = 0 Then Throw New NotSupportedException("GetListaGuiaDescSaldos: os saldos de uma guia nova (PKGuia 0) não são calculados.")
+            If PKGuia = 0 Then Return GetListaGuiaDescSaldosCalculados(IDEscola, AnoEconomico, FKFF, UsaSase)
 
             Dim sSQL As String = "SELECT D.*, A." & D_Atividade.Columns.NumAtividade & " AS NumAtividade, F." & D_FonteFinanciamento.Columns.NumFonteFinanciamento & " AS NumFF " &
                                  "FROM " & Tables.G_GuiaRepSaldosDiscriminada & " AS D " &
@@ -34,6 +34,52 @@ Namespace DAL
                                             r.Try(G_GuiaRepSaldosDiscriminada.Columns.Saldo, 0.0), r.Try(G_GuiaRepSaldosDiscriminada.Columns.FK_ClassifEconomica, 0)))
             Next
             Return L
+        End Function
+
+        ''' <summary>
+        ''' The lines a new balance-replacement guide of the year would hold: per activity, rubric and funding
+        ''' source (only FKFF when not 0), the paid fund requests of the year (RequisicaoFundosService.GetRequisicaoFundosRubricasParaBalancete)
+        ''' as FundosRecebidos, the paid charges (EncargosService.GetEncargosParaBalancete, plus the SASE ones in
+        ''' 2016 when UsaSase, as ContaGerenciaService does) as ValorPagamento, and Saldo = received - paid.
+        ''' Lines with an economic classification are material lines keyed by it; the others are keyed by rubric name.
+        ''' </summary>
+        Private Function GetListaGuiaDescSaldosCalculados(IDEscola As Integer, AnoEconomico As Integer, FKFF As Integer, UsaSase As Boolean) As List(Of DTOGuiaDescSaldos)
+            Dim Requisicoes As List(Of DTORequisicaoFundosRubrica) = New RequisicaoFundosService().GetRequisicaoFundosRubricasParaBalancete(IDEscola, AnoEconomico, 1, 12, True)
+            Dim Encargos As List(Of DTORequisicaoFundosRubrica) = New EncargosService().GetEncargosParaBalancete(IDEscola, AnoEconomico, 1, 12, False)
+            If AnoEconomico = 2016 AndAlso UsaSase Then
+                Encargos.AddRange(New SaseService().GetEncargosParaBalancete_Sase(IDEscola, AnoEconomico, 1, 12, False))
+            End If
+
+            ' SASE charges carry only the funding source's number, so the source is matched by number too.
+            Dim NumFF As String = ""
+            If FKFF <> 0 Then NumFF = New D_FonteFinanciamento(FKFF).NumFonteFinanciamento
+            Dim DaFonte As Func(Of DTORequisicaoFundosRubrica, Boolean) = Function(x) FKFF = 0 OrElse x.FK_FonteFinanciamento = FKFF OrElse (x.FK_FonteFinanciamento = 0 AndAlso x.Nome_FF = NumFF)
+
+            Dim Linhas = Requisicoes.Where(DaFonte).Select(Function(x) New With {.Linha = x, .Recebido = x.Valor_Rubrica, .Pago = 0.0}).Concat(
+                         Encargos.Where(DaFonte).Select(Function(x) New With {.Linha = x, .Recebido = 0.0, .Pago = x.Valor_Rubrica}))
+
+            Dim L As New List(Of DTOGuiaDescSaldos)
+            For Each g In Linhas.GroupBy(Function(x) New With {Key x.Linha.Nome_Atividade, Key x.Linha.Nome_FF, Key x.Linha.FkClassificacao,
+                                                               Key .Rubrica = If(x.Linha.FkClassificacao > 0, "", NomeRubricaGuia(x.Linha))})
+                Dim Primeira As DTORequisicaoFundosRubrica = g.First.Linha
+                Dim Material As Boolean = g.Key.FkClassificacao > 0
+                Dim Recebido As Double = UtilService.Arredonda(g.Sum(Function(x) x.Recebido), 2)
+                Dim Pago As Double = UtilService.Arredonda(g.Sum(Function(x) x.Pago), 2)
+                L.Add(New DTOGuiaDescSaldos(0, If(Material, g.Key.FkClassificacao, Primeira.FK_Rubrica), NomeRubricaGuia(Primeira), Material,
+                                            g.Max(Function(x) x.Linha.FK_Atividade), g.Key.Nome_Atividade,
+                                            If(FKFF <> 0, FKFF, g.Max(Function(x) x.Linha.FK_FonteFinanciamento)), g.Key.Nome_FF,
+                                            Recebido, Pago, UtilService.Arredonda(Recebido - Pago, 2), g.Key.FkClassificacao))
+            Next
+            Return L.OrderBy(Function(x) x.Rubrica).ToList
+        End Function
+
+        ''' <summary>
+        ''' The rubric name of a request or charge line as the trial balance writes it: the name, with the
+        ''' sub-item after a space when the name holds none (BalanceteServiceNew).
+        ''' </summary>
+        Private Function NomeRubricaGuia(Linha As DTORequisicaoFundosRubrica) As String
+            If Linha.Nome_Rubrica.Contains(" ") Then Return Linha.Nome_Rubrica
+            Return Linha.Nome_Rubrica & " " & Linha.Sub_Alinea
         End Function
 
     End Class
