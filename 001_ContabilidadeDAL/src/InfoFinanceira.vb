@@ -145,8 +145,8 @@ Public Module InfoFinanceira
                 If Len(Bala_Rubricas.Classif_Economica) > 1 Then
                     parte_Alinea = New XElement("ClassEconomica", Mid(Replace(clasificacao, ".", ""), 1, 6))
                 End If
-                If Len(Bala_Rubricas.Classif_Alinea) > 1 Then
-                    parte_Alinea2 = New XElement("Alinea", Bala_Rubricas.Classif_Alinea)
+                If Len(alinea) > 1 Then
+                    parte_Alinea2 = New XElement("Alinea", alinea)
                 End If
 
                 If Len(Bala_Rubricas.Classif_SubAlinea) > 1 Then

@@ -137,7 +137,7 @@ Public Class ExportadoresTests
     <Fact>
     Public Sub MisiBalanceSheetLinesKeepSixDigitsOfTheClassificationAndMarkMissingFieldsNil()
         ' Rule: the classification and block of each balance-sheet line, and their nil placeholders.
-        Dim linhas As New List(Of DTOExpMISIBalanceteRubricas) From {Linha("02.02.25A"), Linha("0", "B")}
+        Dim linhas As New List(Of DTOExpMISIBalanceteRubricas) From {Linha("02.02.25A"), Linha("0", "B"), Linha("02.02.10B")}
         Dim d = Exportacao("1234", Pedido(), linhas)
 
         Dim l = InfoFinanceira.XMLPessoal_Financeira(d).Single().Descendants("Linha").ToList()
@@ -145,6 +145,8 @@ Public Class ExportadoresTests
         Assert.Equal("020225", l(0).Element("ClassEconomica").Value)
         Assert.Null(l(0).Element("ClassEconomica").Attribute(Xsi + "nil"))
         Assert.Equal("true", l(1).Element("ClassEconomica").Attribute(Xsi + "nil").Value)
+        ' A lettered code's letter goes out as its alinea ("02.02.10B" is 020210, alinea B0).
+        Assert.Equal({"020210", "B0"}, {l(2).Element("ClassEconomica").Value, l(2).Element("Alinea").Value})
         ' Bloco, empty (nil) or given (one letter is enough), goes out before the classification.
         Assert.Equal("true", l(0).Element("Bloco").Attribute(Xsi + "nil").Value)
         Assert.Equal("B", l(1).Element("Bloco").Value)
