@@ -73,7 +73,8 @@ Namespace DAL
         ''' <summary>
         ''' The appropriation entries of a SASE needs report (024 debit / 0251 credit), carrying
         ''' FK_RelacaoNecessidadeSASE; the folio gives the folio type of the accounts. The sector is not
-        ''' part of the accounts.
+        ''' part of the accounts. A negative value stays negative on its side: the caller that passes
+        ''' one swaps the sides itself.
         ''' </summary>
         Public Function CreateLancamentoPOC_RelNecessidades_SASE(AnoEconomico As Integer, IdEscola As Integer, FKRelacaoNecessidadeSASE As Integer, DataLancamento As Date, Descricao As String, Valor As Double,
                                                                  FF As String, Atividade As String, ClEconomica As String, FKSetor As Integer, FKClEconomica As Integer, FKFolio As Integer) As List(Of DTOLancamentoContaPOC)
@@ -84,28 +85,37 @@ Namespace DAL
                 If Folio IsNot Nothing Then TipoFolio = Folio.Tipo_Folio.ToString
             End If
             AddCabimento(L, AnoEconomico, DataLancamento, OrigemLancamento.RELNEC, Descricao, FKClEconomica, ClEconomica, FF, Atividade, TipoFolio, Valor, 0, FKRelacaoNecessidadeSASE)
+            Return L
+        End Function
+
+        ''' <summary>
+        ''' CreateLancamentoPOC_RelNecessidades_SASE on the folio of the SASE report (the 0251 rows are
+        ''' read back by the folio type), negative values posted on the opposite side.
+        ''' </summary>
+        Public Function CreateLancamentoPOC_RelNecSASE_SemDescricaoConta(AnoEconomico As Integer, IdEscola As Integer, FKRelacaoNecessidadeSASE As Integer, DataLancamento As Date, Descricao As String, Valor As Double,
+                                                                        FF As String, Atividade As String, ClEconomica As String, FKSetor As Integer, FKClEconomica As Integer) As List(Of DTOLancamentoContaPOC)
+            Dim L As List(Of DTOLancamentoContaPOC) = CreateLancamentoPOC_RelNecessidades_SASE(AnoEconomico, IdEscola, FKRelacaoNecessidadeSASE, DataLancamento, Descricao, Valor, FF, Atividade, ClEconomica, FKSetor, FKClEconomica, New InovarDal.DALSASE.RelacaoNecessidade(FKRelacaoNecessidadeSASE).Fk_Folio)
             SNCCompromissoService.TrocaSinais(L)
             Return L
         End Function
 
         ''' <summary>
-        ''' CreateLancamentoPOC_RelNecessidades_SASE without a folio (the accounts carry no folio type).
-        ''' </summary>
-        Public Function CreateLancamentoPOC_RelNecSASE_SemDescricaoConta(AnoEconomico As Integer, IdEscola As Integer, FKRelacaoNecessidadeSASE As Integer, DataLancamento As Date, Descricao As String, Valor As Double,
-                                                                        FF As String, Atividade As String, ClEconomica As String, FKSetor As Integer, FKClEconomica As Integer) As List(Of DTOLancamentoContaPOC)
-            Return CreateLancamentoPOC_RelNecessidades_SASE(AnoEconomico, IdEscola, FKRelacaoNecessidadeSASE, DataLancamento, Descricao, Valor, FF, Atividade, ClEconomica, FKSetor, FKClEconomica, 0)
-        End Function
-
-        ''' <summary>
         ''' The closing entries (RELNECENCERR) of a SASE needs report: its remaining balance leaves the
-        ''' appropriations (0251 debit) back to the available appropriation (024 credit). The year-end
-        ''' flag only changes the text, which the caller builds.
+        ''' appropriations (0251 debit) back to the available appropriation (024 credit), on the folio
+        ''' type of the report's folio as its appropriation. The year-end flag only changes the text,
+        ''' which the caller builds.
         ''' </summary>
         Public Function CreateLancamentoPOC_RelNecessidadesEncerramento_ParaSASE(AnoEconomico As Integer, IdEscola As Integer, FKRelacaoNecessidadeSASE As Integer, DataLancamento As Date, ClEconomica As String,
                                                                                  FF As String, Atividade As String, Saldo As Double, Descricao As String, FKClEconomica As Integer, EncerramentoOrcamental As Boolean) As List(Of DTOLancamentoContaPOC)
             Dim L As New List(Of DTOLancamentoContaPOC)
             If Saldo = 0 Then Return L
-            AddCabimento(L, AnoEconomico, DataLancamento, OrigemLancamento.RELNECENCERR, Descricao, FKClEconomica, ClEconomica, FF, Atividade, "", -Saldo, 0, FKRelacaoNecessidadeSASE)
+            Dim TipoFolio As String = ""
+            Dim FKFolio As Integer = New InovarDal.DALSASE.RelacaoNecessidade(FKRelacaoNecessidadeSASE).Fk_Folio
+            If FKFolio > 0 Then
+                Dim Folio As DTOFolio = New FolioService().GetDadosFolio(FKFolio)
+                If Folio IsNot Nothing Then TipoFolio = Folio.Tipo_Folio.ToString
+            End If
+            AddCabimento(L, AnoEconomico, DataLancamento, OrigemLancamento.RELNECENCERR, Descricao, FKClEconomica, ClEconomica, FF, Atividade, TipoFolio, -Saldo, 0, FKRelacaoNecessidadeSASE)
             SNCCompromissoService.TrocaSinais(L)
             Return L
         End Function

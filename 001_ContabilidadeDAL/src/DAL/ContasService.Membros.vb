@@ -307,7 +307,7 @@ Partial Public Class ContasService
         Dim L As New List(Of DTOLancamentoContaPOC)
         Dim ContaDevedora As String = If(FornecedorAdiantamento, "228", If(Ano >= 2019, "2789111", "278911"))
         L.Add(SNCCompromissoService.NovaLinha(Ano, Data, OrigemLancamento.RDF, Descricao, ContaDevedora, Valor, 0, FKEncargo, FKEncargoSASE, 0, 0))
-        Dim LForn As DTOLancamentoContaPOC = SNCCompromissoService.NovaLinha(Ano, Data, OrigemLancamento.RDF, Descricao, SNCCompromissoService.ContaFornecedor(Ano, NIF), 0, Valor, FKEncargo, FKEncargoSASE, 0, 0)
+        Dim LForn As DTOLancamentoContaPOC = SNCCompromissoService.NovaLinha(Ano, Data, OrigemLancamento.RDF, Descricao, SNCCompromissoService.ContaFornecedor(Ano, NIF, FKEncargoSASE <> 0), 0, Valor, FKEncargo, FKEncargoSASE, 0, 0)
         LForn._DescricaoContaPOC = Descricao
         L.Add(LForn)
         SNCCompromissoService.TrocaSinais(L)
@@ -345,7 +345,7 @@ Partial Public Class ContasService
         Dim c As DTOContas = MapeadorPOC_Oficial.GetContaPocOficial(Ano, FKClassif, Classif, FF, Ativ, New List(Of String) From {"252"})
         If c Is Nothing OrElse String.IsNullOrEmpty(c._CodigoConta) Then Return L
         Dim Conta252 As String = MapeadorPOC_Oficial.BuildContaPoc("25211.", MapeadorPOC_Oficial.BuildContaPoc(Ano, c, If(FF, "")), Ano, 6)
-        L.Add(SNCCompromissoService.NovaLinha(Ano, Data, OrigemLancamento.RDFAUT, Descricao, SNCCompromissoService.ContaFornecedor(Ano, NIF), Valor, 0, FKEncargo, FKEncargoSASE, 0, 0))
+        L.Add(SNCCompromissoService.NovaLinha(Ano, Data, OrigemLancamento.RDFAUT, Descricao, SNCCompromissoService.ContaFornecedor(Ano, NIF, FKEncargoSASE <> 0), Valor, 0, FKEncargo, FKEncargoSASE, 0, 0))
         L.Add(SNCCompromissoService.NovaLinha(Ano, Data, OrigemLancamento.RDFAUT, Descricao, Conta252, 0, Valor, FKEncargo, FKEncargoSASE, 0, 0))
         If DcContas IsNot Nothing Then
             For Each Lanc In L.Where(Function(x) DcContas.ContainsKey(x._ContaPOC))

@@ -8,17 +8,17 @@ Namespace DAL
 Partial Public Class FolhaCofreSaseService
 
     ''' <summary>
-    ''' SASE counterpart of FolhaCofreService.GetFolhaCofreParqueEscolar: the SASE cash sheets
-    ''' (Fk_FolhaCofre) that pay the year's SASE charges with one of the given economic
-    ''' classifications.
+    ''' SASE counterpart of FolhaCofreService.GetFolhaCofreParqueEscolar: the SASE cash-sheet
+    ''' movements (Fk_FolhaCofreMovimento, what the postings' FK_FolhaCofreSASE holds) that pay the
+    ''' year's SASE charges with one of the given economic classifications.
     ''' </summary>
     Public Function GetFolhaCofreSaseParqueEscolar(AnoEconomico As Integer, LpksClassif As List(Of Integer)) As List(Of Integer)
         If LpksClassif Is Nothing OrElse LpksClassif.Count = 0 Then Return New List(Of Integer)
-        Dim sSQL As String = "SELECT DISTINCT " & DALSASE.Tables.Encargo & "." & DALSASE.Encargo.Columns.Fk_FolhaCofre & " FROM " & DALSASE.Tables.Encargo & " "
-        sSQL &= "WHERE (" & DALSASE.Encargo.AnoEconomicoColumn.QualifiedName & " = @AnoEconomico) AND (" & DALSASE.Tables.Encargo & "." & DALSASE.Encargo.Columns.Fk_FolhaCofre & " <> 0) "
+        Dim sSQL As String = "SELECT DISTINCT " & DALSASE.Tables.Encargo & "." & DALSASE.Encargo.Columns.Fk_FolhaCofreMovimento & " FROM " & DALSASE.Tables.Encargo & " "
+        sSQL &= "WHERE (" & DALSASE.Encargo.AnoEconomicoColumn.QualifiedName & " = @AnoEconomico) AND (" & DALSASE.Tables.Encargo & "." & DALSASE.Encargo.Columns.Fk_FolhaCofreMovimento & " <> 0) "
         sSQL &= "AND (" & DALSASE.Encargo.Fk_ClEconomicaColumn.QualifiedName & " IN " & UtilService.BuildIN(LpksClassif, "") & ") "
         Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.InovarAse, sSQL, SQL.Parameter(Of Integer)("AnoEconomico", AnoEconomico))
-        Return (From r As DataRow In dt.Rows Select r.Try(DALSASE.Encargo.Columns.Fk_FolhaCofre, 0)).ToList()
+        Return (From r As DataRow In dt.Rows Select r.Try(DALSASE.Encargo.Columns.Fk_FolhaCofreMovimento, 0)).ToList()
     End Function
 
 End Class

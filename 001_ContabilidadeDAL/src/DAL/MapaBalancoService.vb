@@ -84,8 +84,11 @@ Namespace DAL
         Private Shared Function SaldoLinha(LdtoBal As List(Of DALDTOs.DTOBalancetePOC), Linha As String, Devedor As Boolean) As Double
             Dim Contas As String() = Linha.Split("+"c).Select(Function(x) x.Trim).ToArray
             Dim Ambos As Boolean = LinhasActivo.Contains(Linha) AndAlso LinhasFundosProprios.Contains(Linha)
+            ' As contas de uma linha mais específica (2611, 2612, 269, 2619 dentro de 26) só entram nessa linha.
+            Dim Especificas As String() = LinhasActivo.Concat(LinhasFundosProprios).SelectMany(Function(l) l.Split("+"c)).Select(Function(x) x.Trim) _
+                .Where(Function(o) Contas.Any(Function(c) o.Length > c.Length AndAlso o.StartsWith(c))).ToArray
             Dim Total As Double = 0
-            For Each b In LdtoBal.Where(Function(x) Contas.Any(Function(c) x._ContaPoc.StartsWith(c)))
+            For Each b In LdtoBal.Where(Function(x) Contas.Any(Function(c) x._ContaPoc.StartsWith(c)) AndAlso Not Especificas.Any(Function(o) x._ContaPoc.StartsWith(o)))
                 Dim Saldo As Double = CDbl(b._SaldoDebito) - CDbl(b._SaldoCredito)
                 If Ambos AndAlso (Saldo > 0) <> Devedor Then Continue For
                 Total += Saldo

@@ -40,11 +40,13 @@ Public Class SNCCompromissoService
     End Function
 
     ''' <summary>
-    ''' The supplier account: the supplier prefix and the NIF, as the client account is 2111 and the
-    ''' NIF in SNCLiquidacaoService (the 2020 update renamed the supplier accounts under 2211x).
+    ''' The supplier account: the supplier prefix, a dot and the NIF, as the ledger readers take it
+    ''' apart ("221.1." + NIF; "2212." + NIF for a SASE commitment; the 2020 update Cont_2012458
+    ''' renamed them "221.11." and "22112.").
     ''' </summary>
-    Friend Shared Function ContaFornecedor(Ano As Integer, NIF As String) As String
-        Return If(Ano >= 2020, "22111", "2211") & If(NIF, "").Trim
+    Friend Shared Function ContaFornecedor(Ano As Integer, NIF As String, SASE As Boolean) As String
+        If SASE Then Return If(Ano >= 2020, "22112.", "2212.") & If(NIF, "").Trim
+        Return If(Ano >= 2020, "221.11.", "221.1.") & If(NIF, "").Trim
     End Function
 
     ''' <summary>
@@ -78,7 +80,7 @@ Public Class SNCCompromissoService
         Dim TipoFolio As String = If(Folio Is Nothing, "", Folio.Tipo_Folio.ToString)
         Dim NIF As String = New ContasSNCService().GetNIFdoFornecedordoEncargo(FKFornecedor, FK_UnidadeOrganica_FornecVendas, FK_Evento_FornecVendas)
 
-        LancamentosCompromisso(L, AnoEconomico, DataMovimento, MovDescricao, FKClasseificacaoEconomica, DescricaoClassificacaoEconomica, FF, Ativ, TipoFolio, NIF, TotalValMovimento, ValorTotal, ParecerLancContab, FKEncargo, 0)
+        LancamentosCompromisso(L, AnoEconomico, DataMovimento, MovDescricao, FKClasseificacaoEconomica, DescricaoClassificacaoEconomica, FF, Ativ, TipoFolio, NIF, TotalValMovimento, ValorTotal, ParecerLancContab, FKEncargo, 0, False)
         Return L
     End Function
 
@@ -90,7 +92,7 @@ Public Class SNCCompromissoService
     Public Function CreateLancamentoPOC_Encargos_SASE(AnoEconomico As Integer, IdEscola As Integer, FKEncargoSASE As Integer, ClEconomica As String, DataMovimento As Date, FF As String, Atividade As String,
                                                       MovDescricao As String, ValorTotal As Double, FKSetor As Integer, NIFFornecedor As String, FKClEconomica As Integer, Conta3_4_6 As String) As List(Of DTOLancamentoContaPOC)
         Dim L As New List(Of DTOLancamentoContaPOC)
-        LancamentosCompromisso(L, AnoEconomico, DataMovimento, MovDescricao, FKClEconomica, ClEconomica, FF, Atividade, "", NIFFornecedor, ValorTotal, ValorTotal, Conta3_4_6, 0, FKEncargoSASE)
+        LancamentosCompromisso(L, AnoEconomico, DataMovimento, MovDescricao, FKClEconomica, ClEconomica, FF, Atividade, "", NIFFornecedor, ValorTotal, ValorTotal, Conta3_4_6, 0, FKEncargoSASE, True)
         Return L
     End Function
 
@@ -127,13 +129,13 @@ Public Class SNCCompromissoService
     End Sub
 
     Private Sub LancamentosCompromisso(L As List(Of DTOLancamentoContaPOC), Ano As Integer, Data As Date, Descricao As String, FKClassif As Integer, Classif As String, FF As String, Ativ As String, TipoFolio As String,
-                                       NIF As String, ValorCompromisso As Double, ValorObrigacao As Double, Conta3_4_6 As String, FKEncargo As Integer, FKEncargoSASE As Integer)
+                                       NIF As String, ValorCompromisso As Double, ValorObrigacao As Double, Conta3_4_6 As String, FKEncargo As Integer, FKEncargoSASE As Integer, SASE As Boolean)
         L.Add(NovaLinha(Ano, Data, OrigemLancamento.RDFRELNEC, Descricao, ContaOrcamental(Ano, FKClassif, Classif, FF, Ativ, "0252", TipoFolio), ValorCompromisso, 0, FKEncargo, FKEncargoSASE, 0, 0))
         L.Add(NovaLinha(Ano, Data, OrigemLancamento.RDFRELNEC, Descricao, ContaOrcamental(Ano, FKClassif, Classif, FF, Ativ, "0261", TipoFolio), 0, ValorCompromisso, FKEncargo, FKEncargoSASE, 0, 0))
         L.Add(NovaLinha(Ano, Data, OrigemLancamento.RDF, Descricao, ContaOrcamental(Ano, FKClassif, Classif, FF, Ativ, "0262", TipoFolio), ValorObrigacao, 0, FKEncargo, FKEncargoSASE, 0, 0))
         L.Add(NovaLinha(Ano, Data, OrigemLancamento.RDF, Descricao, ContaOrcamental(Ano, FKClassif, Classif, FF, Ativ, "0271", TipoFolio), 0, ValorObrigacao, FKEncargo, FKEncargoSASE, 0, 0))
         L.Add(NovaLinha(Ano, Data, OrigemLancamento.RDF, Descricao, ContaFinanceira(Ano, FKClassif, Classif, FF, Ativ, Conta3_4_6), ValorObrigacao, 0, FKEncargo, FKEncargoSASE, 0, 0))
-        Dim LForn As DTOLancamentoContaPOC = NovaLinha(Ano, Data, OrigemLancamento.RDF, Descricao, ContaFornecedor(Ano, NIF), 0, ValorObrigacao, FKEncargo, FKEncargoSASE, 0, 0)
+        Dim LForn As DTOLancamentoContaPOC = NovaLinha(Ano, Data, OrigemLancamento.RDF, Descricao, ContaFornecedor(Ano, NIF, SASE), 0, ValorObrigacao, FKEncargo, FKEncargoSASE, 0, 0)
         ' The supplier account takes the entry text as its name (FSEService creates it from it).
         LForn._DescricaoContaPOC = Descricao
         L.Add(LForn)

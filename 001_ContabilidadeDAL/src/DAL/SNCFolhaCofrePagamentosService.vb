@@ -30,7 +30,7 @@ Public Class SNCFolhaCofrePagamentosService
 
     ''' <summary>
     ''' The entries of MapeadorLancamentosPoc's payments: each document on its creditor account (the
-    ''' official 252 account of its classification and funding source, or 25272199 when extra-budget),
+    ''' supplier account its RDF posting credits, SNCCompromissoService.ContaFornecedor, or 25272199 when extra-budget),
     ''' debited (credited when negative), then the net total on contaABater (a negative net is debited).
     ''' </summary>
     Private Function LancarPagamento(idFolhaCofre As Integer, documentos As List(Of DTOEncargo), dataLancamento As Date, ExtraOrcamental As Boolean, contaABater As String, descricao As String) As List(Of DTOLancamentoContaPOC)
@@ -39,10 +39,7 @@ Public Class SNCFolhaCofrePagamentosService
         For Each doc In documentos
             Dim contaOrd As String = "25272199"
             If Not ExtraOrcamental Then
-                Dim contaPocOficial = MapeadorPOC_Oficial.GetContaPocOficial(dataLancamento.Year, doc.FK_ClassificacaoEconomica, doc.Classificacao_Economica, doc.Numero_FonteFinanc,
-                                                                             doc.Numero_Atividade, New List(Of String) From {"252"})
-                Dim conta = MapeadorPOC_Oficial.BuildContaPoc(dataLancamento.Year, contaPocOficial, doc.Numero_FonteFinanc)
-                contaOrd = MapeadorPOC_Oficial.BuildContaPoc("25211.", conta, dataLancamento.Year, 6)
+                contaOrd = SNCCompromissoService.ContaFornecedor(dataLancamento.Year, New ContasSNCService().GetNIFdoFornecedordoEncargo(doc.FK_Fornecedor, doc.FK_PessoalFornecedor, doc.FK_AlunoFornecedor), doc.FKEncargoSASE <> 0)
             End If
 
             If doc.Valor_TotalComIva < 0 Then

@@ -92,15 +92,16 @@ Partial Public Class SaseService
     End Function
 
     ''' <summary>
-    ''' SASE counterpart of FolhaCofreService.GetFolhaCofreDoFolio: the SASE cash sheets
-    ''' (Fk_FolhaCofre) of the SASE charges of the folio, after a leading -1 so the list is never empty.
+    ''' SASE counterpart of FolhaCofreService.GetFolhaCofreDoFolio: the SASE cash-sheet movements
+    ''' (Fk_FolhaCofreMovimento, what the postings hold as FK_FolhaCofreSASE) of the SASE charges of the
+    ''' folio, after a leading -1 so the list is never empty.
     ''' </summary>
     Public Function GetFolhaCofreSaseDoFolio(IDFolio As Integer) As List(Of Integer)
         Dim LPksFolhaCofre As List(Of Integer) = {-1}.ToList
-        Dim sSQL As String = "SELECT DISTINCT " & DALSASE.Encargo.Columns.Fk_FolhaCofre & " FROM " & DALSASE.Tables.Encargo & " "
-        sSQL &= "WHERE (" & DALSASE.Encargo.Columns.Fk_Folio & " = @IDFolio) AND (" & DALSASE.Encargo.Columns.Fk_FolhaCofre & " <> 0)"
+        Dim sSQL As String = "SELECT DISTINCT " & DALSASE.Encargo.Columns.Fk_FolhaCofreMovimento & " FROM " & DALSASE.Tables.Encargo & " "
+        sSQL &= "WHERE (" & DALSASE.Encargo.Columns.Fk_Folio & " = @IDFolio) AND (" & DALSASE.Encargo.Columns.Fk_FolhaCofreMovimento & " <> 0)"
         Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.InovarAse, sSQL, SQL.Parameter("IDFolio", IDFolio))
-        LPksFolhaCofre.AddRange(DataTables.Distinct(dt, DALSASE.Encargo.Columns.Fk_FolhaCofre).ToList)
+        LPksFolhaCofre.AddRange(DataTables.Distinct(dt, DALSASE.Encargo.Columns.Fk_FolhaCofreMovimento).ToList)
         Return LPksFolhaCofre
     End Function
 
