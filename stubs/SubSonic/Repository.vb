@@ -42,52 +42,44 @@ Namespace SubSonic
         End Function
 
         Public Function Update(Of T As {RecordBase(Of T), New})() As Update Implements ISubSonicRepository.Update
-            Return New Update(RecordBase(Of T).TableSchemaOfT())
+            Return New Update()
         End Function
 
         Public Function Insert() As Insert Implements ISubSonicRepository.Insert
-            Return New Insert(_provider)
+            Return New Insert()
         End Function
 
         Public Function Delete() As Delete Implements ISubSonicRepository.Delete
-            Return New Delete(_provider)
+            Return New Delete()
         End Function
 
         Public Function Query() As InlineQuery Implements ISubSonicRepository.Query
-            Return New InlineQuery(_provider)
+            Return New InlineQuery()
         End Function
 
     End Class
 
     ''' <summary>An UPDATE of a record's table. The DB classes hand it out; nothing here builds on it.</summary>
     Public Class Update
-        Private ReadOnly _table As TableSchema.Table
-        Friend Sub New(ByVal table As TableSchema.Table)
-            _table = table
+        Friend Sub New()
         End Sub
     End Class
 
     ''' <summary>An INSERT on a provider. The DB classes hand it out; nothing here builds on it.</summary>
     Public Class Insert
-        Private ReadOnly _provider As DataProvider
-        Friend Sub New(ByVal provider As DataProvider)
-            _provider = provider
+        Friend Sub New()
         End Sub
     End Class
 
     ''' <summary>A DELETE on a provider. The DB classes hand it out; nothing here builds on it.</summary>
     Public Class Delete
-        Private ReadOnly _provider As DataProvider
-        Friend Sub New(ByVal provider As DataProvider)
-            _provider = provider
+        Friend Sub New()
         End Sub
     End Class
 
     ''' <summary>SQL text on a provider. The DB classes hand it out; nothing here builds on it.</summary>
     Public Class InlineQuery
-        Private ReadOnly _provider As DataProvider
-        Friend Sub New(ByVal provider As DataProvider)
-            _provider = provider
+        Friend Sub New()
         End Sub
     End Class
 

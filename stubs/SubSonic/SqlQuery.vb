@@ -193,12 +193,6 @@ Namespace SubSonic
             Return columnName
         End Function
 
-        Friend ReadOnly Property FromTable() As TableSchema.Table
-            Get
-                Return _fromTable
-            End Get
-        End Property
-
         Private ReadOnly Property Provider() As DataProvider
             Get
                 If _fromTable IsNot Nothing AndAlso _fromTable.Provider IsNot Nothing Then Return _fromTable.Provider

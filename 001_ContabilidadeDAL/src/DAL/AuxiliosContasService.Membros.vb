@@ -154,7 +154,6 @@ Namespace DAL
             Dim Res As New List(Of String)
             If Lpks Is Nothing OrElse Lpks.Count = 0 Then Return Res
             Dim cService As New ContasService
-            Dim uService As New UtilService
 
             Dim LLancamentos = If(Sase, cService.GetLancamentoContaPOC_EncargosASE(IdEscola, Ano, Lpks, False), cService.GetLancamentoContaPOC_Encargos(IdEscola, Ano, Lpks, False))
             LLancamentos = ContasService.GetLancamentosSemAnulacoes(LLancamentos)
@@ -162,7 +161,7 @@ Namespace DAL
             For Each Numero In LLancamentos.Where(Function(x) IsLancamentoCompromissoInvalido(Ano, x)).Select(Function(x) x._NumeroLancamento).Distinct.ToList
                 Dim LEntrada = LLancamentos.Where(Function(x) x._NumeroLancamento = Numero).ToList
                 Dim DataLanc As Date = LEntrada.First._DataLancamento
-                If uService.CheckMesesBloqueado(IdEscola, DataLanc.Year, DataLanc.Month) Then DataLanc = GetDataValidaLancamento(IdEscola, DataLanc)
+                DataLanc = GetDataValidaLancamento(IdEscola, DataLanc)
                 If DataLanc.Year > Ano Then DataLanc = New Date(Ano, 12, 31).Date
 
                 Dim LNovos As New List(Of DTOLancamentoContaPOC)

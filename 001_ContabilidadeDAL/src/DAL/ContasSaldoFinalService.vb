@@ -68,12 +68,6 @@ Namespace DAL
             Return If(IsDBNull(v), 0, CDbl(v))
         End Function
 
-    End Class
-End Namespace
-
-Namespace DAL
-    Partial Public Class ContasSaldoFinalService
-
         ''' <summary>
         ''' Conta corrente por conta POC: os lançamentos da escola e ano no razão do ano até ao mês Mes (o ano todo com Mes 0),
         ''' mais os lançamentos de LancamentosExtra. Os lançamentos de saldo inicial (SALDOSINICIASV2) dão o saldo inicial e os

@@ -44,12 +44,6 @@ Partial Public Class ContasService
         SaveInGetFromTableLancPocService.SaveLancPoc_RegistarLancamentosPOC_Generica(anoEconomico, idEscola, movimentos, LdtoExtra, utilizador)
     End Sub
 
-End Class
-End Namespace
-
-Namespace DAL
-Partial Public Class ContasService
-
     ''' <summary>
     ''' Saldo credor (créditos menos débitos) da conta POC nos lançamentos do ano de Data até essa data, inclusive.
     ''' </summary>
@@ -62,12 +56,6 @@ Partial Public Class ContasService
         If dt.Rows.Count = 0 OrElse IsDBNull(dt.Rows(0)("Saldo")) Then Return 0
         Return UtilService.Arredonda(CDbl(dt.Rows(0)("Saldo")), 2)
     End Function
-
-End Class
-End Namespace
-
-Namespace DAL
-Partial Public Class ContasService
 
 #Region "Cancel"
 
@@ -164,12 +152,6 @@ Partial Public Class ContasService
 
 #End Region
 
-End Class
-End Namespace
-
-Namespace DAL
-Partial Public Class ContasService
-
     ''' <summary>
     ''' One account of the school's whole chart of the year (not only the accounts GetContasEscola
     ''' loads), or Nothing when the code is not in the chart. The flag is not used.
@@ -245,12 +227,6 @@ Partial Public Class ContasService
         Next
         Return Lista
     End Function
-
-End Class
-End Namespace
-
-Namespace DAL
-Partial Public Class ContasService
 
 #Region "Compromissos"
 

@@ -300,12 +300,6 @@ Partial Public Class EncargosService
         Return LNovos
     End Function
 
-End Class
-End Namespace
-
-Namespace DAL
-Partial Public Class EncargosService
-
     ''' <summary>
     ''' True when a cash-sheet entry of the school carries the commitment's RDF number in its
     ''' description (" - Doc. " followed by the number), the way the cash sheet records a paid commitment.
@@ -315,12 +309,6 @@ Partial Public Class EncargosService
         Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Descricao", "% - Doc. " & NumeroRDF))
         Return dt.Rows.Count > 0 AndAlso CInt(dt.Rows(0)("Total")) > 0
     End Function
-
-End Class
-End Namespace
-
-Namespace DAL
-Partial Public Class EncargosService
 
     ''' <summary>
     ''' The payment authorisation entries (RDFAUT) of the SASE commitment in the year, read as

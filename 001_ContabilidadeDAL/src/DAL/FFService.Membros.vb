@@ -6,7 +6,7 @@ Partial Public Class FFService
     ''' <summary>
     ''' Source 280 keeps its bare code in every year (see the "280" beside GetFF_282 in MapasFluxoService).
     ''' </summary>
-    Public Shared Function GetFF_280(Ano As Integer, Optional Medida As String = "") As String
+    Public Shared Function GetFF_280(Ano As Integer) As String
         Return "280"
     End Function
 

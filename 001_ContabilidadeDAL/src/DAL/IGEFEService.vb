@@ -43,6 +43,13 @@ Public Class IGEFEService
     ''' school code and the school year. Only the header is read; the data lists stay Nothing.
     ''' </summary>
     Public Function DaDadosExportacaoIGEFE(IDEscola As Integer, Ano As Integer, Mes As Integer, SoLerDados As Boolean) As DTOExpContabilidadeMISI
+        Return CabecalhoExportacao(DaIdExportacaoIGEFE(IDEscola, Ano, Mes), IDEscola, Ano, Mes)
+    End Function
+
+    ''' <summary>
+    ''' The header of the IGEFE export PkExportacao: the school code and NIF and the school year.
+    ''' </summary>
+    Private Function CabecalhoExportacao(PkExportacao As Integer, IDEscola As Integer, Ano As Integer, Mes As Integer) As DTOExpContabilidadeMISI
         Dim AnoEscolar As String
         ' September to December belong to the school year that starts in Ano.
         If Mes >= 9 Then
@@ -54,8 +61,6 @@ Public Class IGEFEService
         Dim Escola As New D_Escola(IDEscola)
         Dim NIF As String = ""
         If (Escola.NIFHasValue) Then NIF = Escola.NIF
-
-        Dim PkExportacao As Integer = DaIdExportacaoIGEFE(IDEscola, Ano, Mes)
 
         Return New DTOExpContabilidadeMISI(PkExportacao, Escola.CodigoEscola, Date.Now.ToShortDateString, Ano,
                                            AnoEscolar, Mes, NIF, "", "", "", "", Nothing, Nothing, Nothing, Nothing, Nothing)
@@ -140,19 +145,7 @@ Public Class IGEFEService
         Dim PkExportacao As Integer = 0
         If dt.Rows.Count > 0 Then PkExportacao = dt.Rows(0).Try("PK_ExpIGEEFE_RecBancaria", 0)
 
-        Dim AnoEscolar As String
-        If Mes >= 9 Then
-            AnoEscolar = Ano & "/" & Ano + 1
-        Else
-            AnoEscolar = Ano - 1 & "/" & Ano
-        End If
-
-        Dim Escola As New D_Escola(IDEscola)
-        Dim NIF As String = ""
-        If (Escola.NIFHasValue) Then NIF = Escola.NIF
-
-        Return New DTOExpContabilidadeMISI(PkExportacao, Escola.CodigoEscola, Date.Now.ToShortDateString, Ano,
-                                           AnoEscolar, Mes, NIF, "", "", "", "", Nothing, Nothing, Nothing, Nothing, Nothing)
+        Return CabecalhoExportacao(PkExportacao, IDEscola, Ano, Mes)
     End Function
 
     ''' <summary>

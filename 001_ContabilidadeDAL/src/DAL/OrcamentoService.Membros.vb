@@ -57,14 +57,6 @@ Namespace DAL
         End Function
 
         ''' <summary>
-        ''' Cabimento total, computed as GetOrcamentoDespesaLinha_Autorizacoes does: credits of original
-        ''' entries, minus debits of annulling entries, minus debits on original entries.
-        ''' </summary>
-        Private Function GetOrcamentoDespesaLinha_Cabimento(L As List(Of DTOLancamentoContaPOC)) As Double
-            Return GetOrcamentoDespesaLinha_Autorizacoes(L)
-        End Function
-
-        ''' <summary>
         ''' Entries whose POC account starts with the line's 027 account: the folio's own account (when
         ''' the classification has one) and each official code (prefixed with "027." before 2017).
         ''' </summary>
@@ -80,13 +72,6 @@ Namespace DAL
                 L.AddRange(LPocEnc.Where(Function(x) x._ContaPOC.StartsWith(ccOficialLimpo)))
             Next
             Return L
-        End Function
-
-        ''' <summary>
-        ''' Compromisso total, computed as the cabimento total.
-        ''' </summary>
-        Private Function GetOrcamentoDespesaLinha_Compromisso(L As List(Of DTOLancamentoContaPOC)) As Double
-            Return GetOrcamentoDespesaLinha_Autorizacoes(L)
         End Function
 
         ''' <summary>
@@ -175,7 +160,7 @@ Partial Public Class OrcamentoService
                                                 OrigemLancamento.ORCDESPCRED.NomeReduzido, OrigemLancamento.ORCDESPDOTCAT.NomeReduzido, OrigemLancamento.ORCDESPDOTDESCAT.NomeReduzido}
         Dim LLanc As List(Of DTOLancamentoContaPOC) = New ContasOrcamentoService().GetLancamentosPOCOrcamentoDespesas(IDEscola, Ano, New List(Of Integer) From {PKOrcamentoValor}, LTipos, Nothing,
                                                                                                                     New Date(Ano, 1, 1), New Date(Ano, 12, 31))
-        LLanc = ContasOrcamentoService.GetLancamentosSemAnulacoes(LLanc)
+        LLanc = ContasService.GetLancamentosSemAnulacoes(LLanc)
         Dim svcLancamento As New ContasService
         For Each id As Integer In LLanc.Select(Function(x) x._NumeroLancamento).Distinct.ToList
             Dim ultimoNumeroExtra As Integer = New LancPocExtraService().GetUltimoNumeroAlteracaoOrcamental(IDEscola, Ano) + 1

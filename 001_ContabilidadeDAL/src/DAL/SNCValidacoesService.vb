@@ -9,12 +9,6 @@ Imports DALSASE = InovarDal.DALSASE
 Namespace DAL
     Public Class SNCValidacoesService
 
-        ' SNC budget accounts of a commitment, as SNCCompromissoService posts them: RDFRELNEC 0252 debit /
-        ' 0261 credit (commitment), RDF 0262 debit / 0271 credit (obligation); payments (FCPRDF) 0272 / 0281.
-        Private Shared ReadOnly ContasCompromisso As String() = {"0252", "0261"}
-        Private Shared ReadOnly ContasObrigacao As String() = {"0262", "0271"}
-        Private Shared ReadOnly ContasPagamento As String() = {"0272", "0281"}
-
 #Region "Auxiliares"
 
         ''' <summary>

@@ -36,17 +36,5 @@ Partial Public Class TribunalContasService
         Return Math.Round(Balanco._Activos.FindAll(Function(x) x._ContaPOC = Conta1 Or x._ContaPOC = Conta2).Sum(Function(x) CDec(x._ValorAno_AP)), 2, MidpointRounding.AwayFromZero)
     End Function
 
-    Public Function GetTotalBalancoAtivoAno(Balanco As DTOBalancoPOC, Conta As String) As Decimal
-        Return Math.Round(Balanco._Activos.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAno_AB)), 2, MidpointRounding.AwayFromZero)
-    End Function
-
-    Public Function GetTotalBalancoPassivoDoAno(Balanco As DTOBalancoPOC, Conta As String) As Decimal
-        Return Math.Round(Balanco._FundosProprios.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAno_AP)), 2, MidpointRounding.AwayFromZero)
-    End Function
-
-    Public Function GetTotalBalancoPassivoDoAnoAnteriror(Balanco As DTOBalancoPOC, Conta As String) As Decimal
-        Return Math.Round(Balanco._FundosProprios.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAnoAnterior_AP)), 2, MidpointRounding.AwayFromZero)
-    End Function
-
 End Class
 End Namespace

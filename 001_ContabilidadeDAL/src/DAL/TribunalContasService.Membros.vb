@@ -35,5 +35,89 @@ Partial Public Class TribunalContasService
         Return GetTribunalContas_Despesas(PKTribunalContas, IDEscola, FKAnoEconomico, UsaSase)
     End Function
 
+    Public Function GetValorDResultadosAnoAnteriorCustos(ByVal Dresultados As DTODemoResultadosPOC, ByVal Conta As String) As Decimal
+
+        Dim Valor = Dresultados._Custos.Find(Function(x) x._ContaPOC = Conta)
+
+        If Valor Is Nothing Then
+            Return 0
+        End If
+
+        Return Math.Round(CDec(Valor._ValorAnoAnterior), 2, MidpointRounding.AwayFromZero)
+
+    End Function
+
+    Public Function GetValorDResultadosAnoAnteriorCustosTipoReg(ByVal Dresultados As DTODemoResultadosPOC, ByVal TipoReg As String) As Decimal
+
+        Dim Valor = Dresultados._Custos.Find(Function(x) x._TipoRegisto = TipoReg)
+
+        If Valor Is Nothing Then
+            Return 0
+        End If
+
+        Return Math.Round(CDec(Valor._ValorAnoAnterior), 2, MidpointRounding.AwayFromZero)
+
+    End Function
+
+    Public Function GetValorDResultadosProveitos(ByVal Dresultados As DTODemoResultadosPOC, ByVal Conta As String) As Decimal
+
+        Dim Valor = Dresultados._Proveitos.Find(Function(x) x._ContaPOC = Conta)
+
+        If Valor Is Nothing Then
+            Return 0
+        End If
+
+        Return Math.Round(CDec(Valor._ValorAno), 2, MidpointRounding.AwayFromZero)
+
+    End Function
+
+    Public Function GetValorDResultadosProveitosTipoReg(ByVal Dresultados As DTODemoResultadosPOC, ByVal TipoReg As String) As Decimal
+
+        Dim Valor = Dresultados._Proveitos.Find(Function(x) x._TipoRegisto = TipoReg)
+
+        If Valor Is Nothing Then
+            Return 0
+        End If
+
+        Return Math.Round(CDec(Valor._ValorAno), 2, MidpointRounding.AwayFromZero)
+
+    End Function
+
+    Public Function GetValorDResultadosAnoAnteriorProveitos(ByVal Dresultados As DTODemoResultadosPOC, ByVal Conta As String) As Decimal
+
+        Dim Valor = Dresultados._Proveitos.Find(Function(x) x._ContaPOC = Conta)
+
+        If Valor Is Nothing Then
+            Return 0
+        End If
+
+        Return Math.Round(CDec(Valor._ValorAnoAnterior), 2, MidpointRounding.AwayFromZero)
+
+    End Function
+
+    Public Function GetValorDResultadosAnoAnteriorProveitosTipoReg(ByVal Dresultados As DTODemoResultadosPOC, ByVal TipoReg As String) As Decimal
+
+        Dim Valor = Dresultados._Proveitos.Find(Function(x) x._TipoRegisto = TipoReg)
+
+        If Valor Is Nothing Then
+            Return 0
+        End If
+
+        Return Math.Round(CDec(Valor._ValorAnoAnterior), 2, MidpointRounding.AwayFromZero)
+
+    End Function
+
+    Public Function GetTotalBalancoAtivoAno(Balanco As DTOBalancoPOC, Conta As String) As Decimal
+        Return Math.Round(Balanco._Activos.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAno_AB)), 2, MidpointRounding.AwayFromZero)
+    End Function
+
+    Public Function GetTotalBalancoPassivoDoAno(Balanco As DTOBalancoPOC, Conta As String) As Decimal
+        Return Math.Round(Balanco._FundosProprios.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAno_AP)), 2, MidpointRounding.AwayFromZero)
+    End Function
+
+    Public Function GetTotalBalancoPassivoDoAnoAnteriror(Balanco As DTOBalancoPOC, Conta As String) As Decimal
+        Return Math.Round(Balanco._FundosProprios.FindAll(Function(x) x._ContaPOC = Conta).Sum(Function(x) CDec(x._ValorAnoAnterior_AP)), 2, MidpointRounding.AwayFromZero)
+    End Function
+
 End Class
 End Namespace

@@ -47,7 +47,7 @@ Namespace Tasks
             Dim dicionario As New Generic.Dictionary(Of String, Boolean)
 
             If MyBase.CanRun() Then
-                Dim lastLogDate As DateTime = GetLastDate()
+                Dim lastLogDate As DateTime = Preferences.GetLastDate()
                 'testar se já foi completa hoje
                 dicionario("Esta tarefa já foi executada hoje") = lastLogDate >= Today
                 'testar se é antes das 23.00 e depois das 23.59
@@ -75,7 +75,7 @@ Namespace Tasks
             Dim anoFim As Integer = Now.Year
 
             'dados escola
-            Dim versaoModuloAssistencia As String = "CybeLioilidade 3.0 (" & PrettyPrintVersionWRevision & ")"
+            Dim versaoModuloAssistencia As String = "CybeLioilidade 3.0 (" & CommonData.PrettyPrintVersionWRevision & ")"
             Dim serviceEscola As New EscolaService
             Dim dtoDadosEscola As DTODadosEscola = serviceEscola.GetValoresDTODadosEscola(1, "")
             Dim nomeEscola As String = dtoDadosEscola.CodigoEscola

@@ -45,16 +45,6 @@ Namespace Tasks
             End Get
         End Property
 
-        Protected ReadOnly Property PrettyPrintVersionWRevision As String
-            Get
-                Return CommonData.PrettyPrintVersionWRevision
-            End Get
-        End Property
-
-        Protected Function GetLastDate() As Date
-            Return Preferences.GetLastDate()
-        End Function
-
         ''' <summary>
         ''' A task runs only when it is active and has the common data.
         ''' </summary>

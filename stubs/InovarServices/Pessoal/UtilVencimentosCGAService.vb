@@ -24,11 +24,7 @@ Namespace InovarServices.Pessoal
         ''' the CGA discounts of each person, by funding source.
         ''' </summary>
         Public Function CalculaValoresFicheiroCGA(IDEscola As Integer, Ano As Integer, Mes As Integer) As List(Of DTOLinhaFicheiroCGA)
-            Return (From r As DataRow In Tabela(BaseDados.Pessoal, "SELECT V.FK_Pessoal, F.FonteFinanciamento, SUM(VD.Valor) AS Valor, MIN(F.Ano * 100 + F.Mes) AS AnoMes FROM VencimentosDescontos AS VD " &
-                                                "INNER JOIN Vencimentos AS V ON V.PK_Vencimento = VD.FK_Vencimento INNER JOIN Descontos AS D ON D.PK_Desconto = VD.FK_Desconto " &
-                                                "INNER JOIN FolhasVencimentosDescricao AS FD ON FD.PK_FolhasVencimentosDescricao = V.FK_FolhasVencimentosDescricao INNER JOIN FolhasVencimentos AS F ON F.PK_FolhasVencimentos = FD.FK_FolhaVencimentos " &
-                                                "WHERE F.FK_Escola = @IDEscola AND F.Ano = @Ano AND F.Mes = @Mes AND D.Sigla = @Sigla GROUP BY V.FK_Pessoal, F.FonteFinanciamento",
-                                                "@IDEscola", IDEscola, "@Ano", Ano, "@Mes", Mes, "@Sigla", "CGA").Rows Select Calculada(r)).ToList()
+            Return (From r As DataRow In UtilVencimentosFolhas.DescontosDoMesPorPessoa(IDEscola, Ano, Mes, "CGA").Rows Select Calculada(r)).ToList()
         End Function
 
         ''' <summary>A worked-out line: the value goes to the column of its funding source (111, 242, or 123 for the others).</summary>

@@ -77,6 +77,19 @@ Namespace InovarServices.Pessoal
             Return lista
         End Function
 
+        ''' <summary>
+        ''' The discounts of the sigla (ADSE, SS, CGA) of the school's salaries of the month, summed by
+        ''' person and funding source (FK_Pessoal, FonteFinanciamento, Valor, AnoMes): the lines the
+        ''' ADSE, social-security and CGA file services work out.
+        ''' </summary>
+        Friend Shared Function DescontosDoMesPorPessoa(IDEscola As Integer, Ano As Integer, Mes As Integer, Sigla As String) As DataTable
+            Return Tabela(BaseDados.Pessoal, "SELECT V.FK_Pessoal, F.FonteFinanciamento, SUM(VD.Valor) AS Valor, MIN(F.Ano * 100 + F.Mes) AS AnoMes FROM VencimentosDescontos AS VD " &
+                          "INNER JOIN Vencimentos AS V ON V.PK_Vencimento = VD.FK_Vencimento INNER JOIN Descontos AS D ON D.PK_Desconto = VD.FK_Desconto " &
+                          "INNER JOIN FolhasVencimentosDescricao AS FD ON FD.PK_FolhasVencimentosDescricao = V.FK_FolhasVencimentosDescricao INNER JOIN FolhasVencimentos AS F ON F.PK_FolhasVencimentos = FD.FK_FolhaVencimentos " &
+                          "WHERE F.FK_Escola = @IDEscola AND F.Ano = @Ano AND F.Mes = @Mes AND D.Sigla = @Sigla GROUP BY V.FK_Pessoal, F.FonteFinanciamento",
+                          "@IDEscola", IDEscola, "@Ano", Ano, "@Mes", Mes, "@Sigla", Sigla)
+        End Function
+
         Private Const SelectGuias As String = "SELECT ISNULL(SUM(G.Valor), 0) FROM GuiasVencimentos AS G INNER JOIN FolhasVencimentos AS F ON F.PK_FolhasVencimentos = G.FK_FolhaVencimentos " & PorMes
 
         ''' <summary>The total of the payment slips (guias) of the school's month and funding source.</summary>

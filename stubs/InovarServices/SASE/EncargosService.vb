@@ -51,12 +51,7 @@ Namespace InovarServices.SASE
         ''' <summary>Fills Nome_Fornecedor from the supplier table of the identification database.</summary>
         Private Shared Function ComFornecedores(lista As List(Of DTOEncargo)) As List(Of DTOEncargo)
             If lista.Count = 0 Then Return lista
-            Dim pares As New List(Of Object)
-            Dim sql As String = "SELECT Pk_Fornecedor, Nome FROM F_Fornecedor WHERE Pk_Fornecedor IN " & ListaIN("f", lista.Select(Function(x) x.FK_Fornecedor).Distinct(), pares)
-            Dim nomes As New Dictionary(Of Integer, String)
-            For Each r As DataRow In Tabela(Ident, sql, pares.ToArray()).Rows
-                nomes(Valor(Of Integer)(r, "Pk_Fornecedor")) = Valor(Of String)(r, "Nome")
-            Next
+            Dim nomes As Dictionary(Of Integer, String) = New GLOBAL_.FornecedoresService().DaDicIdNomeFornecedor(lista.Select(Function(x) x.FK_Fornecedor).Distinct().ToList())
             For Each dto In lista
                 If nomes.ContainsKey(dto.FK_Fornecedor) Then dto.Nome_Fornecedor = nomes(dto.FK_Fornecedor)
             Next

@@ -7,13 +7,9 @@ Namespace InovarServices.SASE
     Public Class MovimentoEncargoProdutoService
 
         Private ReadOnly _usaSige3 As Boolean
-        Private ReadOnly _enderecoIP As String
-        Private ReadOnly _tipoUtilizador As String
 
         Public Sub New(UsaSige3 As Boolean, EnderecoIP As String, NomeTipoUtilizador As String)
             _usaSige3 = UsaSige3
-            _enderecoIP = EnderecoIP
-            _tipoUtilizador = NomeTipoUtilizador
         End Sub
 
         ''' <summary>
