@@ -44,7 +44,7 @@ Public Class AgregadorExportacaoIgefe
             ldtoSS = New ExpRequisicaoFundos().GetListaAbonosDescontos_DosVencimentos(anoEconomico,
                                         mes,
                                         New List(Of Integer) From {0, 2, 3, 4, 5},
-                                        "")
+                                        CnnPessoal)
         End If
 
         Using ms As New MemoryStream()
@@ -80,8 +80,8 @@ Public Class AgregadorExportacaoIgefe
                 End If
                 'Guias de DEPOSITOS PRE PAGAMENTO
                 If Mods.Contains(mes) AndAlso GuiasPrePagamento Then
-                    Dim obj = New ExpGuiasDepositoReceitasPropriasTesouro().CarregaDados_PrePagamento(dataStr, versaoSoftware, codigoEscola.ToString, anoEconomico, periodo, LogUtilizadorIP, SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade,
-                                                                                            SubSonicHelper.ConnString.SubsonicProviderHelpers.Pessoal)
+                    Dim obj = New ExpGuiasDepositoReceitasPropriasTesouro().CarregaDados_PrePagamento(dataStr, versaoSoftware, codigoEscola.ToString, anoEconomico, periodo, LogUtilizadorIP, If(CnnContab = "", SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, CnnContab),
+                                                                                            If(CnnPessoal = "", SubSonicHelper.ConnString.SubsonicProviderHelpers.Pessoal, CnnPessoal))
                     AddAsJsonToZip(zip, obj, "GuiasDepositoReceitasPropriasTesouro.json")
                 End If
 
@@ -123,7 +123,7 @@ Public Class AgregadorExportacaoIgefe
                                                 dataExp,
                                                 anoEconomico,
                                                 mes,
-                                                versaoSoftware, codigoEscola.ToString, RequisicaoFundosMaterial, RequisicaoFundosPessoal, ldtoSS, "", "")
+                                                versaoSoftware, codigoEscola.ToString, RequisicaoFundosMaterial, RequisicaoFundosPessoal, ldtoSS, CnnPessoal, CnnContab)
                     AddAsJsonToZip(zip, obj, "RequisicaoFundos.json")
 
                 End If
@@ -136,7 +136,7 @@ Public Class AgregadorExportacaoIgefe
                                                                  anoEconomico,
                                                                  anoLetivoText,
                                                                  mes,
-                                                                 versaoSoftware, codigoEscola.ToString, "", ldtoSS)
+                                                                 versaoSoftware, codigoEscola.ToString, CnnPessoal, ldtoSS)
                     AddAsJsonToZip(zip, obj, "RequisicaoFundosDetalhes.json")
                 End If
 
@@ -159,10 +159,9 @@ Public Class AgregadorExportacaoIgefe
         ' affects any other ServiceStack serialization running in the same process.
         ServiceStack.Text.JsConfig.IncludeNullValues = True
         Dim json As String = ServiceStack.Text.JsonSerializer.SerializeToString(data)
-        ' ASCIIEncoding writes '?' for every non-ASCII character, so accented text is altered
-        ' inside the zip entries. SaveAsJson writes the same objects to disk with
-        ' File.WriteAllText, which uses UTF-8.
-        Dim NovoEncoding As New Text.ASCIIEncoding()
+        ' UTF8Encoding keeps accented text intact inside the zip entries. SaveAsJson writes the
+        ' same objects to disk with File.WriteAllText, which also uses UTF-8.
+        Dim NovoEncoding As New Text.UTF8Encoding()
         Dim toBytes() As Byte = NovoEncoding.GetBytes(json)
 
         Dim ze As New ZipEntry(filename)
@@ -675,7 +674,7 @@ Public Class AgregadorExportacaoIgefe
                 Dim ResIGEFE = GetInfoGuiaFromIGEFE(n_guia, NIFEscola, codigoEscola, AnoEconomico, "", "")
                 If ResIGEFE.Msg <> "" Then
                     res.Add(New JS_GuiasDepositoReceitasPropriasTesouro.ValidacaoGuiaIGEFE(n_guia, False, ResIGEFE.Msg, "", 0, 0, 0, New JS_GuiasDepositoReceitasPropriasTesouro.Guia, New DocumentoReceita))
-
+                    Exit Try
                 End If
 
                 Dim n_duc_pagSalRec As Integer = 0
@@ -714,7 +713,7 @@ Public Class AgregadorExportacaoIgefe
                     Dim linIGEFE = ResIGEFE.Dados.guias.FirstOrDefault(Function(x) x.n_doc = n_guia)
                     If linIGEFE Is Nothing Then
                         res.Add(New JS_GuiasDepositoReceitasPropriasTesouro.ValidacaoGuiaIGEFE(n_guia, True, "", "INEXISTENTE", 0, 0, 0, obj, ResIGEFE.Dados))
-                        Continue For
+                        Exit For
                     End If
                     ' This is added only while the slip has no entry yet, so the first mismatch
                     ' found sets the reported category.
