@@ -30,8 +30,8 @@ Class Cont_2012169
         ssql += "(M_LancamentoPOC.AnulacaoDePK_LancamentoPOC IS NULL) AND (M_LancamentoPOC.PK_LancamentoPOC NOT IN "
         ssql += "(SELECT AnulacaoDePK_LancamentoPOC "
         ssql += "FROM M_LancamentoPOC AS M1 "
-        ssql += "WHERE (M_LancamentoPOC.FK_Escola = 1) AND (M_LancamentoPOC.AnoEconomico = 2016) AND (M_LancamentoPOC.FK_ReqFundosMaterial > 0) AND "
-        ssql += "(M_LancamentoPOC.FK_FolhaCofre > 0) AND (M_LancamentoPOC.AnulacaoDePK_LancamentoPOC > 0))) "
+        ssql += "WHERE (M1.FK_Escola = 1) AND (M1.AnoEconomico = 2016) AND (M1.FK_ReqFundosMaterial > 0) AND "
+        ssql += "(M1.FK_FolhaCofre > 0) AND (M1.AnulacaoDePK_LancamentoPOC > 0))) "
         Dim DT As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, ssql, SQL.EmptyParam)
 
         If DT.Rows.Count = 0 Then
