@@ -22,6 +22,7 @@ Friend Class Cont_2012168
         query = "select * from M_LancamentoPOC where (FK_FolhaCofreSASE IN " & BuildIN(LFsED, "") & ") and (AnulacaoDePK_LancamentoPOC is null)"
         Dim dtFolhas As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, query, SQL.EmptyParam)
 
+        Dim usados As New HashSet(Of Integer)
         For Each r As DataRow In dt.Rows
             Dim pk As Integer = r.Try("PK_LancamentoPOC", 0)
             Dim NumLanc As Integer = r.Try("NumeroLancamento", 0)
@@ -33,28 +34,35 @@ Friend Class Cont_2012168
             Dim ValorAnulacao As Double = r.Try(Of Double)("ValorCredito", 0)
 
             Dim drR() = dtFolhas.Select("FK_FolhaCofreSASE = " & pkFolhaSC & " AND PK_LancamentoPOC <> " & pk & "")
+            Dim pkAlternativo As Integer = 0
+            Dim ligado As Boolean = False
 
             For Each rf As DataRow In drR
                 Dim DescricaoLancOriginal As String = rf.Try(Of String)("DescricaoLancamento", "")
                 Dim pkLancOriginal As Integer = rf.Try("PK_LancamentoPOC", 0)
 
-                If pkLancOriginal = 0 Then Continue For
+                If pkLancOriginal = 0 OrElse usados.Contains(pkLancOriginal) Then Continue For
 
                 Dim ValorOriginal As Double = rf.Try(Of Double)("ValorDebito", 0)
 
-                ' Both branches write the same link, so the first entry on the sheet with an equal
-                ' amount is linked whether or not the description matches. Exit For stops after
-                ' one link per cancellation.
+                ' An entry with matching description and amount is linked at once; otherwise the
+                ' first unused entry with an equal amount is linked after the loop. Each original
+                ' is linked to at most one cancellation.
                 If DescricaoLancAnulacao = DescricaoLancOriginal AndAlso ValorAnulacao = ValorOriginal Then
                     query = "UPDATE M_LancamentoPOC SET AnulacaoDePK_LancamentoPOC = " & pkLancOriginal & ", ModifiedOn = GETDATE(), ModifiedBy = 'Atualizacao 2012.168' WHERE (PK_LancamentoPOC = " & pk & ") "
                     SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, query, SQL.EmptyParam)
+                    usados.Add(pkLancOriginal)
+                    ligado = True
                     Exit For
                 ElseIf DescricaoLancAnulacao <> DescricaoLancOriginal AndAlso ValorAnulacao = ValorOriginal Then
-                    query = "UPDATE M_LancamentoPOC SET AnulacaoDePK_LancamentoPOC = " & pkLancOriginal & ", ModifiedOn = GETDATE(), ModifiedBy = 'Atualizacao 2012.168' WHERE (PK_LancamentoPOC = " & pk & ") "
-                    SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, query, SQL.EmptyParam)
-                    Exit For
+                    If pkAlternativo = 0 Then pkAlternativo = pkLancOriginal
                 End If
             Next
+            If Not ligado AndAlso pkAlternativo > 0 Then
+                query = "UPDATE M_LancamentoPOC SET AnulacaoDePK_LancamentoPOC = " & pkAlternativo & ", ModifiedOn = GETDATE(), ModifiedBy = 'Atualizacao 2012.168' WHERE (PK_LancamentoPOC = " & pk & ") "
+                SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, query, SQL.EmptyParam)
+                usados.Add(pkAlternativo)
+            End If
         Next
 
     End Sub
