@@ -41,7 +41,7 @@ Friend Class Cont_2012180
         str &= "FROM M_ReceitasNaoCobradas INNER JOIN "
         str &= "D_RubricasOrcamentais ON M_ReceitasNaoCobradas.FK_RubricaOrcamental = D_RubricasOrcamentais.PK_RubricaOrcamental INNER JOIN "
         str &= "D_ReceitasEstado ON D_RubricasOrcamentais.FK_ReceitaEstado = D_ReceitasEstado.PK_ReceitaEstado "
-        str &= "WHERE (M_ReceitasNaoCobradas.AnoEconomico = 2016) AND (D_ReceitasEstado.Rubrica LIKE '%.11')"
+        str &= "WHERE (M_ReceitasNaoCobradas.AnoEconomico = 2016) AND (D_ReceitasEstado.Rubrica LIKE '%.10') AND (M_ReceitasNaoCobradas.ClassificacaoReceita LIKE '%.11')"
         dt = SQL.Q(ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, str, SQL.EmptyParam)
         For Each dr As DataRow In dt.Rows
             Dim pk As Integer = DataRows.Try(dr, "PK_ReceitaNaoCobrada", 0)
