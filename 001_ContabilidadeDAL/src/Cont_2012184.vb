@@ -35,8 +35,8 @@ Class Cont_2012184
         DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "01", "02C", "02.01.02C", "Combustiveis e lubrificantes - Outros", "C0", "00", "")
         DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "02", "01A", "02.02.01A", "Encargos das instalações - Água", "A0", "00", "")
         DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "02", "01E", "02.02.01E", "Encargos das instalações - Eletricidade", "E0", "00", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "01", "08A", "02.02.08A", "Material de escritório", "A0", "00", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "01", "08B", "02.02.08B", "Material de escritório - Consumiveis", "B0", "00", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "01", "08A", "02.01.08A", "Material de escritório", "A0", "00", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "01", "08B", "02.01.08B", "Material de escritório - Consumiveis", "B0", "00", "")
         ' 02.02.20P is the exception to the pattern: its alínea is PE, not P0.
         DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "02", "20P", "02.02.20P", "Outros trabalhos especializados - Parque Escolar", "PE", "00", "")
         DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "02", "03A", "02.02.03A", "Conservação de bens - Edifícios", "A0", "00", "")
@@ -51,18 +51,18 @@ Class Cont_2012184
         DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "02", "17E", "02.02.17E", "Publicidade - Concursos Aquis. Bens e Serviços", "E0", "00", "")
         DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "02", "17F", "02.02.17F", "Publicidade - Outros", "F0", "00", "")
         DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "02", "25B", "02.02.25B", "Outros serviços - Diversos", "B0", "00", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "09A", "07.07.09A", "Equipamento administrativo - Escritório", "A0", "00", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "09B", "07.07.09B", "Equipamento administrativo - Outro", "B0", "00", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10A", "07.07.10A", "Equipamento básico - Equip. e mobiliário de ensino", "A0", "00", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10B", "07.07.10B", "Equipamento básico - Biblioteca", "B0", "00", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10D", "07.07.10D", "Equipamento básico - Desporto e Lazer", "D0", "00", "")
-        ' 07.07.10E appears twice. The two rows have the same alínea, E0, and differ only in
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "09A", "07.01.09A", "Equipamento administrativo - Escritório", "A0", "00", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "09B", "07.01.09B", "Equipamento administrativo - Outro", "B0", "00", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10A", "07.01.10A", "Equipamento básico - Equip. e mobiliário de ensino", "A0", "00", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10B", "07.01.10B", "Equipamento básico - Biblioteca", "B0", "00", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10D", "07.01.10D", "Equipamento básico - Desporto e Lazer", "D0", "00", "")
+        ' 07.01.10E appears twice. The two rows have the same alínea, E0, and differ only in
         ' description and subalínea, A0 and B0.
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10E", "07.07.10E", "Equipamento básico - Alojamento", "E0", "A0", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10E", "07.07.10E", "Equipamento básico - Alimentação", "E0", "B0", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10F", "07.07.10F", "Equipamento básico - Ferramentas e Utensílios", "F0", "00", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10G", "07.07.10G", "Equipamento básico - Equipamento Agricola", "G0", "00", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10R", "07.07.10R", "Equipamento básico - Reprografia", "R0", "00", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10E", "07.01.10E", "Equipamento básico - Alojamento", "E0", "A0", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10E", "07.01.10E", "Equipamento básico - Alimentação", "E0", "B0", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10F", "07.01.10F", "Equipamento básico - Ferramentas e Utensílios", "F0", "00", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10G", "07.01.10G", "Equipamento básico - Equipamento Agricola", "G0", "00", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10R", "07.01.10R", "Equipamento básico - Reprografia", "R0", "00", "")
 
     End Sub
 
