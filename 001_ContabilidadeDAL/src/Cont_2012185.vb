@@ -24,7 +24,7 @@ Friend Class Cont_2012185
         DAL.ActualizacoesFuncoes.UpdateAlineaSubAlinea_ClassifEconomica("02", "02", "10A", "Transportes - Visitas de estudo", "A0", "00")
         DAL.ActualizacoesFuncoes.UpdateAlineaSubAlinea_ClassifEconomica("02", "02", "10B", "Transportes - Outras despesas", "B0", "00")
         DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("02", "02", "20C", "02.02.20C", "Outros Trabalhos Especializados - Parque Escolar", "C0", "00", "")
-        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10I", "07.07.10I", "Equipamento básico - Investigação", "I0", "00", "")
+        DAL.ActualizacoesFuncoes.CriaNovoRegistoTabelaClassificacaoEconomica("07", "01", "10I", "07.01.10I", "Equipamento básico - Investigação", "I0", "00", "")
 
         ' caso existam classificações económicas de 2017 (tabela D_ClassificacaoEcAnoEc), limpa-as e volta a colocar as classificações económicas de 2017
         Dim sSql As String = "SELECT PK_ClassificacaoEcAnoEc FROM D_ClassificacaoEcAnoEc WHERE (AnoEconomico = 2017) GROUP BY PK_ClassificacaoEcAnoEc"
