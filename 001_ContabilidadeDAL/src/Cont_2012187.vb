@@ -12,9 +12,11 @@ Friend Class Cont_2012187
     Implements IUpdateBD
 
     Public Overrides Sub ChildRun(ByVal pkEscola As Integer)
-        ' When this check fails the whole step returns here, so the account code rewrite at the
-        ' end is skipped too.
-        If TemASE() = False Then Exit Sub
+        ' When this check fails only the account code rewrite runs before the step returns.
+        If TemASE() = False Then
+            AtualizaContasRefletidasInvalidas()
+            Exit Sub
+        End If
         Dim strSQL As String
 
         strSQL = "SELECT Model FROM _ModelPressistence WHERE Pk_ModelPressistence='ConfigMenuContabilidade'"
