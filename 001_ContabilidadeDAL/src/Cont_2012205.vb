@@ -113,6 +113,7 @@ Friend Class Cont_2012205
             Dim TpLanc As Tuple(Of Integer, String) = LstLancs(I)
             Dim IdLanc As Integer = TpLanc.Item1
             Dim CodActual As String = TpLanc.Item2
+            If Not DcPrefixo.ContainsKey(I) Then Continue For
             Dim Prefixo As String = DcPrefixo(I)
             '---- Conta correcta
             Dim NovaConta As String = MapeadorLancamentosPoc.BuildConta_024_025(Prefixo, FF, At, ClEco, 2017)
