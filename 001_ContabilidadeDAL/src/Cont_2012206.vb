@@ -182,7 +182,7 @@ Friend Class Cont_2012206
 
             For Each NumLancRanc As Integer In LstNumLancRanc
                 '----- Tem FC de reg?
-                Dim RowsReg As DataRow() = dtLancRequisicoes.Select("NumeroLancamento = " & NumLancRanc & "")
+                Dim RowsReg As DataRow() = dtLancRequisicoes.Select("NumeroLancamento = " & NumLancRanc & " AND FK_ReqFundosMaterial = " & PkReqFundos & "")
                 If RowsReg.Count = 0 Then Continue For
                 Dim LstPKRows As List(Of Integer) = RowsReg.Distinct("PK_LancamentoPOC").ToList
 
