@@ -48,13 +48,14 @@ Friend Class Cont_2012209
         Dim dtb As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strs, SQL.EmptyParam)
         Dim listaMax As List(Of Integer) = New List(Of Integer)
         ' listaMax pools the highest entry number of each encargo. A row is hit when its number
-        ' equals any of them.
+        ' equals the highest entry number of its own encargo.
         If dtb.Rows.Count > 0 Then listaMax = dtb.Distinct("Num").ToList
 
         For Each row As DataRow In dt.Rows
             Dim pk As Integer = row.Try("PK_LancamentoPOC", 0)
             Dim nl As Integer = row.Try("NumeroLancamento", 0)
-            If listaMax.Contains(nl) Then
+            Dim enc As Integer = row.Try("FK_Encargo", 0)
+            If listaMax.Contains(nl) AndAlso dtb.Select("fk_encargo = " & enc & " AND Num = " & nl).Length > 0 Then
                 'lançamento já anulado; corrompeu
                 Dim qq As String = "UPDATE m_lancamentoPOC SET AnoEconomico=-2016,FK_Escola=-1,FK_Encargo=-FK_Encargo,ModifiedBy = '" & _LogVersao & "', "
                 ' The row is kept but moved out of normal queries. The year becomes -2016 and the
