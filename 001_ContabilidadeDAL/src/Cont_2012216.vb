@@ -5,7 +5,7 @@ Partial Class Cont_2012216
     Inherits AtualizacaoHelper
     Implements IUpdateBD
 
-    Dim _LogVersao As String = "Atualizacao 2012.215"
+    Dim _LogVersao As String = "Atualizacao 2012.216"
 
     Public Overrides Sub ChildRun(pkEscola As Integer)
         Dim strSql As String
