@@ -5,10 +5,11 @@ Imports MilaLia.Core.Extensions.Data
 Friend Class Cont_2012234
     Inherits AtualizacaoHelper
     Implements IUpdateBD
-    Dim _LogVersao As String = "Atualizacao 2009.177"
+    Dim _LogVersao As String = "Atualizacao 2012.234"
 #Region "IUpdateBD"
 
     Public Overrides Sub ChildRun(pkEscola As Integer)
+        Dim colunaAdicionada As Boolean = False
         Try
             'Adicionar o campo NumeroOrdem a D_Armazem e numerar os armazéns de cada setor
             Dim strSql As String
@@ -22,6 +23,7 @@ Friend Class Cont_2012234
 
             ' The column is nullable so existing rows accept it before they are numbered.
             MilaLia.Core.SQL.X(ConnString.SubsonicProviderHelpers.InovarAse, "ALTER TABLE D_Armazem ADD NumeroOrdem INT NULL ", MilaLia.Core.SQL.EmptyParam)
+            colunaAdicionada = True
 
             ' Each sector is numbered from 1 by ascending PK_Armazem. For example, warehouses 4, 9
             ' and 12 in sector 2 get 1, 2 and 3.
@@ -37,7 +39,12 @@ Friend Class Cont_2012234
                 Next
             Next
         Catch ex As Exception
-
+            ' A failure after the column was added removes it and fails the step, so a rerun numbers
+            ' the warehouses again. A failure before that, e.g. no InovarAse database, is ignored.
+            If colunaAdicionada Then
+                MilaLia.Core.SQL.X(ConnString.SubsonicProviderHelpers.InovarAse, "ALTER TABLE D_Armazem DROP COLUMN NumeroOrdem ", MilaLia.Core.SQL.EmptyParam)
+                Throw
+            End If
         End Try
 
     End Sub
