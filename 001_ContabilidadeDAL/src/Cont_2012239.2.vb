@@ -48,16 +48,16 @@ Partial Friend Class Cont_2012239
                         contaNova = Replace(contaPoc, "211#", "268315#")
                         ' This second Replace only changes accounts whose text contains the
                         ' classification code.
-                        contaNova = Replace(contaNova, "06.03.01.01.10", "06.03.01.01.10.AE")
+                        contaNova = Replace(Replace(contaNova, "06.03.01.01.10.AE", "06.03.01.01.10"), "06.03.01.01.10", "06.03.01.01.10.AE")
                     End If
 
                 Case 129019
                     If {"06.03.01.01.10", "06.03.01.01.10.AE"}.Contains(class_) Then
                         contaNova = Replace(contaPoc, "211#", "268315#")
-                        contaNova = Replace(contaNova, "06.03.01.01.10", "06.03.01.01.10.AE")
+                        contaNova = Replace(Replace(contaNova, "06.03.01.01.10.AE", "06.03.01.01.10"), "06.03.01.01.10", "06.03.01.01.10.AE")
                     ElseIf {"06.05.01.01.10", "06.05.01.01.10.AE"}.Contains(class_) Then
                         contaNova = Replace(contaPoc, "211#", "268315#")
-                        contaNova = Replace(contaNova, "06.05.01.01.10", "06.05.01.01.10.AE")
+                        contaNova = Replace(Replace(contaNova, "06.05.01.01.10.AE", "06.05.01.01.10"), "06.05.01.01.10", "06.05.01.01.10.AE")
                     End If
 
             End Select
