@@ -340,8 +340,8 @@ Partial Friend Class Cont_2012239
 
         ' These two statements match on type and account only, with no description filter.
         SQLCMD += "UPDATE M_LancamentoPOC SET ContaPOC = '251110630111', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoEconomico = 2017) AND (CodigoTipoLancamento = 'FCREQPES') AND (ContaPOC = '25110630111'); "
-        ' The new account is shorter than the old one, so a rerun does not match it again.
-        SQLCMD += "UPDATE M_LancamentoPOC SET ContaPOC = '25111066031', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoEconomico = 2017) AND (CodigoTipoLancamento = 'FCREQPES') AND (ContaPOC = '25110660311') "
+        ' The new account is longer than the old one, so a rerun does not match it again.
+        SQLCMD += "UPDATE M_LancamentoPOC SET ContaPOC = '251110660311', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoEconomico = 2017) AND (CodigoTipoLancamento = 'FCREQPES') AND (ContaPOC = '25110660311') "
         SQL.Q(SubsonicProviderHelpers.Contabilidade, SQLCMD, SQL.EmptyParam)
 
 
