@@ -21,7 +21,7 @@ Friend Class Cont_2012254
 
     Public Overrides Sub ChildRun(pkEscola As Integer)
 
-        Dim sql As String = "SELECT D_RubricasContabilidade.Rubrica, D_RubricasContabilidade.SubAlinea, D_RubricasContabilidade.RubricaAlinea, M_LancamentoPOC.NumeroLancamento "
+        Dim sql As String = "SELECT D_RubricasContabilidade.Rubrica, D_RubricasContabilidade.SubAlinea, D_RubricasContabilidade.RubricaAlinea, M_LancamentoPOC.NumeroLancamento, M_LancamentoPOC.ValorDebito "
         sql &= "FROM M_RequisicaoFundosRubricas INNER JOIN "
         ' An entry is tied to a requisition line by requisition key and by equal amount, so a line
         ' only counts when its value equals the entry's debit.
@@ -37,6 +37,7 @@ Friend Class Cont_2012254
         For Each r As DataRow In dt.Rows
             Dim ContaNovaPOC As String = ""
             Dim PK As Integer = r.Try("NumeroLancamento", 0)
+            Dim ValorDebito As Decimal = r.Try("ValorDebito", 0D)
             Dim Rubrica As String = r.Try("Rubrica", "")
             Dim Alinea As String = r.Try("RubricaAlinea", "")
             Dim SubAlinea As String = r.Try("SubAlinea", "")
@@ -63,11 +64,12 @@ Friend Class Cont_2012254
                 ' matches. If several lines match one entry, the first row processed wins, and a
                 ' rerun changes nothing.
                 Dim sql2 As String = "UPDATE M_LancamentoPOC SET ContaPOC = '" & ContaNovaPOC & "', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (ContaPOC = '25111103011') AND (AnoEconomico = 2017) "
-                ' NumeroLancamento is not the primary key. The other filters keep the update to
-                ' entries that passed the select.
+                ' NumeroLancamento is not the primary key. The amount keeps the update to the debit
+                ' and the credit posted for this requisition line.
                 sql2 &= "AND (DescricaoLancamento LIKE 'Folha Cofre Registo Requisição Material - 11.02.00%') AND (CodigoTipoLancamento = 'FCREQMATE') AND (NumeroLancamento = " & PK & ") "
+                sql2 &= "AND ((ValorDebito = @Valor) OR (ValorCredito = @Valor)) "
 
-                MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql2, MilaLia.Core.SQL.EmptyParam)
+                MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql2, MilaLia.Core.SQL.Parameter("Valor", ValorDebito))
             End If
 
         Next
