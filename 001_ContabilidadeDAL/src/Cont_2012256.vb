@@ -29,7 +29,7 @@ Friend Class Cont_2012256
         ' 1. Example: 'Abono de Família - N Doc - Ativ. 191 - FF111…' ending '_01.01.03A0B0'
         ' becomes '252111303221#111_191_01.03.03B000'. In LIKE, "_" matches any single character,
         ' so the suffix test does not require a literal underscore before 01.
-        Dim sql As String = "UPDATE M_LancamentoPOC SET ContaPOC = '252111303211#111_190_01.03.03B000' WHERE (AnoEconomico = 2017) AND (DescricaoLancamento LIKE 'Abono de Família - N Doc - Ativ. 190 - FF111%') AND (ContaPOC LIKE '%_01.01.03A0B0'); "
+        Dim sql As String = "UPDATE M_LancamentoPOC SET ContaPOC = '252111303211#111_190_01.03.03B000', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoEconomico = 2017) AND (DescricaoLancamento LIKE 'Abono de Família - N Doc - Ativ. 190 - FF111%') AND (ContaPOC LIKE '%_01.01.03A0B0'); "
         sql &= "UPDATE M_LancamentoPOC SET ContaPOC = '252111303221#111_191_01.03.03B000', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoEconomico = 2017) AND (DescricaoLancamento LIKE 'Abono de Família - N Doc - Ativ. 191 - FF111%') AND (ContaPOC LIKE '%_01.01.03A0B0'); "
         sql &= "UPDATE M_LancamentoPOC SET ContaPOC = '252111303231#111_192_01.03.03B000', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoEconomico = 2017) AND (DescricaoLancamento LIKE 'Abono de Família - N Doc - Ativ. 192 - FF111%') AND (ContaPOC LIKE '%_01.01.03A0B0'); "
         sql &= "UPDATE M_LancamentoPOC SET ContaPOC = '252111303251#111_197_01.03.03B000', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoEconomico = 2017) AND (DescricaoLancamento LIKE 'Abono de Família - N Doc - Ativ. 197 - FF111%') AND (ContaPOC LIKE '%_01.01.03A0B0'); "
