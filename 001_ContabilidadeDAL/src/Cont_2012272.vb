@@ -10,7 +10,7 @@ Class Cont_2012272 : Inherits AtualizacaoHelper : Implements IUpdateBD
         ' DATEDIFF(D,0,...) gives a whole number of days. Stored back into the date column, it
         ' becomes midnight of the same day, so an entry at 14:30 becomes 00:00. Only entries of
         ' the filtered year change.
-        strSQL = "update M_LancamentoPOC set DataLancamento  =DATEDIFF(D,0,DataLancamento), ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (datepart(HOUR, DataLancamento)<>0) and (AnoEconomico=2017) "
+        strSQL = "update M_LancamentoPOC set DataLancamento  =DATEDIFF(D,0,DataLancamento), ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (DataLancamento <> DATEADD(D, DATEDIFF(D,0,DataLancamento), 0)) and (AnoEconomico=2017) "
         SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.EmptyParam)
     End Sub
 
