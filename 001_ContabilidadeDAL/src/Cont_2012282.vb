@@ -79,9 +79,9 @@ Class Cont_2012282
             'se não existir a segunda relação, encontra o primeiro intNum+1 e relaciona com o número seguinte
             If Not blnExisteAssociacaoLIB Then
 
-                ' Fallback: takes the NumeroLancamento of the first returned RDF numbered above
-                ' intNum, then links every RDF with that number.
-                Dim dR = DTLib.Select("FK_Encargo = " & intEnc & " AND CodigoTipoLancamento = 'RDF' AND NumeroLancamento > " & intNum & "")
+                ' Fallback: takes the lowest NumeroLancamento of the RDFs numbered above intNum,
+                ' then links every RDF with that number.
+                Dim dR = DTLib.Select("FK_Encargo = " & intEnc & " AND CodigoTipoLancamento = 'RDF' AND NumeroLancamento > " & intNum & "", "NumeroLancamento ASC")
 
                 If dR IsNot Nothing AndAlso dR.Count > 0 Then
 
