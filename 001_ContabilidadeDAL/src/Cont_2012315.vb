@@ -35,7 +35,7 @@ Class Cont_2012315
             ' A revenue is retired by setting school to -1 and negating year and funding source,
             ' so 2018 becomes -2018. A rerun will not pick it again because the query above
             ' requires year 2018.
-            strSql = "UPDATE D_ReceitasEstado SET FK_Escola = -1, AnoEconomico = -1*AnoEconomico, FK_FonteFinanciamento = -1*FK_FonteFinanciamento, ModifiedOn = GETDATE(), ModifiedBy = '" & Me._LogVersao & "' WHERE (PK_ReceitaEstado = " & pkR & ") "
+            strSql = "UPDATE D_ReceitasEstado SET FK_Escola = -1, AnoEconomico = -1*AnoEconomico, FK_FonteFinanciamento = -1*FK_FonteFinanciamento, ModifiedOn = GETDATE(), ModifiedBy = '" & Me._LogVersao & "' WHERE (PK_ReceitaEstado = " & pkR & ") AND (AnoEconomico = 2018) "
             SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSql, SQL.EmptyParam)
             ' The linked budget item is retired the same way. Its FK_ReceitaEstado is negated so
             ' it no longer matches the revenue key.
