@@ -12,7 +12,7 @@ Friend Class Cont_2012333
     Inherits AtualizacaoHelper
     Implements IUpdateBD
 
-    Private _LogVersao As String = "Atualizacao 2012.332"
+    Private _LogVersao As String = "Atualizacao 2012.333"
 
     ''' <summary>
     '''  DEFINIMOS AS ATUALIZACOES QUE TRATAMOS NESTE PROGRAMA - APENAS PODE SER CHAMADO UM DESTES COMANDOS
