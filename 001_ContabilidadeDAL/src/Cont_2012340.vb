@@ -542,7 +542,7 @@ Class Cont_2012340
         sqlContabilidade += "UPDATE D_ContasPOC SET Ativa = 1, ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoCivil = 2018) AND (CodigoConta = '642643101'); "
         sqlContabilidade += "UPDATE D_ContasPOC SET Ativa = 1, ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoCivil = 2018) AND (CodigoConta = '642643104'); "
         sqlContabilidade += "UPDATE D_ContasPOC SET Ativa = 1, ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoCivil = 2018) AND (CodigoConta = '642643103'); "
-        sqlContabilidade += "UPDATE D_ContasPOC SET Ativa = 1, ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoCivil = 2018) AND (CodigoConta = '642643202'); "
+        sqlContabilidade += "UPDATE D_ContasPOC SET Ativa = 1, ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoCivil = 2018) AND (CodigoConta = '642643102'); "
         sqlContabilidade += "UPDATE D_ContasPOC SET Ativa = 1, ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoCivil = 2018) AND (CodigoConta = '642643201'); "
         sqlContabilidade += "UPDATE D_ContasPOC SET Ativa = 1, ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoCivil = 2018) AND (CodigoConta = '642643202'); "
         sqlContabilidade += "UPDATE D_ContasPOC SET Ativa = 1, ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoCivil = 2018) AND (CodigoConta = '642643203'); "
