@@ -18,6 +18,7 @@ Class Cont_2012353
         query += "FROM M_Encargo "
         query += "WHERE (AnoEconomico = 2018) AND (FK_Escola = 1) AND (ISNULL(ExtraOrcamental,0) <> 0) AND (ValorTotalComIva < 0) AND (FK_EncargoEstornado = 0)"
         Dim dtP = SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, query, SQL.EmptyParam)
+        Dim usados As New System.Collections.Generic.HashSet(Of Integer)
 
         For Each row As DataRow In dtP.Rows
 
@@ -36,12 +37,22 @@ Class Cont_2012353
 
             If dtPS.Rows.Count > 0 Then
 
-                ' When several rows match, only the first is used. Only the negative row is
-                ' updated here.
-                Dim pkNeg As Integer = dtPS.Rows(0).Try("PK_Encargo", 0)
+                ' When several rows match, the first not yet linked in this run is used. Only the
+                ' negative row is updated here.
+                Dim pkNeg As Integer = 0
+                For Each rowPS As DataRow In dtPS.Rows
+                    Dim pkCand As Integer = rowPS.Try("PK_Encargo", 0)
+                    If Not usados.Contains(pkCand) Then
+                        pkNeg = pkCand
+                        Exit For
+                    End If
+                Next
 
-                query = "UPDATE M_Encargo SET FK_EncargoEstornado = " & pkNeg & ", ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (PK_Encargo = " & pkEncho & ") "
-                SQL.X(ConnString.SubsonicProviderHelpers.Contabilidade, query, SQL.EmptyParam)
+                If pkNeg <> 0 Then
+                    usados.Add(pkNeg)
+                    query = "UPDATE M_Encargo SET FK_EncargoEstornado = " & pkNeg & ", ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (PK_Encargo = " & pkEncho & ") "
+                    SQL.X(ConnString.SubsonicProviderHelpers.Contabilidade, query, SQL.EmptyParam)
+                End If
 
             End If
 
