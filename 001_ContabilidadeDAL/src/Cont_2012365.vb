@@ -15,8 +15,8 @@ Class Cont_2012365
         'Cria nova receita Integracao MEGA
         Dim msqlRE As String = "SELECT * FROM "
         msqlRE &= "D_ReceitasEstado "
-        msqlRE &= "WHERE (AnoEconomico = 2018) AND (Rubrica IN ('06.05.01.01.10.AE', '06.05.01.01.10.RF', '06.05.01.01.10.BM')) "
-        Dim dt As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, msqlRE, MilaLia.Core.SQL.EmptyParam)
+        msqlRE &= "WHERE (AnoEconomico = 2018) AND (FK_Escola = @FKEscola) AND (Rubrica IN ('06.05.01.01.10.AE', '06.05.01.01.10.RF', '06.05.01.01.10.BM')) "
+        Dim dt As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, msqlRE, MilaLia.Core.SQL.Parameter("FKEscola", pkEscola))
 
         Dim dictR As New List(Of Integer)
         Dim _NovaPK As Integer = 0
