@@ -104,8 +104,8 @@ Friend Class Cont_2012380
                 If Not UBound(arr) = 0 Then
                     'Está conta correctamente com a classificação orçamental
                     arr2 = Split(arr(1), "_")
-                    ' With fewer than four '_' parts the classification stays empty, and Replace
-                    ' then returns the account unchanged.
+                    ' With fewer than four '_' parts the classification stays empty, and the
+                    ' account is left unchanged.
                     If Not UBound(arr2) < 3 Then
                         ' Example: with ContaPOC "A#B_C_D_0", arr2 is {B, C, D, 0} and the
                         ' classification is "_0".
@@ -116,7 +116,11 @@ Friend Class Cont_2012380
                     If ContaPoc.EndsWith(ContaFundos) Then
                         'Está correcta pois tem o final da RF
                     Else
-                        Dim NovaConta As String = Replace(ContaPoc, ClassificacaoOrcamental, ContaFundos)
+                        Dim NovaConta As String = ContaPoc
+                        If ClassificacaoOrcamental <> "" Then
+                            Dim PosClassif As Integer = ContaPoc.LastIndexOf(ClassificacaoOrcamental, StringComparison.Ordinal)
+                            NovaConta = ContaPoc.Substring(0, PosClassif) & ContaFundos & ContaPoc.Substring(PosClassif + ClassificacaoOrcamental.Length)
+                        End If
 
                         ' Single quotes are doubled so the account stays one SQL literal.
                         ' ModifiedBy marks the rows this version changed.
