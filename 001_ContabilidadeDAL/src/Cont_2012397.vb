@@ -14,10 +14,10 @@ Friend Class Cont_2012397 : Inherits AtualizacaoHelper : Implements IUpdateBD
 
         Dim TabReplaces As New List(Of Tuple(Of String, String))
 
-        ' Pairs run in list order. The 632114211# and 632114213# pairs must run before the last
-        ' two, which produce those same codes and would otherwise be re-coded again.
-        TabReplaces.Add(Tuple.Create("632114211#", "632111121#"))
-        TabReplaces.Add(Tuple.Create("632114213#", "632111123#"))
+        ' Pairs run in list order. The first four pairs must run before the last four, which
+        ' produce those same codes and would otherwise be re-coded again.
+        TabReplaces.Add(Tuple.Create("632114111#", "632111121#"))
+        TabReplaces.Add(Tuple.Create("632114113#", "632111123#"))
         TabReplaces.Add(Tuple.Create("632114211#", "632111221#"))
         TabReplaces.Add(Tuple.Create("632114213#", "632111223#"))
         TabReplaces.Add(Tuple.Create("63211911#", "632114111#"))
