@@ -23,14 +23,14 @@ Class Cont_2012438
 		' other tables are left as they are. Once recoded, a rerun changes nothing.
 		If _DtRubricas.Rows.Count = 0 Then Exit Sub
 
-		sql = "UPDATE D_ReceitasEstado SET Rubrica = REPLACE(Rubrica,'.10','.13'), ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "'"
+		sql = "UPDATE D_ReceitasEstado SET Rubrica = LEFT(Rubrica, LEN(Rubrica) - 3) + '.13', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "'"
 		sql &= " WHERE (AnoEconomico = 2020) AND (RIGHT(Rubrica, 3) = '.10') "
 
 		Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, EmptyParam)
 
 		' E_OrcamentoReceitaValores has no year column here, so the 2020 filter comes from its
 		' parent E_OrcamentoReceita through the join.
-		sql = "UPDATE E_OrcamentoReceitaValores SET Rubrica = REPLACE(Rubrica,'.10','.13'), ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' "
+		sql = "UPDATE E_OrcamentoReceitaValores SET Rubrica = LEFT(Rubrica, LEN(Rubrica) - 3) + '.13', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' "
 		sql &= "FROM E_OrcamentoReceita INNER JOIN "
 		sql &= "E_OrcamentoReceitaValores ON E_OrcamentoReceita.PK_OrcamentoReceita = E_OrcamentoReceitaValores.FK_OrcamentoReceita "
 		sql &= "WHERE (E_OrcamentoReceita.AnoEconomico = 2020) AND (RIGHT(Rubrica, 3) = '.10') "
@@ -38,7 +38,7 @@ Class Cont_2012438
 
 		Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, EmptyParam)
 
-		sql = "UPDATE M_ReceitasNaoCobradas SET ClassificacaoReceita = REPLACE(ClassificacaoReceita,'.10','.13'), ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "'"
+		sql = "UPDATE M_ReceitasNaoCobradas SET ClassificacaoReceita = LEFT(ClassificacaoReceita, LEN(ClassificacaoReceita) - 3) + '.13', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "'"
 		sql &= " WHERE (AnoEconomico = 2020) AND (RIGHT(ClassificacaoReceita, 3) = '.10') "
 
 		Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, EmptyParam)
