@@ -34,8 +34,8 @@ Friend Class Cont_2012458
     ''' <summary>
     ''' Every occurrence of ContaAntiga is replaced, in the dotted ledger form and in the undotted
     ''' chart form. Rows already stamped with _LogVersao in ModifiedBy are skipped, so a rerun
-    ''' changes nothing twice. Rows with a NULL ModifiedBy also fail the &lt;&gt; test and are left
-    ''' out.
+    ''' changes nothing twice. Rows with a NULL ModifiedBy count as not stamped and are
+    ''' changed.
     ''' </summary>
     Private Sub AtualizarRegistosGravados_Fornecedores(ContaAntiga As String, ContaNova As String)
 
@@ -43,7 +43,7 @@ Friend Class Cont_2012458
 
         If VerificaExisteTabela("M_LancamentoPOC_2020") Then
 
-            query = "UPDATE M_LancamentoPOC_2020 SET ContaPoc = REPLACE(ContaPOC, '" & ContaAntiga & "', '" & ContaNova & "'), ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (ContaPOC LIKE '" & ContaAntiga & "%') AND (ModifiedBy <> '" & _LogVersao & "') "
+            query = "UPDATE M_LancamentoPOC_2020 SET ContaPoc = REPLACE(ContaPOC, '" & ContaAntiga & "', '" & ContaNova & "'), ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (ContaPOC LIKE '" & ContaAntiga & "%') AND (ISNULL(ModifiedBy,'') <> '" & _LogVersao & "') "
             SQL.X(SubsonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, query)
 
         End If
@@ -56,7 +56,7 @@ Friend Class Cont_2012458
         ' The rerun guard matters here. "22111..." still matches LIKE '2211%', so without the
         ' ModifiedBy test a second run would make it "221111...". Only 2020 rows with a nonzero
         ' AlteracaoEscola are changed, and a NULL AlteracaoEscola counts as 0.
-        query = "UPDATE D_ContasPOC SET CodigoConta = REPLACE(CodigoConta , '" & StrCodAntiga & "', '" & StrCodNova & "'), PCL = REPLACE(PCL , '" & StrCodAntiga & "', '" & StrCodNova & "'), ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (AnoCivil = 2020) AND (ModifiedBy <> '" & _LogVersao & "') AND (ISNULL(AlteracaoEscola,0) <> 0) AND (CodigoConta LIKE '" & StrCodAntiga & "%') "
+        query = "UPDATE D_ContasPOC SET CodigoConta = REPLACE(CodigoConta , '" & StrCodAntiga & "', '" & StrCodNova & "'), PCL = REPLACE(PCL , '" & StrCodAntiga & "', '" & StrCodNova & "'), ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (AnoCivil = 2020) AND (ISNULL(ModifiedBy,'') <> '" & _LogVersao & "') AND (ISNULL(AlteracaoEscola,0) <> 0) AND (CodigoConta LIKE '" & StrCodAntiga & "%') "
         SQL.X(SubsonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, query)
 
     End Sub
