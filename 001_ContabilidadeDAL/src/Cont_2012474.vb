@@ -36,7 +36,7 @@ Class Cont_2012474
                     ' They stop matching AnoEconomico = 2021 and positive classification keys.
                     ' EmUso = 0 marks the link unused.
                     strSQL = "UPDATE E_OrcamentoValores SET FK_ClassificacaoEconomica = -1 * FK_ClassificacaoEconomica, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (PK_OrcamentoValor = " & PK_OrcamentoValor & "); "
-                    strSQL &= "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (FK_Classificacao_Economica = " & PK_ClassificacaoEconomica & ")"
+                    strSQL &= "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (FK_Classificacao_Economica = " & PK_ClassificacaoEconomica & ") AND (AnoEconomico = 2021)"
                     Dim objj = SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.EmptyParam)
                     ' Stops after the first retirement, so any further duplicates stay untouched
                     ' in this run.
@@ -52,7 +52,7 @@ Class Cont_2012474
                     If Valor2 = 0 Then
                         Dim PK_OrcamentoValor As Integer = tableVal2.Rows(0).Try("PK_OrcamentoValor", 0)
                         strSQL = "UPDATE E_OrcamentoValores SET FK_ClassificacaoEconomica = -1 * FK_ClassificacaoEconomica, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (PK_OrcamentoValor = " & PK_OrcamentoValor & "); "
-                        strSQL &= "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (FK_Classificacao_Economica = " & PK_ClassificacaoEconomica & ")"
+                        strSQL &= "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (FK_Classificacao_Economica = " & PK_ClassificacaoEconomica & ") AND (AnoEconomico = 2021)"
                         Dim objj = SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.EmptyParam)
                         Exit For
                     Else
@@ -60,7 +60,7 @@ Class Cont_2012474
                         ' positive key. Example: first link valued 150, second valued 80: the
                         ' second link gets AnoEconomico -2021 and EmUso 0, and its 80 stays
                         ' attached.
-                        strSQL = "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (FK_Classificacao_Economica = " & PK_ClassificacaoEconomica & ")"
+                        strSQL = "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (FK_Classificacao_Economica = " & PK_ClassificacaoEconomica & ") AND (AnoEconomico = 2021)"
                         Dim obj = SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.EmptyParam)
                         Exit For
                     End If
