@@ -24,6 +24,7 @@ Class Cont_2012475
         Dim dataTable As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.EmptyParam)
         For Each row As DataRow In dataTable.Rows
             Dim PK_ClassificacaoEconomica As Integer = row.Try("PK_ClassificacaoEconomica", 0)
+            Dim PK_ClassificacaoEcAnoEc As Integer = row.Try("PK_ClassificacaoEcAnoEc", 0)
             strSQL = "SELECT PK_OrcamentoValor, Valor FROM E_OrcamentoValores WHERE (FK_ClassificacaoEconomica = " & PK_ClassificacaoEconomica & ") GROUP BY PK_OrcamentoValor, Valor"
             Dim TableVal As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.EmptyParam)
             ' Only row 0 of the budget lookup is inspected. With no budget values the zero test is
@@ -36,7 +37,7 @@ Class Cont_2012475
                     ' classification key, and the year link leaves 2021 with EmUso cleared.
                     ' Flipping again restores both.
                     strSQL = "UPDATE E_OrcamentoValores SET FK_ClassificacaoEconomica = -1 * FK_ClassificacaoEconomica, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (PK_OrcamentoValor = " & PK_OrcamentoValor & "); "
-                    strSQL &= "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (FK_Classificacao_Economica = " & PK_ClassificacaoEconomica & ")"
+                    strSQL &= "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (PK_ClassificacaoEcAnoEc = " & PK_ClassificacaoEcAnoEc & ")"
                     Dim objj = SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.EmptyParam)
                     ' Leaves the loop, so remaining duplicate links are not examined.
                     Exit For
@@ -53,14 +54,14 @@ Class Cont_2012475
                     If Valor2 = 0 Then
                         Dim PK_OrcamentoValor As Integer = tableVal2.Rows(0).Try("PK_OrcamentoValor", 0)
                         strSQL = "UPDATE E_OrcamentoValores SET FK_ClassificacaoEconomica = -1 * FK_ClassificacaoEconomica, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (PK_OrcamentoValor = " & PK_OrcamentoValor & "); "
-                        strSQL &= "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (FK_Classificacao_Economica = " & PK_ClassificacaoEconomica & ")"
+                        strSQL &= "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (PK_ClassificacaoEcAnoEc = " & PK_ClassificacaoEcAnoEc & ")"
                         Dim objj = SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.EmptyParam)
                         Exit For
                     Else
                         ' A non-zero value retires only the year link. Example: values 200 then
                         ' 50: the second link becomes -2021 with EmUso 0, and its 50 keeps its
                         ' positive classification key.
-                        strSQL = "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (FK_Classificacao_Economica = " & PK_ClassificacaoEconomica & ")"
+                        strSQL = "UPDATE D_ClassificacaoEcAnoEc SET AnoEconomico = -1 * AnoEconomico, EmUso = 0, ModifiedON = GETDATE(), ModifiedBY = '" & _LogVersao & "' WHERE (PK_ClassificacaoEcAnoEc = " & PK_ClassificacaoEcAnoEc & ")"
                         Dim obj = SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.EmptyParam)
                         Exit For
                     End If
