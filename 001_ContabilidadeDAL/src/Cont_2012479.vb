@@ -48,6 +48,7 @@ Class Cont_2012479
                 Dim Obj = SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strUpdate, SQL.EmptyParam)
             Next
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
