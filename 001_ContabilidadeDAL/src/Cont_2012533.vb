@@ -111,9 +111,9 @@ Friend Class Cont_2012533
         'Cc;D;02.02.04A; ; A0;;A1;;1
         'Cc;D;02.02.04A; ; A0;;A2;;1
         'DESATIVA - 02.02.04A.A1 e 02.02.04.A2: Conservação de viaturas e máquinas - Peças e pneus e Conservação de viaturas e máquinas - Outras
-        ActualizacoesFuncoes.DesativaClassifEconomica("01", "02", "04A", "A0", "A1", 2023, _LogVersao)
+        ActualizacoesFuncoes.DesativaClassifEconomica("02", "02", "04A", "A0", "A1", 2023, _LogVersao)
         ' A1 and A2 are separate rows under A0, so each needs its own deactivation call.
-        ActualizacoesFuncoes.DesativaClassifEconomica("01", "02", "04A", "A0", "A2", 2023, _LogVersao)
+        ActualizacoesFuncoes.DesativaClassifEconomica("02", "02", "04A", "A0", "A2", 2023, _LogVersao)
 
         ActualizacoesFuncoes.DesativaClassifEconomica("01", "02", "04B", "B0", "00", 2023, _LogVersao)
 
