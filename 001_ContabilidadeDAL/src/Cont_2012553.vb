@@ -47,8 +47,8 @@ Friend Class Cont_2012553
         '15/02/2023
         'Conversão de Classificação Econmica 
         If VerificaExisteTabela("M_LancamentoPoc_2022") Then
-            ' Without the trailing # used in 2012.552, LIKE '68891%' also covers longer codes that
-            ' start with these digits, e.g. 688910.
+            ' As in 2012.552, the trailing # in LIKE '68891#%' keeps out longer codes that start
+            ' with these digits, e.g. 688910.
             Dim clAntiga As String
             Dim clNova As String
 
@@ -113,12 +113,12 @@ Friend Class Cont_2012553
 
     ''' <summary>
     ''' Limited to APRESULTADOSENCERRAMENTO entries in M_LancamentoPoc_2022. REPLACE changes every
-    ''' occurrence of contaAntiga in each matched ContaPoc.
+    ''' occurrence of contaAntiga followed by # in each matched ContaPoc.
     ''' </summary>
     Private Sub AtualizaLancamentos(contaAntiga As String, contaNova As String)
         Dim sqlUpdate As String
 
-        sqlUpdate = "UPDATE M_LancamentoPoc_2022 SET ContaPoc=REPLACE(ContaPoc,'{0}','{1}'), ModifiedOn=GETDATE(), ModifiedBy='" & _LogVersao & "' WHERE ContaPoc LIKE '{0}%' AND CodigoTipoLancamento ='APRESULTADOSENCERRAMENTO'"
+        sqlUpdate = "UPDATE M_LancamentoPoc_2022 SET ContaPoc=REPLACE(ContaPoc,'{0}#','{1}#'), ModifiedOn=GETDATE(), ModifiedBy='" & _LogVersao & "' WHERE ContaPoc LIKE '{0}#%' AND CodigoTipoLancamento ='APRESULTADOSENCERRAMENTO'"
         sqlUpdate = sqlUpdate.FormatWith(contaAntiga, contaNova)
 
         SQL.X(ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sqlUpdate, SQL.EmptyParam)
