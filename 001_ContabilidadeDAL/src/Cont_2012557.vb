@@ -33,7 +33,7 @@ Friend Class Cont_2012557
         For Each dr As DataRow In dt.Rows
             Dim pk As Integer = dr.Try("PK_LancamentoPOC", 0)
             Dim ContaOriginal As String = dr.Try("ContaPOC", "")
-            Dim ListaCampos() As String = Split(ContaOriginal, "#")
+            Dim ListaCampos() As String = Split(ContaOriginal, "#", 2)
             ' Accounts without "#" are left as they are.
             If ListaCampos.Length > 1 Then
                 ' Only the prefix before the first "#" changes, so "12X#541" becomes
