@@ -133,20 +133,20 @@ Friend Class Cont_2012624
             Exit Sub
         End If
 
-        ' In LIKE, # is literal, so this matches accounts with 00510 somewhere before a # and 019
-        ' after it. REPLACE changes every 00510 in the value.
-        Dim q As String = "UPDATE M_LancamentoPOC_2025 SET ContaPOC=REPLACE(ContaPOC,'00510','00511'), ModifiedOn=GETDATE(), ModifiedBy= @ut  WHERE ContaPOC LIKE '%00510%#%019%'"
+        ' In LIKE, # is literal, so this matches accounts with 00509 or 00510 somewhere before a # and 019
+        ' after it. REPLACE changes every 00509 and 00510 in the value.
+        Dim q As String = "UPDATE M_LancamentoPOC_2025 SET ContaPOC=REPLACE(REPLACE(ContaPOC,'00510','00511'),'00509','00511'), ModifiedOn=GETDATE(), ModifiedBy= @ut  WHERE ContaPOC LIKE '%00510%#%019%' OR ContaPOC LIKE '%00509%#%019%'"
         MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, q,
                               MilaLia.Core.SQL.Parameter("ut", _LogVersao))
 
         ' In LIKE each _ matches any one character, while REPLACE changes only the literal text
-        ' 019_510_.
-        q = "UPDATE M_LancamentoPOC_2025 SET ContaPOC=REPLACE(ContaPOC,'019_510_','019_511_'), ModifiedOn=GETDATE(), ModifiedBy= @ut WHERE ContaPOC LIKE '%019_510_%'"
+        ' 019_509_ and 019_510_.
+        q = "UPDATE M_LancamentoPOC_2025 SET ContaPOC=REPLACE(REPLACE(ContaPOC,'019_510_','019_511_'),'019_509_','019_511_'), ModifiedOn=GETDATE(), ModifiedBy= @ut WHERE ContaPOC LIKE '%019_510_%' OR ContaPOC LIKE '%019_509_%'"
         MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, q,
                               MilaLia.Core.SQL.Parameter("ut", _LogVersao))
 
         ' The trailing space keeps descriptions such as 019 Atividade 5101 from matching.
-        q = "UPDATE M_LancamentoPOC_2025 SET DescricaoLancamento=REPLACE(DescricaoLancamento,'019 Atividade 510 ','019 Atividade 511 '), ModifiedOn=GETDATE(), ModifiedBy= @ut WHERE DescricaoLancamento LIKE '%019 Atividade 510 %' "
+        q = "UPDATE M_LancamentoPOC_2025 SET DescricaoLancamento=REPLACE(REPLACE(DescricaoLancamento,'019 Atividade 510 ','019 Atividade 511 '),'019 Atividade 509 ','019 Atividade 511 '), ModifiedOn=GETDATE(), ModifiedBy= @ut WHERE DescricaoLancamento LIKE '%019 Atividade 510 %' OR DescricaoLancamento LIKE '%019 Atividade 509 %' "
         MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, q,
                               MilaLia.Core.SQL.Parameter("ut", _LogVersao))
 
