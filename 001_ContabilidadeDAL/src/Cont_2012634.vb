@@ -15,6 +15,7 @@ Friend Class Cont_2012634
         Dim contaPOCH As String = "752130"
         Dim descricaoModulo As String = "UED - Aquisição computadores"
         Dim modulo As Integer = 11
+        Dim guiasCriadas As New System.Collections.Generic.HashSet(Of Integer)
 
         'Todas guias por esta conta
         Dim q As String = "SELECT PK_GuiaReceitaPOCH, FK_GuiaReceita, ValorPOCH FROM G_GuiaReceitaPOCH " &
@@ -38,11 +39,15 @@ Friend Class Cont_2012634
 
             Else
                 ' Existence is checked on all five fields, so this loop creates at most one module
-                ' row per guide, source, description, module and account.
+                ' row per guide, source, description, module and account. Further lines of a guide
+                ' whose row this loop created add their value to that row.
                 If ExisteRegistoModulo(ff, idGuia, descricaoModulo, modulo, contaPOCH) Then
-
+                    If guiasCriadas.Contains(idGuia) Then
+                        SomaValorRegistoModulo(ff, idGuia, descricaoModulo, modulo, contaPOCH, valorConta)
+                    End If
                 Else
                     CriaRegistoModulo(ff, idGuia, descricaoModulo, modulo, contaPOCH, valorConta)
+                    guiasCriadas.Add(idGuia)
                 End If
             End If
 
@@ -70,6 +75,17 @@ Friend Class Cont_2012634
         Return dt.Rows.Count > 0
 
     End Function
+
+    Private Sub SomaValorRegistoModulo(ff As String, fkGuia As Integer, descricao As String, modulo As Integer, conta As String, valor As Double)
+
+        Dim q As String = "UPDATE G_GuiaReceitaModulo SET valor=valor+@valor, ModifiedOn=GETDATE(), ModifiedBy=@ut " &
+            "WHERE ff =@ff AND DescricaoProjeto=@descricao AND Modulo=@modulo AND Codigo=@conta AND FK_GuiaReceita=@fkGuia "
+        MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, q, MilaLia.Core.SQL.Parameter("ff", ff), MilaLia.Core.SQL.Parameter("fkGuia", fkGuia),
+                              MilaLia.Core.SQL.Parameter("descricao", descricao), MilaLia.Core.SQL.Parameter("modulo", modulo),
+                              MilaLia.Core.SQL.Parameter("conta", conta), MilaLia.Core.SQL.Parameter("valor", valor),
+                              MilaLia.Core.SQL.Parameter("ut", _LogVersao))
+
+    End Sub
 
     Private Sub CriaRegistoModulo(ff As String, fkGuia As Integer, descricao As String, modulo As Integer, conta As String, valor As Double)
 
