@@ -69,9 +69,9 @@ Partial Public Class ActualizacoesFuncoes
 
             'corrigir totais do orcamento valor master (necessariamente depois de actualizar lancs).
             If isPessoal Then
-                AtualizaTotalOrcamentamentadoDespesaPessoal(tabelaLanc._NomeTabela, pkOrcamentoValor, user)
+                AtualizaTotalOrcamentamentadoDespesaPessoal(tabelaLanc._NomeTabela, pkOrcamentoValor, utilizadorLog)
             Else
-                AtualizaTotalOrcamentamentadoDespesa(tabelaLanc._NomeTabela, pkOrcamentoValor, user)
+                AtualizaTotalOrcamentamentadoDespesa(tabelaLanc._NomeTabela, pkOrcamentoValor, utilizadorLog)
             End If
         Next
 
@@ -125,9 +125,8 @@ Partial Public Class ActualizacoesFuncoes
             If code < 0 Then Continue For
             dicGrupos.Add(code)
         Next
-        Dim user = utilizadorLog.EscapeToSql
         For Each pkClE In dicGrupos
-            AgrupaClassificacaoIguaisOrcamentoDespesa(anoEconomico, pkClE, user)
+            AgrupaClassificacaoIguaisOrcamentoDespesa(anoEconomico, pkClE, utilizadorLog)
         Next
     End Sub
 
@@ -351,7 +350,7 @@ Partial Public Class ActualizacoesFuncoes
         Next
 
         'Corrigir rubrica orcamental (inactivar a que não tem relação com o acumulado)
-        DesativaRegistoTabelaReceitasEstadoRub(anoEconomico, ff, lstRubErradas, user)
+        DesativaRegistoTabelaReceitasEstadoRub(anoEconomico, ff, lstRubErradas, utilizadorLog)
 
     End Sub
 
@@ -453,7 +452,7 @@ Partial Public Class ActualizacoesFuncoes
         Next
 
         'Corrigir rubrica orcamental (inactivar a que não tem relação com o acumulado)
-        DesativaRegistoTabelaReceitasEstadoRub(anoEconomico, ff, lstRubErradas, user)
+        DesativaRegistoTabelaReceitasEstadoRub(anoEconomico, ff, lstRubErradas, utilizadorLog)
 
     End Sub
 
