@@ -34,10 +34,14 @@ Partial Public Class ActualizacoesFuncoes
         ' deleting.
         If PK_ContaGerencia = Nothing Then Exit Sub
 
-        ' Only the first key from the query is deleted on each call, even when several contas de
+        ' Every key from the query is deleted, even when several contas de
         ' gerência match.
-        SQLString = "DELETE FROM M_ContaGerencia WHERE (PK_ContaGerencia = " & CStr(PK_ContaGerencia) & ") "
-        ExecuteSQL(Contabilidade, SQLString)
+        For Each RowData As DataRow In ds.Tables(0).Rows
+            PK_ContaGerencia = DataRows.Try(RowData, "PK_ContaGerencia", 0)
+            If PK_ContaGerencia = Nothing Then Continue For
+            SQLString = "DELETE FROM M_ContaGerencia WHERE (PK_ContaGerencia = " & CStr(PK_ContaGerencia) & ") "
+            ExecuteSQL(Contabilidade, SQLString)
+        Next
     End Sub
 
     ''' <summary>
@@ -152,9 +156,9 @@ Partial Public Class ActualizacoesFuncoes
         Dim SQLString As String = ""
 
         'Update da Conta 04.11
-        SQLString = "UPDATE D_ReceitasEstado SET Rubrica = REPLACE(Rubrica,'.11','.12'), ModifiedOn = GETDATE(), ModifiedBy = '" & Replace(ModificadoPor, "'", "''") & "' WHERE (AnoEconomico = 2014) "
-        ' REPLACE changes every ".11" in the heading, not just the last part: "04.11.11" becomes
-        ' "04.12.12". It applies to every 2014 heading.
+        SQLString = "UPDATE D_ReceitasEstado SET Rubrica = LEFT(Rubrica, LEN(Rubrica) - 3) + '.12', ModifiedOn = GETDATE(), ModifiedBy = '" & Replace(ModificadoPor, "'", "''") & "' WHERE (AnoEconomico = 2014) AND (RIGHT(Rubrica, 3) = '.11') "
+        ' Only a final ".11" becomes ".12": "06.05.01.01.11" becomes "06.05.01.01.12", and a ".11"
+        ' elsewhere in the heading stays. It applies to every 2014 heading.
         ExecuteSQL(Contabilidade, SQLString)
     End Sub
 
