@@ -39,12 +39,14 @@ Partial Public Class ActualizacoesFuncoes
     ''' independently.
     ''' </summary>
     Private Shared Sub ExecuteSQL(ByVal connectionString As String, ByVal query As String, ByVal ParamArray parametros() As SqlParameter)
-        Dim objConnection As SqlConnection = New SqlConnection(connectionString)
-        Dim objCommand As SqlCommand = New SqlCommand(query, objConnection)
-        objCommand.Parameters.AddRange(parametros)
-        objConnection.Open()
-        objCommand.ExecuteNonQuery()
-        objConnection.Close()
+        Using objConnection As SqlConnection = New SqlConnection(connectionString)
+            Using objCommand As SqlCommand = New SqlCommand(query, objConnection)
+                objCommand.Parameters.AddRange(parametros)
+                objConnection.Open()
+                objCommand.ExecuteNonQuery()
+                objConnection.Close()
+            End Using
+        End Using
     End Sub
 
     ''' <summary>
