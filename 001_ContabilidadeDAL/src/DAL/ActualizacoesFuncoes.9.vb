@@ -154,7 +154,7 @@ Partial Public Class ActualizacoesFuncoes
         strSql += "AND v.classificacaoEconomica = '{3}' "
         strSql += "AND cl.alinea='{4}' "
         strSql += "AND cl.subAlinea='{5}' "
-        strSql += "AND v.descricao <> '{0}'"
+        strSql += "AND (v.descricao IS NULL OR v.descricao <> '{0}')"
 
         strSql = strSql.FormatWith(nomeClassificacaoCorreto.EscapeToSql(), utilizadorLog.EscapeToSql(), anoEconomico, classificacaoOrcamento.EscapeToSql(), alinea.EscapeToSql(), subAlinea.EscapeToSql())
         SQL.X(ConnString.SubsonicProviderHelpers.Contabilidade, strSql)
@@ -352,7 +352,7 @@ Partial Public Class ActualizacoesFuncoes
                     ' code in the description. In LIKE, "_" matches any single character. Only
                     ' entries tied to fund requests, budget values, charges or needs lists are
                     ' read.
-                    strSql = "SELECT pk_lancamentoPoc, replace(contapoc,'_{0}','_{1}') as contapoc , replace(descricaoLancamento,' {2} ',' {3} ') as descricaoLancamento FROM {4} WHERE contapoc like '%#%_%_{0}%' AND (CodigoTipoLancamento='FCPRDF' OR Fk_OrcamentoDespesaValor>0 OR Fk_Encargo>0 OR Fk_EncargoSASE>0 OR FK_RelacaoNecessidade>0 OR FK_RelacaoNecessidadeSASE>0) "
+                    strSql = "SELECT pk_lancamentoPoc, replace(contapoc,'_{0}','_{1}') as contapoc , replace(descricaoLancamento,'{2}','{3}') as descricaoLancamento FROM {4} WHERE contapoc like '%#%_%_{0}%' AND (CodigoTipoLancamento='FCPRDF' OR Fk_OrcamentoDespesaValor>0 OR Fk_Encargo>0 OR Fk_EncargoSASE>0 OR FK_RelacaoNecessidade>0 OR FK_RelacaoNecessidadeSASE>0) "
                     strSql = strSql.FormatWith(contaPocErrada, contaPocCorreta, contaErradaEspaco, contaCorretaEspaco, tblLancPoc._NomeTabela)
                     dtLancPoc = SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, strSql)
 
@@ -392,13 +392,13 @@ Partial Public Class ActualizacoesFuncoes
 
 
         ' Runs after every reference points at the correct pk, so grouping sees the remapped rows.
-        AgrupaClassificacaoIguaisOrcamentoDespesa(anoEconomico, pkClassifEconomicaCorreta, UtilizadorLog_)
+        AgrupaClassificacaoIguaisOrcamentoDespesa(anoEconomico, pkClassifEconomicaCorreta, utilizadorLog)
 
-        AgrupaClassificacaoIguaisRequisicaoFundos(anoEconomico, pkClassifEconomicaCorreta, UtilizadorLog_)
+        AgrupaClassificacaoIguaisRequisicaoFundos(anoEconomico, pkClassifEconomicaCorreta, utilizadorLog)
 
 
         'Corrigir guias de reposição de saldos
-        CorrigeClassificacoesGuiasRepSaldos(anoEconomico, classifErrada1, classifErrada2, classifErrada3, alineaErrada, subAlineaErrada, classif1, classif2, classif3, alinea, subAlinea, UtilizadorLog_)
+        CorrigeClassificacoesGuiasRepSaldos(anoEconomico, classifErrada1, classifErrada2, classifErrada3, alineaErrada, subAlineaErrada, classif1, classif2, classif3, alinea, subAlinea, utilizadorLog)
 
         ' In the merge mode only the duplicate pk is marked not in use for the year; in the remap
         ' mode the wrong code is marked through its parts.
@@ -406,7 +406,7 @@ Partial Public Class ActualizacoesFuncoes
             strSql = "UPDATE D_ClassificacaoEcAnoEc SET EmUso = 0, ModifiedOn = GETDATE(), ModifiedBy = '" & UtilizadorLog_ & "' WHERE FK_Classificacao_Economica = " & pkClassifEconomicaErrada & " AND AnoEconomico=" & anoEconomico
             SQL.X(ConnString.SubsonicProviderHelpers.Contabilidade, strSql)
         Else
-            SetEmUsoClassifEconomica(classifErrada1, classifErrada2, classifErrada3, alineaErrada, subAlineaErrada, anoEconomico, UtilizadorLog_, False)
+            SetEmUsoClassifEconomica(classifErrada1, classifErrada2, classifErrada3, alineaErrada, subAlineaErrada, anoEconomico, utilizadorLog, False)
         End If
 
 
@@ -440,7 +440,8 @@ Partial Public Class ActualizacoesFuncoes
             Exit Sub
         End If
         Dim UtilizadorLog_ = utilizadorLog.EscapeToSql()
-        Dim pkClassifEconomicaCorreta As Integer = GetPkClassificacaoEconomica(classif1, classif2, classif3, alinea, subAlinea)
+        Dim pkClassifEconomicaCorreta As Integer = GetPkClassificacaoEconomica(classif1, classif2, classif3, alinea, subAlinea, anoEconomico)
+        If pkClassifEconomicaCorreta = 0 Then pkClassifEconomicaCorreta = GetPkClassificacaoEconomica(classif1, classif2, classif3, alinea, subAlinea)
         If pkClassifEconomicaCorreta = 0 Then Exit Sub
 
         ' Guide rubricas use only two characters of classif3, e.g. "02", "01", "0301", "A", "B"
