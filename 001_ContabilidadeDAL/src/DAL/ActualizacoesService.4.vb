@@ -609,10 +609,11 @@ Partial Public Class ActualizacoesService
 
             Return False
         Else
-            ' CONVERT style 105 reads the text as dd-mm-yyyy, so the Date.Now string must come out
-            ' day-first under the running culture. fkEscola is written as it stands and is 0 until
-            ' assigned.
-            strSQL = "INSERT INTO D_Versao (FK_Escola, Versao, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy) VALUES (" & fkEscola & ", '" & Replace(Versao, "'", "''") & "', CONVERT(DATETIME,'" & Date.Now & "',105), '', CONVERT(DATETIME,'" & Date.Now & "',105), '' )"
+            ' CONVERT style 105 reads the text as dd-mm-yyyy, so the Date.Now string is formatted
+            ' day-first with a 24-hour time, independent of the running culture. fkEscola is
+            ' written as it stands and is 0 until assigned.
+            Dim agora As String = Date.Now.ToString("dd-MM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture)
+            strSQL = "INSERT INTO D_Versao (FK_Escola, Versao, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy) VALUES (" & fkEscola & ", '" & Replace(Versao, "'", "''") & "', CONVERT(DATETIME,'" & agora & "',105), '', CONVERT(DATETIME,'" & agora & "',105), '' )"
             ExecuteSQL(ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL)
             Return True
         End If
