@@ -170,12 +170,14 @@ Partial Public Class ActualizacoesService
     ''' semicolons, and they run as one batch. Exceptions reach the caller.
     ''' </summary>
     Public Sub ExecuteSQL(connectionString As String, query As String)
-        Dim cnn As New SqlClient.SqlConnection(connectionString)
-        Dim cmd As New SqlClient.SqlCommand(query, cnn)
+        Using cnn As New SqlClient.SqlConnection(connectionString)
+            Using cmd As New SqlClient.SqlCommand(query, cnn)
 
-        cnn.Open()
-        cmd.ExecuteNonQuery()
-        cnn.Close()
+                cnn.Open()
+                cmd.ExecuteNonQuery()
+                cnn.Close()
+            End Using
+        End Using
 
     End Sub
 
