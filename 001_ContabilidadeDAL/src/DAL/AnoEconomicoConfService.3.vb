@@ -277,10 +277,10 @@ Partial Public Class AnoEconomicoConfService
 
                 Dim PKFF_G16_4831002 As Integer = TabelasServ.GetPKFonteFinanciamentoPeloNumero(AnoAnterior, "483102")
                 ' For 2023 the 48B102 list is filled from the prior year's 483102 source. Amounts
-                ' under 06.07.01.00.00 are then folded into 06.07.01.01.77, so 48B102 lines open
+                ' under 06.07.01.01.77 are then folded into 06.07.01.00.00, so 48B102 lines open
                 ' with 483102's balance.
                 ListaGuias_FF_G16_48B102 = GuiasServ.GetListaGuiaDescriminada(0, AnoAnterior, IDEscola, PKFF_G16_4831002, New Date(AnoAnterior, 12, 31).Date, Nothing)
-                ReparaSaldoInicialRubricaErrada(ListaGuias_FF_G16_48B102, "06.07.01.01.77", "06.07.01.00.00")
+                ReparaSaldoInicialRubricaErrada(ListaGuias_FF_G16_48B102, "06.07.01.00.00", "06.07.01.01.77")
 
 
 
@@ -318,6 +318,8 @@ Partial Public Class AnoEconomicoConfService
             TrocaTerminacaoRubrica_77_78_SaldoInicial(ListaGuias_FF_G16_280019)
             TrocaTerminacaoRubrica_77_78_SaldoInicial(ListaGuias_FF_G16_483102)
             TrocaTerminacaoRubrica_77_78_SaldoInicial(ListaGuias_FF_G16_48B102)
+            TrocaTerminacaoRubrica_77_78_SaldoInicial(ListaGuias_FF_G16_462017)
+            TrocaTerminacaoRubrica_77_78_SaldoInicial(ListaGuias_FF_G16_462019)
 
         End If
 
@@ -470,7 +472,7 @@ Partial Public Class AnoEconomicoConfService
 
     ''' <summary>
     ''' Mutates the entries in place, so the caller's lists change. This must run before the save
-    ''' loop. Replace acts on every ".77" in the code. For example, "06.03.01.99.77" becomes
+    ''' loop. Only the final ".77" of the code changes. For example, "06.03.01.99.77" becomes
     ''' "06.03.01.99.78".
     ''' </summary>
     Private Sub TrocaTerminacaoRubrica_77_78_SaldoInicial(ByRef lista As List(Of DTOGuiasDescriminadas))
@@ -478,7 +480,7 @@ Partial Public Class AnoEconomicoConfService
         'nÃO trocou no novo ano. apenas trocou no ano do relatorio e nÃO tanto na linha de consistencia.
         For Each item As DTOGuiasDescriminadas In lista
             If item.ClassEc.EndsWith(".77") Then
-                item.ClassEc = item.ClassEc.Replace(".77", ".78")
+                item.ClassEc = Left(item.ClassEc, item.ClassEc.Length - 3) & ".78"
             End If
         Next
 
