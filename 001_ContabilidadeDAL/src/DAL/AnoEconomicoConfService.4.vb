@@ -222,9 +222,9 @@ Namespace DAL
         End Sub
 
         Public Sub CreateNovoAno_TabelaFolio(IDEscola As Integer, AnoAnterior As Integer, AnoNovo As Integer, UtilizadorLOG As String)
-            ' Returns when any folio already exists for the new year.
-            Dim ff As New D_Folio(D_Folio.Columns.AnoEconomico, AnoNovo)
-            If ff.IsNew = False Then Return
+            ' Returns when this school already has a folio for the new year.
+            Dim dsExiste As DataSet = DB.Select.From(D_Folio.Schema).Where(D_Folio.Columns.AnoEconomico).IsEqualTo(AnoNovo).And(D_Folio.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteDataSet
+            If dsExiste.Tables(0).Rows.Count > 0 Then Return
 
             Dim ut As New UtilService
             Dim ts As New TabelasService
@@ -311,9 +311,9 @@ Namespace DAL
         End Sub
 
         Private Sub CreateNovoAno_TabelaMesesAnoEconomico(IDEscola As Integer, AnoAnterior As Integer, AnoNovo As Integer, UtilizadorLOG As String)
-            Dim ff As New D_MesesAnoEconomico(D_MesesAnoEconomico.Columns.AnoEconomico, AnoNovo)
-            ' Returns when any month row already exists for the new year.
-            If ff.IsNew = False Then Return
+            Dim dsExiste As DataSet = DB.Select.From(D_MesesAnoEconomico.Schema).Where(D_MesesAnoEconomico.Columns.AnoEconomico).IsEqualTo(AnoNovo).And(D_MesesAnoEconomico.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteDataSet
+            ' Returns when this school already has a month row for the new year.
+            If dsExiste.Tables(0).Rows.Count > 0 Then Return
 
             Dim ut As New UtilService
             Dim ds As DataSet = DB.Select.From(D_MesesAnoEconomico.Schema).Where(D_MesesAnoEconomico.Columns.AnoEconomico).IsEqualTo(AnoAnterior).And(D_MesesAnoEconomico.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteDataSet
