@@ -364,8 +364,9 @@ Partial Public Class AnoEconomicoConfService
     End Function
     ''' <summary>
     ''' Returns the origin-year commitments whose ids were copied and not cancelled at year change.
-    ''' It also returns the origin-year commitments whose IdEncargoCorresp is one of the cancelled
-    ''' ids.
+    ''' With TemProgramaASE it also returns those whose SASE commitment (FKEncargoSASE) was copied
+    ''' and not cancelled. It also returns the origin-year commitments whose IdEncargoCorresp is one
+    ''' of the cancelled ids.
     ''' </summary>
     Public Function GetListaEncargosCopiadosAbrirAno(AnoOrigem As Integer, AnoNovo As Integer, TemProgramaASE As Boolean) As List(Of DALDTOs.DTOEncargo)
         Dim result As New List(Of DALDTOs.DTOEncargo)
@@ -387,6 +388,7 @@ Partial Public Class AnoEconomicoConfService
         Dim listaEncargosAno As List(Of DALDTOs.DTOEncargo) = encargoService.GeEncargosComSASE(AnoOrigem, TemProgramaASE)
         '// Tem ids de Encargos copiados para o ano novo
         result = listaEncargosAno.FindAll(Function(f) ListaIdsCopiados.Contains(f.IdEncargo))
+        result.AddRange(listaEncargosAno.FindAll(Function(f) ListaIdsCopiadosASE.Contains(f.FKEncargoSASE)))
         '// Encontrar todos os que estão no ano antigo, e que no ano novo correspondendm ao ANULADO.
         result.AddRange(listaEncargosAno.FindAll(Function(f) listaIdsAnulados.Contains(f.IdEncargoCorresp)))
         Return result
