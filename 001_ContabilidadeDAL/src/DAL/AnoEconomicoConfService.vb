@@ -13,7 +13,7 @@ Namespace DAL
         ''' Shared, so every instance of the service locks the same object and only one new-year run
         ''' proceeds at a time within this process.
         ''' </summary>
-        Private Shared _semaforo As Object
+        Private Shared ReadOnly _semaforo As New Object
 
         Public Sub CreateNovoAnoEconomico(ByVal IDEscola As Integer,
                                              ByVal AnoAnterior As Integer,
