@@ -67,17 +67,17 @@ Namespace DAL
             ' '.10', the budget values and uncollected revenue rows are left as they are, even if
             ' some of them end in '.10'.
             If Dt.Rows.Count > 0 Then
-                strSQL = "UPDATE D_ReceitasEstado SET Rubrica = REPLACE(Rubrica,'.10','.13'), ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (AnoEconomico = @NovoAno) AND (RIGHT(Rubrica, 3) = '.10') "
+                strSQL = "UPDATE D_ReceitasEstado SET Rubrica = LEFT(Rubrica, LEN(Rubrica) - 3) + '.13', ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (AnoEconomico = @NovoAno) AND (RIGHT(Rubrica, 3) = '.10') "
                 SQL.Q(Contabilidade, strSQL, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("NovoAno", NovoAno))
                 ' This is the same suffix rename as above, applied to the budget value lines. It
                 ' is limited to budgets of the new year through the join on E_OrcamentoReceita.
-                strSQL = "UPDATE E_OrcamentoReceitaValores SET Rubrica = REPLACE(Rubrica,'.10','.13'), ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG "
+                strSQL = "UPDATE E_OrcamentoReceitaValores SET Rubrica = LEFT(Rubrica, LEN(Rubrica) - 3) + '.13', ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG "
                 strSQL += "FROM E_OrcamentoReceita INNER JOIN "
                 strSQL += "E_OrcamentoReceitaValores ON E_OrcamentoReceita.PK_OrcamentoReceita = E_OrcamentoReceitaValores.FK_OrcamentoReceita "
                 strSQL += "WHERE (E_OrcamentoReceita.AnoEconomico = @NovoAno) AND (RIGHT(Rubrica, 3) = '.10') "
                 SQL.Q(Contabilidade, strSQL, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("NovoAno", NovoAno))
 
-                strSQL = "UPDATE M_ReceitasNaoCobradas SET ClassificacaoReceita = REPLACE(ClassificacaoReceita,'.10','.13'), ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (AnoEconomico = @NovoAno) AND (RIGHT(ClassificacaoReceita, 3) = '.10') "
+                strSQL = "UPDATE M_ReceitasNaoCobradas SET ClassificacaoReceita = LEFT(ClassificacaoReceita, LEN(ClassificacaoReceita) - 3) + '.13', ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (AnoEconomico = @NovoAno) AND (RIGHT(ClassificacaoReceita, 3) = '.10') "
                 SQL.Q(Contabilidade, strSQL, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("NovoAno", NovoAno))
             End If
             CheckClassifEconomicaEmFalta(1, NovoAno, True, UtilizadorLOG)   '# AQUI SE CRIAM NOVAS CLASSIFICAÇÕES (em Falta) # <----
