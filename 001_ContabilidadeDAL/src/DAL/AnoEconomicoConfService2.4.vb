@@ -448,10 +448,10 @@ Partial Public Class AnoEconomicoConfService2
         ' The delete runs only if at least one listed heading exists. If none exists, no folio of
         ' the year is touched.
         If RubrcsApagarFolio.Count > 0 Then
-            ' Deletes every folio of NovoAno except those linked to the listed headings and those
-            ' whose description contains "COLUNA6" or "COLUNA 6". Folios with a NULL FK or NULL
-            ' Descricao also survive, since NOT IN and NOT LIKE give unknown on NULL.
-            strSQL = "DELETE FROM " & Tables.D_Folio & " WHERE (" & D_Folio.Columns.AnoEconomico & " = @NovoAno) AND (" & D_Folio.Columns.FK_RubricaDaContabilidade & " NOT IN " & UtilService.BuildIN(RubrcsApagarFolio, "") & ") AND REPLACE(" & D_Folio.Columns.Descricao & ",'COLUNA 6','COLUNA6') NOT LIKE '%COLUNA6%'"
+            ' Deletes the folios of NovoAno linked to the listed headings, except those whose
+            ' description contains "COLUNA6" or "COLUNA 6". Folios with a NULL FK or NULL
+            ' Descricao also survive, since IN and NOT LIKE give unknown on NULL.
+            strSQL = "DELETE FROM " & Tables.D_Folio & " WHERE (" & D_Folio.Columns.AnoEconomico & " = @NovoAno) AND (" & D_Folio.Columns.FK_RubricaDaContabilidade & " IN " & UtilService.BuildIN(RubrcsApagarFolio, "") & ") AND REPLACE(" & D_Folio.Columns.Descricao & ",'COLUNA 6','COLUNA6') NOT LIKE '%COLUNA6%'"
             SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, Parameter("NovoAno", NovoAno))
         End If
         '################# 4 - UPDATE SALDOS INICIAIS - Coluna 5 e Re-Insert dos de baixo  #####################
