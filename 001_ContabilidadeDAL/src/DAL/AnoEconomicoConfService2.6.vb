@@ -24,7 +24,7 @@ Namespace DAL
 
       ' The WHERE clause is fixed to 2024 and does not use novoAno. It only matches codes with at
       ' least four dots that end in .77. For example, 1.2.3.4.77 becomes 1.2.3.4.78.
-      Dim strSQL As String = "UPDATE D_ReceitasEstado SET Rubrica=REPLACE(Rubrica,'.77','.78'), ModifiedOn=GETDATE(), ModifiedBy=@utilizadorLOG " & _
+      Dim strSQL As String = "UPDATE D_ReceitasEstado SET Rubrica=LEFT(Rubrica,LEN(Rubrica)-3)+'.78', ModifiedOn=GETDATE(), ModifiedBy=@utilizadorLOG " & _
                              "WHERE AnoEconomico=2024 AND Rubrica LIKE '%.%.%.%.77'"
       SQL.X(SubsonicProviderHelpers.Contabilidade, strSQL, SQL.Parameter("utilizadorLOG", UtilizadorLOG))
 
