@@ -106,7 +106,7 @@ Namespace DAL
                                 Dim aRowsOrcValor_ByValor_Desc As DataRow() = dtValoresUsaClassif.Select("FK_Orcamento = " & PK_Orcamento & "", "Valor DESC")
                                 For Each pRowValor As DataRow In aRowsOrcValor_ByValor_Desc
                                     If idxRow > 0 Then
-                                        Dim valor As Integer = DataRows.Try(pRowValor, "Valor", 0)
+                                        Dim valor As Decimal = DataRows.Try(Of Decimal)(pRowValor, "Valor", 0D)
                                         ' Lines with a non-zero value are never detached, so no
                                         ' amount is lost.
                                         If valor = 0 Then
@@ -145,17 +145,21 @@ Namespace DAL
             Dim lstClassifAtiva As List(Of MapeadorPOC_Oficial.LClassifPOCE) = MapeadorPOC_Oficial.GetMapeadorClassifPOCE(Ano)
 
             Dim sqlText As String
-            ' This reset is filtered only by year, not by FKEscola, so it affects every school's
+            ' This reset is filtered by year and by FKEscola, so it affects only this school's
             ' rows for Ano. It must run before the select below, so that the EmUso values read
             ' there reflect the reset.
             If ValidarPeloFicheiro Then
                 ' coloca todos a EmUso = 0
                 sqlText = "UPDATE D_ClassificacaoEcAnoEc " &
                       "SET EmUso = 0, Bloco = '', ModifiedON = GETDATE(), ModifiedBY = @UtilizadorLog  " &
-                      "WHERE (" & DALContab.D_ClassificacaoEcAnoEc.AnoEconomicoColumn.QualifiedName & " = @Ano)"
+                      "WHERE (" & DALContab.D_ClassificacaoEcAnoEc.AnoEconomicoColumn.QualifiedName & " = @Ano) AND (" &
+                      DALContab.D_ClassificacaoEcAnoEc.FK_Classificacao_EconomicaColumn.QualifiedName & " IN (SELECT " &
+                      DALContab.D_ClassificacaoEconomica.PK_ClassificacaoEconomicaColumn.QualifiedName & " FROM " &
+                      DALContab.Tables.D_ClassificacaoEconomica & " WHERE " &
+                      DALContab.D_ClassificacaoEconomica.FK_EscolaColumn.QualifiedName & " = @FKEscola))"
                 ' The "R_" prefix plus at most 47 characters gives at most 49 characters for
                 ' ModifiedBY.
-                SQL.X(Contabilidade, sqlText, SQL.Parameter("UtilizadorLog", "R_" & Left(UtilizadorLog, 47)), New SqlParameter() {SQL.Parameter("Ano", Ano)})
+                SQL.X(Contabilidade, sqlText, SQL.Parameter("UtilizadorLog", "R_" & Left(UtilizadorLog, 47)), New SqlParameter() {SQL.Parameter("Ano", Ano), SQL.Parameter("FKEscola", FKEscola)})
             End If
 
 
@@ -289,9 +293,13 @@ Namespace DAL
                       "SET AnoEconomico = -1 * AnoEconomico, ModifiedON = GETDATE(), ModifiedBY = @UtilizadorLog " &
                       "WHERE (" & DALContab.D_ClassificacaoEcAnoEc.AnoEconomicoColumn.QualifiedName & " = @Ano) AND (" &
                       DALContab.D_ClassificacaoEcAnoEc.EmUsoColumn.QualifiedName & " = 0) AND (" &
-                      DALContab.D_ClassificacaoEcAnoEc.BlocoColumn.QualifiedName & " = '') "
+                      DALContab.D_ClassificacaoEcAnoEc.BlocoColumn.QualifiedName & " = '') AND (" &
+                      DALContab.D_ClassificacaoEcAnoEc.FK_Classificacao_EconomicaColumn.QualifiedName & " IN (SELECT " &
+                      DALContab.D_ClassificacaoEconomica.PK_ClassificacaoEconomicaColumn.QualifiedName & " FROM " &
+                      DALContab.Tables.D_ClassificacaoEconomica & " WHERE " &
+                      DALContab.D_ClassificacaoEconomica.FK_EscolaColumn.QualifiedName & " = @FKEscola)) "
                 ' "RA_" plus at most 47 characters gives at most 50 characters.
-                SQL.X(Contabilidade, sqlText, SQL.Parameter("UtilizadorLog", "RA_" & Left(UtilizadorLog, 47)), New SqlParameter() {SQL.Parameter("Ano", Ano)})
+                SQL.X(Contabilidade, sqlText, SQL.Parameter("UtilizadorLog", "RA_" & Left(UtilizadorLog, 47)), New SqlParameter() {SQL.Parameter("Ano", Ano), SQL.Parameter("FKEscola", FKEscola)})
             End If
 
 
