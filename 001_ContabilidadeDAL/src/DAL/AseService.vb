@@ -257,6 +257,8 @@ Public Class AseService
                     End If
                     '********** Verificar se existe na BD
                     Dim pkE As Integer = sE.PK_POCEASESetorEscola
+                    ' An unsaved school with no school code has no code to store and is skipped.
+                    If pkE = 0 And sE._CodigoContaProvisorio = "" Then Continue For
                     If pkE = 0 Then
                         ' The same code is stored as both school code and account code.
                         pkE = SavePOCEAseSetorEscola(0, pk, sE._FKEscolaAgrupamento, sE._CodigoContaProvisorio, sE._CodigoContaProvisorio, sE._NomeEscola, UtilizadorLog)
