@@ -39,7 +39,7 @@ Public Class AtasService
                 If dFiles Is Nothing Then
                     Continue For
                 End If
-                Dim file = New DTOTipoAta.FicheriosAtas(dFiles.PK_FicheirosAtas, f.FK_FicheirosAtas, dFiles.Ficheiro, dFiles.Nome, dFiles.Descricao, dFiles.Numero)
+                Dim file = New DTOTipoAta.FicheriosAtas(dFiles.PK_FicheirosAtas, f.FK_Ata, dFiles.Ficheiro, dFiles.Nome, dFiles.Descricao, dFiles.Numero)
                 dto.Ficheiros.Add(file)
             Next
             lst.Add(dto)
