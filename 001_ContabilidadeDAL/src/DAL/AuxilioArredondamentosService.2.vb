@@ -328,9 +328,13 @@ Namespace DAL
         ''' with LIKE, and log texts that are not numeric are ignored.
         ''' </summary>
         Public Function GetCompromissosNaoCorrigidos() As List(Of DTOEncargo)
+            Return GetCompromissosNaoCorrigidos(2017)
+        End Function
+
+        Private Function GetCompromissosNaoCorrigidos(AnoEconomico As Integer) As List(Of DTOEncargo)
 
             Dim dt As DataTable
-            dt = (DALContab.DB.Select(DALContab.D_LOG.Columns.RegistoLOG).From(DALContab.D_LOG.Schema).Where(DALContab.D_LOG.Columns.TipoLOG).Like(TipoRegLOG_Compromissos).And(DALContab.D_LOG.Columns.AnoEconomico).IsEqualTo(2017)).ExecuteDataSet().Tables(0)
+            dt = (DALContab.DB.Select(DALContab.D_LOG.Columns.RegistoLOG).From(DALContab.D_LOG.Schema).Where(DALContab.D_LOG.Columns.TipoLOG).Like(TipoRegLOG_Compromissos).And(DALContab.D_LOG.Columns.AnoEconomico).IsEqualTo(AnoEconomico)).ExecuteDataSet().Tables(0)
 
             Dim lst As New List(Of Integer)
             For Each r As DataRow In dt.Rows
@@ -360,7 +364,7 @@ Namespace DAL
         ''' </summary>
         Public Sub EnviaEmail_CompromissosNaoCorrigidos(NIFEscola As String, UtilizadorLOG As String, AnoEconomico As Integer)
 
-            Dim lst As List(Of DTOEncargo) = GetCompromissosNaoCorrigidos()
+            Dim lst As List(Of DTOEncargo) = GetCompromissosNaoCorrigidos(AnoEconomico)
             If lst.Count = 0 Then
                 Exit Sub
             End If
