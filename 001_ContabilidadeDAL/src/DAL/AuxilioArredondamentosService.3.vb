@@ -160,7 +160,7 @@ Namespace DAL
             If DifEnt < 0 Then
                 Dim Max = LinhasContaComValor.Max(Function(x) CDec(x.Valor))
                 Dim LinhaAcerto = LinhasContaComValor.Find(Function(x) x.Valor = Max)
-                Dim Linha = LinhasConta.FirstOrDefault(Function(x) x.Valor <> 0)
+                Dim Linha = LinhasConta.FirstOrDefault(Function(x) x Is LinhaAcerto)
                 If Not Linha Is Nothing Then
                     LinhaAcerto.Valor = UtilService.Arredonda(LinhaAcerto.Valor + Convert.ToDouble(DifEnt), 2)
                     Linha.Valor = LinhaAcerto.Valor
@@ -168,7 +168,7 @@ Namespace DAL
             ElseIf DifEnt > 0 Then
                 Dim Min = LinhasContaComValor.Min(Function(x) CDec(x.Valor))
                 Dim LinhaAcerto = LinhasContaComValor.Find(Function(x) x.Valor = Min)
-                Dim Linha = LinhasConta.FirstOrDefault(Function(x) x.Valor <> 0)
+                Dim Linha = LinhasConta.FirstOrDefault(Function(x) x Is LinhaAcerto)
                 If Not Linha Is Nothing Then
                     LinhaAcerto.Valor = UtilService.Arredonda(LinhaAcerto.Valor + Convert.ToDouble(DifEnt), 2)
                     Linha.Valor = LinhaAcerto.Valor
