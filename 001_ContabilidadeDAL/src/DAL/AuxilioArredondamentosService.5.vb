@@ -185,7 +185,7 @@ Namespace DAL
 
                 If LinhaAcertoAmort IsNot Nothing Then
 
-                    LinhaAcerto.Valor = UtilService.Arredonda(LinhaAcerto.Valor + Convert.ToDouble(Diferenca), 2)
+                    LinhaAcerto.Valor = UtilService.Arredonda(LinhaAcerto.Valor + If(LinhaAcerto.ValorNoCredito, -1, 1) * Convert.ToDouble(Diferenca), 2)
                     LinhaAcertoAmort.Valor = LinhaAcerto.Valor
 
                 End If
@@ -205,7 +205,7 @@ Namespace DAL
 
                 If LinhaAcertoAmort IsNot Nothing Then
 
-                    LinhaAcerto.Valor = UtilService.Arredonda(LinhaAcerto.Valor + Convert.ToDouble(Diferenca), 2)
+                    LinhaAcerto.Valor = UtilService.Arredonda(LinhaAcerto.Valor + If(LinhaAcerto.ValorNoCredito, -1, 1) * Convert.ToDouble(Diferenca), 2)
                     LinhaAcertoAmort.Valor = LinhaAcerto.Valor
 
                 End If
@@ -239,7 +239,7 @@ Namespace DAL
                 Dim o = New Configuracao(1)
 
                 EmailService.Send(o.Smtp, o.LoginSMTP, o.PasswSMTP, CInt(o.PortaSMTP), o.SMTPEnableSSL, _
-                                  "Lista de amortizações que não foi feita correção completa de cêntimos no ano 2017", _
+                                  "Lista de amortizações que não foi feita correção completa de cêntimos no ano " & AnoEconomico, _
                                   "<b>{0} ({1})</b> <br /><br /> {2} <br /><br /> r{3}".FormatWith(Escola.NomeEscola, CStr(Escola.NIF), "Na Escola " & Escola.NomeEscola & ", NIF " & Escola.NIF & ", o auxilio de correção de cêntimos, não conseguiu retificar as seguintes amortizações:<br />" & Msg, My.Application.Info.Version.Revision), _
                                   New String() {"geral@fornecedor.example"}, _
                                   New String() {Nothing})
