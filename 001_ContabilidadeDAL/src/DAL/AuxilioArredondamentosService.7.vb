@@ -198,7 +198,7 @@ Namespace DAL
 
                 Dim configuracao As New InovarDal.DALENSINOBASICO.Configuracao(1)
 
-                Dim Assunto As String = "Lista de abates que não foi feita correção completa de cêntimos no ano 2017"
+                Dim Assunto As String = "Lista de abates que não foi feita correção completa de cêntimos no ano " & CStr(AnoEconomico)
                 Dim Denom As String = Nothing
 
                 Dim emailCc = "geral@empresa.example"
