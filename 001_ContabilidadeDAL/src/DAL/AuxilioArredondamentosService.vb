@@ -134,8 +134,8 @@ Partial Public Class AuxilioArredondamentosService
         Campos.Add("ValorCredito", "FLOAT")
         Campos.Add("Fk_Analitica", "INT")
         Campos.Add("ValorAnalitica", "FLOAT")
-        ' The correction table for the year is created before both passes run.
-        UtilService.CriaTabela("TmpRegArredComp" & AnoEconomico, Campos, "")
+        ' The correction table is created before both passes run.
+        UtilService.CriaTabela("TmpRegArredCompromissos", Campos, "")
 
         Arredonda2CasasDecimaisCompromissosGravados(AnoEconomico, UtilizadorLOG)
         Arredonda2CasasDecimaisCompromissosAnulados(AnoEconomico, UtilizadorLOG)
