@@ -30,7 +30,7 @@ Namespace DAL
             If NumLancamentosAnular.Count > 0 Then
                 ' Only the first number in NumLancamentosAnular is looked up. Rows are sorted by
                 ' FK_FolhaCofre descending, so row 0 holds the highest one.
-                Dim querySqlRdf = "SELECT " + TabelaLancPoc._NomeTabelaPCampos + " FROM " + TabelaLancPoc._NomeTabela + " WHERE (" + TabelaLancPoc._NomeTabelaPCampos + "AnoEconomico = @Ano) AND (" + TabelaLancPoc._NomeTabelaPCampos + "CodigoTipoLancamento = 'FCPRDF') AND (" + TabelaLancPoc._NomeTabelaPCampos + "NumeroLancamento = " & NumLancamentosAnular.FirstOrDefault & ") ORDER BY " + TabelaLancPoc._NomeTabelaPCampos + "FK_FolhaCofre DESC  "
+                Dim querySqlRdf = "SELECT " + TabelaLancPoc._NomeTabelaPCampos + "FK_FolhaCofre FROM " + TabelaLancPoc._NomeTabela + " WHERE (" + TabelaLancPoc._NomeTabelaPCampos + "AnoEconomico = @Ano) AND (" + TabelaLancPoc._NomeTabelaPCampos + "CodigoTipoLancamento = 'FCPRDF') AND (" + TabelaLancPoc._NomeTabelaPCampos + "NumeroLancamento = " & NumLancamentosAnular.FirstOrDefault & ") ORDER BY " + TabelaLancPoc._NomeTabelaPCampos + "FK_FolhaCofre DESC  "
                 Dim TabelaLancamentosRDF = SQL.Q(SubsonicProviderHelpers.Contabilidade, querySqlRdf,
                             SQL.Parameter("Ano", Ano))
                 If TabelaLancamentosRDF.Rows.Count > 0 Then
@@ -65,9 +65,10 @@ Namespace DAL
 
             Dim contasPocInvalidas = (New ValidacaoService).CheckContasPocValidas(Ano, contasPocLancar.Select(Function(x) x._ContaPOC).Distinct.ToList)
 
-            ' Invalid accounts are only reported. The postings are still cancelled and saved.
+            ' Invalid accounts are reported and nothing is cancelled or saved.
             If contasPocInvalidas.Count > 0 Then
                 listaErros.Add("Não foi possivel corrigir o Comp. RDF Nº" & Doc.Numero_RDF & " (Pag. Folha de cofre). Contas poc inválidas: " & vbNewLine + String.Join(vbNewLine, contasPocInvalidas))
+                Return listaErros
             End If
 
             Dim conSvc As New ContasService
@@ -125,6 +126,7 @@ Namespace DAL
 
             If contasPocInvalidas.Count > 0 Then
                 listaErros.Add("Não foi possivel corrigir o Comp. RDF Nº" & Doc.Numero_RDF & " (Pag. Folha de cofre). Contas poc inválidas: " & vbNewLine + String.Join(vbNewLine, contasPocInvalidas))
+                Return listaErros
             End If
 
             Dim conSvc As New ContasService
