@@ -139,25 +139,32 @@ Namespace DAL
                                 'Anular lancamentos RDFAUT
                                 For Each nlanc As Integer In LRFCP.Distinct().ToList
                                     Dim errors = ContasService.AnularPacoteLancamentos_V2(Ano, IdEscola, nlanc, UtilizadorLOG, DataContabiliza, Nothing, Nothing)
+                                    If errors IsNot Nothing AndAlso errors.Count > 0 Then
+                                        RegistosSemCorrecao.AddRange(errors)
+                                        FoundDocsList = True
+                                        Exit For
+                                    End If
                                 Next
 
                                 ' The new entries are saved only after the old packages are
                                 ' cancelled. Both steps use the same accounting date.
-                                ContasService.SaveLancamentoPOC(IdEscola, Ano, ListPocAp, True, UtilizadorLOG, Nothing)
+                                If Not FoundDocsList Then
+                                    ContasService.SaveLancamentoPOC(IdEscola, Ano, ListPocAp, True, UtilizadorLOG, Nothing)
 
-                                ' Once the authorisation has been re-posted, every cash-sheet
-                                ' document of the commitment is corrected, not just the mismatched
-                                ' ones in LR. This includes documents whose account already
-                                ' matched.
-                                If LRFCPDocs.Count > 0 Then
-                                    RegistosSemCorrecao.AddRange(CorrigeLancamentosPagamentoDocsFolhaCofre(Ano, IdEscola, encargo.FK_TipoPagamento, encargo, DataContabiliza, LRFCPDocs, UtilizadorLOG))
-                                    FoundDocsList = True
+                                    ' Once the authorisation has been re-posted, every cash-sheet
+                                    ' document of the commitment is corrected, not just the mismatched
+                                    ' ones in LR. This includes documents whose account already
+                                    ' matched.
+                                    If LRFCPDocs.Count > 0 Then
+                                        RegistosSemCorrecao.AddRange(CorrigeLancamentosPagamentoDocsFolhaCofre(Ano, IdEscola, encargo.FK_TipoPagamento, encargo, DataContabiliza, LRFCPDocs, UtilizadorLOG))
+                                        FoundDocsList = True
+                                    End If
                                 End If
                             End If
 
-                            ' Without a re-post, only cash-sheet documents whose account differs
-                            ' are corrected. If both lists are empty, the commitment is left as it
-                            ' is and no message is added.
+                            ' Without a re-post, and when no cancellation failed, only cash-sheet
+                            ' documents whose account differs are corrected. If both lists are
+                            ' empty, the commitment is left as it is and no message is added.
                             If (Not FoundDocsList) And LR.Count > 0 Then
                                 RegistosSemCorrecao.AddRange(CorrigeLancamentosPagamentoDocsFolhaCofre(Ano, IdEscola, encargo.FK_TipoPagamento, encargo, DataContabiliza, LR, UtilizadorLOG))
                             End If
@@ -349,21 +356,28 @@ Namespace DAL
                                 'Anular lancamentos RDFAUT
                                 For Each nlanc As Integer In LRFCP.Distinct().ToList
                                     Dim errors = ContasService.AnularPacoteLancamentos_V2(Ano, IdEscola, nlanc, UtilizadorLOG, DataContabizilacao, Nothing, Nothing)
+                                    If errors IsNot Nothing AndAlso errors.Count > 0 Then
+                                        RegistosSemCorrecao.AddRange(errors)
+                                        FoundDocsList = True
+                                        Exit For
+                                    End If
                                 Next
 
-                                ContasService.SaveLancamentoPOC(IdEscola, Ano, ListaLancamentosCorrecao, True, UtilizadorLOG, Nothing)
+                                If Not FoundDocsList Then
+                                    ContasService.SaveLancamentoPOC(IdEscola, Ano, ListaLancamentosCorrecao, True, UtilizadorLOG, Nothing)
 
-                                If LRFCPDocs.Count > 0 Then
-                                    ' As in the regular block, after a re-post all collected
-                                    ' documents are corrected, including sheet entries that
-                                    ' already matched.
-                                    RegistosSemCorrecao.AddRange(CorrigeLancamentosPagamentoDocsFolhaCofreSASE(Ano, IdEscola, encargo.FK_TipoPagamento, encargo, DataContabizilacao, LRFCPDocs, UtilizadorLOG))
-                                    FoundDocsList = True
+                                    If LRFCPDocs.Count > 0 Then
+                                        ' As in the regular block, after a re-post all collected
+                                        ' documents are corrected, including sheet entries that
+                                        ' already matched.
+                                        RegistosSemCorrecao.AddRange(CorrigeLancamentosPagamentoDocsFolhaCofreSASE(Ano, IdEscola, encargo.FK_TipoPagamento, encargo, DataContabizilacao, LRFCPDocs, UtilizadorLOG))
+                                        FoundDocsList = True
+                                    End If
                                 End If
                             End If
 
-                            ' Without a re-post, only the mismatched sheet documents are
-                            ' corrected.
+                            ' Without a re-post, and when no cancellation failed, only the
+                            ' mismatched sheet documents are corrected.
                             If (Not FoundDocsList) And LR.Count > 0 Then
                                 RegistosSemCorrecao.AddRange(CorrigeLancamentosPagamentoDocsFolhaCofreSASE(Ano, IdEscola, encargo.FK_TipoPagamento, encargo, DataContabizilacao, LR, UtilizadorLOG))
                             End If
