@@ -52,14 +52,13 @@ Namespace DAL
                         ' previous processed row's. Rows of one entry therefore share a new number
                         ' only if they sit next to each other in the list. Rows skipped by the
                         ' lookup leave NumeroLancAnterior unchanged.
-                        If (NumL <> NumeroLancAnterior) Then
-                            NumLanc = NumLanc + 1
-                            NumeroLancAnterior = NumL
-                        End If
-
-                        ' Only rows for which CheckLancPoc_IsNew returns False are rewritten. The
-                        ' number may still have been advanced by this row.
+                        ' Only rows for which CheckLancPoc_IsNew returns False are rewritten. Only
+                        ' those rows advance the number.
                         If (SaveInGetFromTableLancPocService.CheckLancPoc_IsNew(AnoEconomico, PKLancComprASE) = False) Then
+                            If (NumL <> NumeroLancAnterior) Then
+                                NumLanc = NumLanc + 1
+                                NumeroLancAnterior = NumL
+                            End If
                             SaveInGetFromTableLancPocService.SaveLancPoc_CorrigeDataLanc(PKLancComprASE, NewAno, NumLanc, LogDescr)
                         End If
                     End If
@@ -100,12 +99,11 @@ Namespace DAL
 
                         Dim NumLanc As Integer = ContasSrv.GetUltimoNumLancamentoPOC(NewAno, IdEscola)
                         Dim NumL As Integer = ItemLanc._NumeroLancamento
-                        If (NumL <> NumeroLancAnterior) Then
-                            NumLanc = NumLanc + 1
-                            NumeroLancAnterior = NumL
-                        End If
-
                         If (SaveInGetFromTableLancPocService.CheckLancPoc_IsNew(AnoEconomico, PKLancCompr) = False) Then
+                            If (NumL <> NumeroLancAnterior) Then
+                                NumLanc = NumLanc + 1
+                                NumeroLancAnterior = NumL
+                            End If
                             SaveInGetFromTableLancPocService.SaveLancPoc_CorrigeDataLanc(PKLancCompr, NewAno, NumLanc, LogDescr)
                         End If
                     End If
@@ -163,12 +161,11 @@ Namespace DAL
 
                         Dim NumLanc As Integer = ContasSrv.GetUltimoNumLancamentoPOC(NewAno, IdEscola)
                         Dim NumL As Integer = ItemLanc._NumeroLancamento
-                        If (NumL <> NumeroLancAnterior) Then
-                            NumLanc = NumLanc + 1
-                            NumeroLancAnterior = NumL
-                        End If
-
                         If (SaveInGetFromTableLancPocService.CheckLancPoc_IsNew(AnoEconomico, PKLancRelaoNec) = False) Then
+                            If (NumL <> NumeroLancAnterior) Then
+                                NumLanc = NumLanc + 1
+                                NumeroLancAnterior = NumL
+                            End If
                             SaveInGetFromTableLancPocService.SaveLancPoc_CorrigeDataLanc(PKLancRelaoNec, NewAno, NumLanc, LogDescr)
                         End If
                     End If
@@ -222,12 +219,11 @@ Namespace DAL
 
                         Dim NumLanc As Integer = ContasSrv.GetUltimoNumLancamentoPOC(NewAno, IdEscola)
                         Dim NumL As Integer = ItemLanc._NumeroLancamento
-                        If (NumL <> NumeroLancAnterior) Then
-                            NumLanc = NumLanc + 1
-                            NumeroLancAnterior = NumL
-                        End If
-
                         If (SaveInGetFromTableLancPocService.CheckLancPoc_IsNew(NewAno, PKLancRelaoNec) = False) Then
+                            If (NumL <> NumeroLancAnterior) Then
+                                NumLanc = NumLanc + 1
+                                NumeroLancAnterior = NumL
+                            End If
                             SaveInGetFromTableLancPocService.SaveLancPoc_CorrigeDataLanc(PKLancRelaoNec, NewAno, NumLanc, LogDescr)
                         End If
                     End If
@@ -242,9 +238,9 @@ Namespace DAL
                                                                ByVal AnoEconomicoAColocar As Integer)
             Dim LogDescr As String = "VAL.Ano Fora Intervalo" & "-" & UtilizadorLOG
 
-            ' This step takes rows with no encargo link and no ASE needs-relation link. Their year
+            ' This step takes rows with no encargo link and no needs-relation link. Their year
             ' comes from AnoEconomicoAColocar instead of a linked record.
-            Dim LstLancOutros As List(Of DTOLancamentoContaPOC) = LstLanc.FindAll(Function(x) x._FKEncargo = 0 And x._FKEncargoSASE = 0 And x._FKRelacaoNecessidadesSASE = 0)
+            Dim LstLancOutros As List(Of DTOLancamentoContaPOC) = LstLanc.FindAll(Function(x) x._FKEncargo = 0 And x._FKEncargoSASE = 0 And x._FKRelacaoNecessidadesSASE = 0 And x._FKRelacaoNecessidades = 0)
 
             Dim ContasSrv As New ContasService
 
