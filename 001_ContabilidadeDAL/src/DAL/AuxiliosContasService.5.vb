@@ -90,7 +90,7 @@ Partial Public Class AuxiliosContasService
         ' If this returns 0, the opening-balance step exits. The other three steps still run
         ' because they filter by year, not by this key.
         Dim pkAno As Integer = daoAnoEco.GetPKAnoEconomico(IdEscola, Ano)
-        For x As Integer = 0 To UBound(Lines) - 1
+        For x As Integer = 0 To UBound(Lines)
             If Trim(Lines(x)) = "" Then Continue For
             ' Each line has the form "old code;new code". Lines where either code is blank are
             ' ignored.
