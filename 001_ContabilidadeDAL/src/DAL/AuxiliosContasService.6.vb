@@ -28,8 +28,9 @@ Namespace DAL
 
             QuerySelect &= "WHERE " & tabMLancPoc._NomeTabelaPCampos & "AnoEconomico =" & AnoEconomico & " AND " & tabMLancPoc._NomeTabelaPCampos & "ContaPOC IN ('831','881','811') "
             QuerySelect &= "AND " & tabMLancPoc._NomeTabelaPCampos & "CodigoTipoLancamento = '" & OrigemLancamento.DEMORESULTADOSMES13.NomeReduzido & "' "
+            QuerySelect &= "AND " & tabMLancPoc._NomeTabelaPCampos & "FK_Escola = @IdEscola "
 
-            Dim dtNumerosLancamento As DataTable = SQL.Q(Db.Contabilidade, QuerySelect, SQL.EmptyParam)
+            Dim dtNumerosLancamento As DataTable = SQL.Q(Db.Contabilidade, QuerySelect, SQL.Parameter("IdEscola", IdEscola))
             ' With no matching entries there is nothing to log, update or void.
             If dtNumerosLancamento.Rows.Count = 0 Then Exit Sub
 
@@ -55,8 +56,8 @@ Namespace DAL
             ' This WHERE must stay identical to the SELECT filter so that the logged and voided
             ' numbers are exactly the rows moved to 818. Once it has run, those rows no longer
             ' match, and a second call stops early unless new rows appear.
-            QueryUpdate &= "WHERE AnoEconomico = 2018 AND ContaPOC IN ('831','881','811') AND CodigoTipoLancamento = '" & OrigemLancamento.DEMORESULTADOSMES13.NomeReduzido & "' "
-            SQL.X(Db.Contabilidade, QueryUpdate, SQL.Parameter("UtilizadorLOG", UtilizadorLOG))
+            QueryUpdate &= "WHERE AnoEconomico = 2018 AND ContaPOC IN ('831','881','811') AND CodigoTipoLancamento = '" & OrigemLancamento.DEMORESULTADOSMES13.NomeReduzido & "' AND FK_Escola = @IdEscola "
+            SQL.X(Db.Contabilidade, QueryUpdate, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("IdEscola", IdEscola))
 
             Dim ExCon = New ContasService()
 
