@@ -59,7 +59,7 @@ Namespace DAL
                 ' Se acima de 50 tiver erro , interromper para nao preencher a DTobserv
                 If listaErros.Count > 50 Then
                     Dim Across As Int32 = dt.Rows.Count
-                    Dim Restam As Int32 = Across - listaErros.Count
+                    Dim Restam As Int32 = dt.Rows.Cast(Of DataRow)().Count(Function(r) Not HashContas.Contains(r.Try("ContaPOC", "").Split("#"c)(0).Replace(".", ""))) - listaErros.Count
                     listaErros.Add("Existem mais " & Restam & " contas com erros")
                     Exit For
                 End If
@@ -290,7 +290,7 @@ Namespace DAL
                 SQL.X(SubsonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sqlUpdate, SQL.Parameter("Nome", vDescr), SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("Pk", PK_ContaPOC))
                 Dim msg = "Alterou conta sem descrição do Pk: {0} para a descrição: {1}".FormatWith(PK_ContaPOC, vDescr)
                 ' One log entry is written for each account that was renamed.
-                ServiceUtil.SaveRegistoLOG(2018, "CORRE. DESCR. CONTA SNC FORNC.", msg, Nothing, UtilizadorLOG)
+                ServiceUtil.SaveRegistoLOG(2023, "CORRE. DESCR. CONTA SNC FORNC.", msg, Nothing, UtilizadorLOG)
             Next
         End Sub
 
