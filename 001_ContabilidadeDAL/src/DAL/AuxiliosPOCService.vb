@@ -632,12 +632,12 @@ Namespace DAL
                     Rel.Save(Left(UtilizadorLOG, 50))
 
                     ' The ordinary needs list linked to this SASE list gets the same date. When
-                    ' none is linked the loop moves on. The SASE header then keeps its new date,
-                    ' but its product lines are not marked authorised and no error is recorded.
+                    ' none is linked, only the SASE header and its product lines are updated.
                     Dim RelSasePoc As New M_RelacaoNecessidades(M_RelacaoNecessidades.Columns.FK_RelacaoNecessidadeSASE, PK)
-                    If RelSasePoc.IsNew Then Continue For
-                    RelSasePoc.DataAutorizacao = DataCab
-                    RelSasePoc.Save(Left(UtilizadorLOG, 50))
+                    If Not RelSasePoc.IsNew Then
+                        RelSasePoc.DataAutorizacao = DataCab
+                        RelSasePoc.Save(Left(UtilizadorLOG, 50))
+                    End If
 
                     Dim UpdateSql As String = "UPDATE " & InovarDal.DALSASE.Tables.RelacaoNecessidadesProduto & " SET " & InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.ModifiedOn & "=GETDATE(), " & InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.ModifiedBy & "=@UtilizadorLOG, "
                     UpdateSql += InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.Autorizacao & "=1 WHERE " & InovarDal.DALSASE.RelacaoNecessidadesProduto.Columns.Cabimento & "=1 "
