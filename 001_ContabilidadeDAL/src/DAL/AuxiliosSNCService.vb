@@ -341,12 +341,12 @@ Public Class AuxiliosSNCService
                 Dim conta0153 As String = ""
 
                 If lstDocs.Count > 0 Then
-                    conta0152 = MapeadorPOC_Oficial.BuildContaPoc(DATAALTERACAO.Year, MapeadorPOC_Oficial.GetContaPocOficial(DATAALTERACAO.Year, 0, contaPoc16, fkFF, {"0152"}.ToList), df.NumFonteFinanciamento)
-                    conta014 = MapeadorPOC_Oficial.BuildContaPoc(DATAALTERACAO.Year, MapeadorPOC_Oficial.GetContaPocOficial(DATAALTERACAO.Year, 0, contaPoc16, fkFF, {"014"}.ToList), df.NumFonteFinanciamento)
+                    conta0152 = MapeadorPOC_Oficial.BuildContaPoc(DATAALTERACAO.Year, MapeadorPOC_Oficial.GetContaPocOficial(DATAALTERACAO.Year, 0, contaPoc16, df.NumFonteFinanciamento, {"0152"}.ToList), df.NumFonteFinanciamento)
+                    conta014 = MapeadorPOC_Oficial.BuildContaPoc(DATAALTERACAO.Year, MapeadorPOC_Oficial.GetContaPocOficial(DATAALTERACAO.Year, 0, contaPoc16, df.NumFonteFinanciamento, {"014"}.ToList), df.NumFonteFinanciamento)
 
-                    conta0171 = MapeadorPOC_Oficial.BuildContaPoc(DATAALTERACAO.Year, MapeadorPOC_Oficial.GetContaPocOficial(DATAALTERACAO.Year, 0, contaPoc16, fkFF, {"0171"}.ToList), df.NumFonteFinanciamento)
+                    conta0171 = MapeadorPOC_Oficial.BuildContaPoc(DATAALTERACAO.Year, MapeadorPOC_Oficial.GetContaPocOficial(DATAALTERACAO.Year, 0, contaPoc16, df.NumFonteFinanciamento, {"0171"}.ToList), df.NumFonteFinanciamento)
 
-                    conta0153 = MapeadorPOC_Oficial.BuildContaPoc(DATAALTERACAO.Year, MapeadorPOC_Oficial.GetContaPocOficial(DATAALTERACAO.Year, 0, contaPoc16, fkFF, {"0153"}.ToList), df.NumFonteFinanciamento)
+                    conta0153 = MapeadorPOC_Oficial.BuildContaPoc(DATAALTERACAO.Year, MapeadorPOC_Oficial.GetContaPocOficial(DATAALTERACAO.Year, 0, contaPoc16, df.NumFonteFinanciamento, {"0153"}.ToList), df.NumFonteFinanciamento)
 
                     Dim Rubricas As New List(Of DTOLancamentoContaPOC)
 
@@ -1278,6 +1278,7 @@ Public Class AuxiliosSNCService
 
             ' The balance sheet values are limited to balance sheets of the 2019 economic year.
             Dim lstPN As List(Of Integer) = dt2.ColumnAsList("PK_BalancetePOC").ToList
+            Dim lstBalAlterados As New HashSet(Of Integer)
 
             For Each k In dContasCorr.Keys
                 Dim v = dContasCorr(k)
@@ -1295,9 +1296,10 @@ Public Class AuxiliosSNCService
                     Dim ContaPoc As String = Data.DataRows.Try(dr, "ContaPOC", "")
 
                     ' Balance sheet values get the same whole-code rule. These rows are not
-                    ' checked against any log table, so the '#' boundary and the key are the only
-                    ' filters.
+                    ' checked against any log table. A value renamed by one key in this run is
+                    ' not renamed again by a later key.
                     If Len(ContaPoc) > lenK AndAlso Mid(ContaPoc, lenK + 1, 1) <> "#" Then Continue For
+                    If Not lstBalAlterados.Add(PK) Then Continue For
 
 
                     Dim ContaFinal = Replace(ContaPoc, k, v, 1, lenK)
@@ -1622,6 +1624,7 @@ Public Class AuxiliosSNCService
     ''' </summary>
     Private Sub CorrigeLancamentosPOC_Conta2_2020_V2(ByVal UtilizadorLOG As String)
         Dim strSql As String = ""
+        Dim lstBalAlterados As New HashSet(Of Integer)
 
         Dim dContasCorr As New Dictionary(Of String, String)
 
@@ -1836,6 +1839,7 @@ Public Class AuxiliosSNCService
                     ' This is the same whole-code rule for the 2020 balance sheet values. There is
                     ' no log check on these rows either.
                     If Len(ContaPoc) > lenK AndAlso Mid(ContaPoc, lenK + 1, 1) <> "#" Then Continue For
+                    If Not lstBalAlterados.Add(PK) Then Continue For
 
                     Dim ContaFinal = Replace(ContaPoc, k, v, 1, lenK)
 
@@ -2006,7 +2010,7 @@ Public Class AuxiliosSNCService
                      "UPDATE " & mlp._NomeTabela & " SET " & TabelaLancamentos & "ValorDebito=ROUND(" & TabelaLancamentos & "ValorDebito+0.0000000001,2)," & TabelaLancamentos & "ValorCredito=ROUND(" & TabelaLancamentos & "ValorCredito+0.0000000001,2)" & _
                      "," & TabelaLancamentos & "ModifiedOn=GETDATE()," & TabelaLancamentos & "ModifiedBy=@UtilizadorLOG WHERE CAST(ROUND(" & TabelaLancamentos & "ValorCredito+0.0000000001,2) AS DECIMAL(20,2))-CAST(" & TabelaLancamentos & "ValorCredito AS DECIMAL(20,5))<>0"
 
-        SQL.X(ConnString.SubsonicProviderHelpers.Contabilidade, strSql, SQL.Parameter(Of String)("UtilizadorLOG", UtilizadorLOG.EscapeToSql))
+        SQL.X(ConnString.SubsonicProviderHelpers.Contabilidade, strSql, SQL.Parameter(Of String)("UtilizadorLOG", UtilizadorLOG))
 
     End Sub
 
@@ -2072,7 +2076,7 @@ Public Class AuxiliosSNCService
         For Each ddrs In dResults
             lstMsg.Add(ddrs.Descricao_Registo & " - " & ddrs.Outras_Observacoes)
             If lstMsg.Count >= ncmax Then
-                lstMsg.Add("Existem mais " & ncmor & " conta(s) com erro(s)")
+                If ncmor > 0 Then lstMsg.Add("Existem mais " & ncmor & " conta(s) com erro(s)")
                 Exit For
             End If
         Next
