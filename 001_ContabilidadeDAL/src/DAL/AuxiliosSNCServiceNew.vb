@@ -59,7 +59,7 @@ Namespace DAL
          Next
          'Apagar tb quem tem filhos 
          For Each Linha As DataRow In Tabelita.Select("AnulacaoDePK_LancamentoPOC > 0")
-            ListDesanulados.Add(Linha)
+            If Not ListDesanulados.Contains(Linha) Then ListDesanulados.Add(Linha)
          Next
 
          For Each Linha In ListDesanulados
@@ -235,7 +235,7 @@ Namespace DAL
          Next
          'Apagar tb quem tem filhos 
          For Each Linha As DataRow In Tabelita.Select("AnulacaoDePK_LancamentoPOC > 0")
-            ListDesanulados.Add(Linha)
+            If Not ListDesanulados.Contains(Linha) Then ListDesanulados.Add(Linha)
          Next
 
          For Each Linha In ListDesanulados
@@ -399,8 +399,6 @@ Namespace DAL
 
       ' ################################# AUXILIOS
       Private Sub InsereRegistoLancamento(Tabela As String, Ano As Integer, NumLancamento As Integer, CodigoTipoLancamento As String, Data As Date, Descricao As String, Conta As String, ValorDebito As Double, ValorCredito As Double, IDFolhaCofre As Integer, IDRequisicaoFMaterial As Double, UtilizadorLOG As String)
-
-         UtilizadorLOG = UtilizadorLOG.EscapeToSql
 
          Dim sqlInsert As String = "INSERT INTO " & Tabela & " (FK_Encargo, DataLancamento, CodigoTipoLancamento, NumeroLancamento, DescricaoLancamento, ContaPOC, ValorDebito, ValorCredito, "
          sqlInsert += "CreatedOn, CreatedBy, ModifiedOn, ModifiedBy, FK_Escola, AnoEconomico, AnulacaoDePK_LancamentoPOC, FK_FolhaCofre, AlteracaoManual, "
