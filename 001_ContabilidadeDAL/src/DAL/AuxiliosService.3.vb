@@ -92,6 +92,7 @@ Partial Public Class AuxiliosService
 
         Dim strSql As String = ""
         Dim runed As Boolean = False
+        Dim gravado As Boolean = False
 
         Try
 
@@ -116,9 +117,10 @@ Partial Public Class AuxiliosService
                 '' GRAVA TAREFA RODADA
                 strSql = "INSERT INTO D_RunStartTask (ValorKey, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy) " &
                              "VALUES (@Key, GETDATE(), '', GETDATE(), '')"
-                ' The key is recorded before its task runs, so a task that fails partway is not
-                ' attempted again on a later startup.
+                ' The key is recorded before its task runs; it is removed again if the task fails,
+                ' so the task is attempted again on a later startup.
                 SQL.X(ConnString.SubsonicProviderHelpers.Contabilidade, strSql, SQL.Parameter(Of String)("Key", Key))
+                gravado = True
 
                 ' Keys with an empty Case, and unknown keys that reach Case Else, do nothing
                 ' beyond being recorded as run.
@@ -333,6 +335,13 @@ Partial Public Class AuxiliosService
 
         Catch ex As Exception
             Dim msg As String = ""
+            If gravado Then
+                Try
+                    SQL.X(ConnString.SubsonicProviderHelpers.Contabilidade, "DELETE FROM D_RunStartTask WHERE (ValorKey = @Key)", SQL.Parameter(Of String)("Key", Key))
+                Catch
+                End Try
+            End If
+            Throw
         End Try
 
     End Sub
