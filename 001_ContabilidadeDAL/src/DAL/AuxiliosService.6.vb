@@ -173,8 +173,8 @@ Namespace DAL
                 strSql = "SELECT DISTINCT " & InovarDal.DALSASE.Encargo.Pk_EncargoColumn.QualifiedName & ", " & InovarDal.DALSASE.Encargo.Fk_FolhaCofreMovimentoColumn.QualifiedName & ", " & InovarDal.DALSASE.Encargo.DataPagamentoColumn.QualifiedName & " "
                 strSql &= "FROM " & InovarDal.DALSASE.Tables.Encargo & " "
                 strSql &= "WHERE (" & InovarDal.DALSASE.Encargo.Fk_EscolaColumn.QualifiedName & " = @IDEscola) AND (" & InovarDal.DALSASE.Encargo.AnoEconomicoColumn.QualifiedName & " = @Ano) AND (" & InovarDal.DALSASE.Encargo.NumeroRDFColumn.QualifiedName & " = @NumRDF) "
-                ' DISTINCT can still return several commitments for one RDF. Only the first row is
-                ' undone.
+                ' DISTINCT can still return several commitments for one RDF. The payment of every
+                ' one of them paid by the first row's movement is cleared.
                 Dim EncargoASE As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, strSql, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", Ano), SQL.Parameter("NumRDF", NRDF))
                 ' An RDF with no commitment is skipped silently and does not appear in the
                 ' returned list.
@@ -204,7 +204,10 @@ Namespace DAL
                 'Retira o pagamento do compromisso e os movimentos das Folhas de Cofre da BD ASE
                 strUpdate = "UPDATE " & InovarDal.DALSASE.Tables.Encargo & " SET " & InovarDal.DALSASE.Encargo.Columns.Fk_FolhaCofreMovimento & " = 0, " & InovarDal.DALSASE.Encargo.Columns.DataPagamento & " = NULL, ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG " &
                     "WHERE (" & InovarDal.DALSASE.Encargo.Columns.Pk_Encargo & " = @PKEncAse) "
-                SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, strUpdate, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKEncAse", PkEncargo))
+                For Each rowEncAse As DataRow In EncargoASE.Rows
+                    If rowEncAse.Try("Fk_FolhaCofreMovimento", 0) <> FKFolhaCofreMov Then Continue For
+                    SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.GalmelioAse, strUpdate, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKEncAse", rowEncAse.Try("Pk_Encargo", 0)))
+                Next
                 ' The "> 0" condition keeps this from flipping an already negated movement back to
                 ' positive on a second run.
                 strUpdate = "UPDATE " & InovarDal.DALSASE.Tables.FolhaCofreMovimento & " SET " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofreMovimento & " , " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & " = -1 * " & InovarDal.DALSASE.FolhaCofreMovimento.Columns.Fk_FolhaCofrePrincipal & ", " &
@@ -223,7 +226,10 @@ Namespace DAL
                     ' The local commitment is found through FK_EncargoSASE, the social-support
                     ' key, not through its own primary key.
                     strUpdate = "UPDATE " & DALContab.Tables.M_Encargo & " SET " & M_Encargo.Columns.FK_FolhaCofre & " = 0, " & M_Encargo.Columns.DataPagamento & " = NULL, ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG WHERE (" & M_Encargo.Columns.FK_EncargoSASE & " = @PKEncAse) "
-                    SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strUpdate, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKEncAse", PkEncargo))
+                    For Each rowEncAse As DataRow In EncargoASE.Rows
+                        If rowEncAse.Try("Fk_FolhaCofreMovimento", 0) <> FKFolhaCofreMov Then Continue For
+                        SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strUpdate, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKEncAse", rowEncAse.Try("Pk_Encargo", 0)))
+                    Next
                 End If
 
 
