@@ -142,10 +142,9 @@ Namespace DAL
         Public Sub CriaFF129(ByVal Ano As Integer, ByVal UtilizadorLog As String)
             If Ano < 2016 Then
                 Dim sql2 As String
-                ' REPLACE changes every '.11' in the code, not just a trailing one:
-                ' "06.05.01.01.11" becomes "06.05.01.01.12", and any other '.11' in the same code
-                ' changes too. Every heading of the year is affected.
-                sql2 = "UPDATE D_ReceitasEstado SET Rubrica = REPLACE(Rubrica,'.11','.12'), ModifiedOn = GETDATE(), ModifiedBy = 'Auxilio Cria FF 129' WHERE (AnoEconomico = @Ano) "
+                ' Only a final '.11' becomes '.12': "06.05.01.01.11" becomes "06.05.01.01.12", and a
+                ' '.11' elsewhere in the code stays. Every heading of the year is affected.
+                sql2 = "UPDATE D_ReceitasEstado SET Rubrica = LEFT(Rubrica, LEN(Rubrica) - 3) + '.12', ModifiedOn = GETDATE(), ModifiedBy = 'Auxilio Cria FF 129' WHERE (AnoEconomico = @Ano) AND (RIGHT(Rubrica, 3) = '.11') "
                 SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql2, SQL.Parameter("Ano", Ano))
 
                 ' Runs after the rename so the '.12' code it looks for already exists.
