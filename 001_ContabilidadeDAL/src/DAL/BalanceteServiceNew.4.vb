@@ -446,7 +446,7 @@ Namespace DAL
                             '111, 123, 123 extra Pessoal, 486096
 
 
-                            If ReqFundosResumo.ContainsKey(Linha2017.Nome_FonteFinanc) AndAlso ReqFundosResumo.Item(Linha2017.Nome_FonteFinanc).Exists(Function(x) x._TipoRegisto = 10) Then
+                            If IsNumeric(Linha2017.Nome_FonteFinanc) AndAlso ReqFundosResumo.ContainsKey(Linha2017.Nome_FonteFinanc) AndAlso ReqFundosResumo.Item(Linha2017.Nome_FonteFinanc).Exists(Function(x) x._TipoRegisto = 10) Then
                                 If ReqFundosResumo.Item(Linha2017.Nome_FonteFinanc).FirstOrDefault(Function(x) x._TipoRegisto = 10)._ValorEntradaFC <> 0 Then
                                     ' AbonoReposto is the month's guia total for the fund minus
                                     ' its repaid discounts, rounded. For example 500.00 − 120.00 =
@@ -528,9 +528,9 @@ Namespace DAL
                             InsertLineBalanceteRubricaPessoal_V2(Linha2017, Balanco, GuiasDescontoRepostoSaldos, ListaFolhasVencimento_AnoAnterior, ListaRequisicoesVencimento_AnoAnterior, Mes, FK_FF123_ExtraPessoal_AnoCorr_Dez, FFService.GetFF_123_ExtraPessoal(Ano, 0, ""),
                                                  Saldo_AnoAnterior_123_EXTRA, Requisicoes_123_EXTRA, Dispendido_123_EXTRA, Saldo_Acumulado_123_EXTRA, AbonoReposto)
                         End If
-                        ' This is separate from the month-0 case above. When both names match the
-                        ' same line, both calls run, each with its own FK.
-                        If Linha2017.Nome_FonteFinanc = FFService.GetFF_123_ExtraPessoal(Ano, Mes, "") AndAlso Not JaColocadosPagasParciais Then
+                        ' This is separate from the month-0 case above. When both names are the
+                        ' same, only the month-0 call above runs.
+                        If Linha2017.Nome_FonteFinanc = FFService.GetFF_123_ExtraPessoal(Ano, Mes, "") AndAlso FFService.GetFF_123_ExtraPessoal(Ano, Mes, "") <> FFService.GetFF_123_ExtraPessoal(Ano, 0, "") AndAlso Not JaColocadosPagasParciais Then
                             'pode ser necessário acrescentar linha
                             InsertLineBalanceteRubricaPessoal_V2(Linha2017, Balanco, GuiasDescontoRepostoSaldos, ListaFolhasVencimento_AnoAnterior, ListaRequisicoesVencimento_AnoAnterior, Mes, FK_FF123_ExtraPessoal, FFService.GetFF_123_ExtraPessoal(Ano, Mes, ""),
                                                  Saldo_AnoAnterior_123_EXTRA, Requisicoes_123_EXTRA, Dispendido_123_EXTRA, Saldo_Acumulado_123_EXTRA, AbonoReposto)
