@@ -181,9 +181,9 @@ ByRef OutrasPensoes As Dictionary(Of String, Double))
 
             If NomeRubrica = "" Then Exit Sub
 
-            ' The row is skipped only when this sum is zero and the previous-year and accumulated
-            ' amounts are all zero.
-            If SaldoAnoAnterior + ReqAcum + DispAcum + SaldoInicial + Requisitado_Mes + SaldoINI_Requisitado + SaldoINI_Dispendido = 0 Then
+            ' The row is skipped only when these amounts are each zero and the previous-year and
+            ' accumulated amounts are all zero.
+            If SaldoInicial = 0 And Requisitado_Mes = 0 And SaldoINI_Requisitado = 0 And SaldoINI_Dispendido = 0 Then
                 If SaldoAnoAnterior = 0 And ReqAcum = 0 And DispAcum = 0 Then
                     Exit Sub
                 End If
