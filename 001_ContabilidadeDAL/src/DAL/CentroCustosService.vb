@@ -338,7 +338,7 @@ Public Class CentroCustosService
                 dictPagamentosCentroCustos.Add(Key, New DTOBalanceteAuxiliarMovimento(item.PK_BalanceteAuxMovimento, 0, item.Data_Movimento, 0, item.Descricao_Movimento, 0, item.Valor_Pagamento, -item.Valor_Pagamento, True))
             Else
                 Dim MROW = dictPagamentosCentroCustos(Key)
-                MROW.Valor_Recebimento = item.Valor_Recebimento
+                MROW.Valor_Pagamento += item.Valor_Pagamento
                 ' The balance is always kept as receipt minus payment. A first payment of 150.00
                 ' therefore shows a balance of -150.00.
                 MROW.Valor_Saldo = MROW.Valor_Recebimento - MROW.Valor_Pagamento
@@ -395,13 +395,13 @@ Public Class CentroCustosService
                 dictPagamentosCentroCustos.Add(Key, New DTOBalanceteAuxiliarMovimento(item.PK_BalanceteAuxMovimento, 0, item.Data_Movimento, 0, item.Descricao_Movimento, item.Valor_Recebimento, 0, item.Valor_Recebimento, True))
             Else
                 Dim MROW = dictPagamentosCentroCustos(Key)
-                MROW.Valor_Recebimento = item.Valor_Recebimento
+                MROW.Valor_Recebimento += item.Valor_Recebimento
                 MROW.Valor_Saldo = MROW.Valor_Recebimento - MROW.Valor_Pagamento
             End If
         Next
         ' Movements are ordered by Data_Movimento across all centres before being split per
         ' centre. Each centre's list keeps that order.
-        Dim tmp = (From X In dictPagamentosCentroCustos.Values Order By X.Data_Movimento).ToList
+        Dim tmp = (From X In dictPagamentosCentroCustos.Values Order By DataOrdenacao(X.Data_Movimento)).ToList
         ' Os saldos iniciais são inseridos no início da lista de cada centro de custos.
         Dim tmp2 = (From X In dictSaldoInicial.Values Order By X.Data_Movimento).ToList
         ' Ids are taken from both movements and opening balances. A centre that has only an
@@ -627,5 +627,12 @@ Public Class CentroCustosService
 
 
 #End Region
+
+    Private Shared Function DataOrdenacao(ByVal Data As String) As Date
+        Dim d As Date
+        If Date.TryParseExact(Data, "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, d) Then Return d
+        If IsDate(Data) Then Return CDate(Data)
+        Return Date.MinValue
+    End Function
 End Class
 End Namespace
