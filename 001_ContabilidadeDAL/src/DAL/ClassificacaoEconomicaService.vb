@@ -424,7 +424,7 @@ Namespace DAL
                                                                 DR("Descricao"),
                                                                 bloco,
                                                                 DR("EmUso"),
-                                                                False
+                                                                clAA
                                                                 ))
                     Next
                     DicTemp.Add(L_Classif2(j), LTemp)
