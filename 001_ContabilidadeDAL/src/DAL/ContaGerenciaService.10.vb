@@ -132,9 +132,10 @@ Namespace DAL
                 If Not linha("DataInicio") Is DBNull.Value Then P1 = UtilService.CDateMinha(linha("DataInicio"))
                 If Not linha("DataTermo") Is DBNull.Value Then P2 = UtilService.CDateMinha(linha("DataTermo"))
                 ' The new interval is rejected when the start or the end of any other account in
-                ' the same school and year falls inside it.
+                ' the same school and year falls inside it, or when its start falls inside that account.
                 If UtilService.CheckDataEntreLimites(P1, DataInicio, DataFim) Then Return False
                 If UtilService.CheckDataEntreLimites(P2, DataInicio, DataFim) Then Return False
+                If UtilService.CheckDataEntreLimites(DataInicio, P1, P2) Then Return False
 
             Next
 
