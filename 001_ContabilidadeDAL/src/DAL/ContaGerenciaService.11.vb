@@ -158,9 +158,9 @@ Namespace DAL
 
             ' ordemTrabalhos is inserted verbatim between the approval paragraph and the closing
             ' sentence, with no separator added, so callers supply any line breaks it needs.
-            ' Placeholders {0} to {18} are filled by position from the FormatWith argument list
+            ' Placeholders {0} to {20} are filled by position from the FormatWith argument list
             ' below, so reordering either side shifts values into the wrong sentences.
-            Dim TextoAta As String = "Aos " & DiaPorExtenso.ToLower & ", reuniu o Conselho Administrativo da(o) " & NomeEscola &
+            Dim TextoAta As String = "Aos " & DiaPorExtenso.ToLower & ", reuniu o Conselho Administrativo da(o) " & "{19}" &
                     " com a presença de {0} - Presidente, {1} e {2} - Secretário." & vbNewLine & vbNewLine &
                     "Aberta a sessão, foram presentes os documentos de receita e de despesa relativos ao período de um de janeiro a trinta e um de dezembro de " &
                     UtilS.PorExtenso2(AnoEconomico).ToLower & ". " &
@@ -176,7 +176,7 @@ Namespace DAL
                     "Os saldos inicial e final de operações de tesouraria foram, respetivamente, de {17} e de {18}." & vbNewLine & vbNewLine &
                     "Verificou-se, assim, que todos os documentos entregues na gerência estavam em conformidade, tendo sido aprovada " &
                     "a Conta de Gerência a remeter ao Tribunal de Contas." & vbNewLine & vbNewLine &
-                    ordemTrabalhos &
+                    "{20}" &
                     "Nada mais havendo a tratar, foi encerrada a sessão, da qual foi lavrada a presente ata que, depois de lida e aprovada, " &
                     "vai ser assinada pelos presentes."
 
@@ -191,7 +191,7 @@ Namespace DAL
             TextoAta = TextoAta.FormatWith(NomePresidente, NomeVicePresidenteEnviado, NomeSecretario, TotalRecebimento, TotalPagamentos,
                                             TotalAtivo, TotalPatrimonioLiquido, TotalPassivo, TotalReceita, TotalDespesa,
                                             TotalResultado, ReceitaTotal, DespesaTotal, FluxosAlheiosEntrada, FluxosAlheiosSaida,
-                                            SaldoInicialO, SaldoFinalO, SaldoInicialT, SaldoFinalT)
+                                            SaldoInicialO, SaldoFinalO, SaldoInicialT, SaldoFinalT, NomeEscola, ordemTrabalhos)
 
             Return TextoAta
 
