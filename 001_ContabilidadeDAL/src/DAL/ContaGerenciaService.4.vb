@@ -78,8 +78,8 @@ Namespace DAL
                                     If Linha IsNot Nothing Then
                                         Saldo2013 = Linha.Valor_Saldo
                                         ' dictTmp keeps headings already given an opening balance.
-                                        ' A heading whose balance is zero is not kept, so the
-                                        ' January loop can still add it.
+                                        ' A heading whose balance is zero is kept only when it gets
+                                        ' a row below, so the January loop can still add it otherwise.
                                         If Not dictTmp.ContainsKey(NomeAtividade) And Linha.Valor_Saldo <> 0 Then
                                             dictTmp.Add(NomeAtividade, Linha.Valor_Saldo)
                                         End If
@@ -130,6 +130,9 @@ Namespace DAL
                                 ' minus spent, e.g. 500 + 1000 - 1220 = 280.
                                 If Saldo2013 <> 0 Or Rubrica.Requisitado_Acumulado <> 0 Or TSaldoAnoAnterior1 <> 0 Then
                                     LRetorno.Add(New DTOContGerenciaRegisto(0, "1", Rubrica.Nome_Atividade, Rubrica.Nome_Rubrica, Saldo2013, Rubrica.Requisitado_Acumulado, Arredonda(TSaldoAnoAnterior1, 2), Arredonda(Saldo2013 + Rubrica.Requisitado_Acumulado - TSaldoAnoAnterior1, 2), True, True))
+                                    If Not dictTmp.ContainsKey(NomeAtividade) Then
+                                        dictTmp.Add(NomeAtividade, Saldo2013)
+                                    End If
                                 End If
                             Case Else 'Receita
 
