@@ -159,11 +159,11 @@ Namespace DAL
                             Dim Valor_Pago_Ano As Double = 0
                             Dim rubPessoal As String = Rub.Nome_Rubrica.Replace(".", "")
                             If LClassifEco_Rub.ContainsKey(rubPessoal) Then RubNome = LClassifEco_Rub(rubPessoal)
-                            For Each DG As DTOGuiaDescSaldos In GuiasRepSaldos.Where(Function(x) x.Rubrica = Rub.Nome_Rubrica)
+                            For Each DG As DTOGuiaDescSaldos In GuiasRepSaldos.Where(Function(x) x.Rubrica = Rub.Nome_Rubrica AndAlso x.Anulado = 0)
                                 Valor_Pago_Ano += DG.Saldo
                             Next
-                            ' Every guide row for this rubric is summed as spent, whatever its
-                            ' Anulado flag. For example, guides of 40 and 15 with an opening
+                            ' Every guide row for this rubric that is not annulled is summed as
+                            ' spent. For example, guides of 40 and 15 with an opening
                             ' balance of 100 give a closing balance of 45.
                             LORCGerr.Add(New DTOContGerenciaRegisto(0, "1", Rub.Nome_Rubrica, RubNome, Rub.Saldo_AnoAnterior, 0, UtilService.Arredonda(Valor_Pago_Ano, 2), UtilService.Arredonda(Rub.Saldo_AnoAnterior - Valor_Pago_Ano, 2), True, True))
                         End If
