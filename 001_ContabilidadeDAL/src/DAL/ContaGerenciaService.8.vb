@@ -168,13 +168,13 @@ Partial Public Class ContaGerenciaService
                     If item.Tipo_Rubrica = 2 Then
                         Select Case UCase(item.Nome_Rubrica)
                             Case "COLUNA 5"
-                                ' Column 5 rows add up. For columns 6 and 7 and the cash account,
+                                ' Column 5, 6 and 7 rows add up. For the cash account,
                                 ' only the last matching row in the list is kept.
                                 SaldoFundoManutencao += item.Saldo_Transitar
                             Case "COLUNA 6"
-                                SaldoConsignadas = item.Saldo_Transitar
+                                SaldoConsignadas += item.Saldo_Transitar
                             Case "COLUNA 7"
-                                SaldoEntregarTesouro = item.Saldo_Transitar
+                                SaldoEntregarTesouro += item.Saldo_Transitar
                         End Select
                     Else
                         SaldoContaCaixa = item.Saldo_Transitar
