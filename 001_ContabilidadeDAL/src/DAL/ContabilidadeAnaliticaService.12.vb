@@ -133,10 +133,8 @@ Partial Public Class ContabilidadeAnaliticaService
                 Dim Numalunos As Double = (From c In LstNaoRefletida Select c.ValorColuna).Sum
                 Dim Valor As Double = (From c In LstNaoRefletida Select c.ValorDebito).Sum
 
-                ' Share of the group's first line in the group total, as a percentage: a first
-                ' line of 30 out of a total of 120 gives 25. This replaces the per-row percentages
-                ' in the emitted lines.
-                Dim PercDesc As Double = (NaoRefl.ValorDebito * 100) / Valor
+                ' The stored percentages of the group's lines are summed into the emitted lines.
+                Dim PercDesc As Double = Numalunos
                 If NaoRefl IsNot Nothing Then ListaOrig.Add(New DTOOrigemCusto(NaoRefl.ContaPOC9, NaoRefl.CodigoOrigemLancamento, Valor, PercDesc, NaoRefl.TipoCol, NaoRefl.NumLancamento, False))
                 If Refletidas IsNot Nothing Then ListaOrig.Add(New DTOOrigemCusto(Refletidas.ContaPOC9, Refletidas.CodigoOrigemLancamento, Valor, PercDesc, Refletidas.TipoCol, Refletidas.NumLancamento, True))
             Next
@@ -170,10 +168,10 @@ Partial Public Class ContabilidadeAnaliticaService
                 Dim NumLancamento As Integer = LookupVenc(FKCargaHorariaPessoal).First._NumeroLancamento
 
                 Dim ObjPrinc As New DTOOrigemCusto(CodNivel5, OrigemLancamento.ANALIVENC.NomeReduzido, Value1, HorasTot, DTOOrigemCusto.TipoColuna.Horas, NumLancamento, False)
-                ' Unlike the other two sources, the key leaves out the reflected account. Rows of
-                ' one cost centre and posting with different reflected accounts fall into one
-                ' group, and only the first reflected account found is emitted.
-                Dim Key As String = CodNivel5 & "#" & NumLancamento
+                ' As in the other two sources, the key includes the reflected account, so rows of
+                ' one cost centre and posting with different reflected accounts form separate
+                ' groups.
+                Dim Key As String = CodNivel5 & "#" & NumLancamento & "#" & ContaRefl
 
                 If Not DAmortVenc.ContainsKey(Key) Then
                     DAmortVenc.Add(Key, New List(Of DTOOrigemCusto))
