@@ -97,8 +97,8 @@ Partial Public Class ContabilidadeAnaliticaService
 
         ' Despite its name, this list holds the values-row ids (the dictionary keys), which is
         ' what the FK_CargaHorariaPessoalValores filter below needs. Keys not found in the values
-        ' table keep their existing classes.
-        Dim LstIdsCargaHorariaPessoal = DcIdsCargaHorariaPessoal.Keys.ToList
+        ' table, or whose row has no staff-load link, keep their existing classes.
+        Dim LstIdsCargaHorariaPessoal = DcIdsCargaHorariaPessoal.Where(Function(kv) kv.Value <> 0).Select(Function(kv) kv.Key).ToList
         LstIdsCargaHorariaValoresSpl = _UtilService.GetSplittedList(LstIdsCargaHorariaPessoal, 1000)
 
         For Each LIds In LstIdsCargaHorariaValoresSpl
