@@ -66,8 +66,7 @@ Namespace DAL
             End If
 
 
-            ' Any exception ends reading, and the lines built up to that point are returned as
-            ' they are.
+            ' Any exception ends reading and is passed on to the caller.
             Try
                 Dim query = "SELECT FK_Pessoal,ReducaoCL,HorasCargo,Pessoal.CF,Pessoal.Docente,Pessoal.NOME,FK_Cargo "
                 query &= $"FROM PessoalCargos INNER JOIN Pessoal on Pessoal.PK_Pessoal=PessoalCargos.FK_Pessoal "
@@ -194,6 +193,7 @@ Namespace DAL
 
 
             Catch ex As Exception
+                Throw
 
             End Try
 
