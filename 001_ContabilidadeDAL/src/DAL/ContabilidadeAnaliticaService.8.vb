@@ -30,12 +30,13 @@ Partial Public Class ContabilidadeAnaliticaService
             SQLProgRef += "GROUP BY PCH.Fk_Turma,PCH.Fk_Disciplina,PCH.Fk_Professor,M_OfertaCurricular.FK_Escola,M_Turma.Designacao,M_turma.FK_Ano"
             Dim DtProgRef As New DataTable
             Try
-                ' When the flag is off, or the query throws, DtProgRef stays an empty table and
-                ' the loop below adds nothing.
+                ' When the flag is off, DtProgRef stays an empty table and the loop below adds
+                ' nothing. A query error is passed on to the caller.
                 If TemInovarRecorrente Then
                     DtProgRef = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Recorrente, SQLProgRef, SQL.Parameter(Of Integer)("AnoLetivo", AnoLetivo))
                 End If
             Catch ex As Exception
+                Throw
 
             End Try
             Dim RecRecorrente As DTOTurmasDisciplinas
