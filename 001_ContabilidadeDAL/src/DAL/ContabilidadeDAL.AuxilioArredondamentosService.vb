@@ -144,7 +144,7 @@ Namespace DAL
             End If
 
 
-            If diferenca < 0 Then
+            If diferenca > 0 Then
 
                 Dim max = LstLCC.Max(Function(x) x._ValorDebito)
                 Dim LancM = LstLCC.Find(Function(x) x._ValorDebito = max)
@@ -152,19 +152,19 @@ Namespace DAL
 
                 ' Returns False, leaving the lines untouched, when the largest debit is smaller
                 ' than the cut.
-                If LancM._ValorDebito + Convert.ToDouble(diferenca) < 0 Then Return False
+                If LancM._ValorDebito - Convert.ToDouble(diferenca) < 0 Then Return False
 
-                LancM._ValorDebito = UtilService.Arredonda(LancM._ValorDebito + Convert.ToDouble(diferenca), 2)
+                LancM._ValorDebito = UtilService.Arredonda(LancM._ValorDebito - Convert.ToDouble(diferenca), 2)
 
                 LancAcerto = LancM
 
-            ElseIf diferenca > 0 Then
+            ElseIf diferenca < 0 Then
 
                 Dim min = LstLCC.Min(Function(x) x._ValorDebito)
                 Dim LancM = LstLCC.Find(Function(x) x._ValorDebito = min)
                 If LancM Is Nothing Then Return False
 
-                LancM._ValorDebito = UtilService.Arredonda(LancM._ValorDebito + Convert.ToDouble(diferenca), 2)
+                LancM._ValorDebito = UtilService.Arredonda(LancM._ValorDebito - Convert.ToDouble(diferenca), 2)
 
                 LancAcerto = LancM
 
