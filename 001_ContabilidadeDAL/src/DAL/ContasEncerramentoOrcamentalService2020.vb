@@ -40,8 +40,8 @@ Public Class ContasEncerramentoOrcamentalService2020
 		Return Lancamentos
 	End Function
 	''' <summary>
-	''' Returns a single reversal with the same account and fields as LancCopiar and debit and
-	''' credit exchanged.
+	''' Returns a single reversal with the same account and fields as LancCopiar, debit and
+	''' credit exchanged and the closing type set.
 	''' </summary>
 	Private Function CriaLancamentoCompromisso(ByVal LancCopiar As DALDTOs.DTOLancamentoContaPOC, ByVal DataLancamento As Date) As DALDTOs.DTOLancamentoContaPOC
 
@@ -54,6 +54,7 @@ Public Class ContasEncerramentoOrcamentalService2020
 		LancCriado._ValorDebito = LancCopiar._ValorCredito
 		LancCriado._ValorCredito = LancCopiar._ValorDebito
 		LancCriado._DataCriacaoRegisto = Date.Now
+		LancCriado._TipoEncerrAbertura = TipoEncerramentoAbertura.COMPROMENCERRAMENTO.Codigo
 
 		Return LancCriado
 	End Function
