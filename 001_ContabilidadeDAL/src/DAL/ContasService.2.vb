@@ -504,7 +504,7 @@ Partial Public Class ContasService
         ' example, "62" matches "621" and "6211".
         Dim DT As DataTable = Q(ConnString.SubsonicProviderHelpers.Contabilidade, SQL, Parameter(Of Integer)("IdEscola", IdEscola), Parameter(Of Integer)("AnoEconomico", AnoEconomico), Parameter(Of String)("FiltrarConta", FiltrarConta.EscapeToSql() & "%"))
 
-        Dim DcContas As Dictionary(Of String, DALDTOs.DTOContas) = GetContas(1, False, AnoEconomico)
+        Dim DcContas As Dictionary(Of String, DALDTOs.DTOContas) = GetContas(IdEscola, False, AnoEconomico)
         Dim DcContasToString As Dictionary(Of String, String) = DcContas.ToDictionary(Function(x) x.Key, Function(y) y.Value._DescricaoConta)
 
         For Each r As DataRow In DT.Rows
