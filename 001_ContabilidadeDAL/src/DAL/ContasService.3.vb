@@ -83,7 +83,7 @@ Partial Public Class ContasService
 
         Dim T As TabMLancPoc = GetTableNameLancamentosPOC(Ano)
         Dim sqlQuery As String = DALContab.DB.Select(T._NomeTabela + ".* ").From(T._NomeTabela).BuildSqlStatement
-        sqlQuery &= "WHERE (" & T._NomeTabelaPCampos & "AnoEconomico = @Ano) AND (" & T._NomeTabelaPCampos & "CodigoTipoLancamento IN " & UtilService.BuildIN(LOrigs) & ") "
+        sqlQuery &= "WHERE (" & T._NomeTabelaPCampos & "FK_Escola = @FKEscola) AND (" & T._NomeTabelaPCampos & "AnoEconomico = @Ano) AND (" & T._NomeTabelaPCampos & "CodigoTipoLancamento IN " & UtilService.BuildIN(LOrigs) & ") "
 
         ' Only for 2018 is the export further limited to entries dated 1 January of that year.
         If Ano = 2018 Then
@@ -93,7 +93,7 @@ Partial Public Class ContasService
 
         sqlQuery &= "ORDER BY " & T._NomeTabelaPCampos & "NumeroLancamento, " & T._NomeTabelaPCampos & "PK_LancamentoPOC "
 
-        Dim dt As DataTable = SQL.Q(Contabilidade, sqlQuery, SQL.Parameter("Ano", Ano))
+        Dim dt As DataTable = SQL.Q(Contabilidade, sqlQuery, SQL.Parameter("FKEscola", FKEscola), SQL.Parameter("Ano", Ano))
 
         Dim DContas As Dictionary(Of String, String) = Me.GetContas(FKEscola, False, Ano).ToDictionary(Function(x) x.Key, Function(y) y.Value._DescricaoConta)
 
