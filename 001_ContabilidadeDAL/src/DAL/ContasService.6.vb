@@ -79,7 +79,7 @@ Partial Public Class ContasService
     Public Function ExisteLancamentosAnaliticaSemAnulacoes(ByVal IdEscola As Integer, ByVal AnoEconomico As Integer) As Boolean
         Dim oTabMLancPOC = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
 
-        Dim sSQL As String = "SELECT TOP 1 " & oTabMLancPOC._NomeTabelaPCampos & "PK_LancamentoPOC "
+        Dim sSQL As String = "SELECT " & oTabMLancPOC._NomeTabelaPCampos & "PK_LancamentoPOC "
         sSQL += "FROM " & oTabMLancPOC._NomeTabela & "  "
         sSQL += "WHERE " & oTabMLancPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL "
         sSQL += "AND " & oTabMLancPOC._NomeTabelaPCampos & "AnoEconomico =@AnoEconomico AND " & oTabMLancPOC._NomeTabelaPCampos & "FK_Escola =@IdEscola "
@@ -211,9 +211,9 @@ Partial Public Class ContasService
         ' on either one.
         Dim sSql As String = "WHERE (" & sCampoAno & "FK_Escola = @IdEscola) AND (" & sCampoAno & "AnoEconomico=@AnoEconomico OR YEAR(" & sCampoAno & "DataLancamento) = @AnoEconomico) "
         If Not String.IsNullOrWhiteSpace(ExtraWhereCond) Then
-            ' sSql already has a WHERE, so a leading WHERE is removed and the rest is appended as
-            ' is; the condition should therefore begin with AND or OR.
-            If ExtraWhereCond.ToUpper.StartsWith("WHERE") Then ExtraWhereCond = ExtraWhereCond.Remove(0, 5)
+            ' sSql already has a WHERE, so a leading WHERE is replaced by AND; any other condition
+            ' is appended as is and should therefore begin with AND or OR.
+            If ExtraWhereCond.ToUpper.StartsWith("WHERE") Then ExtraWhereCond = " AND (" & ExtraWhereCond.Remove(0, 5) & ")"
             sSql += ExtraWhereCond & " "
         End If
 
