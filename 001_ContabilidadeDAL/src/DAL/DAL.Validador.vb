@@ -385,7 +385,7 @@ Partial Public Class ValidadorService
                 Else
 
                     'Pode vir acrescentado o SASE
-                    If AnoCivil >= 2016 AndAlso dr.Try("FK_FolhaCofreMovimentoASE", 0) <> 0 Then
+                    If UsaSase AndAlso AnoCivil >= 2016 AndAlso dr.Try("FK_FolhaCofreMovimentoASE", 0) <> 0 Then
                         ' A partir do ano civil 2016, se o registo de folha cofre tem o FK_FolhaCofreMovimentoASE preenchido faz a validação sobre o do SASE:
 
                         Dim DRNumeroRDFComValorRegistoFolhaCofreASE As DataRow() = dtCompASE.Select("NumeroRDF = " & NumeroRDFComValorRegistoFolhaCofre & "")
