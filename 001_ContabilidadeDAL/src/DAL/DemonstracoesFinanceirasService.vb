@@ -123,7 +123,7 @@ Public Class DemonstracoesFinanceirasService
 
         Dim LstBalConta1 = LstBal.FindAll(
             Function(x As DTOBalancetePOC)
-                Return Left(x._ContaPoc, 3).IsIn("111", "122")
+                Return Left(x._ContaPoc, 3).IsIn("111", "117", "118", "121", "122", "131", "132", "133")
             End Function)
 
         Dim LstRubricas = New List(Of String) _
