@@ -80,13 +80,13 @@ Namespace DAL
             For Each CodRub In dcMapeadorCorrespondenciaDespesa.Keys
 
                 'Valores incondicionais
-                If UltimoTituloSeccao = "D9" Then
+                If UltimoTituloSeccao = If(AnoEconomico >= 2019, "D8", "D9") Then
                     LstDtos.Add(DTODesempenhoOrcamental.CriaLinhaPagSemTipo(CodRubrica.DespesaEfetiva5, 0, 0, 0, 0, 0, 0, New DTODesempenhoOrcamental.Formatacao(True, 3, True), False, ""))
                     LstDtos.Add(DTODesempenhoOrcamental.CriaLinhaPagSemTipo(CodRubrica.DespesaNaoEfetiva6, 0, 0, 0, 0, 0, 0, New DTODesempenhoOrcamental.Formatacao(True, 3, True), False, ""))
                 End If
-                ' The "Despesa de capital" title goes between the D6 section and the section that
-                ' follows it.
-                If UltimoTituloSeccao = "D6" Then
+                ' The "Despesa de capital" title goes between the last current section (D5 from
+                ' 2019, D6 before) and the section that follows it.
+                If UltimoTituloSeccao = If(AnoEconomico >= 2019, "D5", "D6") Then
                     LstDtos.Add(New DTODesempenhoOrcamental("", "Despesa de capital", 0, 0, 0, 0, 0, 0, New DTODesempenhoOrcamental.Formatacao(True, 3, False),
                                                             False, "", DTODesempenhoOrcamental.TipoMapa.Pagamento, SNCOrcamentoService.TipoReceitaDespesa.Nenhum))
                 End If
