@@ -71,9 +71,9 @@ Partial Public Class DesempenhoOrcamentalService
 		Dim TotalUE As Double = DTODesempenhoOrcamental.ValoresConta.CalculaValorLstFF(linhasCle, lstFFUE, debitoMenosCredito)
 		Dim TotalAnoAnterior As Double = 0
 		If debitoMenosCredito Then
-			UtilService.Arredonda(linhasCleAnt.Sum(Function(x) x.ValorDebito - x.ValorCredito), 2)
+			TotalAnoAnterior = UtilService.Arredonda(linhasCleAnt.Sum(Function(x) x.ValorDebito - x.ValorCredito), 2)
 		Else
-			UtilService.Arredonda(linhasCleAnt.Sum(Function(x) x.ValorCredito - x.ValorDebito), 2)
+			TotalAnoAnterior = UtilService.Arredonda(linhasCleAnt.Sum(Function(x) x.ValorCredito - x.ValorDebito), 2)
 		End If
 		Return New TotaisLinha(TotalRP, TotalRG, TotalUE, 0, TotalAnoAnterior)
 	End Function
