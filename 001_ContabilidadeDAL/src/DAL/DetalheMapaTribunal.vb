@@ -68,6 +68,7 @@ Public Structure DetalheMapaTribunal
     ''' </summary>
     Public Property NomeFichSemExtensao As String
     Public Shared Function Detalhes(Codigo As String) As DetalheMapaTribunal
+        If Codigo = SAS16.Codigo Then Return SAS16
         Return Todos.First(Function(x) x.Codigo = Codigo)
 
     End Function
@@ -232,10 +233,11 @@ Public Structure DetalheMapaTribunal
         }
 
     Public Shared Function DaTodos(AnoEconomico As Integer) As List(Of DetalheMapaTribunal)
-        If AnoEconomico > 2021 Then
-            CONTRAT_ADM_SIT_CONTRATO.NomeFicheiroXSD = "mapa_3000005_sitcontratos.xsd"
-        End If
         Dim MapaComMaisInvestimentos As List(Of DetalheMapaTribunal) = New List(Of DetalheMapaTribunal)(Todos)
+        If AnoEconomico > 2021 Then
+            CONTRAT_ADM_SIT_CONTRATO.NomeFicheiroXSD = "mapa_3000012_sitcontratos.xsd"
+            MapaComMaisInvestimentos(MapaComMaisInvestimentos.FindIndex(Function(x) x.Codigo = "CONTRAT_ADM_SIT_CONTRATO")) = CONTRAT_ADM_SIT_CONTRATO
+        End If
         Return MapaComMaisInvestimentos
     End Function
 
@@ -243,15 +245,17 @@ Public Structure DetalheMapaTribunal
         If AnoEconomico <= 2018 Then
             Return New List(Of DetalheMapaTribunal)(Todos)
         End If
-        ' Picks the contract-situation schema by year: 2021 gets mapa_3000005_sitcontratos.xsd,
-        ' and 2022 or later, e.g. 2025, gets mapa_3000012_sitcontratos.xsd. The value stays in the
-        ' shared field for every later reader until another call replaces it.
+        ' Picks the contract-situation schema by year: 2019 and 2020 get mapa_2000547.xsd, 2021
+        ' gets mapa_3000005_sitcontratos.xsd, and 2022 or later, e.g. 2025, gets
+        ' mapa_3000012_sitcontratos.xsd, set in the shared field on each call.
         If AnoEconomico > 2020 Then
             If AnoEconomico < 2022 Then
                 CONTRAT_ADM_SIT_CONTRATO.NomeFicheiroXSD = "mapa_3000005_sitcontratos.xsd"
             Else
                 CONTRAT_ADM_SIT_CONTRATO.NomeFicheiroXSD = "mapa_3000012_sitcontratos.xsd"
             End If
+        Else
+            CONTRAT_ADM_SIT_CONTRATO.NomeFicheiroXSD = "mapa_2000547.xsd"
         End If
         ' Built from the shared fields after the schema choice above, so this list carries the
         ' year's schema name for CONTRAT_ADM_SIT_CONTRATO.
