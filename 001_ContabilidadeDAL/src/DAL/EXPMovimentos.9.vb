@@ -346,7 +346,8 @@ Partial Public Class ExpMovimentos
                            DALContab.G_GuiaCompRec.NGuiaColumn.QualifiedName).
                     From(DALContab.G_GuiaCompRec.Schema).
                     Where(DALContab.G_GuiaCompRec.Columns.NGuia).IsLessThan(0) _
-                    .And(DALContab.G_GuiaCompRec.Columns.AnoEconomico).IsEqualTo(Ano).ExecuteDataSet
+                    .And(DALContab.G_GuiaCompRec.Columns.AnoEconomico).IsEqualTo(Ano) _
+                    .And(DALContab.G_GuiaCompRec.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteDataSet
 
         Dim DSNormal = DB.Select(DALContab.G_GuiaCompRec.PK_GuiaCompRecColumn.QualifiedName,
                                          DALContab.G_GuiaCompRec.NGuiaColumn.QualifiedName).
