@@ -883,6 +883,8 @@ Public Class EncargosQRCodeService
 
         ' Expired tokens are purged first so the shared dictionary does not grow with tokens
         ' nobody validates.
+        SyncLock DicQrCodeTokens
+
         RemoveTokensForaValidade()
 
         If Not DicQrCodeTokens.ContainsKey(tokenQrCode) Then
@@ -908,9 +910,13 @@ Public Class EncargosQRCodeService
         End If
 
         Return True
+
+        End SyncLock
     End Function
 
     Public Sub RemoveTokensForaValidade()
+
+        SyncLock DicQrCodeTokens
 
         If DicQrCodeTokens.Count = 0 Then
 
@@ -937,6 +943,8 @@ Public Class EncargosQRCodeService
             End If
 
         Next
+
+        End SyncLock
 
     End Sub
 
@@ -981,7 +989,9 @@ Public Class EncargosQRCodeService
 
         ' The validity window starts when the token is registered here, after the JSON text has
         ' been built.
-        DicQrCodeTokens(objLoginInfo.Token) = Date.Now
+        SyncLock DicQrCodeTokens
+            DicQrCodeTokens(objLoginInfo.Token) = Date.Now
+        End SyncLock
 
         Return jsonLoginInfo
 
