@@ -40,11 +40,11 @@ Namespace DAL
             Dim DataCompromissoAntiga As DateTime = M_Encargo.DataCompromisso
             Dim DataRequisicaoAntiga As DateTime = M_Encargo.DataRequisicao
 
-            ' For an existing charge whose stored folha cofre no longer loads, the incoming
+            ' For an existing charge whose incoming folha cofre does not load, the incoming
             ' FK_FolhaCofre is reset to 0, so the assignment below writes 0 instead of the DTO's
             ' value.
             If Not M_Encargo.IsNew And DTO.FK_FolhaCofre > 0 Then
-                Dim M_FolhaCofre As New M_FolhaCofre(M_Encargo.FK_FolhaCofre)
+                Dim M_FolhaCofre As New M_FolhaCofre(DTO.FK_FolhaCofre)
                 If M_FolhaCofre.IsNew Then
                     DTO.FK_FolhaCofre = 0
                 End If
