@@ -13,9 +13,14 @@ Namespace DAL
 Partial Public Class EncargosService
 
     Public Sub CopiaEncargosContabilidade(IDEscola As Integer, AnoOrigem As Integer, AnoNovo As Integer, DcIdsEncargoNovaFkClEconomica As Dictionary(Of Integer, Integer), UtilizadorLOG As String)
-        ' The copy runs only when no charge exists yet for the new year. Once any charge is saved
-        ' in AnoNovo, including one from a copy that stopped part way, a later call does nothing.
-        If New M_Encargo(M_Encargo.Columns.AnoEconomico, AnoNovo).IsNew Then
+        ' The copy runs when this school has no charge yet in the new year, or when some of its
+        ' charges there are recorded as copies, so a copy that stopped part way can go on.
+        Dim dsEncargosAnoNovoEscola As DataSet = DB.Select(M_Encargo.Columns.PK_Encargo).From(M_Encargo.Schema).Where(M_Encargo.Columns.AnoEconomico).IsEqualTo(AnoNovo) _
+                                                     .And(M_Encargo.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteDataSet()
+        Dim IdsNovosCopiados As New HashSet(Of Integer)(DB.Select(D_RegCopiaEncargoRelNec.Columns.IdRegistoNovo).From(D_RegCopiaEncargoRelNec.Schema).Where(D_RegCopiaEncargoRelNec.Columns.TipoRegisto).IsEqualTo("COMPROMISSOS") _
+                                                     .And(D_RegCopiaEncargoRelNec.Columns.NovoAno).IsEqualTo(AnoNovo).ExecuteDataSet().Tables(0).Rows.Cast(Of DataRow)().Select(Function(r) MilaLia.Core.Extensions.Data.DataRows.Try(r, "IdRegistoNovo", 0)))
+        If dsEncargosAnoNovoEscola.Tables(0).Rows.Count = 0 _
+            OrElse dsEncargosAnoNovoEscola.Tables(0).Rows.Cast(Of DataRow)().Any(Function(r) IdsNovosCopiados.Contains(CInt(r(M_Encargo.Columns.PK_Encargo)))) Then
 
             Dim UtilServ As New UtilService
             Dim ContasServ As New ContasService
@@ -380,7 +385,7 @@ Partial Public Class EncargosService
                         'CALCULOS DO IVA
                         'GALMELIO-3345: RelacaoNecessidadesValor. Valores de IVA e Total c\ Iva tem que ter em que conta a taxa de Iva
 
-                        Dim IvaTaxa As Double = MilaLia.Core.Extensions.Collections.Dictionaries.Try(DcIvaValores, newItemRelNecessidades.FK_Iva, 1)
+                        Dim IvaTaxa As Double = MilaLia.Core.Extensions.Collections.Dictionaries.Try(DcIvaValores, newItemRelNecessidades.FK_Iva, 0)
                         newItemRelNecessidades.ValorTotalComIva = Math.Round(newItemRelNecessidades.ValorUnitario, 2)
                         ' A zero or negative rate leaves the total equal to the rounded net unit
                         ' value.
@@ -446,8 +451,8 @@ Partial Public Class EncargosService
                     End If
 
                     ' The ledger product list includes extra-budget charges. A VAT rate that is
-                    ' not in the dictionary reads as 1 here too.
-                    Dim taxaIvaProdEncargo As Double = MilaLia.Core.Extensions.Collections.Dictionaries.Try(DcIvaValores, newProdEncargo.FK_Iva, 1)
+                    ' not in the dictionary reads as 0 here too.
+                    Dim taxaIvaProdEncargo As Double = MilaLia.Core.Extensions.Collections.Dictionaries.Try(DcIvaValores, newProdEncargo.FK_Iva, 0)
                     ListProdutosParaPOC.Add(New DTOEncargoProduto(newProdEncargo.PK_EncargoProduto,
                                                                   newProdEncargo.FK_Produto,
                                                                   0,
