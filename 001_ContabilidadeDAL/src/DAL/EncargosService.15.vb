@@ -23,10 +23,9 @@ Partial Public Class EncargosService
         ' Without the ASE program nothing is copied.
         If TemProgramaASE = False Then Return
         'Se já existirem dados não copiar.
-        Dim dcAno = New Encargo(Encargo.Columns.AnoEconomico, AnoNovo)
-        ' IsNew is False when some commitment already exists in AnoNovo. The lookup matches on the
-        ' year only, not on the school.
-        If Not dcAno.IsNew = True Then
+        Dim dcAno = DB.Select(Encargo.Columns.Pk_Encargo).From(Encargo.Schema).Where(Encargo.Columns.AnoEconomico).IsEqualTo(AnoNovo).And(Encargo.Columns.Fk_Escola).IsEqualTo(IDEscola).ExecuteDataSet
+        ' Rows come back when this school already has some commitment in AnoNovo.
+        If dcAno.Tables(0).Rows.Count > 0 Then
             If VerificarSeExistemDados = True Then
                 Return
             End If
@@ -361,10 +360,10 @@ Partial Public Class EncargosService
                     newP.Autorizacao = True
 
                     newP.Fk_Iva = _EncargoProduto.Fk_Iva
-                    ' A missing Fk_Iva falls back to a rate of 1.0. Example: a price of 10.004 at
-                    ' rate 0.23 gives 10.00 and then 12.30, while the fallback gives 20.00.
+                    ' A missing Fk_Iva falls back to a rate of 0. Example: a price of 10.004 at
+                    ' rate 0.23 gives 10.00 and then 12.30, while the fallback gives 10.00.
                     ' Quantity is not multiplied in.
-                    Dim PercentagemIva = Dictionaries.Try(DecIva, newP.Fk_Iva, 1.0)
+                    Dim PercentagemIva = Dictionaries.Try(DecIva, newP.Fk_Iva, 0.0)
                     newP.ValorTotalComIva = Math.Round(newP.ValorUnitario, 2)
                     If PercentagemIva > 0 Then
                         newP.ValorTotalComIva = Math.Round(newP.ValorTotalComIva + (newP.ValorTotalComIva * PercentagemIva), 2)
