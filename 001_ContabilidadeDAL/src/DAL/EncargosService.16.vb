@@ -372,7 +372,7 @@ Partial Public Class EncargosService
         Dim Ldc As New Dictionary(Of Integer, Double)
         If Lpks.Count = 0 Then Return Ldc
 
-        Dim dt = DALContab.DB.Select("DISTINCT " & DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.Fk_EncargoProduto, DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.ValorAcertoIvaEncargo).From(DALSASE.EncargoProdutoRelNecessidadesProduto.Schema).Where(DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.Fk_EncargoProduto).In(Lpks).And(DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.Fk_EncargoProduto).IsGreaterThan(0).ExecuteDataSet.Tables(0)
+        Dim dt = DALSASE.DB.Select("DISTINCT " & DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.Fk_EncargoProduto, DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.ValorAcertoIvaEncargo).From(DALSASE.EncargoProdutoRelNecessidadesProduto.Schema).Where(DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.Fk_EncargoProduto).In(Lpks).And(DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.Fk_EncargoProduto).IsGreaterThan(0).ExecuteDataSet.Tables(0)
         Ldc = DataTables.ToDictionary(Of Integer, Double)(dt, DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.Fk_EncargoProduto, DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.ValorAcertoIvaEncargo)
         Return Ldc
 
