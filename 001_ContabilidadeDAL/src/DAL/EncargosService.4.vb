@@ -219,9 +219,9 @@ DALContab.M_Encargo.NumAtivExtraOrcamentalColumn.QualifiedName) _
                 Dim ValorTotalComIvaInicial As Double = uts.TryGetValue(Of Double)(dr(DALContab.M_Encargo.Columns.ValorTotalComIvaInicial), 0)
                 Dim DataAutorizacaoPagam As String = UtilService.GetValorDataDaBaseDados(dr, DALContab.M_Encargo.Columns.DataAutorizacaoPagam, "--")
 
-                ' FK_TipoPagamento must not be NULL here, because CInt of DBNull throws. Codes
+                ' A NULL FK_TipoPagamento is read as 0. Codes
                 ' other than 1, 2 and 3 leave TipoPagamento empty.
-                Select Case CInt(dr("FK_TipoPagamento"))
+                Select Case dr.Try(Of Integer)("FK_TipoPagamento", 0)
                     Case 1
                         TipoPagamento = "Numerário"
                     Case 2
