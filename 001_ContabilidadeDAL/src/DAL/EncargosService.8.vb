@@ -204,7 +204,7 @@ Partial Public Class EncargosService
 
             ' Codes 1, 2 and 3 map to cash, bank transfer and cheque. Any other code leaves the
             ' label empty.
-            Dim TipoPagamento As Integer = _row("FK_TipoPagamento")
+            Dim TipoPagamento As Integer = DataRows.[Try](_row, "FK_TipoPagamento", 0)
 
             Select Case TipoPagamento
                 Case 1
@@ -233,9 +233,15 @@ Partial Public Class EncargosService
 
             Dim ClientePK As Integer = DataRows.Try(_row, DALContab.M_Encargo.Columns.Fk_Cliente, 0)
 
+            If ClientePK <> 0 Then
+                If DictClientes.ContainsKey(ClientePK) Then
+                    NomeFornecedor = DictClientes(ClientePK)
+                End If
+            End If
+
             ' An entry tied to a student, staff member or client is kept only if its resolved name
-            ' equals NomeFornec. For a client entry, the name compared is still the joined
-            ' supplier Nome. Entries with all three IDs at 0 are never name-checked.
+            ' equals NomeFornec. For a client entry, the name compared is the client name when the
+            ' client is found. Entries with all three IDs at 0 are never name-checked.
             If ALUNO_PK <> 0 Or PESSOAL_PK <> 0 Or ClientePK <> 0 Then
                 If NomeFornec <> NomeFornecedor Then
                     Continue For
