@@ -12,8 +12,8 @@ Namespace DAL
         ''' <summary>
         ''' Returns the year's commitments whose payment authorisation date equals DataAutor,
         ''' skipping rows with a zero total or with FK_EncargoSASE other than 0. Rows are ordered by
-        ''' NumeroCompromisso and the result keeps that order. IDEscola is passed only to the rubric
-        ''' lookup. When SoExtraOrcamental is True, only rows flagged ExtraOrcamental are returned.
+        ''' NumeroCompromisso and the result keeps that order. IDEscola limits the rows to that school
+        ''' and is passed to the rubric lookup. When SoExtraOrcamental is True, only rows flagged ExtraOrcamental are returned.
         ''' </summary>
         Public Function GetEncargosComAutorizacaoPagamento(ByVal IDEscola As Integer, ByVal AnoEconomico As Integer, ByVal DataAutor As Date, ByVal SoExtraOrcamental As Boolean) As List(Of DALDTOs.DTOEncargo)
 
@@ -81,6 +81,7 @@ Namespace DAL
 
             '//WHERE
             sqlquery &= "WHERE (" & DALContab.M_Encargo.AnoEconomicoColumn.QualifiedName & " = @AnoEconomico)" _
+                               & " AND (" & DALContab.M_Encargo.FK_EscolaColumn.QualifiedName & " = @IDEscola)" _
                                & " AND (" & DALContab.M_Encargo.Columns.ValorTotalComIva & " <> 0)" _
                                 & " AND (" & CtUtil.SQLDateEqual(DALContab.M_Encargo.Columns.DataAutorizacaoPagam, DataAutor) & ") "
 
@@ -93,11 +94,11 @@ Namespace DAL
 
 
             Dim tELenc As DataTable
-            ' Only AnoEconomico is sent as a parameter; SQLDateEqual writes the authorisation date
+            ' Only AnoEconomico and IDEscola are sent as parameters; SQLDateEqual writes the authorisation date
             ' into the SQL text. The WHERE text is appended straight after BuildSqlStatement's
             ' output, so it relies on that output ending in whitespace. The "= 0" test on
             ' FK_EncargoSASE also drops rows where that column is NULL.
-            tELenc = SQL.Q(SubsonicProviderHelpers.Contabilidade, sqlquery, SQL.Parameter("AnoEconomico", AnoEconomico))
+            tELenc = SQL.Q(SubsonicProviderHelpers.Contabilidade, sqlquery, SQL.Parameter("AnoEconomico", AnoEconomico), SQL.Parameter("IDEscola", IDEscola))
 
             ' Distinct ids let students and staff each be resolved in one batch call rather than
             ' one query per row.
