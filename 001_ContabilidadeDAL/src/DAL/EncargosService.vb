@@ -472,28 +472,34 @@ Partial Public Class EncargosService
         Dim rec As New M_EncargoProduto(IDProdutoEncargo)
         Dim recProdEncargoRelNecessidadeValor = New M_EncargoProdutoRelNecessidadesValor(M_EncargoProdutoRelNecessidadesValor.Columns.FK_EncargoProduto, IDProdutoEncargo)
         If Not recProdEncargoRelNecessidadeValor.IsNew AndAlso recProdEncargoRelNecessidadeValor.FK_RelacaoNecessidadesValorHasValue Then
-            ' This removes every link row for the product line, but only the value from the link
-            ' loaded above is restored.
+            ' This removes every link row for the product line, and the value of every link read
+            ' before the delete is restored.
+            Dim dsLinks As System.Data.DataSet = DB.Select(M_EncargoProdutoRelNecessidadesValor.Columns.FK_RelacaoNecessidadesValor) _
+                .From(DALContab.M_EncargoProdutoRelNecessidadesValor.Schema) _
+                .Where(M_EncargoProdutoRelNecessidadesValor.Columns.FK_EncargoProduto).IsEqualTo(IDProdutoEncargo).ExecuteDataSet()
             SubSonic.ActiveRecord(Of M_EncargoProdutoRelNecessidadesValor).Delete(M_EncargoProdutoRelNecessidadesValor.Columns.FK_EncargoProduto, IDProdutoEncargo)
-            If recProdEncargoRelNecessidadeValor.FK_RelacaoNecessidadesValor <> 0 Then
-                'repõe a quantidade temporária
-                Dim recRelacaoNecVal = New M_RelacaoNecessidadesValores(recProdEncargoRelNecessidadeValor.FK_RelacaoNecessidadesValor)
-                If Not recRelacaoNecVal.IsNew Then
-                    ' The needs-list value takes the requisition and invoice-register keys
-                    ' returned by the service for that value, and leaves this commitment's.
-                    recRelacaoNecVal.FK_RequisicaoProduto = RelacaoNecessidadesService.GetOutroPKRequisicaoDaRelacaoNecessidades(recProdEncargoRelNecessidadeValor.FK_RelacaoNecessidadesValor)
-                    recRelacaoNecVal.FK_RegistoDiarioFaturas = RelacaoNecessidadesService.GetOutroPKRDFDaRelacaoNecessidades(recProdEncargoRelNecessidadeValor.FK_RelacaoNecessidadesValor)
-                    recRelacaoNecVal.Save(LogUtilizadorIP)
-                    Dim recRelNec = New ContabilidadeDAL.DALContab.M_RelacaoNecessidades(recRelacaoNecVal.FK_RelacaoNecessidades)
-                    ' A closed needs list is reopened because one of its values is free again. One
-                    ' that is already open is not saved again.
-                    If Not recRelNec.IsNew AndAlso recRelNec.EncerradaHasValue AndAlso recRelNec.Encerrada Then
-                        recRelNec.Encerrada = False
-                        recRelNec.Save(LogUtilizadorIP)
-                    End If
+            For Each drLink As System.Data.DataRow In dsLinks.Tables(0).Rows
+                Dim IDRelNecVal As Integer = Data.DataRows.Try(drLink, "FK_RelacaoNecessidadesValor", 0)
+                If IDRelNecVal <> 0 Then
+                    'repõe a quantidade temporária
+                    Dim recRelacaoNecVal = New M_RelacaoNecessidadesValores(IDRelNecVal)
+                    If Not recRelacaoNecVal.IsNew Then
+                        ' The needs-list value takes the requisition and invoice-register keys
+                        ' returned by the service for that value, and leaves this commitment's.
+                        recRelacaoNecVal.FK_RequisicaoProduto = RelacaoNecessidadesService.GetOutroPKRequisicaoDaRelacaoNecessidades(IDRelNecVal)
+                        recRelacaoNecVal.FK_RegistoDiarioFaturas = RelacaoNecessidadesService.GetOutroPKRDFDaRelacaoNecessidades(IDRelNecVal)
+                        recRelacaoNecVal.Save(LogUtilizadorIP)
+                        Dim recRelNec = New ContabilidadeDAL.DALContab.M_RelacaoNecessidades(recRelacaoNecVal.FK_RelacaoNecessidades)
+                        ' A closed needs list is reopened because one of its values is free again. One
+                        ' that is already open is not saved again.
+                        If Not recRelNec.IsNew AndAlso recRelNec.EncerradaHasValue AndAlso recRelNec.Encerrada Then
+                            recRelNec.Encerrada = False
+                            recRelNec.Save(LogUtilizadorIP)
+                        End If
 
+                    End If
                 End If
-            End If
+            Next
         End If
         SubSonic.ActiveRecord(Of M_EncargoProduto).Delete(IDProdutoEncargo)
     End Sub
