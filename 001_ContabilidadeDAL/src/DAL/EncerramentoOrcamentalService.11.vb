@@ -110,12 +110,13 @@ abortaTarefa:
 
             Dim errosProcessamento As New List(Of String)
 
-            ' ProcessaEncerramentoMes14 still runs when month 13 returned errors. Both error sets
-            ' end up in one list, month 13's first.
+            ' ProcessaEncerramentoMes14 runs only when month 13 returned no errors; otherwise
+            ' month 13's errors are returned alone.
             errosProcessamento.AddRange(ProcessaEncerramentoMes13(idEscola, anoEconomico,
                                                dataInicio, dataFim, dataMovimentoEncerr,
                                                temASE, temAlunos, temProfissional, temEFA, temRecorrente,
                                                utilizadorLog, pBar))
+            If errosProcessamento.Count > 0 Then Return errosProcessamento
 
             ' ProcessaEncerramentoMes14 takes utilizadorLog before the flags, unlike
             ' ProcessaEncerramentoMes13. Keep the argument order when editing either call.
