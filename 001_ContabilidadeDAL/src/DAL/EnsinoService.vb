@@ -129,7 +129,7 @@ Namespace DAL
             Dim DS = DB.Select(D_POCEEscola.Columns.PK_PoceEscola,
                                          D_POCEEscola.Columns.FK_EscolaAgrupamento,
                                          D_POCEEscola.Columns.NomeEscola,
-                                         D_POCEEscola.Columns.CodigoEscola).From(D_POCEEscola.Schema) _
+                                         D_POCEEscola.Columns.CodigoPOCEscola).From(D_POCEEscola.Schema) _
                          .Where(D_POCEEscola.Columns.NivelEnsino).IsEqualTo(IDNivelEnsino) _
                          .And(D_POCEEscola.Columns.AnoLetivo).IsEqualTo(AnoLetivo).ExecuteDataSet
 
@@ -141,8 +141,8 @@ Namespace DAL
                 LRes.Add(New DTOPOCEEscola(DataRows.Try(DR, D_POCEEscola.Columns.PK_PoceEscola, 0),
                                            IDEscola,
                             DataRows.Try(DR, D_POCEEscola.Columns.NomeEscola, ""),
-                            DataRows.Try(DR, D_POCEEscola.Columns.CodigoEscola, ""),
-                            DataRows.Try(DR, D_POCEEscola.Columns.CodigoEscola, ""),
+                            DataRows.Try(DR, D_POCEEscola.Columns.CodigoPOCEscola, ""),
+                            DataRows.Try(DR, D_POCEEscola.Columns.CodigoPOCEscola, ""),
                             Ativa))
             Next
             Return LRes
@@ -280,6 +280,7 @@ Namespace DAL
 
             For Each DR As DataRow In DTEnsino.Rows
                 Dim IDEscola = DataRows.Try(DR, D_EscolasAgrupamento.Columns.PK_EscolaAgrupamento, 0)
+                If LRes.Exists(Function(x) x._FKEscolaAgrupamento = IDEscola) Then Continue For
                 Dim Nome As String = DataRows.Try(DR, D_EscolasAgrupamento.Columns.NomeEscola, "")
                 Dim ACTIVA As Boolean = DataRows.Try(DR, D_EscolasAgrupamento.Columns.Activa, False)
 
@@ -723,13 +724,13 @@ Namespace DAL
         Public Sub AtribuirCodigosContas(IDNivelEnsino As Integer, AnoLetivo As Integer, IDEscolaAgrup As Integer, UtilizadorLog As String, TemInovarProfissional As Boolean,
                                          TemEFA As Boolean, TemAlunos As Boolean, TemRecorrente As Boolean)
 
-            ' The teaching type list is read before taking the lock. Types saved by another thread
-            ' between this read and the lock still look unsaved here.
-            Dim LTipoEnsino As List(Of DTOPOCETipoEnsino) = GetTipoEnsino(IDNivelEnsino, IDEscolaAgrup, AnoLetivo)
+            ' The teaching type list is read inside the lock, so types saved by another thread
+            ' are seen here.
 
             ' The lock object is Shared, so this block is serialized across every EnsinoService
             ' instance in the process, not just this one.
             SyncLock _semaforo
+                Dim LTipoEnsino As List(Of DTOPOCETipoEnsino) = GetTipoEnsino(IDNivelEnsino, IDEscolaAgrup, AnoLetivo)
 
                 Dim LEscolas As List(Of DTOPOCEEscola) = GetEscolas(IDNivelEnsino, AnoLetivo, TemInovarProfissional, TemEFA, TemAlunos, TemRecorrente)
 
@@ -770,6 +771,7 @@ Namespace DAL
                             '----------------------------------------------------------
                             If Not E._Ativa Then
                                 RetirarEscola(PKEscola)
+                                Continue For
                             End If
 
                         End If
