@@ -426,6 +426,7 @@ Public Class EstatisticaDespesaService
         Dim dt As New DataTable
 
         Get_ListaFFs(Ano, IDEscola)
+        Get_FoliosParqueEscolar(Ano, IDEscola)
         Get_RelParqueEscolar(Ano, IDEscola)
         Get_CompParqueEscolar(Ano, IDEscola)
 
@@ -543,6 +544,7 @@ Public Class EstatisticaDespesaService
         Dim dt As New DataTable
 
         Get_ListaFFs(Ano, IDEscola)
+        Get_FoliosParqueEscolar(Ano, IDEscola)
         Get_CompParqueEscolar(Ano, IDEscola)
 
         Dim TabelaPOC As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(Ano)
@@ -648,11 +650,11 @@ Public Class EstatisticaDespesaService
                 ' them in the year.
                 sql &= "(SELECT SUM(" & M_Encargo.ValorTotalComIvaColumn.QualifiedName & ") AS T "
                 sql &= "FROM " & Tables.M_Encargo & " "
-                sql &= "WHERE (" & M_Encargo.AnoEconomicoColumn.QualifiedName & " = @an) AND (" & M_Encargo.FK_FolioColumn.QualifiedName & " NOT IN " & UtilService.BuildIN(LFolios) & ") AND (NOT (" & M_Encargo.DataPagamentoColumn.QualifiedName & " IS NULL))) AS Pagamento "
+                sql &= "WHERE (" & M_Encargo.AnoEconomicoColumn.QualifiedName & " = @an) AND (" & M_Encargo.FK_FolioColumn.QualifiedName & " NOT IN " & UtilService.BuildIN(LFolios) & ") AND (" & M_Encargo.FK_FolioColumn.QualifiedName & " IN (SELECT " & D_Folio.PK_FolioColumn.QualifiedName & " FROM " & Tables.D_Folio & " WHERE " & D_Folio.FK_EscolaColumn.QualifiedName & " = @IDEscola)) AND (NOT (" & M_Encargo.DataPagamentoColumn.QualifiedName & " IS NULL))) AS Pagamento "
                 sql &= "FROM " & Tables.M_Encargo & " "
-                sql &= "WHERE (" & M_Encargo.AnoEconomicoColumn.QualifiedName & " = @an) AND (" & M_Encargo.FK_FolioColumn.QualifiedName & " NOT IN " & UtilService.BuildIN(LFolios) & ") "
+                sql &= "WHERE (" & M_Encargo.AnoEconomicoColumn.QualifiedName & " = @an) AND (" & M_Encargo.FK_FolioColumn.QualifiedName & " NOT IN " & UtilService.BuildIN(LFolios) & ") AND (" & M_Encargo.FK_FolioColumn.QualifiedName & " IN (SELECT " & D_Folio.PK_FolioColumn.QualifiedName & " FROM " & Tables.D_Folio & " WHERE " & D_Folio.FK_EscolaColumn.QualifiedName & " = @IDEscola)) "
 
-                dt = Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, Parameter(Of Integer)("an", an))
+                dt = Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, Parameter(Of Integer)("an", an), Parameter(Of Integer)("IDEscola", IDEscola))
                 ' SUM without GROUP BY returns one row even when nothing matches, so this check
                 ' passes and the NULL sums reach Try.
                 If dt.Rows.Count > 0 Then
