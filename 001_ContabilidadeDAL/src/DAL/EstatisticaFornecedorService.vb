@@ -134,7 +134,12 @@ Public Class EstatisticaFornecedorService
         ' - - - - - - - - - - - - - - -
         'Verifico Fornecedores Ases e Cont. Que são os mesmo e adiciono.
         ' - - - - - - - - - - - - - - -
-        For Each Item As Integer In DictFornecedoresCont.Keys
+        For Each Item As Integer In DictFornecedoresCont.Keys.ToList
+            'Já incluído noutro fornecedor com o mesmo NIF.
+            If _DictFornecedoresComuns.Values.Any(Function(l) l.Contains(Item)) Then
+                DictFornecedoresCont.Remove(Item)
+                Continue For
+            End If
             Dim FornecedoresIguais As New List(Of Integer) From {Item}
             'Só se o item for fornecedor da contab.
             If Item > 0 Then
