@@ -193,11 +193,11 @@ Public Class EstatisticaReceitaService
 
         strQuery = "SELECT SUM(" & l._NomeTabelaPCampos & "ValorDebito) AS D, SUM(" & l._NomeTabelaPCampos & "ValorCredito) AS C, " & l._NomeTabelaPCampos & "ContaPOC, LEFT(" & l._NomeTabelaPCampos & "ContaPOC,4) AS Conta, "
         ' Derives each row's funding-source code so it can be matched against the list below.
-        ' Without a '#' in ContaPOC, the code comes from the description if it holds '»',
+        ' Without a '#' in ContaPOC, the code comes from the description if it holds ' » ' from character 4 on,
         ' otherwise from the last 3 characters of the account. With a '#', see the two branches
         ' that follow.
         strQuery &= "case when ( CHARINDEX('#', " & l._NomeTabelaPCampos & "ContaPOC) = 0 ) then "
-        strQuery &= "  case when ( CHARINDEX('»', " & l._NomeTabelaPCampos & "DescricaoLancamento) <> 0 ) then "
+        strQuery &= "  case when ( CHARINDEX(' » ', " & l._NomeTabelaPCampos & "DescricaoLancamento) >= 4 ) then "
         ' Expects a description shaped like 'FF-123 » ...'. Reading starts at character 4, and the
         ' length is the position of ' » ' minus 4. For 'FF-123 » x', ' » ' sits at position 7, so
         ' this yields '123'.
@@ -420,11 +420,11 @@ Public Class EstatisticaReceitaService
                 ' DataLiquidacao.
                 strQuery &= "(SELECT SUM(" & M_ReceitasNaoCobradas.MontanteCobradoColumn.QualifiedName & ") AS T "
                 strQuery &= "FROM " & Tables.M_ReceitasNaoCobradas & " "
-                strQuery &= "WHERE (" & M_ReceitasNaoCobradas.AnoEconomicoColumn.QualifiedName & " = @an ) AND (NOT (" & M_ReceitasNaoCobradas.DataLiquidacaoColumn.QualifiedName & " IS NULL))) AS Recebimento "
+                strQuery &= "WHERE (" & M_ReceitasNaoCobradas.AnoEconomicoColumn.QualifiedName & " = @an ) AND (" & M_ReceitasNaoCobradas.FK_EscolaColumn.QualifiedName & " = @IDEscola) AND (NOT (" & M_ReceitasNaoCobradas.DataLiquidacaoColumn.QualifiedName & " IS NULL))) AS Recebimento "
                 strQuery &= "FROM " & Tables.M_ReceitasNaoCobradas & " "
-                strQuery &= "WHERE (" & M_ReceitasNaoCobradas.AnoEconomicoColumn.QualifiedName & " = @an) "
+                strQuery &= "WHERE (" & M_ReceitasNaoCobradas.AnoEconomicoColumn.QualifiedName & " = @an) AND (" & M_ReceitasNaoCobradas.FK_EscolaColumn.QualifiedName & " = @IDEscola) "
 
-                dt = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strQuery, SQL.Parameter(Of Integer)("an", a))
+                dt = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strQuery, SQL.Parameter(Of Integer)("an", a), New SqlClient.SqlParameter() {SQL.Parameter(Of Integer)("IDEscola", IDEscola)})
 
                 If dt.Rows.Count > 0 Then
                     Liquidação.Add(a, UtilService.Arredonda(Extensions.Data.DataRows.Try(Of Double)(dt.Rows(0), "Liquidacao", 0), 2))
