@@ -261,6 +261,8 @@ Partial Public Class ExpMovimentos
                 .Where(TabLancPoc._NomeTabelaPCampos + "[FK_EncargoSASE]").IsEqualTo(FKEncargoEstornadoSase) _
                 .And(TabLancPoc._NomeTabelaPCampos + "[AnulacaoDePK_LancamentoPOC]").IsNull() _
                 .And(TabLancPoc._NomeTabelaPCampos + "[CodigoTipoLancamento]").In(New List(Of String) From {OrigemLancamento.RDF.NomeReduzido, OrigemLancamento.RDFLIBERTMONT.NomeReduzido, OrigemLancamento.RDFRELNEC.NomeReduzido}).ExecuteDataSet.Tables(0)
+        Else
+            Return Tuple.Create(Of String, String)("", "")
         End If
 
         ' The first row of year Ano wins if several remain.
