@@ -138,8 +138,8 @@ Namespace DAL
                                 If If(NIFFornecedor.HasValue, NIFFornecedor = 0, True) Then 'tornava as variáveis superiores "Not Recognized"
                                     If DictFornc("F_ASE").ContainsKey(FEncargo.FK_Fornecedor) Then
                                         Dim fnc = DictFornc("F_ASE")(FEncargo.FK_Fornecedor)
-                                        If Not fnc = "" AndAlso (fnc.Length >= 9) Then
-                                            ' The length test is on the raw stored value, and the
+                                        If Not fnc = "" AndAlso (ExtractDigits(fnc).Length >= 9) Then
+                                            ' The length test is on the ExtractDigits result, and the
                                             ' first 9 characters of the ExtractDigits result are
                                             ' kept. For example, "123456789" gives 123456789.
                                             NIFFornecedor = CInt(Left(ExtractDigits(fnc), 9))
@@ -150,7 +150,7 @@ Namespace DAL
                                 If If(NIFFornecedor.HasValue, NIFFornecedor = 0, True) Then 'tornava as variáveis superiores "Not Recognized"
                                     If DictFornc("A").ContainsKey(FEncargo.FK_AlunoFornecedor) Then
                                         Dim fnc = DictFornc("A")(FEncargo.FK_AlunoFornecedor)
-                                        If Not fnc = "" AndAlso (fnc.Length >= 9) Then
+                                        If Not fnc = "" AndAlso (ExtractDigits(fnc).Length >= 9) Then
                                             NIFFornecedor = CInt(Left(ExtractDigits(fnc), 9))
                                         End If
                                     End If
@@ -159,7 +159,7 @@ Namespace DAL
                                 If If(NIFFornecedor.HasValue, NIFFornecedor = 0, True) Then 'tornava as variáveis superiores "Not Recognized"
                                     If DictFornc("P").ContainsKey(FEncargo.FK_PessoalFornecedor) Then
                                         Dim fnc = DictFornc("P")(FEncargo.FK_PessoalFornecedor)
-                                        If Not fnc = "" AndAlso (fnc.Length >= 9) Then
+                                        If Not fnc = "" AndAlso (ExtractDigits(fnc).Length >= 9) Then
                                             NIFFornecedor = CInt(Left(ExtractDigits(fnc), 9))
                                         End If
                                     End If
@@ -168,7 +168,7 @@ Namespace DAL
                                 If If(NIFFornecedor.HasValue, NIFFornecedor = 0, True) Then 'tornava as variáveis superiores "Not Recognized"
                                     If DictFornc("F").ContainsKey(FEncargo.FK_Fornecedor) Then
                                         Dim fnc = DictFornc("F")(FEncargo.FK_Fornecedor)
-                                        If Not fnc = "" AndAlso (fnc.Length >= 9) Then
+                                        If Not fnc = "" AndAlso (ExtractDigits(fnc).Length >= 9) Then
                                             NIFFornecedor = CInt(Left(ExtractDigits(fnc), 9))
                                         End If
                                     End If
@@ -562,9 +562,9 @@ Namespace DAL
                                     autsas = Result._Encargo._NumeroAutorizacaoPag
                                     If doc = "" Then
                                         If Result._Encargo._FKRelNecessidades <> 0 Then
-                                            doc = "RELNEC_" & Result._Encargo._FKRelNecessidades
+                                            doc = "RELNEC_S_" & Result._Encargo._FKRelNecessidades
                                         Else
-                                            doc = "RDF_" & Result._Encargo._FKEncargo
+                                            doc = "RDF_S_" & Result._Encargo._FKEncargo
                                         End If
                                     End If
                                     If cab = "" AndAlso Result._Encargo._NumeroRelNecessidades <> 0 Then
