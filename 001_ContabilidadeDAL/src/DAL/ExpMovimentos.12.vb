@@ -41,7 +41,7 @@ Partial Public Class ExpMovimentos
         Dim contravalor = 0.0
         Dim rat2 As Integer = 0
 
-        Dim LTodosFiltrados = LMov.FindAll(Function(x) (x._TipoEncerrAbertura = "AA" & "AAC" & "AAG" & "AAR" & "AAS" & "AP" & "AR") Or (x._PKPlanoOrcamental = 0 And Right(x._PkPOC_conta, 1) = "." And x._PkPOC_conta <> "25111." And x._PkPOC_conta <> "25112.")) '' It will handle the plano de orcamento quando 0 i.e. para as contas que não estão no ORC_POC_Ligacao
+        Dim LTodosFiltrados = LMov.FindAll(Function(x) (Array.IndexOf(New String() {"AA", "AAC", "AAG", "AAR", "AAS", "AP", "AR"}, x._TipoEncerrAbertura) >= 0) Or (x._PKPlanoOrcamental = 0 And Right(x._PkPOC_conta, 1) = "." And x._PkPOC_conta <> "25111." And x._PkPOC_conta <> "25112.")) '' It will handle the plano de orcamento quando 0 i.e. para as contas que não estão no ORC_POC_Ligacao
 
         ' Only the filtered movements count toward the debit total; no match gives zero.
         Dim Debito = LTodosFiltrados.Sum(Function(x) x._ValorDebito)
