@@ -176,11 +176,11 @@ Namespace DAL
                     _DcPKANuladoPK.Add(RDF._PKLancamentoConta, RDF._AnulacaoDePK)
                 End If
             Next
-            ' Any RDFRELNEC key that has no row in _LRDFS is loaded by key for Ano and appended.
-            ' The builders then get rows for every RDFRELNEC key gathered above.
+            ' Any entry reversed by an RDFRELNEC entry that has no row in _LRDFS is loaded by key
+            ' for Ano and appended. The builders then also get rows for those reversed entries.
             Dim LPKsRRDFForaMes As New List(Of Integer)
-            For Each PK In LPKsLanEX
-                If Not _DcPKANuladoPK.ContainsKey(PK) Then
+            For Each PK In _DcPKANuladoPK.Values
+                If PK > 0 AndAlso Not _DcPKANuladoPK.ContainsKey(PK) AndAlso Not LPKsRRDFForaMes.Contains(PK) Then
                     LPKsRRDFForaMes.Add(PK)
                 End If
             Next
@@ -657,6 +657,9 @@ Namespace DAL
 
                     Case "ORCDESPDOTCAT"
                         Dim ExpMovORCDESP As PExp = Get_PExp_ORCDESP(Ano, AnoLetivo, LPKLan, LLancamentos, Lancamento._FKOrcamentoDespesaValor, "ORCDESPDOTCAT", CodigoClassLanc, ZData, Lancamento._AnulacaoDePK, _LRDFS, _LRDFS_ASE)
+                        If ExpMovORCDESP Is Nothing OrElse Trim(ExpMovORCDESP.n_exp) = "" Then
+                            Continue For
+                        End If
                         If Lista.Exists(Function(e) e = ExpMovORCDESP) Then
                             Lista.Where(Function(w) w = ExpMovORCDESP).First.p_vrb.AddRange(ExpMovORCDESP.p_vrb)
                         Else
