@@ -173,7 +173,7 @@ Partial Public Class ExpRequisicaoFundos
         Dim TpTotOutrosDesc As New EXP_POCE.JS_ReqFundos.PTot
 
         TpTotOutrosDesc.tipo_tot = "OTR"
-        TpTotOutrosDesc.mnt_tot = UtilService.Arredonda(TotalOutrosDesc + OutrasPensoes, 2)
+        TpTotOutrosDesc.mnt_tot = UtilService.Arredonda(TotalOutrosDesc + OutrasPensoes + OutrasPensoesRegistoManual, 2)
         LValor.Add(TpTotOutrosDesc)
 
         Return LValor
