@@ -103,7 +103,7 @@ Namespace DAL
                 Dim CodVinc As Integer = dr.Try("CodVinc", 8)
                 DadosPE.CodVinculo = Indice100D.Try(CodVinc, 0)
                 DadosPE.CodVinculo_V2 = Indice100ND.Try(CodVinc, 0)
-                DadosPE.Indice = GetIndiceNivel(dr.Try(Of String)("Docente", ""), dr.Try(Of String)("Indice", ""), dr.Try(Of String)("Escalao", ""))
+                DadosPE.Indice = GetIndiceNivel(Docente, dr.Try(Of String)("Indice", ""), dr.Try(Of String)("Escalao", ""))
                 DadosPE.HorarioSemanal = dr.Try(Of Double)("HorarioSemanal", 0)
                 DadosPE.HorarioCompleto = dr.Try(Of Double)("HorarioCompleto", 0)
 
@@ -215,7 +215,7 @@ Namespace DAL
                     Dim CodVinc As Integer = dr.Try("CodVinc", 8)
                     DadosPE.CodVinculo = Indice100D.Try(CodVinc, 0)
                     DadosPE.CodVinculo_V2 = Indice100ND.Try(CodVinc, 0)
-                    DadosPE.Indice = GetIndiceNivel(dr.Try(Of String)("Docente", ""), dr.Try(Of String)("Indice", ""), dr.Try(Of String)("Escalao", ""))
+                    DadosPE.Indice = GetIndiceNivel(Docente, dr.Try(Of String)("Indice", ""), dr.Try(Of String)("Escalao", ""))
 
                     Dim AnoDescricao As String = Ano
                     ' Additional months above 12 are mapped to their ordinary month before the
@@ -269,19 +269,20 @@ Namespace DAL
 
                     DadosPE.NIF = dr.Try(Of String)("CF", "0")
                     Dim VencimentoBase As Double = 0
-                    ' Index "0" leaves the base salary at 0. Otherwise the index must be numeric,
+                    ' Index "0" leaves the base salary at 0, and so does an empty index unless a
+                    ' teacher's RemuneracaoTransitoria applies. Otherwise the index must be numeric,
                     ' since it is converted to Integer on the call. A teacher's positive
                     ' RemuneracaoTransitoria takes precedence over the index table.
                     If DadosPE.Indice <> "0" Then
                         If Docente = "S" Then
                             If dr.Try(Of Double)("RemuneracaoTransitoria", 0) > 0 Then
                                 VencimentoBase = dr.Try(Of Double)("RemuneracaoTransitoria", 0)
-                            Else
+                            ElseIf DadosPE.Indice <> "" Then
                                 VencimentoBase = GetVencimentoBasePeloIndice(Indice100DocentesAno,
                                                                                  Indice100NDocentesAno, DadosPE.Indice,
                                                                                  Docente = "S")
                             End If
-                        Else
+                        ElseIf DadosPE.Indice <> "" Then
                             VencimentoBase = GetVencimentoBasePeloIndice(Indice100DocentesAno, Indice100NDocentesAno,
                                                                          DadosPE.Indice, Docente = "S")
                         End If
