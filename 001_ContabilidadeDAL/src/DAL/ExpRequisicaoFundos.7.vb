@@ -219,8 +219,8 @@ Namespace DAL
                 Dim p As New EXP_POCE.JS_ReqFundos.PGuias
                 Dim nguia As String = (New GuiasService).GetNumGuiaReceitaParaIGEFE(n)
                 If Pessoal Then
-                    ' The converted number is looked up among the raw numbers gathered above.
-                    If LnGuiasReemb.Contains(nguia) Then
+                    ' The raw number is looked up among the raw numbers gathered above.
+                    If LnGuiasReemb.Contains(n) Then
                         p.n_guia = "GRP" & nguia
                     Else
                         p.n_guia = "NRP" & nguia
