@@ -141,7 +141,7 @@ Partial Public Class ExpRequisicaoFundos
         ' The month filter is in HAVING because it tests a grouped column. Groups whose sum nets
         ' to exactly 0 are left out.
         strSQL &= "HAVING (Vencimentos.Mes IN " & UtilService.BuildIN(LMeses, "") & ") AND (SUM(VencimentosAbonos.Valor) <> 0) "
-        strSQL &= "UNION "
+        strSQL &= "UNION ALL "
         strSQL &= "SELECT Vencimentos.FK_Pessoal, Vencimentos.Mes, Vencimentos.FonteFinanciamento, 0 AS TotalReceber, 0.0 AS TotalAbono, 0 AS TipoAbono, 0 AS Retroactivo, SUM(VencimentosDescontos.Valor) AS TotalDesconto, Descontos.TipoDesconto, CAST('' AS VARCHAR(50)) AS CodigoInterno "
         strSQL &= "FROM Vencimentos INNER JOIN "
         strSQL &= "VencimentosDescontos ON Vencimentos.PK_Vencimento = VencimentosDescontos.FK_Vencimento INNER JOIN "
