@@ -30,7 +30,7 @@ Partial Public Class ExpMovimentos
         Dim DictReqFundosEstornadas As New Dictionary(Of Integer, Integer)
         ' Reversal rows are the year-Ano requests with a negative NumeroRequisicao.
         Dim DsReqFundosEstornadas As DataSet = DB.Select(M_RequisicaoFundos.PK_RequisicaoFundosColumn.QualifiedName, M_RequisicaoFundos.NumeroRequisicaoColumn.QualifiedName) _
-            .From(M_RequisicaoFundos.Schema).Where(M_RequisicaoFundos.Columns.NumeroRequisicao).IsLessThan(0).And(M_RequisicaoFundos.Columns.AnoEconomico).IsEqualTo(Ano).ExecuteDataSet()
+            .From(M_RequisicaoFundos.Schema).Where(M_RequisicaoFundos.Columns.NumeroRequisicao).IsLessThan(0).And(M_RequisicaoFundos.Columns.AnoEconomico).IsEqualTo(Ano).And(M_RequisicaoFundos.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteDataSet()
 
         '(2) LpksReq > 0: Requisições Futuras (reais)
         Dim DsReqFundos As DataSet = DB.Select(M_RequisicaoFundos.PK_RequisicaoFundosColumn.QualifiedName, M_RequisicaoFundos.NumeroRequisicaoColumn.QualifiedName) _
@@ -172,7 +172,7 @@ Partial Public Class ExpMovimentos
         '(1) Receitas a Estornar: NumeroLancamento NEGATIVO
         Dim DictReceitasNCEstornadas As New Dictionary(Of Integer, Integer)
         Dim DsReceitasNCEstornadas As DataSet = DB.Select(M_ReceitasNaoCobradas.PK_ReceitaNaoCobradaColumn.QualifiedName, M_ReceitasNaoCobradas.NumeroRecebimentoColumn.QualifiedName) _
-            .From(M_ReceitasNaoCobradas.Schema).Where(M_ReceitasNaoCobradas.Columns.NumeroRecebimento).IsLessThan(0).And(M_ReceitasNaoCobradas.Columns.AnoEconomico).IsEqualTo(Ano).ExecuteDataSet()
+            .From(M_ReceitasNaoCobradas.Schema).Where(M_ReceitasNaoCobradas.Columns.NumeroRecebimento).IsLessThan(0).And(M_ReceitasNaoCobradas.Columns.AnoEconomico).IsEqualTo(Ano).And(M_ReceitasNaoCobradas.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteDataSet()
         '(2) LpksReceita > 0: Receitas Futuras (reais)
         Dim DsReceitasNC As DataSet = DB.Select(M_ReceitasNaoCobradas.PK_ReceitaNaoCobradaColumn.QualifiedName, M_ReceitasNaoCobradas.NumeroRecebimentoColumn.QualifiedName) _
             .From(M_ReceitasNaoCobradas.Schema).Where(M_ReceitasNaoCobradas.Columns.PK_ReceitaNaoCobrada).In(LpksReceita).And(M_ReceitasNaoCobradas.Columns.NumeroRecebimento).IsGreaterThan(0).ExecuteDataSet()
