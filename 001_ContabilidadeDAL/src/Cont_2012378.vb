@@ -75,8 +75,8 @@ Friend Class Cont_2012378
 
                 ' The fourth field after '#' is the current suffix. For example, "62351#a_b_c_2"
                 ' with ContaDest "_3" becomes "62351#a_b_c_3". With fewer than four fields, folhaC
-                ' stays empty, Replace returns the code unchanged, and only ModifiedOn and
-                ' ModifiedBy change.
+                ' stays empty, the code is left unchanged, and only ModifiedOn and ModifiedBy
+                ' change.
                 Dim paramS = Split(ctsplit(1), "_")
                 If UBound(paramS) >= 3 Then
                     folhaC = "_" & paramS(3)
@@ -84,7 +84,11 @@ Friend Class Cont_2012378
                 ' Entries already ending in the target suffix are not touched.
                 If Not ContaPOC.EndsWith(ContaDest) Then
 
-                    Dim ContaPOC_new = Replace(ContaPOC, folhaC, ContaDest)
+                    Dim ContaPOC_new = ContaPOC
+                    If folhaC <> "" Then
+                        Dim posFolha As Integer = ContaPOC.LastIndexOf(folhaC, StringComparison.Ordinal)
+                        ContaPOC_new = ContaPOC.Substring(0, posFolha) & ContaDest & ContaPOC.Substring(posFolha + folhaC.Length)
+                    End If
                     ' Single quotes are doubled so the new code is a valid SQL literal.
                     Dim strUp As String = "UPDATE M_LancamentoPOC SET ContaPOC = '" & Replace(ContaPOC_new, "'", "''") & "', ModifiedON = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (PK_LancamentoPOC = " & PK_Lancamento & ")"
                     SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strUp, SQL.EmptyParam)
