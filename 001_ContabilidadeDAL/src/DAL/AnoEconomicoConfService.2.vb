@@ -203,7 +203,7 @@ Namespace DAL
                     Dim PK_RubricaOrcamental As Integer = rw.Try("PK_RubricaOrcamental", 0)
 
                     StrSQL = "UPDATE D_ReceitasEstado SET FK_Escola = -1, AnoEconomico = -1*AnoEconomico, FK_FonteFinanciamento = -1*FK_FonteFinanciamento, ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG" &
-                    " WHERE (PK_ReceitaEstado = @PKReceita) "
+                    " WHERE (PK_ReceitaEstado = @PKReceita) AND (AnoEconomico = 2018) "
                     SQL.X(SubsonicProviderHelpers.Contabilidade, StrSQL, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKReceita", PK_ReceitaEstado))
 
                     StrSQL = "UPDATE D_RubricasOrcamentais SET FK_Escola = -1, AnoEconomico = -1*AnoEconomico, FK_ReceitaEstado = -1* FK_ReceitaEstado, ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG" &
