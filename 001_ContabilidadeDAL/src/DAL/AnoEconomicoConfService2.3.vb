@@ -435,13 +435,12 @@ Partial Public Class AnoEconomicoConfService2
         ' With no matching rubric nothing is deleted, so the year's folios are left untouched
         ' rather than filtered against an empty list.
         If ListRubrica.Count > 0 Then
-            ' Despite the comment above, this keeps the folios tied to the listed rubrics and
-            ' deletes every other folio of the year. Folios whose description mentions column 6
-            ' are also kept. REPLACE makes both spellings match, e.g. 'Receita COLUNA 6' becomes
-            ' 'Receita COLUNA6' and matches '%COLUNA6%'.
+            ' Deletes the folios of the year tied to the listed rubrics. Folios whose description
+            ' mentions column 6 are kept. REPLACE makes both spellings match, e.g. 'Receita
+            ' COLUNA 6' becomes 'Receita COLUNA6' and matches '%COLUNA6%'.
             GeneratedSQl = "DELETE FROM " & Tables.D_Folio & " " &
                                "WHERE (" & D_Folio.Columns.AnoEconomico & " = @NovoAno) " &
-                               "AND (" & D_Folio.Columns.FK_RubricaDaContabilidade & " NOT IN " & UtilService.BuildIN(ListRubrica) & ")" &
+                               "AND (" & D_Folio.Columns.FK_RubricaDaContabilidade & " IN " & UtilService.BuildIN(ListRubrica) & ")" &
                                " AND REPLACE(" & D_Folio.Columns.Descricao & ",'COLUNA 6','COLUNA6') NOT LIKE '%COLUNA6%'"
             SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, GeneratedSQl, SQL.Parameter("NovoAno", NovoAno))
         End If
