@@ -20,9 +20,9 @@ Class Cont_2012595
     Private _logVersao As String = "Atualizacao 2012.595"
 
     Public Overrides Sub ChildRun(pkEscola As Integer)
-        ' The LIKE keeps codes with at least five dot-separated parts that end in .77. REPLACE
-        ' then rewrites every ".77" in those codes, not only the last one.
-        Dim query As String = "UPDATE D_ReceitasEstado SET Rubrica=REPLACE(Rubrica,'.77','.78'), ModifiedOn=GETDATE(), ModifiedBy='" & _logVersao & "' WHERE AnoEconomico=2024 AND Rubrica LIKE '%.%.%.%.77'"
+        ' The LIKE keeps codes with at least five dot-separated parts that end in .77. Only the
+        ' final ".77" is rewritten.
+        Dim query As String = "UPDATE D_ReceitasEstado SET Rubrica=LEFT(Rubrica,LEN(Rubrica)-3)+'.78', ModifiedOn=GETDATE(), ModifiedBy='" & _logVersao & "' WHERE AnoEconomico=2024 AND Rubrica LIKE '%.%.%.%.77'"
         SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, query, SQL.EmptyParam)
 
         'Creates entries in table D_ReceitasEstado for year "ano"
@@ -37,7 +37,7 @@ Class Cont_2012595
 
         ' The year filter is part of the join condition, so only value rows joined to a
         ' matching E_OrcamentoReceita row are recoded.
-        query = "UPDATE E_OrcamentoReceitaValores SET E_OrcamentoReceitaValores.Rubrica=REPLACE(E_orcamentoReceitaValores.Rubrica,'.77','.78'), E_OrcamentoReceitaValores.ModifiedOn=GETDATE(), E_OrcamentoReceitaValores.ModifiedBy='" & _logVersao & "' FROM E_OrcamentoReceita INNER JOIN E_OrcamentoReceitaValores ON Pk_OrcamentoReceita=Fk_OrcamentoReceita AND AnoEconomico=2024 AND Rubrica LIKE '%.%.%.%.77'"
+        query = "UPDATE E_OrcamentoReceitaValores SET E_OrcamentoReceitaValores.Rubrica=LEFT(E_orcamentoReceitaValores.Rubrica,LEN(E_orcamentoReceitaValores.Rubrica)-3)+'.78', E_OrcamentoReceitaValores.ModifiedOn=GETDATE(), E_OrcamentoReceitaValores.ModifiedBy='" & _logVersao & "' FROM E_OrcamentoReceita INNER JOIN E_OrcamentoReceitaValores ON Pk_OrcamentoReceita=Fk_OrcamentoReceita AND AnoEconomico=2024 AND Rubrica LIKE '%.%.%.%.77'"
         SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, query, SQL.EmptyParam)
 
 
@@ -55,7 +55,7 @@ Class Cont_2012595
         End If
 
 
-        query = "UPDATE M_ReceitasNaoCobradas SET classificacaoReceita=REPLACE(ClassificacaoReceita,'.77','.78'), ModifiedOn=GETDATE(), ModifiedBy='" & _logVersao & "' WHERE AnoEconomico=2024 AND ClassificacaoReceita LIKE '%.%.%.%.77'"
+        query = "UPDATE M_ReceitasNaoCobradas SET classificacaoReceita=LEFT(ClassificacaoReceita,LEN(ClassificacaoReceita)-3)+'.78', ModifiedOn=GETDATE(), ModifiedBy='" & _logVersao & "' WHERE AnoEconomico=2024 AND ClassificacaoReceita LIKE '%.%.%.%.77'"
         SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, query, SQL.EmptyParam)
 
 
