@@ -48,12 +48,14 @@ Partial Public Class ContabilidadeAnaliticaService
 
         Dim DtCargaHorariaProf As New DataTable
         Try
-            ' When the flag is False or the query throws, the table stays empty and the loop adds
-            ' nothing. The matriculation list below is still requested with the same flag.
+            ' When the flag is False, the table stays empty and the loop adds nothing. A query
+            ' error is passed on to the caller. The matriculation list below is still requested
+            ' with the same flag.
             If TemInovarAlunos Then
                 DtCargaHorariaProf = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Basico, sql, MilaLia.Core.SQL.Parameter(Of Integer)("AnoLetivo", AnoLetivo))
             End If
         Catch ex As Exception
+            Throw
         End Try
 
         Dim ObjLstTurmasDisc As DTOTurmasDisciplinas = ServicoTurmasDisc.GetDisciplinasTurmasAlunosBasico(AnoLetivo, TemInovarAlunos, True)
@@ -275,6 +277,7 @@ Partial Public Class ContabilidadeAnaliticaService
                                            {MilaLia.Core.SQL.Parameter(Of Integer)("AnoLetivo1", AnoLetivo + 1)})
             End If
         Catch ex As Exception
+            Throw
         End Try
 
         Dim ObjLstTurmasDisc As DTOTurmasDisciplinas = ServicoTurmasDisc.GetDisciplinasTurmasAlunosEFA(AnoLetivo, TemEFA, True)
@@ -418,6 +421,7 @@ Partial Public Class ContabilidadeAnaliticaService
                 DtCargaHorariaProf = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Profissional, sql, MilaLia.Core.SQL.Parameter(Of Integer)("AnoLetivo", AnoLetivo))
             End If
         Catch ex As Exception
+            Throw
         End Try
 
         Dim ObjLstTurmasDisc As DTOTurmasDisciplinas = ServicoTurmasDisc.GetDisciplinasTurmasAlunosProfissional(AnoLetivo, TemInovarProfissional, True)
