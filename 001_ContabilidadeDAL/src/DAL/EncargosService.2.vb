@@ -198,7 +198,7 @@ Namespace DAL
                 Dim Data_AutorizacaoPag As String = UtilService.GetValorDataDaBaseDados(Row, M_Encargo.Columns.DataAutorizacaoPagam, "--")
 
                 ' Codes other than 1, 2 and 3 leave the payment type text empty.
-                Select Case CInt(Row("FK_TipoPagamento"))
+                Select Case Row.[Try]("FK_TipoPagamento", 0)
                     Case 1
                         Tipo_Pagamento = "Numerário"
                     Case 2
