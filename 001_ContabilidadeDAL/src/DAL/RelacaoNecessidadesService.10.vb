@@ -68,7 +68,7 @@ Partial Public Class RelacaoNecessidadesService
     End Sub
     Public Sub UpdateValorAcertoIVAEncargoRelNEC_ASE(ByVal FKEncargoProduto As Integer, ByVal FKRelNecProduto As Integer, ByVal ValorAcerto As Double, ByVal UtilizadorLOG As String, ByVal JuntarAoValorJaExistente As Boolean)
 
-        Dim dtEncRelNec As DataTable = DALContab.DB.Select(DALSASE.EncargoProdutoRelNecessidadesProduto.Pk_EncargoProdutoRelNecessidadesProdutoColumn.QualifiedName) _
+        Dim dtEncRelNec As DataTable = DALSASE.DB.Select(DALSASE.EncargoProdutoRelNecessidadesProduto.Pk_EncargoProdutoRelNecessidadesProdutoColumn.QualifiedName) _
             .From(DALSASE.EncargoProdutoRelNecessidadesProduto.Schema) _
             .Where(DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.Fk_EncargoProduto).IsEqualTo(FKEncargoProduto) _
             .And(DALSASE.EncargoProdutoRelNecessidadesProduto.Columns.Fk_RelacaoNecessidadesValor).IsEqualTo(FKRelNecProduto) _
