@@ -124,31 +124,30 @@ Namespace DAL
                                 Case Encargo.FKEncargoSASE > 0
                                     If DictFornc("F_ASE").ContainsKey(Encargo.FK_Fornecedor) Then
                                         Dim NumContribuinteTemp As String = DictFornc("F_ASE")(Encargo.FK_Fornecedor)
-                                        ' The length check is on the raw text, including spaces
-                                        ' and letters. The digits are then extracted and cut to
-                                        ' nine, so "PT 501 234 567" gives 501234567.
-                                        If NumContribuinteTemp <> "" AndAlso NumContribuinteTemp.Length >= 9 Then
+                                        ' The length check is on the extracted digits, which are
+                                        ' then cut to nine, so "PT 501 234 567" gives 501234567.
+                                        If NumContribuinteTemp <> "" AndAlso StringExt.ExtractDigits(NumContribuinteTemp).Length >= 9 Then
                                             nContribuinte = Left(StringExt.ExtractDigits(NumContribuinteTemp), 9)
                                         End If
                                     End If
                                 Case Encargo.FK_AlunoFornecedor > 0
                                     If DictFornc("A").ContainsKey(Encargo.FK_AlunoFornecedor) Then
                                         Dim NumContribuinteTemp As String = DictFornc("A")(Encargo.FK_AlunoFornecedor)
-                                        If NumContribuinteTemp <> "" AndAlso NumContribuinteTemp.Length >= 9 Then
+                                        If NumContribuinteTemp <> "" AndAlso StringExt.ExtractDigits(NumContribuinteTemp).Length >= 9 Then
                                             nContribuinte = Left(StringExt.ExtractDigits(NumContribuinteTemp), 9)
                                         End If
                                     End If
                                 Case Encargo.FK_PessoalFornecedor > 0
                                     If DictFornc("P").ContainsKey(Encargo.FK_PessoalFornecedor) Then
                                         Dim NumContribuinteTemp As String = DictFornc("P")(Encargo.FK_PessoalFornecedor)
-                                        If NumContribuinteTemp <> "" AndAlso NumContribuinteTemp.Length >= 9 Then
+                                        If NumContribuinteTemp <> "" AndAlso StringExt.ExtractDigits(NumContribuinteTemp).Length >= 9 Then
                                             nContribuinte = Left(StringExt.ExtractDigits(NumContribuinteTemp), 9)
                                         End If
                                     End If
                                 Case Else
                                     If DictFornc("F").ContainsKey(Encargo.FK_Fornecedor) Then
                                         Dim NumContribuinteTemp As String = DictFornc("F")(Encargo.FK_Fornecedor)
-                                        If NumContribuinteTemp <> "" AndAlso NumContribuinteTemp.Length >= 9 Then
+                                        If NumContribuinteTemp <> "" AndAlso StringExt.ExtractDigits(NumContribuinteTemp).Length >= 9 Then
                                             nContribuinte = Left(StringExt.ExtractDigits(NumContribuinteTemp), 9)
                                         End If
                                     End If
@@ -518,9 +517,9 @@ Namespace DAL
                                         If FCApag._Encargo._DataAutorizacaoPagamento <> "" Then DataAutorizacao = ToDDMMYYYY_ComTracos(CDateMinha(FCApag._Encargo._DataAutorizacaoPagamento))
                                         NumeroAutorizacao = FCApag._Encargo._NumeroAutorizacaoPag
                                         If FCApag._Encargo._FKRelNecessidades <> 0 Then
-                                            NumeroRelNec = "RELNEC_" & FCApag._Encargo._FKRelNecessidades
+                                            NumeroRelNec = "RELNEC_S_" & FCApag._Encargo._FKRelNecessidades
                                         Else
-                                            NumeroRelNec = "RDF_" & FCApag._Encargo._FKEncargo
+                                            NumeroRelNec = "RDF_S_" & FCApag._Encargo._FKEncargo
                                         End If
                                         If CCabimento = "" AndAlso FCApag._Encargo._NumeroRelNecessidades <> 0 Then CCabimento = FCApag._Encargo._NumeroRelNecessidades
                                         If NumeroRDF = "" AndAlso FCApag._Encargo._NumeroRDF <> 0 Then NumeroRDF = FCApag._Encargo._NumeroRDF
