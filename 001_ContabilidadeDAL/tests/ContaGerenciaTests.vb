@@ -18,4 +18,19 @@ Public Class ContaGerenciaTests
         Assert.Equal("Regu. 01-09-2021 a 31-08-2022 (Mês 13)", DTOContaGerenciaDados.DaDescricaoBalanceteContaGerencia(meses(2), ini, fim))
         Assert.Equal("Apuramento 01-09-2021 a 31-08-2022 (Mês 14)", DTOContaGerenciaDados.DaDescricaoBalanceteContaGerencia(meses(3), ini, fim))
     End Sub
+
+    <Fact>
+    Public Sub APayrollLineWhoseSignedFiguresAddUpToZeroStillEntersTheTrialBalance()
+        ' Opening 100, nothing requested and a 300 slip paid: 100 + 0 + 100 - 200 is zero, yet the line has figures.
+        Dim linhas As New List(Of DTOBalancete)
+        Dim guias As New List(Of DTOGuiaDescSaldos) From {New DTOGuiaDescSaldos(1, 7, "01.01.03", False, 0, "", 5, "111", 0, 300, 300)}
+        Dim m = GetType(ContabilidadeDAL.DAL.BalanceteServiceNew).GetMethod("InsertLineBalanceteRubricaPessoal_V2", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim p = m.GetParameters()
+        m.Invoke(New ContabilidadeDAL.DAL.BalanceteServiceNew(), {New DTOBalancete(0, 7, "01.01.03", 1, 0, "", 5, "111", 0, 0, 0, 0, 0, 0, 0, 0, False, False), linhas, guias,
+                                                                  Activator.CreateInstance(p(3).ParameterType), Activator.CreateInstance(p(4).ParameterType), 3, 5, "111", 0.0, 0.0, 0.0, 100.0, 0.0})
+
+        Dim linha = Assert.Single(linhas)
+        Assert.Equal(300.0, linha.Dispendido_Mes)
+        Assert.Equal(-200.0, linha.Saldo_Transitar)
+    End Sub
 End Class

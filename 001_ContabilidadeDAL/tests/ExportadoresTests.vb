@@ -170,4 +170,42 @@ Public Class ExportadoresTests
         Assert.Contains("""iban"":""PT500035000100012345""", json)
         Assert.DoesNotContain("Banco Apagado", json)
     End Sub
+
+    <Fact>
+    Public Sub IgefeZipEntryKeepsAccentedTextAsUtf8()
+        ' Job: a JSON file added to the IGEFE zip (AgregadorExportacaoIgefe.AddAsJsonToZip), here the
+        ' bank reconciliation of a bank with accented letters in its name.
+        Dim contas As New List(Of DTOExpRecBancariaIGEFE) From {New DTOExpRecBancariaIGEFE With {._DescricaoBanco = "Crédito Agrícola", ._IBAN = "0045"}}
+        Dim dados = AgregadorExportacaoIgefe.GerarRecBancaria(1, "09-03-2020", "3.1", "1234", 2020, 3, contas)
+        Dim adiciona = GetType(AgregadorExportacaoIgefe).GetMethod("AddAsJsonToZip", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Static)
+
+        Using ms As New MemoryStream()
+            Using zip As New ZipOutputStream(ms)
+                zip.IsStreamOwner = False
+                adiciona.Invoke(Nothing, {zip, dados, "ReconciliacaoBancaria.json"})
+                zip.Finish()
+            End Using
+            ms.Position = 0
+            Using zf As New ZipFile(ms)
+                Using r As New StreamReader(zf.GetInputStream(zf.GetEntry("ReconciliacaoBancaria.json")), Encoding.UTF8)
+                    Assert.Contains("""banco"":""Crédito Agrícola""", r.ReadToEnd())
+                End Using
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub PayrollFundsRequestOtherDiscountsTotalHoldsTheManuallyRegisteredPensions()
+        ' Job: the payroll funds request for IGEFE (ExpRequisicaoFundos), the totals lines only.
+        Dim pensoes As New DAL.ExpRequisicaoFundos.dtoVencEntPatronaleOutrasPensoesValores(0, 0, 10, 25.5D, 0)
+        Dim entidade As New List(Of DAL.ExpRequisicaoFundos.dtoVencEntPatronal) From {New DAL.ExpRequisicaoFundos.dtoVencEntPatronal(111, 3, pensoes)}
+        Dim detalhe As New DAL.ExpRequisicaoFundos.dtoVencFuncFF(111, 3, 900, New List(Of DAL.ExpRequisicaoFundos.dtoVencFuncAb),
+                                                                 New List(Of DAL.ExpRequisicaoFundos.dtoVencFuncDesc) From {New DAL.ExpRequisicaoFundos.dtoVencFuncDesc(7, "207", 4.5D)})
+        Dim funcionarios As New List(Of DAL.ExpRequisicaoFundos.dtoVencFuncAbDesc) From {New DAL.ExpRequisicaoFundos.dtoVencFuncAbDesc(1, New List(Of DAL.ExpRequisicaoFundos.dtoVencFuncFF) From {detalhe})}
+
+        Dim r = New DAL.ExpRequisicaoFundos().GetP_Tot_Requisicao(3, 111, New DAL.ExpRequisicaoFundos.dtoVencExpReqFundosPessoal(entidade, funcionarios), True)
+
+        ' Other discounts 4.50, plus the other pensions 10 and the manual ones 25.50.
+        Assert.Equal(40.0, r.Single(Function(t) t.tipo_tot = "OTR").mnt_tot)
+    End Sub
 End Class

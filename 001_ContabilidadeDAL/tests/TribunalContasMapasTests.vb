@@ -154,4 +154,27 @@ Public Class TribunalContasMapasTests
             End Using
         End Using
     End Sub
+
+    ' Job: the contract-situation map names the schema of the year asked for, whatever year was
+    ' asked before, in the year's list and in the full catalogue.
+    <Fact>
+    Public Sub ContractSituationMapNamesTheSchemaOfTheYearAsked()
+        Dim esquema = Function(l As List(Of DetalheMapaTribunal)) l.Single(Function(m) m.Codigo = "CONTRAT_ADM_SIT_CONTRATO").NomeFicheiroXSD
+        Assert.Equal("mapa_3000012_sitcontratos.xsd", esquema(DetalheMapaTribunal.GetLista(2023)))
+        Assert.Equal("mapa_2000547.xsd", esquema(DetalheMapaTribunal.GetLista(2020)))
+        Assert.Equal("mapa_3000012_sitcontratos.xsd", esquema(DetalheMapaTribunal.DaTodos(2023)))
+    End Sub
+
+    ' Job: the financial statements give each class-1 rubric the debit-minus-credit balance of its
+    ' accounts in the closing trial balance.
+    <Fact>
+    Public Sub FinancialStatementsFillTheClass1RubricsFromTheirAccounts()
+        Dim linha = Function(conta As String, d As Double, c As Double) New DTOBalancetePOC(0, conta, "", 0, 0, 0, 0, 0, 0, 0, 0, d, c, False, True)
+        Dim balancete As New List(Of DTOBalancetePOC) From {linha("1111", 100, 0), linha("1181", 40, 0), linha("12111", 250, 50), linha("1311", 0, 30)}
+        Dim valores = CType(GetType(DemonstracoesFinanceirasService).GetMethod("GetValoresBalanceteContas1", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New DemonstracoesFinanceirasService(), {balancete}), Dictionary(Of String, String))
+        Assert.Equal(100.0.ToString("n"), valores("[Saldo_D-C_conta_1111]"))
+        Assert.Equal(40.0.ToString("n"), valores("[Saldo_D-C_conta_118]"))
+        Assert.Equal(200.0.ToString("n"), valores("[Saldo_D-C_conta_12111]"))
+        Assert.Equal((-30.0).ToString("n"), valores("[Saldo_D-C_conta_1311]"))
+    End Sub
 End Class

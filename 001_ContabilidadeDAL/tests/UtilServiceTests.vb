@@ -13,4 +13,17 @@ Public Class UtilServiceTests
         Assert.Equal(-2.68D, UtilService.Arredonda(-2.675D))
         Assert.Equal(3.0, UtilService.Arredonda(2.5, 0))
     End Sub
+
+    <Fact>
+    Public Sub AcertoDeCentimosDasAmortizacoesLevaUmaLinhaACreditoAoTotal()
+        ' An annulled amortisation entry whose 6 accounts hold a credit line (kept as a magnitude
+        ' with ValorNoCredito): 20.00 - 10.00 must become 20.00 - 9.99 to reach the total 10.01.
+        Dim debito As New AuxilioArredondamentosService.DadosArredondamento(1, 0, "642", 20.004, 0, 1, 0, 7, 0)
+        Dim credito As New AuxilioArredondamentosService.DadosArredondamento(2, 0, "6421", -9.998, 0, 1, 0, 7, 0) With {.ValorNoCredito = True}
+        Dim linhas As New List(Of AuxilioArredondamentosService.DadosArredondamento) From {debito, credito}
+        GetType(AuxilioArredondamentosService).GetMethod("TrataCasasDecimaisLancamentosAmort", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(New AuxilioArredondamentosService(), New Object() {linhas, 10.01D, False})
+        Assert.Equal(20.0, debito.Valor)
+        Assert.Equal(9.99, credito.Valor)
+    End Sub
 End Class
