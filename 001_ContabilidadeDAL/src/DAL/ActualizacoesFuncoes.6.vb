@@ -34,8 +34,7 @@ Partial Public Class ActualizacoesFuncoes
         ' deleting.
         If PK_ContaGerencia = Nothing Then Exit Sub
 
-        ' Every key from the query is deleted, even when several contas de
-        ' gerência match.
+        ' Every key from the query is deleted when several contas de gerência match.
         For Each RowData As DataRow In ds.Tables(0).Rows
             PK_ContaGerencia = DataRows.Try(RowData, "PK_ContaGerencia", 0)
             If PK_ContaGerencia = Nothing Then Continue For

@@ -52,12 +52,12 @@ Namespace DAL
 
                 'Envia um email para a galmelio caso a escola tenha 3 casas decimais em alguma natureza/classificação de alguma conta de Gasto/Rendimento
                 If EnviarEmailParaGalmelio = True Then
-                Try
-                    ' Errors are swallowed, so a failed email never stops the current-year
-                    ' correction. This call is gated by EnviarEmailParaGalmelio.
-                    EnviaEmail_EncerramentoAnaliticaNaoCorrigidos(AnoEconomico, NIFEscola, AnoEncerrAnalitica - 1, UtilizadorLOG)
-                Catch ex As Exception
-                End Try
+                    Try
+                        ' Errors are swallowed, so a failed email never stops the current-year
+                        ' correction.
+                        EnviaEmail_EncerramentoAnaliticaNaoCorrigidos(AnoEconomico, NIFEscola, AnoEncerrAnalitica - 1, UtilizadorLOG)
+                    Catch ex As Exception
+                    End Try
                 End If
             End If
 
