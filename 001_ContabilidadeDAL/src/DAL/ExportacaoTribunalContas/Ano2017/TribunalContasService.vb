@@ -115,9 +115,9 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
         x.s4261.c1000118 = Service.GetValorDResultadosAnoAnteriorCustosTipoReg(Dresultados, "A")
         x.s4261.c1000119 = Service.GetValorDResultadosAnoAnteriorCustosTipoReg(Dresultados, "C")
         x.s4261.c1000120 = Service.GetValorDResultadosAnoAnteriorCustosTipoReg(Dresultados, "E")
-        ' Sums every cost row for the previous year. Rounding goes through UtilService.Arredonda,
+        ' Adds the previous-year type-E cost total to account 88. Rounding goes through UtilService.Arredonda,
         ' not the Math.Round with AwayFromZero used elsewhere in this method.
-        x.s4261.c1000121 = UtilService.Arredonda(Dresultados._Custos.Sum(Function(x1) CDec(x1._ValorAnoAnterior)), 2)
+        x.s4261.c1000121 = UtilService.Arredonda(x.s4261.c1000120 + x.s4261.c2009, 2)
         x.s4262 = New TribunalContasDtos.Ano2017.m3107S4262
         x.s4262.c2014 = Service.GetValorDResultadosAnoAnteriorProveitos(Dresultados, "72")
         x.s4262.c2015 = Math.Round(CDec(Dresultados._Proveitos.Find(Function(x1) x1._ContaPOC = "72" And x1._TipoRegisto = "4")._ValorAnoAnterior), 2, MidpointRounding.AwayFromZero)
@@ -377,7 +377,7 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
         x.s4277.c1000132 = Service.GetTotalBalancoAtivoLiquido(Balanco, "218", True)
 
 
-        x.s4277.c2128 = Service.GetTotalBalancoAtivoLiquido(Balanco, "", True)
+        x.s4277.c2128 = Service.GetTotalBalancoAtivoLiquido(Balanco, "451", True)
         x.s4277.c2129 = Service.GetTotalBalancoAtivoLiquido(Balanco, "452", True)
         x.s4277.c2130 = Service.GetTotalBalancoAtivoLiquido(Balanco, "453", True)
         x.s4277.c2131 = Service.GetTotalBalancoAtivoLiquido(Balanco, "454", True)
@@ -907,10 +907,10 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
     End Function
     Public Function GetListaClEconomicaInvalidasParaExportacaoFluxosCaixa(Dados As DTOFluxosCaixa, Pagamentos As Boolean) As List(Of String)
         Dim Linhas = Dados.Linhas.FindAll(Function(x) Not String.IsNullOrEmpty(x.ClEconomica))
-        ' The classifier is checked as the dot-stripped code cut to six characters, for both
-        ' payments and receipts. CreateXML_MapaPagamentos looks codes up in that same
+        ' The classifier is checked as the dot-stripped code, cut to six characters for
+        ' payments only. CreateXML_MapaPagamentos looks codes up in that same
         ' six-character form. CreateXML_MapaRecebimentos looks up the full dot-stripped code.
-        Dim ListaClEconomica As List(Of String) = Linhas.Select(Function(x) Left(x.ClEconomica.Replace(".", ""), 6)).Distinct.ToList
+        Dim ListaClEconomica As List(Of String) = Linhas.Select(Function(x) If(Pagamentos, Left(x.ClEconomica.Replace(".", ""), 6), x.ClEconomica.Replace(".", ""))).Distinct.ToList
 
         If Pagamentos Then
             Dim DicClassfPagamentos As Dictionary(Of String, TribunalContasDtos.Ano2017.Pagamentos.c1484) = GetClassfEnumPagamentos()
@@ -923,37 +923,46 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
         End If
     End Function
     ''' <summary>
-    ''' Validates XMLPath against the schema in FichStruct and leaves the field Reader open. The
+    ''' Validates XMLPath against the schema in FichStruct and, unless validation throws, leaves the field Reader open. The
     ''' caller must close it afterwards. The handler reads Reader during validation, so it cannot be
     ''' a local variable that is disposed here.
     ''' </summary>
     Private Function ValidaXSD_SemGlobalTypes(ByVal XMLPath As String, ByVal FichStruct As String) As Boolean
         Reader = New XmlTextReader(XMLPath)
-        Dim F2 As New StreamReader(FichStruct)
-        Dim xmlSchemaParaMetodos As Schema.XmlSchema = New Schema.XmlSchema
-        Dim xmlSchemaBase As Schema.XmlSchema = New Schema.XmlSchema
-        ' Errors found while reading the XSD itself go through the same handler. They land in the
-        ' same lists and count toward the 20-error cap.
-        xmlSchemaParaMetodos = Schema.XmlSchema.Read(F2, AddressOf ValidacaoXSD)
-        ' Create the XmlReaderSettings object.
-        Dim settings As XmlReaderSettings = New XmlReaderSettings()
-        settings.ValidationType = ValidationType.Schema
-        settings.Schemas.Add(xmlSchemaParaMetodos)
-        settings.Schemas.Add(xmlSchemaBase)
-        ' Read and validate the XML data. 
-        AddHandler settings.ValidationEventHandler, AddressOf ValidacaoXSD
-        ' The validating reader wraps the field Reader, so Reader.LineNumber follows the position
-        ' being validated. ValidacaoXSD relies on that for its excerpt.
-        Dim reader2 As XmlReader = XmlReader.Create(Reader, settings)
-        While reader2.Read()
-            ' Once 20 errors are collected, reading stops. Later parts of the document are not
-            ' validated and add nothing to the report. The Create methods ignore the returned
-            ' Boolean and only look at the lists.
-            If ListaErrosComXml.Count = 20 Then
-                Return False
-            End If
-        End While
-        Return True
+        Try
+            Dim F2 As New StreamReader(FichStruct)
+            Dim xmlSchemaParaMetodos As Schema.XmlSchema = New Schema.XmlSchema
+            Dim xmlSchemaBase As Schema.XmlSchema = New Schema.XmlSchema
+            ' Errors found while reading the XSD itself go through the same handler. They land in the
+            ' same lists and count toward the 20-error cap.
+            Try
+                xmlSchemaParaMetodos = Schema.XmlSchema.Read(F2, AddressOf ValidacaoXSD)
+            Finally
+                F2.Close()
+            End Try
+            ' Create the XmlReaderSettings object.
+            Dim settings As XmlReaderSettings = New XmlReaderSettings()
+            settings.ValidationType = ValidationType.Schema
+            settings.Schemas.Add(xmlSchemaParaMetodos)
+            settings.Schemas.Add(xmlSchemaBase)
+            ' Read and validate the XML data. 
+            AddHandler settings.ValidationEventHandler, AddressOf ValidacaoXSD
+            ' The validating reader wraps the field Reader, so Reader.LineNumber follows the position
+            ' being validated. ValidacaoXSD relies on that for its excerpt.
+            Dim reader2 As XmlReader = XmlReader.Create(Reader, settings)
+            While reader2.Read()
+                ' Once 20 errors are collected, reading stops. Later parts of the document are not
+                ' validated and add nothing to the report. The Create methods ignore the returned
+                ' Boolean and only look at the lists.
+                If ListaErrosComXml.Count = 20 Then
+                    Return False
+                End If
+            End While
+            Return True
+        Catch ex As Exception
+            Reader.Close()
+            Throw
+        End Try
     End Function
 
     ''' <summary>
@@ -972,7 +981,7 @@ Namespace DAL.ExportacaoTribunalContas.Ano2017
         ' Reader.LineNumber is 1-based, while XmlLinesFile below is a 0-based array. So the error
         ' line is at index LinhaAtual - 1, which is why the marker test is i + 1 = LinhaAtual.
         Dim LinhaAtual = Reader.LineNumber
-        Dim linhasInicio = LinhaAtual
+        Dim linhasInicio = 0
         ' Keeps the start index from going negative for errors near the top of the file.
         If LinhaAtual - NumeroLinhasParaErrosXML >= 0 Then
             linhasInicio = LinhaAtual - NumeroLinhasParaErrosXML
