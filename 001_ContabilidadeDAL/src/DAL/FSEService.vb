@@ -390,6 +390,9 @@ Public Class FSEService
             IDClassEcon = classEconService.GetPKClassificacaoEconomicaEmUso(ClassificacaoEconomica, AnoCivil, 1)
             If IDClassEcon = 0 Then Throw New Exception("A Classificação económica " & ClassificacaoEconomica & " não é válida para o ano " & AnoCivil)
 
+            ' The accounts are checked before the needs report and the commitment are saved.
+            Dim MsgDadosInvalidos As String = VerificaDadosInvalidos(TipoDoc, PKAluno, AnoCivil, UtilService.Arredonda(ValorTotalDocumento, 2), ClassificacaoEconomica, DataRegisto, IDFolio)
+            If Not String.IsNullOrEmpty(MsgDadosInvalidos) Then Throw New Exception(MsgDadosInvalidos)
 
             Dim NewNumeroRequisicao As Integer = ObjServiceEnc.GetUltimoNumeroRequisicao(AnoCivil) + 1
             If idCentroCustos <> 0 Then
@@ -440,8 +443,8 @@ Public Class FSEService
                 GravaContaFornecedor(1, ListaPOC, "FSE-GravaDocumento")
             End If
 
-            ' Any inactive account aborts before the postings are saved. The commitment and needs
-            ' report saved above stay.
+            ' Any inactive account aborts before the postings are saved. Most accounts were
+            ' already checked by VerificaDadosInvalidos before anything was stored.
             Dim MsgErroAtualizarPoc As String = GetContasInvalidas(ListaPOC)
             If Not String.IsNullOrEmpty(MsgErroAtualizarPoc) Then
                 Throw New Exception(MsgErroAtualizarPoc)
