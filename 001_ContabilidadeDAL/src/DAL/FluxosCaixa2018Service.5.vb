@@ -169,11 +169,11 @@ Namespace DAL
                 For Each ccitmf In LstDadFF
                     Dim CCitm As Dados.DadosLinha = Nothing
                     If Recebimentos Then
-                        ' Matching is by classification only. An existing row under another
-                        ' funding source with the same classification receives the amount.
-                        CCitm = itm.SubLinhas.Find(Function(x) x.ClEconomica = ccitmf.ClEconomica)
+                        ' Matching is by funding source and classification. Only an existing row
+                        ' under the same funding source with the same classification receives the amount.
+                        CCitm = itm.SubLinhas.Find(Function(x) x.FF = ff AndAlso x.ClEconomica = ccitmf.ClEconomica)
                     Else
-                        CCitm = itm.SubLinhas.Find(Function(x) x.ClEconomica = ccitmf.ClEconomica)
+                        CCitm = itm.SubLinhas.Find(Function(x) x.FF = ff AndAlso x.ClEconomica = ccitmf.ClEconomica)
                     End If
 
 
