@@ -142,7 +142,7 @@ Namespace DAL
                         subr.ValorN1 = UtilService.Arredonda(outrasTransf.Sum(Function(x) x.Val2), 2)
 
                         'atualiza Ano_1 do agrupador
-                        subr.ValorN1str = row.Linha.ValorN1.ToString("0.00")
+                        subr.ValorN1str = subr.ValorN1.ToString("0.00")
                     End With
                 Next
             End If
