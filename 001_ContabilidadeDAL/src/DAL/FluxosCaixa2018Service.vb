@@ -187,7 +187,7 @@ Namespace DAL
                                                       TipoItem.RecebAtivosIntangiveis,
                                                       TipoItem.RecebPropriedadesInvestimento,
                                                       TipoItem.recebInvestimentosFinanceiros,
-                                                      TipoItem.PagmtoOutrosAtivos
+                                                      TipoItem.RecebOutrosAtivos
                                                      }.ToList
                 RemoveBlocoSeNaoTemValores(LstDados, LstTpItemARetirarNaoTemValores)
             End If
