@@ -174,7 +174,7 @@ Namespace DAL
         Public Function ExistePkFolhaCofreSASE(PkFolhaCofreSASE As Integer) As Boolean
             ' True when at least one row matches the given key.
             Dim t = DALContab.DB.Select(D_RegistoFolhaCofreMovimentoASE.Columns.FK_FolhaCofreMovimentoASE) _
-                          .From(M_FolhaCofre.Schema) _
+                          .From(D_RegistoFolhaCofreMovimentoASE.Schema) _
                           .Where(D_RegistoFolhaCofreMovimentoASE.Columns.FK_FolhaCofreMovimentoASE).IsEqualTo(PkFolhaCofreSASE) _
                           .ExecuteDataSet().Tables(0)
             Return t.Rows.Count > 0
@@ -301,7 +301,7 @@ Namespace DAL
                             CaixaSASE = True
                         Case enumTipoGuia.GuiaEncargosRecolha
                             Descricao = "Guia Nº " & _guia._NGuia
-                            If (_guia._FF = FFService.GetFF_111(AnoEconomico, "") OrElse _guia._FF = FFService.GetFF_111(Dia.Year, "095") OrElse _guia._FF = FFService.GetFF_111(Dia.Year, "096")) OrElse _guia._FF.StartsWith("311") Then
+                            If (_guia._FF = FFService.GetFF_111(Dia.Year, "") OrElse _guia._FF = FFService.GetFF_111(Dia.Year, "095") OrElse _guia._FF = FFService.GetFF_111(Dia.Year, "096")) OrElse _guia._FF.StartsWith("311") Then
                                 _folhasUsadas.Add("C3", _guia._ValorTotalGuia)
                             Else
                                 _folhasUsadas.Add("C4", _guia._ValorTotalGuia)
