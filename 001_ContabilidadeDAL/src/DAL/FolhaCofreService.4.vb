@@ -139,7 +139,7 @@ Partial Public Class FolhaCofreService
                     Dim ValorTotalRequisicao As Double = UtilService.Arredonda(lDtoGuias.Where(Function(x) x._NGuia = NReq).Sum(Function(x) x._ValorTotalGuia), 2)
 
                     'rubricas da requisição de fundos
-                    Dim lDescricao As List(Of Integer) = lDtoGuias.Where(Function(x) x._PKNGuia = NReq).Distinct(Function(x) x._PKNGuia).ToList
+                    Dim lDescricao As List(Of Integer) = lDtoGuias.Where(Function(x) x._NGuia = NReq).Distinct(Function(x) x._PKNGuia).ToList
 
 
                     Dim GuiaCompRecTemp As Boolean = False
@@ -232,7 +232,7 @@ Partial Public Class FolhaCofreService
             For Each itemFolha As DTOGuias In lDtoFolhas
                 'Folha de Vencimento
 
-                If itemFolha.FF = FFService.GetFF_111(AnoEconomico, "") Then
+                If itemFolha.FF = FFService.GetFF_111(AnoEconomico, "") OrElse itemFolha.FF.StartsWith("311") Then
                     FF = "C3"
                 Else
                     FF = "C4"
