@@ -397,9 +397,9 @@ Namespace DAL
                 Dim s As String
                 s = ofc.Descricao
                 ' The search is case-insensitive and matches anywhere in the description. Mid then
-                ' takes the text from character 10 to the end.
+                ' takes the text from the last character of the match to the end.
                 If InStr(s, "Cheque nº ", CompareMethod.Text) <> 0 Then
-                    lst(1) = Mid(s, 10, Len(s))
+                    lst(1) = Mid(s, InStr(s, "Cheque nº ", CompareMethod.Text) + 9, Len(s))
                 End If
             End If
             Return lst
