@@ -109,11 +109,11 @@ Namespace DAL
             VSQL += Tables.D_RubricasOrcamentais & " ON " & G_GuiaCompRecDescriminada.FK_ReceitaEstadoColumn.QualifiedName & " = " & D_RubricasOrcamentais.FK_ReceitaEstadoColumn.QualifiedName & " "
             VSQL += "WHERE (" & M_FolhaCofre.FK_EscolaColumn.QualifiedName & " = @IDEscola) AND (" & M_FolhaCofre.Columns.ColunaCaixa & " = 'C5') "
             VSQL += "AND (YEAR(" & M_FolhaCofre.Columns.Data & ") = @Ano) AND (MONTH(" & M_FolhaCofre.Columns.Data & ") = @Mes)  "
-            ' Grouping also by NGuia gives one row per guia for each funding source, and the loop
-            ' below adds those rows together. SUM(DISTINCT) counts each distinct credit value once
-            ' per guia. This keeps rows repeated by the joins to itemised lines and rubrics from
-            ' being added again.
-            VSQL += "GROUP BY " & D_FonteFinanciamento.PK_FonteFinanciamentoColumn.QualifiedName & ", " & D_FonteFinanciamento.NumFonteFinanciamentoColumn.QualifiedName & ", " & G_GuiaCompRec.NGuiaColumn.QualifiedName & " "
+            ' Grouping also by NGuia and movement gives one row per movement and guia for each
+            ' funding source, and the loop below adds those rows together. SUM(DISTINCT) counts
+            ' the movement's credit once per group. This keeps rows repeated by the joins to
+            ' itemised lines and rubrics from being added again.
+            VSQL += "GROUP BY " & D_FonteFinanciamento.PK_FonteFinanciamentoColumn.QualifiedName & ", " & D_FonteFinanciamento.NumFonteFinanciamentoColumn.QualifiedName & ", " & G_GuiaCompRec.NGuiaColumn.QualifiedName & ", " & M_FolhaCofre.PK_FolhaCofreColumn.QualifiedName & " "
             Dim TABSaidas As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, VSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", Ano), SQL.Parameter("Mes", Mes))
             'PARA JUNTAR TUDO NUM S DT
             For Each VRowAux As DataRow In TABSaidas.Rows
@@ -209,8 +209,8 @@ Namespace DAL
             VSQL += "WHERE (" & M_FolhaCofre.FK_EscolaColumn.QualifiedName & " = @IDEscola) AND (" & D_ReceitasEstado.Columns.Rubrica & " = @Rubrica) "
             ' Both bounds are inclusive. Style 105 reads the text as dd-mm-yyyy, so the Date must
             ' render day first.
-            VSQL += "AND (" & M_FolhaCofre.DataColumn.QualifiedName & " >= CONVERT(DATETIME,'" & DataInicio & "',105)) "
-            VSQL += "AND (" & M_FolhaCofre.DataColumn.QualifiedName & " <= CONVERT(DATETIME,'" & DataFim & "',105)) "
+            VSQL += "AND (" & M_FolhaCofre.DataColumn.QualifiedName & " >= CONVERT(DATETIME,'" & DataInicio.ToString("dd-MM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',105)) "
+            VSQL += "AND (" & M_FolhaCofre.DataColumn.QualifiedName & " <= CONVERT(DATETIME,'" & DataFim.ToString("dd-MM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',105)) "
             VSQL += "AND (" & D_FonteFinanciamento.NumFonteFinanciamentoColumn.QualifiedName & " = @FF) "
             Dim TABRes As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, VSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Rubrica", Rubrica), SQL.Parameter("FF", FF))
             ' Returns 0 when no entry matches.
