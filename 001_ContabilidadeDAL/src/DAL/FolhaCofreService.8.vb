@@ -37,9 +37,13 @@ Partial Public Class FolhaCofreService
             ' FK_FolhaCofreMovimentoASE as null. Try turns that into 0, and the row takes the Else
             ' branch below.
             query.From(M_FolhaCofre.Schema).LeftOuterJoin(D_RegistoFolhaCofreMovimentoASE.FK_FolhaCofreColumn, M_FolhaCofre.PK_FolhaCofreColumn)
-            ' Matches FCs whose FK_FolhaCofreInicial equals IDFinal. The row whose own PK is
-            ' IDFinal is returned only if it meets that condition too.
-            query.Where(M_FolhaCofre.Columns.FK_FolhaCofreInicial).IsEqualTo(IDFinal)
+            ' Matches FCs whose FK_FolhaCofreInicial equals IDFinal. An FC that no other FC points
+            ' to holds its own encargos, so it is then matched by its own PK.
+            If New M_FolhaCofre(M_FolhaCofre.Columns.FK_FolhaCofreInicial, IDFinal).IsNew Then
+                query.Where(M_FolhaCofre.Columns.PK_FolhaCofre).IsEqualTo(IDFinal)
+            Else
+                query.Where(M_FolhaCofre.Columns.FK_FolhaCofreInicial).IsEqualTo(IDFinal)
+            End If
             query.OrderAsc(M_FolhaCofre.Columns.NumeroDocumento)
             Dim dataset As DataSet = query.ExecuteDataSet()
 
@@ -160,8 +164,8 @@ Partial Public Class FolhaCofreService
                 End If
 
                 ' Stops at the second distinct payee key, so later rows are never read. The fields
-                ' left over come from the row that added that key; the block below resets only the
-                ' ID, name and NIB, so NIF, IBAN, BIC and invoice number still belong to that
+                ' left over come from the row that added that key; the block below resets the ID,
+                ' name, NIB, NIF, IBAN and BIC, so only the invoice number still belongs to that
                 ' second payee.
                 If LUtentes.Count > 1 Then
                     ' Get out
@@ -171,11 +175,14 @@ Partial Public Class FolhaCofreService
             Next
 
             ' More than one payee: the DTO gets ID 0, the label "Vários Fornecedores" and a blank
-            ' NIB, so no single account is used for the transfer.
+            ' NIB, IBAN, BIC and NIF, so no single account is used for the transfer.
             If LUtentes.Count > 1 Then
                 IDFornecedor = 0
                 NomeFornecedor = "Vários Fornecedores"
                 NIBFornecedor = ""
+                IBANFornecedor = ""
+                BICFornecedor = ""
+                NIFFornecedor = ""
             End If
 
             ' The amount is the CaixaDebito of the FC that was asked for, even when its rows were
