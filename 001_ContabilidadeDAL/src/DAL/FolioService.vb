@@ -89,7 +89,13 @@ Public Class FolioService
             End If
         End If
 
+        If IDFolio = 0 Then Exit Sub
+
         'Apagar Duodecimos
+        Dim dsMeses As DataSet = DB.Select().From(D_FolioDuodecimosDiscriminacao.Schema).Where(D_FolioDuodecimosDiscriminacao.Columns.FK_Folio).IsEqualTo(IDFolio).ExecuteDataSet
+        For Each rowMes As DataRow In dsMeses.Tables(0).Rows
+            SubSonic.ActiveRecord(Of D_FolioDuodecimoAntecipacao).Delete(D_FolioDuodecimoAntecipacao.Columns.FK_FolioDuodecimoDiscriminacao, DataRows.Try(rowMes, "PK_FolioDuodecimoDiscriminacao", 0))
+        Next
         SubSonic.ActiveRecord(Of D_FolioDuodecimosDiscriminacao).Delete(D_FolioDuodecimosDiscriminacao.Columns.FK_Folio, IDFolio)
         SubSonic.ActiveRecord(Of D_FolioDuodecimos).Delete(D_FolioDuodecimos.Columns.FK_Folio, IDFolio)
         SubSonic.ActiveRecord(Of D_Folio).Delete(IDFolio)
@@ -154,7 +160,7 @@ Public Class FolioService
                 res.Add(New DTOFolioDuodecimoAntecipacao(0, i, UtilService.NomeDoMes(i), 0, ""))
             Else
                 ' Only the first stored row for a month is used.
-                res.Add(New DTOFolioDuodecimoAntecipacao(DataRows.Try(rowAnt(0), "PK_FolioDuodecimoDiscriminacao", 0), DataRows.Try(rowAnt(0), "Mes", 0), DataRows.Try(Of String)(rowAnt(0), "Nome", ""), DataRows.Try(Of Double)(rowAnt(0), "ValorAntecipacao", 0), DataRows.Try(Of String)(rowAnt(0), "Observacoes", "")))
+                res.Add(New DTOFolioDuodecimoAntecipacao(DataRows.Try(rowAnt(0), "PK_FolioDuodecimoAntecipacao", 0), DataRows.Try(rowAnt(0), "Mes", 0), DataRows.Try(Of String)(rowAnt(0), "Nome", ""), DataRows.Try(Of Double)(rowAnt(0), "ValorAntecipacao", 0), DataRows.Try(Of String)(rowAnt(0), "Observacoes", "")))
             End If
         Next
 
@@ -613,7 +619,11 @@ Public Class FolioService
             ' zero-valued months dated on the first day of each month of Ano are built and then
             ' saved under the new PK.
             For Each dtoDVa In GetFolioDuodecimosMeses(0, Ano) '0=Duoécimos de Generico
-                SaveFolioDuodecimoMes(dtoDVa, db.PK_Folio, LogUtilizadorIP)
+                Dim listAntNovo As New List(Of DTOFolioDuodecimoAntecipacao)
+                For Each dtoAntVa In dtoDVa._AntecipacaoDuodecimos
+                    listAntNovo.Add(New DTOFolioDuodecimoAntecipacao(0, dtoAntVa._NumeroMes, dtoAntVa._NomeMes, dtoAntVa._ValorAntecipacao, dtoAntVa._Observacoes))
+                Next
+                SaveFolioDuodecimoMes(New DTOFolioDuodecimosMeses(0, dtoDVa.Numero_Mes, dtoDVa.Nome_Mes, dtoDVa.Valor_Duodecimo, dtoDVa.Data_Duodecimo, listAntNovo), db.PK_Folio, LogUtilizadorIP)
             Next
         End If
 
