@@ -89,7 +89,7 @@ Namespace DAL
             ' become Nothing so that a real code is generated below instead of the placeholder
             ' being stored.
             If DTO.Codigo_Fornecedor = "<Por Atribuir>" OrElse DTO.Codigo_Fornecedor = "--" Then DTO.Codigo_Fornecedor = Nothing
-            If DTO.Codigo_Fornecedor IsNot Nothing Then
+            If Not String.IsNullOrEmpty(DTO.Codigo_Fornecedor) Then
                 myF_Fornecedor.CodigoFornecedor = DTO.Codigo_Fornecedor
             Else
                 If DTO.PK_Fornecedor = 0 OrElse String.IsNullOrEmpty(DTO.Codigo_Fornecedor) OrElse DTO.Codigo_Fornecedor = "0" Then
@@ -172,7 +172,7 @@ Namespace DAL
             '----------- Vamos Buscar Contabilidade ------------------
             Dim Res As New List(Of DTOFornecedor)
             Dim dt As New DataTable
-            Dim strSQL = "SELECT "
+            Dim strSQL = "SELECT * "
             strSQL += "FROM " & DALContab.Tables.F_Fornecedor & " "
             strSQL += "WHERE (" & F_Fornecedor.FK_EscolaColumn.QualifiedName & " = @IDEscola) "
             If SoAtivos = True Then
@@ -463,10 +463,11 @@ Namespace DAL
             strSql &= DALContab.Tables.D_ClassificacaoEcAnoEc & " ON " & P_ProdutoClEc.FK_Classificacao_EconomicaColumn.QualifiedName & " = " & D_ClassificacaoEcAnoEc.FK_Classificacao_EconomicaColumn.QualifiedName & " INNER JOIN "
             strSql &= DALContab.Tables.F_Fornecedor & " ON " & P_ProdutoFornecedor.FK_FornecedorColumn.QualifiedName & " = " & F_Fornecedor.PK_FornecedorColumn.QualifiedName & " "
             strSql &= "WHERE (" & F_Fornecedor.ActivoColumn.QualifiedName & " <> 0) "
+            strSql &= "AND (" & F_Fornecedor.FK_EscolaColumn.QualifiedName & " = @IDEscola) "
             strSql &= "AND (" & D_ClassificacaoEcAnoEc.AnoEconomicoColumn.QualifiedName & " = @Ano) "
             strSql &= "GROUP BY " & F_Fornecedor.PK_FornecedorColumn.QualifiedName & ", " & F_Fornecedor.NomeColumn.QualifiedName & ", " & F_Fornecedor.CodigoInternoColumn.QualifiedName & " "
             strSql &= "ORDER BY " & F_Fornecedor.NomeColumn.QualifiedName & " "
-            Dim Dt As DataTable = Q(SubsonicProviderHelpers.Contabilidade, strSql, Parameter(Of Integer)("Ano", Ano))
+            Dim Dt As DataTable = Q(SubsonicProviderHelpers.Contabilidade, strSql, Parameter(Of Integer)("Ano", Ano), Parameter(Of Integer)("IDEscola", IDEscola))
             For Each R As DataRow In Dt.Rows
                 ' Negative internal codes (student, staff, manual) are left out.
                 If R.Try("CodigoInterno", 0) < 0 Then
@@ -1760,7 +1761,8 @@ Namespace DAL
                 Dim NIF As String = RW.Try(Of String)(F_Fornecedor.Columns.NIF, "")
                 Dim CodigoFornecedor As String = RW.Try(Of String)(F_Fornecedor.Columns.CodigoFornecedor, "")
                 '-----------Cria ChavePrincipal
-                Dim ChavePrincipal As String = NIF & "#" & CodigoFornecedor
+                ' Keyed by NIF like the other sources; a supplier without NIF keeps its own code key.
+                Dim ChavePrincipal As String = If(NIF = "", NIF & "#" & CodigoFornecedor, NIF)
                 If Not Dicfinal.ContainsKey(ChavePrincipal) Then
                     Dim Unico = New DTOFornecedor.DadosTipo(PK, Nome, NIF, DTOFornecedor.TipoFornecedor.Contabilidade)
                     Dicfinal.Add(ChavePrincipal, Unico)
