@@ -45,6 +45,7 @@ Namespace DAL
         End Function
 
         Public Sub SaveGuiaReceitaSase(ByVal FKGuiaReceita As Integer, ByVal L As List(Of DALDTOs.DTOGuiaReceitaSASE), ByVal LogUtilizadorIP As String)
+            If FKGuiaReceita = 0 Then Return
 
             Dim PKsKeeped As New List(Of Integer)
 
