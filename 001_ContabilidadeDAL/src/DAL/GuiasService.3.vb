@@ -219,7 +219,7 @@ Partial Public Class GuiasService
         Dim Util As New UtilService
 
         Dim Total As Double = 0
-        Dim SQL As String = Contabilidade.DB.Select(Contabilidade.M_FolhaCofre.Columns.EscolaDebito).From(Contabilidade.M_FolhaCofre.Schema).InnerJoin(Contabilidade.M_FolhaCofreEntrada.FK_FolhaCofreColumn, Contabilidade.M_FolhaCofre.PK_FolhaCofreColumn).InnerJoin(Contabilidade.D_RubricasOrcamentais.PK_RubricaOrcamentalColumn, Contabilidade.M_FolhaCofreEntrada.FK_RubricaOrcamentalColumn).InnerJoin(Contabilidade.D_ReceitasEstado.PK_ReceitaEstadoColumn, Contabilidade.D_RubricasOrcamentais.FK_ReceitaEstadoColumn).BuildSqlStatement
+        Dim SQL As String = Contabilidade.DB.Select(Contabilidade.M_FolhaCofre.PK_FolhaCofreColumn.QualifiedName, Contabilidade.M_FolhaCofre.EscolaDebitoColumn.QualifiedName).From(Contabilidade.M_FolhaCofre.Schema).InnerJoin(Contabilidade.M_FolhaCofreEntrada.FK_FolhaCofreColumn, Contabilidade.M_FolhaCofre.PK_FolhaCofreColumn).InnerJoin(Contabilidade.D_RubricasOrcamentais.PK_RubricaOrcamentalColumn, Contabilidade.M_FolhaCofreEntrada.FK_RubricaOrcamentalColumn).InnerJoin(Contabilidade.D_ReceitasEstado.PK_ReceitaEstadoColumn, Contabilidade.D_RubricasOrcamentais.FK_ReceitaEstadoColumn).BuildSqlStatement
         SQL += "WHERE (" & Contabilidade.M_FolhaCofre.Columns.ColunaCaixa & " = @Coluna) "
         SQL += "And (" & Contabilidade.M_FolhaCofre.AnoEconomicoColumn.QualifiedName & " = @anoeconomico) "
         SQL += "And (" & Contabilidade.M_FolhaCofre.FK_EscolaColumn.QualifiedName & " = @idescola) "
@@ -232,7 +232,10 @@ Partial Public Class GuiasService
         End If
 
         Dim dt As DataTable = MilaLia.Core.SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, SQL, MilaLia.Core.SQL.Parameter("Coluna", Coluna), MilaLia.Core.SQL.Parameter("anoeconomico", anoeconomico), MilaLia.Core.SQL.Parameter("idescola", idescola))
+        Dim vistos As New HashSet(Of Integer)
         For Each dr As DataRow In dt.Rows
+            ' Each sheet is counted once, however many of its entries matched.
+            If Not vistos.Add(CInt(dr(Contabilidade.M_FolhaCofre.Columns.PK_FolhaCofre))) Then Continue For
             ' Expects EscolaDebito never to be NULL; CDbl of DBNull throws.
             Total += CDbl(dr(Contabilidade.M_FolhaCofre.Columns.EscolaDebito))
         Next
