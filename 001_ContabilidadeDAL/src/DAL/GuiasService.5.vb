@@ -189,11 +189,12 @@ Namespace DAL
         Qry &= Tables.G_GuiaCompRecDescriminada & " ON " & G_GuiaCompRecDescriminada_Docs.FK_GuiaCompRecDescColumn.QualifiedName & " = " & G_GuiaCompRecDescriminada.PK_GuiaCompRecDescColumn.QualifiedName & " INNER JOIN "
         Qry &= Tables.G_GuiaCompRec & " ON " & G_GuiaCompRecDescriminada.FK_GuiaCompRecColumn.QualifiedName & " = " & G_GuiaCompRec.PK_GuiaCompRecColumn.QualifiedName & " "
         Qry &= "WHERE (" & G_GuiaCompRecDescriminada_Docs.FkRubricaSaldoIniColumn.QualifiedName & " = @FKRubrica) AND (" & G_GuiaCompRecDescriminada_Docs.FFColumn.QualifiedName & " = @FF) "
+        Qry &= "AND (" & G_GuiaCompRec.AnoEconomicoColumn.QualifiedName & " = @Ano) AND (" & G_GuiaCompRec.PK_GuiaCompRecColumn.QualifiedName & " <> @PKGuia) "
         Qry &= "GROUP BY " & G_GuiaCompRec.NGuiaColumn.QualifiedName & ", " & G_GuiaCompRec.FK_FonteFinanciamentoColumn.QualifiedName
 
         ' The values travel as parameters; only schema column names are concatenated into the
         ' text.
-        Dim tbl As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, Qry, SQL.Parameter("FKRubrica", FKRubrica), SQL.Parameter("FF", FF))
+        Dim tbl As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, Qry, SQL.Parameter("FKRubrica", FKRubrica), SQL.Parameter("FF", FF), SQL.Parameter("Ano", Ano), SQL.Parameter("PKGuia", PKGuia))
 
         Dim ValorTotalGastoUtilizadoSaldos As Double = 0
         For Each r As DataRow In tbl.Rows
