@@ -47,7 +47,7 @@ Partial Public Class GuiasService
         Next
 
         '''----------- Lista de Requisicao/Pagamento
-        Dim dcPagamento As New Dictionary(Of Integer, Tuple(Of Double, DateTime, Integer))
+        Dim dcPagamento As New Dictionary(Of Tuple(Of Integer, DateTime), Tuple(Of Double, DateTime, Integer))
         sel = "SELECT DISTINCT " & DALPESSOAL.RequisicaoFundo.Columns.NumeroRequisicao & "," & DALPESSOAL.RequisicaoFundo.Columns.FonteFinanciamento & "," & DALPESSOAL.RequisicaoFundosRubrica.Columns.DataPagamento & ", SUM(" & DALPESSOAL.RequisicaoFundosRubrica.Columns.Activ190Valor & "+" & DALPESSOAL.RequisicaoFundosRubrica.Columns.Activ191Valor & "+" & DALPESSOAL.RequisicaoFundosRubrica.Columns.Activ192Valor & "+" & DALPESSOAL.RequisicaoFundosRubrica.Columns.Activ197Valor & "+" & DALPESSOAL.RequisicaoFundosRubrica.Columns.Activ198Valor & "+" & DALPESSOAL.RequisicaoFundosRubrica.Columns.Activ199Valor & "+" & DALPESSOAL.RequisicaoFundosRubrica.Columns.Activ957Valor & ") AS Total " +
               "FROM " & DALPESSOAL.Tables.RequisicaoFundo & " " +
               "INNER JOIN " & DALPESSOAL.Tables.RequisicaoFundosRubrica & " " +
@@ -62,11 +62,10 @@ Partial Public Class GuiasService
             Dim Dt_Pagamento As DateTime = dr.Try(Of DateTime)(DALPESSOAL.RequisicaoFundosRubrica.Columns.DataPagamento, Nothing)
             Dim Total As Double = Convert.ToDouble(dr.Try(Of Decimal)("Total", 0))
 
-            ' Keyed by request number only, so when a request has rubrics paid on several dates,
-            ' only the first row read is kept. The query has no ORDER BY, so which row comes first
-            ' is not fixed.
-            If Not dcPagamento.ContainsKey(NReq) Then
-                dcPagamento.Add(NReq, Tuple.Create(Total, Dt_Pagamento, FF))
+            ' Keyed by request number and payment date, so when a request has rubrics paid on
+            ' several dates, each date keeps its own total.
+            If Not dcPagamento.ContainsKey(Tuple.Create(NReq, Dt_Pagamento)) Then
+                dcPagamento.Add(Tuple.Create(NReq, Dt_Pagamento), Tuple.Create(Total, Dt_Pagamento, FF))
             End If
         Next
 
@@ -97,10 +96,10 @@ Partial Public Class GuiasService
             Dim NReq_int As Integer = CInt(num)                   'Caso Pretende-se integer
 
             'Cacula o Tuple dos pagamentos
-            If Not dcPagamento.ContainsKey(NReq_int) Then Continue For
+            If Not dcPagamento.ContainsKey(Tuple.Create(NReq_int, Dt_Pagamento)) Then Continue For
             ' The cash-book date must equal this stored payment date exactly, time part included;
             ' otherwise the withdrawal is skipped.
-            Dim t = dcPagamento(NReq_int)
+            Dim t = dcPagamento(Tuple.Create(NReq_int, Dt_Pagamento))
 
             'Testa se a data é igual
             If t.Item2 <> Dt_Pagamento Then Continue For
