@@ -147,10 +147,8 @@ Public Class GuiasServiceNew
 
         Dim TotalGuias = dt.Rows(0).Try(Of Double)("Total", 0)
 
-        ' Only TotalGuias is rounded here. ValorTotalReqFundos is compared exactly as
-        ' GetValorTotalReqFundos returns it, so a request total with more than two decimals never
-        ' matches.
-        Dim DiferencaValor = UtilService.Arredonda(TotalGuias, 2) = ValorTotalReqFundos
+        ' Both TotalGuias and ValorTotalReqFundos are rounded to two places before comparing.
+        Dim DiferencaValor = UtilService.Arredonda(TotalGuias, 2) = UtilService.Arredonda(ValorTotalReqFundos, 2)
 
         Return DiferencaValor
 
@@ -187,8 +185,8 @@ Public Class GuiasServiceNew
             ValorNotaReceita += r.Try(Of Double)("Valor", 0)
         Next
 
-        ' Only the note side is rounded. The request total is compared exactly as returned.
-        Dim DiferencaValor = ValorTotalReqFundos = UtilService.Arredonda(ValorNotaReceita, 2)
+        ' Both the request total and the note total are rounded to two places before comparing.
+        Dim DiferencaValor = UtilService.Arredonda(ValorTotalReqFundos, 2) = UtilService.Arredonda(ValorNotaReceita, 2)
 
         Return DiferencaValor
     End Function
