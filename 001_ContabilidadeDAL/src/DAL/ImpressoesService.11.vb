@@ -423,7 +423,7 @@ Partial Public Class ImpressoesService
                 'vamos verificar se a Atividade e o Folio têm associados descontos de saldo RP
                 If AnoEconomico >= 2021 Then
                     ' Balance discounts are added only to rows without an ASE sector.
-                    For Each DescSaldo As DTOGuiaDescSaldos In lstGuiasDesc.Where(Function(x) x.FK_Folio = IDAtividade And x.FK_Rubrica = IDFR)
+                    For Each DescSaldo As DTOGuiaDescSaldos In lstGuiasDesc.Where(Function(x) x.FK_Atividade = IDAtividade And x.FK_Rubrica = IDFR)
                         Despesas += DescSaldo.Saldo
                     Next
                 Else
