@@ -149,9 +149,9 @@ Partial Public Class ImpressoesService
         Dim control As New Dictionary(Of String, String)
         For Each rec In AtivosNC
             Dim conta As String = rec.CodigoConta
-            ' A parent is any remaining account whose code occurs inside this code. For "4321",
+            ' A parent is any remaining account whose code begins this code. For "4321",
             ' that includes "43" and "432".
-            Dim contasMae As List(Of DTOContas) = Contas.FindAll(Function(x) conta.Contains(x._CodigoConta))
+            Dim contasMae As List(Of DTOContas) = Contas.FindAll(Function(x) conta.StartsWith(x._CodigoConta, StringComparison.Ordinal))
             For Each contaM In contasMae
                 If Not control.ContainsKey(contaM._CodigoConta) Then
                     ' Parent headings are zero-valued rows. The control map makes each parent and
