@@ -146,7 +146,8 @@ Namespace DAL
                     If Rub.Nome_FF = dts1FF(i) Then
                         ' LRubricas is reset for each source, so a rubric gets at most one row per
                         ' funding source, built from its first occurrence.
-                        If LRubricas.Contains(Rub.FK_Rubrica) Then
+                        Dim ChaveRub As Integer = If(Rub.FkClassificacao > 0, -Rub.FK_Rubrica, Rub.FK_Rubrica)
+                        If LRubricas.Contains(ChaveRub) Then
                             Continue For
                         End If
                         Dim LinhaJan As Double = 0
@@ -164,8 +165,9 @@ Namespace DAL
                             Dim RubInfo = Rub.FK_Rubrica
                             Dim FFInfo = Rub.Nome_FF
                             Dim ativInfo = LAtiv.Item(am)
+                            Dim ClassInfo As Boolean = Rub.FkClassificacao > 0
 
-                            For Each rec In ListRubricasEstornar.Where(Function(p) p.FK_Rubrica = RubInfo AndAlso p.Nome_FF = FFInfo AndAlso p.FK_Atividade = ativInfo)
+                            For Each rec In ListRubricasEstornar.Where(Function(p) p.FK_Rubrica = RubInfo AndAlso (p.FkClassificacao > 0) = ClassInfo AndAlso p.Nome_FF = FFInfo AndAlso p.FK_Atividade = ativInfo)
                                 ' Under Option Strict Off the activity name is converted to
                                 ' Integer implicitly, and a name that is not numeric throws
                                 ' InvalidCastException.
@@ -195,7 +197,7 @@ Namespace DAL
                             Next
                         Next
 
-                        LRubricas.Add(Rub.FK_Rubrica)
+                        LRubricas.Add(ChaveRub)
                         ' The total adds the unrounded sums, so it can differ by a cent from the
                         ' rounded columns: 1.004 and 1.004 show as 1.00 and 1.00 but total 2.01.
                         LinhaT = UtilService.Arredonda(LinhaJan + LinhaFev + LinhaMar + LinhaAbr + LinhaMai + LinhaJun + LinhaJul, 2)
