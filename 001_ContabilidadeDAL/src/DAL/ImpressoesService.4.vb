@@ -92,7 +92,7 @@ Namespace DAL
                 Dim Entradas As Double = Arredonda(DTOcolunas.SaldoColuna3 + DTOcolunas.SaldoColuna4 + DTOcolunas.SaldoColuna5 + DTOcolunas.SaldoColuna6 + DTOcolunas.SaldoColuna7, 2)
 
                 dt.Rows.Add(
-                        "01-01-" & AnoEconomico,
+                        dataStr,
                         1,
                         "Saldo do Mês Anterior",
                         0,
