@@ -234,13 +234,13 @@ Namespace DAL
                 End If
                 Dim aux_credito As Double = Registo.Valor_Credito
                 Num_Linha = Num_Linha + 1
-                If (N_registos = ContaGerencia.ImportanciasEstado_Registos.Count) Then
+                If (N_registos = ContaGerencia.ImportanciasEstado_Registos.Count + If(ImprimeMapaAntigo, If(ImprimeSeparacaoGuiasRepSaldos, 2, 1), 0)) Then
                     ' A record with no debit or credit but a nonzero saldo is not printed on its
                     ' own. Its saldo is added to the last row instead. For example, a saldo-only
                     ' record of 150 and a last saldo of 50 print 200. A later record of this kind
                     ' replaces an earlier one.
                     If (Registo.Valor_Debito = 0 And Registo.Valor_Credito = 0 And Not Registo.Valor_Saldo = 0) Then
-                        aux_saldo = Registo.Valor_Saldo
+                        aux_saldo = 0
                     End If
                     DT.Rows.Add(Num_Linha, "", Registo.Tipo_Registo, "", Registo.Descricao_Registo, Registo.Valor_Debito, ContaGerencia.ImportanciasEstado_Debito, "", 0, "", Registo.Descricao_Registo, Math.Round(aux_credito, 2), ContaGerencia.ImportanciasEstado_Credito, Math.Round(Registo.Valor_Saldo + aux_saldo, 2))
                 Else
@@ -295,7 +295,7 @@ Namespace DAL
 
                 If N_registos = ContaGerencia.SaldoSeguinte_Registos.Count Then
                     ' The debit side has no description on the last row; only the amounts print.
-                    DT.Rows.Add(Num_Linha, "", Registo.Tipo_Registo, "", "", Registo.Valor_Debito, ContaGerencia.SaldoSeguinte_Debito, "", 0, "", Descricao, 0, UtilService.Arredonda(Total_Despesas, 2), 0)
+                    DT.Rows.Add(Num_Linha, "", Registo.Tipo_Registo, "", "", Registo.Valor_Debito, ContaGerencia.SaldoSeguinte_Debito, "", 0, "", Descricao, Valor_Credito, UtilService.Arredonda(Total_Despesas, 2), 0)
                 Else
                     If (Valor_Credito <> 0 OrElse Registo.Tipo_Registo = "7") Then DT.Rows.Add(Num_Linha, "", Registo.Tipo_Registo, "", "", Registo.Valor_Debito, 0, "", 0, "", Descricao, Valor_Credito, 0, 0)
                 End If
