@@ -231,9 +231,9 @@ Partial Public Class ImpressoesService
             _sql &=
                 Tables.D_FonteFinanciamento & " ON " & D_Folio.FK_FonteFinanciamentoColumn.QualifiedName & " = " & D_FonteFinanciamento.PK_FonteFinanciamentoColumn.QualifiedName & " "
             ' A null Pessoal counts as 0, so budgets with no personnel flag are included. The
-            ' budget rows are filtered by economic year only.
-            _sql &= "WHERE (" & E_Orcamento.AnoEconomicoColumn.QualifiedName & " = @anoEconomico) AND (ISNULL(" & E_Orcamento.PessoalColumn.QualifiedName & ", 0) = 0) "
-            Dim dt As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Contabilidade, _sql, MilaLia.Core.SQL.Parameter("anoEconomico", anoEconomico))
+            ' budget rows are filtered by school and economic year.
+            _sql &= "WHERE (" & E_Orcamento.AnoEconomicoColumn.QualifiedName & " = @anoEconomico) AND (" & E_Orcamento.FK_EscolaColumn.QualifiedName & " = @idEscola) AND (ISNULL(" & E_Orcamento.PessoalColumn.QualifiedName & ", 0) = 0) "
+            Dim dt As DataTable = MilaLia.Core.SQL.Q(SubsonicProviderHelpers.Contabilidade, _sql, MilaLia.Core.SQL.Parameter("anoEconomico", anoEconomico), MilaLia.Core.SQL.Parameter("idEscola", idEscola))
             For Each dr As DataRow In dt.Rows
                 Dim FK_Atividade = dr.Try("FK_Atividade", 0)
                 Dim FK_FonteFinanciamento = dr.Try("FK_FonteFinanciamento", 0)
