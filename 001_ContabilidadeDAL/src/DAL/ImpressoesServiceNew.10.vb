@@ -40,7 +40,7 @@ Namespace DAL
             todosOrcamentosDespesa = (New OrcamentoService).GetOrcamentosDespesa(IDEscola, AnoCivil, False)
             ' A budget is kept when either its folio classification or its folio key matches, so a
             ' Dto that sets only one of the two still finds its budgets.
-            Dim todosOrcamentosDespesaFiltrados = todosOrcamentosDespesa.Where(Function(o) (o._ClassifFolio = Dto._ClassifFolio OrElse o._FKFolio = Dto._FKFolio)).ToList
+            Dim todosOrcamentosDespesaFiltrados = todosOrcamentosDespesa.Where(Function(o) ((Dto._ClassifFolio <> "" AndAlso o._ClassifFolio = Dto._ClassifFolio) OrElse (Dto._FKFolio <> 0 AndAlso o._FKFolio = Dto._FKFolio))).ToList
             ' The budget key is passed only when the Dto has a folio key; otherwise 0 is sent and
             ' the folio classification selects the data.
             Dim listMisicDtos = MisiSrvc.GetBalanceteExpMISI2023(IDEscola, AnoCivil, Mes, UsaInovarASE, If(Dto._FKFolio = 0, 0, Dto.PK_Orcamento), Dto._ClassifFolio, todosOrcamentosDespesaFiltrados)
@@ -168,6 +168,7 @@ Namespace DAL
                             Dim somar = True
                             If somar Then
                                 With RubricaT0
+                                    .Requisitado_Acumulado += Rubrica.Requisitado_Acumulado
                                     .Dispendido_Acumulado += Rubrica.Dispendido_Acumulado
                                     .Encargos_Assumidos += Rubrica.Encargos_Assumidos
                                     .Orcamento_Corrigido += Rubrica.Orcamento_Corrigido
