@@ -161,10 +161,10 @@ Namespace DAL
                     MenosMesesPagamentosRF += Linha.Try(Of Double)("Total", 0)
                 Next
                 For Each Linha As DataRow In TabelaEncargos.Select("MesPag <> 0 AND MesPag < " & Mes)
-                    MenosMesesPagamentosAsae += Linha.Try(Of Double)("ValorTotalComIva", 0)
+                    If Linha.Try(Of Date)("DataPagamento", New Date(1900, 1, 1)).Year = Ano Then MenosMesesPagamentosAsae += Linha.Try(Of Double)("ValorTotalComIva", 0)
                 Next
                 ' The carried balance is fund requests paid before Mes minus all gathered expenses
-                ' paid before Mes, from both systems. For example, with Mes = 3, requests of 1000
+                ' paid before Mes of Ano, from both systems. For example, with Mes = 3, requests of 1000
                 ' and expenses of 800 paid in January and February give 200. The balance stays 0
                 ' for January.
                 Menos6MesesPagamentos = UtilService.Arredonda(MenosMesesPagamentosRF - MenosMesesPagamentosAsae, 2)
