@@ -231,7 +231,7 @@ Namespace DAL
                 ' Later rows leave them at 0 so the requisition amount is not repeated.
                 If N = 1 Then
                     'Vamos ter que acrescentar a descrição da Rubrica e o ValorReq
-                    DT.Rows.Add(CInt(Ativ), UtilService.Arredonda(ValorReq, 2), LinhaFolha.Try(Of String)("Descricao", ""), 1, "Folha Vencimentos Nº " & LinhaFolha.Try("NumeroFolha", 0) & "", "", UtilService.Arredonda(ValorFolha, 2), TempDP, 0)
+                    DT.Rows.Add(CInt(Ativ), UtilService.Arredonda(ValorReq, 2), LinhaFolha.Try(Of String)("Descricao", ""), 1, "Folha Vencimentos Nº " & LinhaFolha.Try("NumeroFolha", 0) & "", "", UtilService.Arredonda(ValorFolha, 2), TempDP, If(QueryP.Count = 1, UtilService.Arredonda(ValorReq - Total, 2), 0.0))
                 Else
 
                     Dim DiferençaDif As Double = 0
