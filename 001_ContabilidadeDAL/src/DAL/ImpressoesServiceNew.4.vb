@@ -65,7 +65,7 @@ Namespace DAL
             Else
                 ' Before 2023, revenues come from receipt documents tied to a cash sheet and to a
                 ' sector. Lines with FkFolhaCofre or FK_SetorASE at 0 are not taken here.
-                SqlStr = "SELECT " & M_ReceitasNaoCobradas.FK_SetorASEColumn.QualifiedName & ", " & G_GuiaCompRecDescriminada_Docs.ValorColumn.QualifiedName & ", " &
+                SqlStr = "SELECT DISTINCT " & M_ReceitasNaoCobradas.FK_SetorASEColumn.QualifiedName & ", " & G_GuiaCompRecDescriminada_Docs.ValorColumn.QualifiedName & ", " &
                     G_GuiaCompRec.PagamentoColumn.QualifiedName & ", " & G_GuiaCompRec.FK_FonteFinanciamentoColumn.QualifiedName & ", " & D_FonteFinanciamento.NumFonteFinanciamentoColumn.QualifiedName & ", " & M_ReceitasNaoCobradas.PK_ReceitaNaoCobradaColumn.QualifiedName & " " &
                   "FROM " & Tables.G_GuiaCompRecDescriminada & " INNER JOIN " &
                             Tables.M_RequisicaoFundos & " INNER JOIN " &
@@ -79,12 +79,12 @@ Namespace DAL
                 "WHERE (" & M_RequisicaoFundos.FK_EscolaColumn.QualifiedName & " = @IdEscola) AND (" & M_RequisicaoFundos.AnoEconomicoColumn.QualifiedName & " = @AnoEconomico) AND (" & G_GuiaCompRecDescriminada_Docs.FkFolhaCofreColumn.QualifiedName & " <> 0) AND " &
                 "(" & M_ReceitasNaoCobradas.FK_SetorASEColumn.QualifiedName & " <> 0) "
 
-                SqlStr = SqlStr & "UNION "
+                SqlStr = SqlStr & "UNION ALL "
 
                 'Saldos Iniciais das rubricas
                 Dim CampoValor As String = If(AnoEconomico >= 2018, D_RubricaOrcamentalSetor.ValorDoSetorColumn.QualifiedName, G_GuiaCompRecDescriminada_Docs.ValorColumn.QualifiedName)
-                ' Initial balances carry 0 as receipt id, so two balances with the same sector,
-                ' value, date and source collapse into one row through the UNION. From 2018 the
+                ' Initial balances carry 0 as receipt id; UNION ALL keeps two balances with the
+                ' same sector, value, date and source as separate rows. From 2018 the
                 ' value is the sector's share of the rubric; before that it is the document line
                 ' value. FkFolhaCofre = 0 marks these lines, the opposite of the first half.
                 SqlStr = SqlStr & "SELECT " & D_RubricaOrcamentalSetor.FK_SetorColumn.QualifiedName & " AS FK_SetorASE, " & CampoValor & " AS Valor, " &
