@@ -49,12 +49,12 @@ Partial Public Class ImpressoesServiceNew
         Dim lstrubricas2019 As List(Of DTORubricasReceita2019)
 
 
-        If anoEconomico = 2024 Then
+        If anoEconomico = 2024 AndAlso dataInicial <= New Date(anoEconomico, 6, 30) Then
             Dim dtInicial As Date = dataInicial
             Dim dtFinal As Date = dataFinal
 
             ' For 2024 only, collection guides up to 30 June are added. If the interval starts
-            ' after that date, both ends become 30 June, so the range is never inverted.
+            ' after that date, none are added.
             If dtFinal > New Date(anoEconomico, 6, 30) Then dtFinal = New Date(anoEconomico, 6, 30)
 
             If dtInicial > dtFinal Then dtInicial = dtFinal
@@ -125,7 +125,7 @@ Partial Public Class ImpressoesServiceNew
                 If Not novoDicRel.ContainsKey(NFonteFinanc) Then
                     Dim gd1 As New ContabilidadeDAL.DALDTOs.DTOGuiasDescriminadas(0, 0, 0, val.ClassEc, val.Descricao, val.Valor, val.Saldo_Anterior, val.Valor_Entradas, val.Valor_Saidas, val.Saldo)
                     novoDicRel.Add(NFonteFinanc, New List(Of Receitas))
-                    novoDicRel(NFonteFinanc).Add(New Receitas(gd1, 0, 0, val.Valor_Saidas))
+                    novoDicRel(NFonteFinanc).Add(New Receitas(gd1, 0, 0, 0) With {.GuiaReceita = val.Valor_Saidas})
                 Else
                     Dim lsth = novoDicRel(NFonteFinanc)
                     Dim gd2 As ContabilidadeDAL.DALDTOs.DTOGuiasDescriminadas.Receitas = lsth.Find(Function(r) r.InfoRubrica.ClassEc = ClasseEconomica)
@@ -144,7 +144,7 @@ Partial Public Class ImpressoesServiceNew
                         gd2.InfoRubrica.Saldo = UtilService.Arredonda(gd2.InfoRubrica.Saldo_Anterior + gd2.InfoRubrica.Valor_Entradas - gd2.GuiaReceita, 2)
                     Else
                         Dim gd1 As New ContabilidadeDAL.DALDTOs.DTOGuiasDescriminadas(0, 0, 0, val.ClassEc, val.Descricao, val.Valor, val.Saldo_Anterior, val.Valor_Entradas, val.Valor_Saidas, val.Saldo)
-                        novoDicRel(NFonteFinanc).Add(New Receitas(gd1, 0, 0, val.Valor_Saidas))
+                        novoDicRel(NFonteFinanc).Add(New Receitas(gd1, 0, 0, 0) With {.GuiaReceita = val.Valor_Saidas})
                     End If
                 End If
             Next
