@@ -334,8 +334,7 @@ Namespace DAL
             VI.Save(UtilizadorLOG)
             ' Guardar das linhas
             If VI.PK_POCELancamentoTipo <> 0 AndAlso
-                lancamento.LinhasLancamento IsNot Nothing AndAlso
-                lancamento.LinhasLancamento.Any() Then
+                lancamento.LinhasLancamento IsNot Nothing Then
                 ' SaveLinhasLancamentoTipo reads the PK from the DTO. A new template arrives with
                 ' PK 0, so it must get the saved key first or its lines would be refused. The
                 ' caller's DTO is changed as a side effect.
@@ -353,8 +352,7 @@ Namespace DAL
         Private Shared Function SaveLinhasLancamentoTipo(lancamento As DTOLancamentoTipo, UtilizadorLOG As String) As Boolean
             If lancamento Is Nothing OrElse
             lancamento.PK_LancamentosTipo = 0 OrElse
-            lancamento.LinhasLancamento Is Nothing OrElse
-            Not lancamento.LinhasLancamento.Any() Then Return False
+            lancamento.LinhasLancamento Is Nothing Then Return False
 
             'Apagar linhas já existentes
             DeleteLinhasLancamentoTipoByFK_LancamentoTipo(lancamento.PK_LancamentosTipo, UtilizadorLOG)
