@@ -1081,10 +1081,10 @@ Public Class MISIService
             ValorReqFundosTotal += ValorReqFundos
             Dispendio += DispendidoLinha
             Pagamentos += PagamentosLinha
-            ' Both balances use the block's running sums up to and including this line, not the
-            ' line's own spent and outstanding amounts.
-            SaldoEscolaLinha = UtilService.Arredonda(ValorReqFundos - Dispendio, 2)
-            SaldoFinalLinha = UtilService.Arredonda(ValorOrcamentado - (Dispendio + Pagamentos), 2)
+            ' Both balances use the line's own budgeted, spent and outstanding amounts, not the
+            ' block's running sums.
+            SaldoEscolaLinha = UtilService.Arredonda(ValorReqFundos - DispendidoLinha, 2)
+            SaldoFinalLinha = UtilService.Arredonda(Linha.Valor_Orcamentado - (DispendidoLinha + PagamentosLinha), 2)
 
             LReturn.Add(New DTOExpMISIBalanceteRubricas("P", Bloco, Linha.Classificacao_Economica, Linha.Classif_Alinea, Linha.Classif_SubAlinea,
                                                        Linha.Valor_Orcamentado, ValorReqFundos, UtilService.Arredonda(DispendidoLinha, 2), SaldoEscolaLinha, UtilService.Arredonda(PagamentosLinha, 2), SaldoFinalLinha))
@@ -1345,7 +1345,7 @@ Public Class MISIService
 
         Dim GuiasService As New GuiasService
         ' GUIAS RECEBIDAS POR MES
-        Dim ListMeses As String = "(" & Mes & ", 2" & Mes & ", 3" & Mes & ", 4" & Mes & ")"
+        Dim ListMeses As String = "(" & Mes & ", 2" & Mes & ", 3" & Mes & ", 4" & Mes & ", 5" & Mes & ", 6" & Mes & ", 7" & Mes & ", 8" & Mes & ", 9" & Mes & ", 10" & Mes & ", 11" & Mes & ", 12" & Mes & ")"
 
         ' GUIAS COMPENSACAO E RECEITA
         Dim vSelect As String = DB.Select(
