@@ -232,10 +232,10 @@ Partial Public Class MapaBalanceteService
 
 
         For Each s As String In dcDescricaoInativas.Keys
-            ' A subtotal is made only when a line with exactly this code is already in the
-            ' balance. It then sums every line whose code starts with it, e.g. code 62 sums 62,
+            ' A subtotal is made only when a line whose code starts with this code is already in
+            ' the balance. It then sums every line whose code starts with it, e.g. code 62 sums 62,
             ' 621 and 6221.
-            If Not lstTodasContasRef.Exists(Function(x) x = s) Then
+            If Not lstTodasContasRef.Exists(Function(x) x.StartsWith(s)) Then
                 Continue For
             End If
             Dim tDesc As String = dcDescricaoInativas(s)
