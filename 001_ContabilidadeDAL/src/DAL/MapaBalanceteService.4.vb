@@ -404,11 +404,11 @@ ProximoItem:
 
         Dim SubGrupos As New List(Of DTOBalancetePOC)
 
-        ' A total line is only built for codes in the analytic set that are already present in
-        ' result. It sums every line with that code, so several posting rows collapse into one
+        ' A total line is only built for codes in the analytic set that prefix a code present in
+        ' result. It sums every line under that code, so several detail rows collapse into one
         ' total.
         For Each contaDesc In tlContasAnaliticas.Keys
-            If tlSubGrupos.Exists(Function(x) x = contaDesc) Then
+            If tlSubGrupos.Exists(Function(x) x.StartsWith(contaDesc, StringComparison.Ordinal)) Then
                 Dim Desc = tlContasAnaliticas(contaDesc)
                 ' An empty description in the analytic set falls back to the account plan lookup.
                 If Desc = "" Then
@@ -418,7 +418,7 @@ ProximoItem:
                                               tlContasFornecedores)
                 End If
 
-                Dim tlLancamentosComSubGrupo = result.FindAll(Function(x) x._ContaPoc = contaDesc)
+                Dim tlLancamentosComSubGrupo = result.FindAll(Function(x) x._ContaPoc.StartsWith(contaDesc, StringComparison.Ordinal))
                 Dim NovoLancamento = DTOBalancetePOC.CalculaTotaisLinhaPorLista(tlLancamentosComSubGrupo)
                 NovoLancamento._ContaPoc = contaDesc
                 NovoLancamento._DescricaoContaPOC = Desc
