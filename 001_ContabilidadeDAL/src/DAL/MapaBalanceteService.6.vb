@@ -306,7 +306,7 @@ Namespace DAL
             ' Data aprovação contas
             MapaBalanco.GravaDataAprovacao(PK_Balanco, DataAprovacao, UtilizadorLOG)
 
-            UtilS.SaveRegistoLOG(PKBotaoEncerramento, AnoEconomico, "ENCERRAMENTO-FINAL", "0;1;2;3;4;5;6;8;9;10;11", Nothing, UtilizadorLOG)
+            UtilS.SaveRegistoLOG(PKBotaoEncerramento, AnoEconomico, "ENCERRAMENTO-FINAL", "0;1;2;3;4;5;6;7;8;9;10;11", Nothing, UtilizadorLOG)
 
             ' Processa mes final 
             If Not PBar Is Nothing Then PBar.ReportProgress(2000, "", "A processar o mês final do balanço")
@@ -315,7 +315,7 @@ Namespace DAL
             If Not PBar Is Nothing Then PBar.ReportProgress(2100, "", "A anular os lançamentos do mes final do balanço")
             MapaBalanco.AnulaLancPOCE_MesFinal(AnoEconomico, IdEscola, UtilizadorLOG, New Date(AnoEconomico, 12, 31).Date)
 
-            UtilS.SaveRegistoLOG(PKBotaoEncerramento, AnoEconomico, "ENCERRAMENTO-FINAL", "0;1;2;3;4;5;6;8;9;10;11", Nothing, UtilizadorLOG)
+            UtilS.SaveRegistoLOG(PKBotaoEncerramento, AnoEconomico, "ENCERRAMENTO-FINAL", "0;1;2;3;4;5;6;7;8;9;10;11", Nothing, UtilizadorLOG)
 
             If Not PBar Is Nothing Then PBar.ReportProgress(2200, "", "A gravar os lançamentos do mês final do balanço")
             ' Grava o mes final
