@@ -44,9 +44,9 @@ Public Class MapaConsultoriaService
     Dim LstLancSI_Abertura As List(Of DTOLancamentoContaPOC) = BDSaldos.FindAll(Function(x) x._CodigoTipoLancamento = OrigemLancamento.SALDOSINICIASV2.NomeReduzido)
 
     Dim LstReceitasNaoCobradas As List(Of DTOReceitaNaoCobrada) = (New ReceitaNaoCobradaService).GetReceitasNaoCobradas(IdEscola, AnoEconomico).FindAll(Function(x) x._DataReceita.Month <= Mes)
-    ' Only encargos whose commitment date falls exactly in Mes are kept, not earlier months, so
-    ' every encargo-based figure below covers that month alone.
-    Dim LstEncargos As List(Of DTOEncargo) = (New EncargosService).GetEncargo(IdEscola, AnoEconomico, UsaASE).FindAll(Function(x) CDateMinha(x.Data_Compromisso).Month = Mes)
+    ' Only encargos whose commitment date falls in a month up to Mes are kept, so every
+    ' encargo-based figure below is cumulative up to that month.
+    Dim LstEncargos As List(Of DTOEncargo) = (New EncargosService).GetEncargo(IdEscola, AnoEconomico, UsaASE).FindAll(Function(x) CDateMinha(x.Data_Compromisso).Month <= Mes)
 
     'ENCARGOS COM RDF POR PAGAR
     Dim LstEncargosRDFPorPagar As List(Of DTOEncargo) = LstEncargos.FindAll(Function(x) x.Numero_RDF > 0 AndAlso Not IsDate(x.Data_Pagamento))
@@ -214,7 +214,7 @@ Public Class MapaConsultoriaService
       TotalCreditos += Mov.Credito
     Next
     Dim SUBTOTAL As Double = UtilService.Arredonda(TotalCreditos - TotalDebitos, 2)
-    Retorno.Add("[RB_correta_incorreta]", If(SomaDifsDebito_Antigas = SomaDifsDebito_Antigas, "correta", "incorreta"))
+    Retorno.Add("[RB_correta_incorreta]", If(SomaDifsDebito_Antigas = SUBTOTAL, "correta", "incorreta"))
 
     Return Retorno
   End Function
@@ -549,7 +549,7 @@ Public Class MapaConsultoriaService
     Retorno.Add("[contas_comecadas_por _31_D-C_movimentos _abertura]", GetTotalLancSI(LstLancSI, {"31"}.ToList, False).ToString("n"))
     Retorno.Add("[contas_comecadas_por_31_D-C_do_balancete_contas_coluna_saldo_final_do_mes_em_analise]", TotalSaldo31.ToString("n"))
     Retorno.Add("[Verificar_se_o_saldo_da_conta_e_zero_D-C_e_apresentar_o_valor]", valor.ToString("n"))
-    Retorno.Add("[31_coincide_ou_31_nao_coincide]", If(TotalSaldo31 = valor, "coincide", "não coincide"))
+    Retorno.Add("[31_coincide_ou_31_nao_coincide]", If(TotalSaldo31 = 0, "coincide", "não coincide"))
 
     'SEGUNDA PARTE
     Dim serviceASE As New InovarServices.SASE.AnoEconomicoService
@@ -764,11 +764,10 @@ Public Class MapaConsultoriaService
       If Not Retorno.ContainsKey(novoreceita) Then
         Retorno.Add(novoreceita, Receita.ToString("n"))
       Else
-        ' Rebuilds the number from text stored earlier with the "n" format by dropping "." and
-        ' turning "," into ".", so "1.234,56" becomes "1234.56" before CDbl; this depends on the
-        ' culture both the "n" format and CDbl run under.
-        Dim receitaTexto As String = Retorno.Item(novoreceita).Replace(".", "").Replace(",", ".")
-        Dim novoValorReceita As Double = Arredonda(CDbl(receitaTexto) + Receita, 2)
+        ' Rebuilds the number from text stored earlier with the "n" format by parsing it back
+        ' under the current culture, the same culture the "n" format used.
+        Dim receitaTexto As String = Retorno.Item(novoreceita)
+        Dim novoValorReceita As Double = Arredonda(Double.Parse(receitaTexto, System.Globalization.NumberStyles.Number Or System.Globalization.NumberStyles.AllowParentheses, System.Globalization.CultureInfo.CurrentCulture) + Receita, 2)
         Retorno.Item(novoreceita) = novoValorReceita.ToString("n")
         'substituir valor Receita pela soma
         Receita = novoValorReceita
@@ -777,8 +776,8 @@ Public Class MapaConsultoriaService
       If Not Retorno.ContainsKey(novoDespesa) Then
         Retorno.Add(novoDespesa, Despesa.ToString("n"))
       Else
-        Dim despesaTexto As String = Retorno.Item(novoDespesa).Replace(".", "").Replace(",", ".")
-        Dim novoValorDespesa As Double = Arredonda(CDbl(despesaTexto) + Despesa, 2)
+        Dim despesaTexto As String = Retorno.Item(novoDespesa)
+        Dim novoValorDespesa As Double = Arredonda(Double.Parse(despesaTexto, System.Globalization.NumberStyles.Number Or System.Globalization.NumberStyles.AllowParentheses, System.Globalization.CultureInfo.CurrentCulture) + Despesa, 2)
         Retorno.Item(novoDespesa) = novoValorDespesa.ToString("n")
 
         Despesa = novoValorDespesa
