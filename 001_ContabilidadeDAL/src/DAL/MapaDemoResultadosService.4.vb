@@ -24,6 +24,7 @@ Partial Public Class MapaDemoResultadosService
         'ir buscar todos os Lançamentos do Mes Fecho Ano
         Dim dtLanc = DB.Select(TabLanc._NomeTabela & ".* ").From(TabLanc._NomeTabela) _
             .Where(TabLanc._NomeTabelaPCampos & "[AnoEconomico]").IsEqualTo(AnoEconomico) _
+            .And(TabLanc._NomeTabelaPCampos & "[FK_Escola]").IsEqualTo(IdEscola) _
             .And(TabLanc._NomeTabelaPCampos & "[CodigoTipoLancamento]").IsEqualTo(OrigemLancamento.DEMORESULTADOSMES13.NomeReduzido) _
             .And(TabLanc._NomeTabelaPCampos & "[ContaPOC]").IsEqualTo("881").ExecuteDataSet().Tables(0)
 
@@ -53,6 +54,7 @@ Partial Public Class MapaDemoResultadosService
         '1 buscar todos os lançamentos dos diarios especificos SENDO ESPECIFICOS dai nao necessitar de contas no where
         Dim dsLanctos As DataSet = DB.Select(TabLanc._NomeTabela & ".* ").From(TabLanc._NomeTabela) _
          .Where(TabLanc._NomeTabelaPCampos & "[AnoEconomico]").IsEqualTo(AnoEconomico) _
+         .And(TabLanc._NomeTabelaPCampos & "[FK_Escola]").IsEqualTo(IdEscola) _
          .And(TabLanc._NomeTabelaPCampos & "[CodigoTipoLancamento]").IsEqualTo(OrigemLancamento.DEMORESULTADOSMES13.NomeReduzido) _
         .OrderAsc(TabLanc._NomeTabelaPCampos & "[PK_LancamentoPOC]").ExecuteDataSet()
 
