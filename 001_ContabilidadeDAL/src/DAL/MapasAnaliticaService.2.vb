@@ -35,24 +35,27 @@ Partial Public Class MapasAnaliticaService
         ' merged.
         If DataInicial.Year <> DataFinal.Year Then
             dt = GetDadosLancamentos(DataInicial, New DateTime(DataInicial.Year, 12, 31), IdEscola)
+            For ano As Integer = DataInicial.Year + 1 To DataFinal.Year - 1
+                dt.Merge(GetDadosLancamentos(New DateTime(ano, 1, 1), New DateTime(ano, 12, 31), IdEscola))
+            Next
             dt.Merge(GetDadosLancamentos(New DateTime(DataFinal.Year, 1, 1), DataFinal, IdEscola))
         Else
             dt = GetDadosLancamentos(DataInicial, DataFinal, IdEscola)
         End If
 
         ' Invalid analytic PKs are kept per year, so a range that crosses a year takes the union
-        ' of both years' sets.
+        ' of every year's sets.
         Dim dcPkAnaliticaInvalidos As HashSet(Of Integer) = GetDcPkAnaliticaInvalidos(DataInicial.Year)
 
-        If DataFinal.Year <> DataInicial.Year Then
-            Dim dcPkAnaliticaInvalidos2 = GetDcPkAnaliticaInvalidos(DataFinal.Year)
+        For ano As Integer = DataInicial.Year + 1 To DataFinal.Year
+            Dim dcPkAnaliticaInvalidos2 = GetDcPkAnaliticaInvalidos(ano)
 
             For Each i As Integer In dcPkAnaliticaInvalidos2
                 If Not dcPkAnaliticaInvalidos.Contains(i) Then
                     dcPkAnaliticaInvalidos.Add(i)
                 End If
             Next
-        End If
+        Next
 
         ' Each list holds the distinct non-zero ids linked from the entries. The Count > 0 guards
         ' below depend on these lists, so a kind with no linked ids is never queried and never
