@@ -100,12 +100,12 @@ Namespace DAL
                         Dim QTdresp As Decimal = 1
                         Dim resp As DTOResumoAnalitica = Nothing
                         ' For the school codes, the source line is matched by the level-2 account
-                        ' instead of the code. When more than one level-2 entry exists, the line
-                        ' is split evenly among them. For example, a Total of 900 over 3 entries
-                        ' gives 300 to each.
+                        ' instead of the code. When more than one level-2 entry shares that
+                        ' account, the line is split evenly among them. For example, a Total of
+                        ' 900 over 3 entries gives 300 to each.
                         If nv = 9911 Or nv = 9919 Then 'escola
                             resp = lista.Find(Function(x) x.ContaPOC = nv2.Nivel2.ContaPOC)
-                            Dim cont = lnv2Filtro.Count
+                            Dim cont = lnv2Filtro.FindAll(Function(x) x.Nivel2.ContaPOC = nv2.Nivel2.ContaPOC).Count
                             If resp IsNot Nothing Then
                                 If cont > 1 Then
                                     QTdresp = cont
