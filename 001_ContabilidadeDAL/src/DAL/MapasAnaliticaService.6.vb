@@ -121,8 +121,8 @@ Namespace DAL
                             Next
 
                             ' Only entries whose selected classes include this class are spread
-                            ' onto it.
-                            Dim ListaLinhasEnsino = ListaDadosAnaliticaN4.FindAll(Function(x) x.ListaTurmasSel.Exists(Function(y) y.IdTurma = LinhaTurma.IdTurma))
+                            ' onto it. Entries ending in "4" are left to the second pass below.
+                            Dim ListaLinhasEnsino = ListaDadosAnaliticaN4.FindAll(Function(x) Right(x.CodNivel5, 1) <> "4" AndAlso x.ListaTurmasSel.Exists(Function(y) y.IdTurma = LinhaTurma.IdTurma))
                             infoN5.Nivel5.ListaAnalitica = ListaLinhasEnsino
                             For Each LinhaLancEnsino In ListaLinhasEnsino
 
