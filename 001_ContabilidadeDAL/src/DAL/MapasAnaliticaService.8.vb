@@ -124,6 +124,7 @@ Namespace DAL
                             ' This pass must count pupils exactly the same way as the first one.
                             ' Otherwise the shares no longer add up to 1 and the check below
                             ' reports a mismatch.
+                            Dim TotalFuncAnteriorASE As Decimal = Nivel4.GetTotalFunc
                             For Each EscolaASE In ListaEscolas
                                 Dim IDEscolaASE As Integer = EscolaASE.IdEscola
                                 Dim TotalGruposAlunosEscola As Integer = 0
@@ -174,7 +175,7 @@ Namespace DAL
                                 Nivel4.ListaNiveis4.Add(NivelMais4)
                             Next
 
-                            Dim TotalFuncionamentoASE As Decimal = Nivel4.GetTotalFunc
+                            Dim TotalFuncionamentoASE As Decimal = Nivel4.GetTotalFunc - TotalFuncAnteriorASE
 
                             ' The two sides are compared at 4 decimal places, so tiny rounding
                             ' differences from the split are ignored. A mismatch is only added to
