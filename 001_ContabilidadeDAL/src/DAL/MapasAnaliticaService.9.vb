@@ -190,6 +190,11 @@ Partial Public Class MapasAnaliticaService
 
     Private Sub FazAcertoArredondamentosCI_Final(ByRef LEnsino As InfoLinhaPrincipal, LApoioAux As InfoLinhaPrincipal, LApoioUtentes As InfoLinhaPrincipal, LAse As InfoLinhaPrincipal, LOutrasAt As InfoLinhaPrincipal, LCustosNi As InfoLinhaPrincipal)
         FazAcertoArredondamentosCI_Final(LEnsino)
+        FazAcertoArredondamentosCI_Final(LApoioAux)
+        FazAcertoArredondamentosCI_Final(LApoioUtentes)
+        FazAcertoArredondamentosCI_Final(LAse)
+        FazAcertoArredondamentosCI_Final(LOutrasAt)
+        FazAcertoArredondamentosCI_Final(LCustosNi)
     End Sub
 
     ''' <summary>
