@@ -273,7 +273,8 @@ Partial Public Class MapasFluxoService
         If ano <= 2016 Then
             Dim lcs As List(Of DTOContGerenciaRegisto) = cgs.GetContaGerenciaSASE(pkcg, IdEscola, desde, False)
             If Not lcs Is Nothing AndAlso lcs.Count > 0 Then
-                valorsasesaldoanterior = lcs.FirstOrDefault(Function(x) x.Tipo_Registo = "1").Valor_Debito
+                Dim rsase As DTOContGerenciaRegisto = lcs.FirstOrDefault(Function(x) x.Tipo_Registo = "1")
+                valorsasesaldoanterior = If(rsase Is Nothing, 0.0, rsase.Valor_Debito)
             End If
 
             lst.Add(New DTOFluxosCaixa.Linha("", "SASE", "", "", "", False, DTOFluxosCaixa.TipoRegisto.SemTipo, ""))
