@@ -267,7 +267,8 @@ Partial Public Class MapasFluxoService
         If AnoEconomico <= 2016 Then
             Dim CgUC = CActs.GetContaGerenciaSASE(PkCg, IdEscola, New Date(AnoEconomico, 1, 1).Date, False)
             If Not CgUC Is Nothing AndAlso CgUC.Count > 0 Then
-                Dim ValorColuna5CG = CgUC.FirstOrDefault(Function(x) x.Tipo_Registo = "3").Valor_Credito 'Apenar o compensado pois o que não é compensado, exceptuando as excepções, deverão ser recebidas e portanto a inserir no "ValorColuna5POC"
+                Dim RegistoColuna5CG = CgUC.FirstOrDefault(Function(x) x.Tipo_Registo = "3")
+                Dim ValorColuna5CG = If(RegistoColuna5CG Is Nothing, 0, RegistoColuna5CG.Valor_Credito) 'Apenar o compensado pois o que não é compensado, exceptuando as excepções, deverão ser recebidas e portanto a inserir no "ValorColuna5POC"
                 TotalRecebimentosReceitasProprias += ValorColuna5CG
             End If
         End If
