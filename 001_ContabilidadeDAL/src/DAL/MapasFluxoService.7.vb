@@ -26,9 +26,9 @@ Partial Public Class MapasFluxoService
 
         ' Every _ContaPOC needs at least six characters, or Substring throws.
         Dim lancamentos As List(Of DTOLancamentoContaPOC) = Me.LancamentosPOC.FindAll(Function(x) x._ContaPOC.Substring(0, 6) = "020210" Or x._ContaPOC.Substring(0, 6) = "020211" OrElse
-                                                                                                             x._ContaPOC.Substring(0, 6) = "040108" OrElse x._ContaPOC.Substring(0, 6) = "20210" OrElse
-                                                                                                             x._ContaPOC.Substring(0, 6) = "040102" OrElse x._ContaPOC.Substring(0, 6) = "4010100" OrElse
-                                                                                                             x._ContaPOC.Substring(0, 6) = "4010200")
+                                                                                                             x._ContaPOC.Substring(0, 6) = "040108" OrElse x._ContaPOC.StartsWith("20210") OrElse
+                                                                                                             x._ContaPOC.Substring(0, 6) = "040102" OrElse x._ContaPOC.StartsWith("4010100") OrElse
+                                                                                                             x._ContaPOC.StartsWith("4010200"))
 
         ' Prefixes are listed in compact and dotted forms so either spelling of a Rubrica is
         ' picked up. Each Rubrica needs at least two characters here.
@@ -217,7 +217,7 @@ Partial Public Class MapasFluxoService
             End If
         Next
 
-        For Each g As DadosGuias In (From l In guiasDesp Where l.Rubrica.StartsWith("11.02.00"))
+        For Each g As DadosGuias In (From l In Guias Where l.Rubrica.StartsWith("11.02.00"))
             ' The search covers the whole list, so a capital slip can also merge into a
             ' current-expense line with the same code.
             Dim codclas As DTOFluxosCaixa.Linha = res.Find(Function(x) x.Conta = g.Rubrica.Substring(0, 8))
