@@ -93,8 +93,8 @@ Partial Public Class MapasFluxoService
             Dim Soma = TotalLancamentosDebito - TotalLancamentosCredito
 
             ' Para resolver as contas exceção
-            Dim TotalLancamentosCreditoExcecao = LancamentosFilhos.FindAll(Function(x) x.ValorCredito > 0).Sum(Function(x) x.ValorCredito)
-            Dim TotalLancamentosDebitoExcecao = LancamentosFilhos.FindAll(Function(x) x.ValorDebito > 0).Sum(Function(x) x.ValorDebito)
+            Dim TotalLancamentosCreditoExcecao = LancamentosFilhos.FindAll(Function(x) x.ValorCredito < 0).Sum(Function(x) x.ValorCredito)
+            Dim TotalLancamentosDebitoExcecao = LancamentosFilhos.FindAll(Function(x) x.ValorDebito < 0).Sum(Function(x) x.ValorDebito)
             Dim ValorAdicionar = TotalLancamentosCreditoExcecao - TotalLancamentosDebitoExcecao
 
             Soma = Soma - ValorAdicionar
@@ -182,14 +182,17 @@ Partial Public Class MapasFluxoService
             '                                                       RUBRICAS A QUE FALTA A DESCRICAO
 
             Dim LancamentosFilhos = Lancamentos.FindAll(Function(x) x.ContaPOC.StartsWith(ContaPocPai))
+            If LancamentosFilhos.Any(Function(x) GetPartesContaPOC(x.ContaPOC).Item4 <> ContaPocPai) Then
+                LancamentosFilhos = LancamentosFilhos.FindAll(Function(x) GetPartesContaPOC(x.ContaPOC).Item4 = ContaPocPai)
+            End If
             Dim TotalLancamentosDebito = LancamentosFilhos.FindAll(Function(x) x.ValorDebito > 0).Sum(Function(x) x.ValorDebito)
             Dim TotalLancamentosCredito = LancamentosFilhos.FindAll(Function(x) x.ValorCredito > 0).Sum(Function(x) x.ValorCredito)
 
             Dim Soma = TotalLancamentosDebito - TotalLancamentosCredito
             ' ====================================================================================================================================================
             ' Para resolver as contas exceção
-            Dim TotalLancamentosCreditoExcecao = LancamentosFilhos.FindAll(Function(x) x.ValorCredito > 0).Sum(Function(x) x.ValorCredito)
-            Dim TotalLancamentosDebitoExcecao = LancamentosFilhos.FindAll(Function(x) x.ValorDebito > 0).Sum(Function(x) x.ValorDebito)
+            Dim TotalLancamentosCreditoExcecao = LancamentosFilhos.FindAll(Function(x) x.ValorCredito < 0).Sum(Function(x) x.ValorCredito)
+            Dim TotalLancamentosDebitoExcecao = LancamentosFilhos.FindAll(Function(x) x.ValorDebito < 0).Sum(Function(x) x.ValorDebito)
             Dim ValorAdicionar = TotalLancamentosCreditoExcecao - TotalLancamentosDebitoExcecao
             Soma = Soma - ValorAdicionar
             ' ====================================================================================================================================================
