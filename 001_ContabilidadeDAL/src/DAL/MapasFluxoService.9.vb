@@ -22,11 +22,7 @@ Partial Public Class MapasFluxoService
 
         Dim res As New List(Of DTOFluxosCaixa.Linha)
 
-        Dim LstByFF As List(Of DTOBalancete)
         Dim aReceberAcumulado As Decimal
-
-        ' Rows whose source ends in "111"; the capital line below reads from this list.
-        LstByFF = Lst.FindAll(Function(x) x.FF.EndsWith("111"))
 
         '
         ' Listar todas as FFs / repartições 
@@ -158,7 +154,7 @@ Partial Public Class MapasFluxoService
 
             '
             'SALDO SEM NUMERARIO
-            Dim saldo_sem_numerario As Decimal = LstByFF.FindAll(Function(x) x.Nome_Rubrica.StartsWith("11.02.00")).Sum(Function(x) x.Saldo_Transitar)
+            Dim saldo_sem_numerario As Decimal = LstByRepartFF.FindAll(Function(x) x.Nome_Rubrica.StartsWith("11.02.00")).Sum(Function(x) x.Saldo_Transitar)
 
             res.Add(New DTOFluxosCaixa.Linha("", "            FF " & Left(Fonte, 3) & " Capital - medida " & strSufixo, saldo_sem_numerario.ToString("0.00"), saldo_sem_numerario.ToString("0.00"), "", False, DTOFluxosCaixa.TipoRegisto.Pag_SaldoGerSeguinteLstFFRecPropPosseServico, Fonte))
 
