@@ -106,7 +106,7 @@ Public Class MigracaoSNC_V1
         strSQL &= "REPLACE(CASE WHEN (CHARINDEX('#', " & TabLanc._NomeTabelaPCampos & "ContaPOC, 0) > 0) THEN LEFT(" & TabLanc._NomeTabelaPCampos & "ContaPOC, CHARINDEX('#', " & TabLanc._NomeTabelaPCampos & "ContaPOC, 0) - 1) ELSE " & TabLanc._NomeTabelaPCampos & "ContaPOC END, '.', '') AS ContaAnalisar "
         strSQL &= "FROM " & TabLanc._NomeTabela & " "
         strSQL &= "WHERE (" & TabLanc._NomeTabelaPCampos & "AnoEconomico = @Ano) AND (" & TabLanc._NomeTabelaPCampos & "FK_Escola = @IDEscola) "
-        strSQL &= "AND (LEFT(" & TabLanc._NomeTabelaPCampos & "ContaPOC,3) IN " & UtilService.BuildIN(ContasAntigas) & ")"
+        strSQL &= "AND (LEFT(REPLACE(" & TabLanc._NomeTabelaPCampos & "ContaPOC, '.', ''),3) IN " & UtilService.BuildIN(ContasAntigas) & ")"
 
         Dim dt_Contas As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, strSQL, SQL.Parameter("Ano", Ano), SQL.Parameter("IDEscola", IDEscola))
         For Each dr As DataRow In dt_Contas.Rows
@@ -278,7 +278,7 @@ Public Class MigracaoSNC_V1
 
 #Region "Lancamentos Poc ContaPoc = Todas 725 com Fonte Financiamento diferente da Rubrica"
 
-        strSQL = "SELECT " & TabLanc._NomeTabelaPCampos & "PK_LancamentoPOC, " & TabLanc._NomeTabelaPCampos & "ContaPOC, " & TabLanc._NomeTabelaPCampos & "NumFonteFinanciamento "
+        strSQL = "SELECT " & TabLanc._NomeTabelaPCampos & "PK_LancamentoPOC, " & TabLanc._NomeTabelaPCampos & "ContaPOC, D_FonteFinanciamento.NumFonteFinanciamento "
         strSQL &= "FROM M_FolhaCofre INNER JOIN "
         strSQL &= "G_GuiaCompRec INNER JOIN "
         strSQL &= "M_FolhaCofreGuia ON G_GuiaCompRec.PK_GuiaCompRec = M_FolhaCofreGuia.FK_Guia ON "
