@@ -227,7 +227,8 @@ Public Class MigracaoTabelasPorAno
             ' IDENTITY_INSERT keeps the original PK_LancamentoPOC values, so values in
             ' AnulacaoDePK_LancamentoPOC that point at other entries still match after the copy.
             ' It is switched off again at the end of the same batch.
-            sSQL = "SET IDENTITY_INSERT " & cTab & " ON; "
+            sSQL = "SET XACT_ABORT ON; BEGIN TRANSACTION; "
+            sSQL &= "SET IDENTITY_INSERT " & cTab & " ON; "
             sSQL &= "INSERT INTO " & cTab & " (PK_LancamentoPOC, FK_Encargo, DataLancamento, CodigoTipoLancamento, NumeroLancamento, DescricaoLancamento, ContaPOC, ValorDebito, "
             sSQL &= "ValorCredito, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy, FK_Escola, AnoEconomico, AnulacaoDePK_LancamentoPOC, FK_FolhaCofre, AlteracaoManual, "
             sSQL &= "FK_ReqFundosMaterial, FK_ReqFundosPessoal, FK_GuiaMaterial, FK_GuiaPessoal, FK_FolhaVencimentos, FK_OrcamentoReceitaValor, FK_OrcamentoDespesaValor, "
@@ -243,14 +244,13 @@ Public Class MigracaoTabelasPorAno
             sSQL &= "FROM dbo.M_LancamentoPOC "
             ' Only school 1 and economic year 2019 are moved.
             sSQL &= "WHERE (dbo.M_LancamentoPOC.FK_Escola = 1) AND (dbo.M_LancamentoPOC.AnoEconomico = 2019); "
-            sSQL &= "SET IDENTITY_INSERT " & cTab & " OFF "
-
-            SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sSQL, SQL.EmptyParam)
+            sSQL &= "SET IDENTITY_INSERT " & cTab & " OFF; "
 
             ' The moved rows are marked with FK_Escola = -1 and AnoEconomico = -2019 so they no
             ' longer match the copy filter. A second run then copies nothing. The copy must run
             ' before this update, or the filter finds no rows.
-            sSQL = "UPDATE dbo.M_LancamentoPOC SET FK_Escola = -1, AnoEconomico = -2019, ModifiedON = GETDATE(), ModifiedBY = @UtilizadorLOG WHERE (FK_Escola = 1) AND (AnoEconomico = 2019)"
+            sSQL &= "UPDATE dbo.M_LancamentoPOC SET FK_Escola = -1, AnoEconomico = -2019, ModifiedON = GETDATE(), ModifiedBY = @UtilizadorLOG WHERE (FK_Escola = 1) AND (AnoEconomico = 2019) AND PK_LancamentoPOC IN (SELECT PK_LancamentoPOC FROM " & cTab & "); "
+            sSQL &= "COMMIT TRANSACTION;"
 
             SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sSQL, 900, New SqlParameter() {SQL.Parameter("UtilizadorLOG", UtilizadorLOG)})
 
