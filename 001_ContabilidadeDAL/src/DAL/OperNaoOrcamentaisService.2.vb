@@ -59,8 +59,8 @@ Partial Public Class OperNaoOrcamentaisService
         Where = "WHERE " & DALContab.D_POCEAmortizacoes.Columns.Ano & "=" & AnoInicial & " AND " & DALContab.D_POCEAmortizacoes.Columns.Mes & " >= " & MesInicial & " AND " & DALContab.D_POCEAmortizacoes.Columns.Mes & "<=" & MesFinal & " "
 
         ' When the period crosses a year, this filter keeps AnoInicial from MesInicial onwards,
-        ' and the UNION below adds AnoFinal with MesFinal excluded. For example, 2020/10 to 2021/3
-        ' reads months 10 to 12 of 2020 and months 1 to 2 of 2021.
+        ' and the UNION below adds AnoFinal up to MesFinal inclusive. For example, 2020/10 to 2021/3
+        ' reads months 10 to 12 of 2020 and months 1 to 3 of 2021.
         If AnoFinal > AnoInicial Then
             Where = "WHERE " & DALContab.D_POCEAmortizacoes.Columns.Ano & "=" & AnoInicial & " AND " & DALContab.D_POCEAmortizacoes.Columns.Mes & " >= " & MesInicial & " "
         End If
@@ -73,7 +73,7 @@ Partial Public Class OperNaoOrcamentaisService
             ' the statement fails.
             SQL &= DALContab.DB.Select(DALContab.Tables.D_POCEAmortizacoesValores & ".*", DALContab.D_POCEAmortizacoes.Columns.Ano, DALContab.D_POCEAmortizacoes.Columns.Mes).From(DALContab.D_POCEAmortizacoesValores.Schema).InnerJoin(DALContab.D_POCEAmortizacoes.PK_POCEAmortizacoesColumn, DALContab.D_POCEAmortizacoesValores.FK_POCEAmortizacoesColumn).BuildSqlStatement
             SQL &= "WHERE " & DALContab.D_POCEAmortizacoes.Columns.Ano & "=@AnoFinal AND " &
-                              DALContab.D_POCEAmortizacoes.Columns.Mes & " < @MesFinal "
+                              DALContab.D_POCEAmortizacoes.Columns.Mes & " <= @MesFinal "
         End If
 
         Dim dt As DataTable
