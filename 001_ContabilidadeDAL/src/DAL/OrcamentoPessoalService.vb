@@ -344,7 +344,10 @@ Namespace DAL
                     ' reinforcement of 200.
                     Dim ValorDiferenca As Double = UtilService.Arredonda(DTO._ValorOrcamentado - DifValor, 2)
 
-                    If ValorDiferenca = 0 Then Return ListaAvisos
+                    If ValorDiferenca = 0 Then
+                        ListaLinhasOrcamentoReceitaUpdate.Add(DTO)
+                        Continue For
+                    End If
                     ' On 1 January of the budget year, the initial value itself is replaced
                     ' instead of reinforced or annulled. The current stored initial entries are
                     ' queued for annulment, and a new initial for the full target is created.
