@@ -205,7 +205,7 @@ Partial Public Class OrcamentoService
             Dim BalanceteSRV As New BalanceteService
 
 
-            If ListFolhaCofreComplementarNaoPaga Is Nothing Then
+            If ListFolhaCofreComplementarNaoPaga.Count = 0 Then
                 ListFolhaCofreComplementarNaoPaga = BalanceteSRV.GetListaPKEncargosFolhaCofreComplementar(IDEscola, AnoEconomico)
             End If
 
