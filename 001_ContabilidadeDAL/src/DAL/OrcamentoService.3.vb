@@ -122,9 +122,9 @@ Partial Public Class OrcamentoService
                                            Where Pa._Data.Year = Ano AndAlso Pa._ContaPOC.StartsWith(NovoCodConta) And Pa._AnulacaoDePK > 0
                                            Select Pa)
 
-                    ' The mark stays above zero, so a later CcOficial pass whose prefix also
-                    ' matches adds the same entry again.
-                    PocAnulEncerr._AnulacaoDePK = 1
+                    ' The mark is cleared, so a later CcOficial pass whose prefix also
+                    ' matches skips the same entry.
+                    PocAnulEncerr._AnulacaoDePK = 0
                     LPocs.Add(PocAnulEncerr)
 
                 Next
@@ -133,8 +133,8 @@ Partial Public Class OrcamentoService
             'Cabimento
             For Each ContaPoc In CcOficial
                 ' From 2017 onward the codes in CcOficial are used as given. For earlier years
-                ' they get the "026" prefix. Only dots are removed here, not spaces.
-                NovoCodConta = Replace(If(Ano >= 2017, ContaPoc, "026." & ContaPoc), ".", "")
+                ' they get the "026" prefix. Spaces are removed as well as dots.
+                NovoCodConta = Replace(If(Ano >= 2017, ContaPoc, "026." & ContaPoc), ".", "").Replace(" ", "")
                 'SI/Ajustes de Abertura
                 LPocs.AddRange((From I In LPocRel
                                   Where I._Data.Year = Ano AndAlso I._ContaPOC.StartsWith(NovoCodConta) _
@@ -153,7 +153,7 @@ Partial Public Class OrcamentoService
                                            Where Pa._Data.Year = Ano AndAlso Pa._ContaPOC.StartsWith(NovoCodConta) And Pa._AnulacaoDePK > 0
                                            Select Pa)
 
-                    PocAnulEncerr._AnulacaoDePK = 1
+                    PocAnulEncerr._AnulacaoDePK = 0
                     LPocs.Add(PocAnulEncerr)
 
                 Next
