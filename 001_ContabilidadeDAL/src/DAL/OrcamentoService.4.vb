@@ -206,26 +206,26 @@ Partial Public Class OrcamentoService
                 If CalculaDetalhes Then
                     ' An empty LContasIniciais is passed, so the removal step in the called
                     ' function never runs from here.
-                    LanctosCont_Ordens_Processamento = GetOrcamentoDespesaLinhaPessoal(AnoEconomico, L_Orc_Lanc_Iniciais, _NumFF, _NumAtiv, _ClasfEconom, _ClasfEconomAA, OrigemLancamento.FOLHASVCAB.NomeReduzido, New List(Of String))
+                    LanctosCont_Ordens_Processamento = GetOrcamentoDespesaLinhaPessoal(AnoEconomico, L_Orc_Lanc_Iniciais.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FOLHASVCAB.NomeReduzido).ToList, _NumFF, _NumAtiv, _ClasfEconom, _ClasfEconomAA, OrigemLancamento.FOLHASVCAB.NomeReduzido, New List(Of String))
                     _SaldoCabimentado = UtilService.Arredonda(GetOrcamentoDespesaLinhaPessoal(LanctosCont_Ordens_Processamento, True), 2)
                 End If
 
                 Dim LanctosCont_Ordens_Compromisso As List(Of DTOLancamentoContaPOC) = New List(Of DTOLancamentoContaPOC)
                 If CalculaDetalhes Then
-                    LanctosCont_Ordens_Compromisso = GetOrcamentoDespesaLinhaPessoal(AnoEconomico, L_Orc_Lanc_Iniciais, _NumFF, _NumAtiv, _ClasfEconom, _ClasfEconomAA, OrigemLancamento.FOLHASVCOMP.NomeReduzido, New List(Of String))
+                    LanctosCont_Ordens_Compromisso = GetOrcamentoDespesaLinhaPessoal(AnoEconomico, L_Orc_Lanc_Iniciais.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FOLHASVCOMP.NomeReduzido).ToList, _NumFF, _NumAtiv, _ClasfEconom, _ClasfEconomAA, OrigemLancamento.FOLHASVCOMP.NomeReduzido, New List(Of String))
                     _SaldoADJContrato = UtilService.Arredonda(GetOrcamentoDespesaLinhaPessoal(LanctosCont_Ordens_Compromisso, True), 2)
                 End If
 
                 Dim LanctosCont_Pagamento As List(Of DTOLancamentoContaPOC) = New List(Of DTOLancamentoContaPOC)
                 If CalculaDetalhes Then
-                    LanctosCont_Pagamento = GetOrcamentoDespesaLinhaPessoal(AnoEconomico, L_Orc_Lanc_Iniciais, _NumFF, _NumAtiv, _ClasfEconom, _ClasfEconomAA, OrigemLancamento.FOLHASVAUTPAG.NomeReduzido, New List(Of String))
+                    LanctosCont_Pagamento = GetOrcamentoDespesaLinhaPessoal(AnoEconomico, L_Orc_Lanc_Iniciais.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FOLHASVAUTPAG.NomeReduzido).ToList, _NumFF, _NumAtiv, _ClasfEconom, _ClasfEconomAA, OrigemLancamento.FOLHASVAUTPAG.NomeReduzido, New List(Of String))
                     ' This is the only sum here called with False; the other sums pass True.
                     _SaldoContabiliz = UtilService.Arredonda(GetOrcamentoDespesaLinhaPessoal(LanctosCont_Pagamento, False), 2)
                 End If
 
                 Dim LanctosCont_Pagamento_DaContab As List(Of DTOLancamentoContaPOC) = New List(Of DTOLancamentoContaPOC)
                 If CalculaDetalhes Then
-                    LanctosCont_Pagamento_DaContab = GetOrcamentoDespesaLinhaPessoal(AnoEconomico, L_Orc_Lanc_Iniciais, _NumFF, _NumAtiv, _ClasfEconom, _ClasfEconomAA, OrigemLancamento.FCPAGFOLHASV.NomeReduzido, New List(Of String))
+                    LanctosCont_Pagamento_DaContab = GetOrcamentoDespesaLinhaPessoal(AnoEconomico, L_Orc_Lanc_Iniciais.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FCPAGFOLHASV.NomeReduzido).ToList, _NumFF, _NumAtiv, _ClasfEconom, _ClasfEconomAA, OrigemLancamento.FCPAGFOLHASV.NomeReduzido, New List(Of String))
                     _SaldoPorContabilizar = UtilService.Arredonda(GetOrcamentoDespesaLinhaPessoal(LanctosCont_Pagamento_DaContab, True), 2)
                 End If
 
