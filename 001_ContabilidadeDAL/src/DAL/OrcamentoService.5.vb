@@ -110,8 +110,8 @@ Partial Public Class OrcamentoService
     Public Sub DeleteOrcamentoDespesa(IDOrcamento As Integer, Pessoal As Boolean, UTilizadorLOG As String, DataPOC As Date)
         Dim BD As New UtilService
         Dim OrcDesp As New E_Orcamento(IDOrcamento)
-        ' The ledger table is chosen from the year of DataPOC, not from the budget's AnoEconomico.
-        Dim TAbPoc = UtilsSNCService.GetTableNameLancamentosPOC(DataPOC.Year)
+        ' The ledger table is chosen from the budget's AnoEconomico, not from the year of DataPOC.
+        Dim TAbPoc = UtilsSNCService.GetTableNameLancamentosPOC(OrcDesp.AnoEconomico)
         ' The audit entry is written first, before anything is cancelled or deleted.
         BD.SaveRegistoLOG(OrcDesp.AnoEconomico, "APAGOU ORÇAMENTO DESPESA", "Apagou o Registo PK:" & IDOrcamento & " FF:" & OrcDesp.FK_FonteFinanciamento & " Activ:" & OrcDesp.FK_Atividade & "", Nothing, UTilizadorLOG)
         Dim dt = CType(DB.Select(E_OrcamentoValores.Columns.PK_OrcamentoValor).From(E_OrcamentoValores.Schema).Where(E_OrcamentoValores.Columns.FK_Orcamento).IsEqualTo(IDOrcamento).ExecuteDataSet().Tables(0).Distinct("PK_OrcamentoValor"), IEnumerable(Of Integer))
@@ -159,7 +159,7 @@ Partial Public Class OrcamentoService
         ' deleted.
         If PKOrcRec = 0 Then Exit Sub
         BD.SaveRegistoLOG(AnoEconomico, "APAGOU ORÇAMENTO RECEITA", "Apagou o Registo PK:" & PKOrcRec & " FF:" & dtoFF.Numero_FonteFianciamento & " ", Nothing, UTilizadorLOG)
-        ' Unlike the expense delete, the ledger table here follows AnoEconomico.
+        ' As in the expense delete, the ledger table here follows AnoEconomico.
         Dim TabPOC = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
         Dim dt = CType(DB.Select(E_OrcamentoReceitaValores.Columns.PK_OrcamentoReceitaValor).From(E_OrcamentoReceitaValores.Schema).Where(E_OrcamentoReceitaValores.Columns.FK_OrcamentoReceita).IsEqualTo(PKOrcRec).ExecuteDataSet().Tables(0).Distinct("PK_OrcamentoReceitaValor"), IEnumerable(Of Integer))
         Dim LPKsOrcVals As List(Of Integer) = dt.ToList()
