@@ -129,7 +129,7 @@ Public Class PortalBaseService
         Dim DT As DataTable = GetDataTable(IdEscola, AnoEconomico, Mes, RegistoASE)
 
         'obter os fornecedores
-        Dim DicFornecedores As Dictionary(Of Integer, DTOFornecedor) = GetDicFornecedores(IdEscola, True)
+        Dim DicFornecedores As Dictionary(Of Integer, DTOFornecedor) = GetDicFornecedores(IdEscola, RegistoASE)
 
         'controlo para só agrupar um encargo por RN
         Dim HS As New HashSet(Of Integer)
@@ -405,9 +405,9 @@ Public Class PortalBaseService
             If response.StatusCode <> Net.HttpStatusCode.OK Then
                 LstRet.Add("Erro, status code: " & response.StatusCode.ToString)
             End If
-            If response.Data.Success = False Then
+            If response.Data Is Nothing OrElse response.Data.Success = False Then
                 '--> ERRO
-                LstRet.Add("Erro no envio de dados RDF nº " & PortalBase.NumRDF & ", detalhes: " & response.Data.Message)
+                LstRet.Add("Erro no envio de dados RDF nº " & PortalBase.NumRDF & ", detalhes: " & If(response.Data IsNot Nothing, response.Data.Message, response.ErrorMessage))
             Else
                 PortalBase.PBase.idprocedimento = response.Data.Dados
             End If
@@ -442,9 +442,9 @@ Public Class PortalBaseService
         If response.StatusCode <> Net.HttpStatusCode.OK Then
             LstRet.Add("Erro, status code: " & response.StatusCode.ToString)
         End If
-        If response.Data.Success = False Then
+        If response.Data Is Nothing OrElse response.Data.Success = False Then
             '--> ERRO
-            LstRet.Add("Erro na atualização de dados IdProcedimento: " & Dados.PBase.idprocedimento & ", detalhes: " & response.Data.Message)
+            LstRet.Add("Erro na atualização de dados IdProcedimento: " & Dados.PBase.idprocedimento & ", detalhes: " & If(response.Data IsNot Nothing, response.Data.Message, response.ErrorMessage))
         End If
         Return LstRet
     End Function
