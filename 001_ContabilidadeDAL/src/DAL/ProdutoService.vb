@@ -614,7 +614,7 @@ Public Class ProdutoService
         Sql += "WHERE (" & DALContab.P_Produto.NomeColumn.QualifiedName & " = @NomeP) AND (ISNULL(" & DALContab.P_Produto.CodigoInternoEscolaColumn.QualifiedName & ", '') <> '') "
         Sql += "GROUP BY " & DALContab.P_Produto.PK_ProdutoColumn.QualifiedName
 
-        Dim Dt As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, Sql, MilaLia.Core.SQL.Parameter("NomeP", Trim(NomeU)))
+        Dim Dt As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, Sql, MilaLia.Core.SQL.Parameter("NomeP", Trim(NomeProduto)))
         If Dt.Rows.Count = 0 Then
             ' Products created here always go to school 1, inactive, with the zero-rate VAT and an
             ' empty CodigoInternoInovar.
@@ -819,6 +819,9 @@ Public Class ProdutoService
             LPKsFornecCriadosOUAlterados.Add(PF.PK_ProdutoFornecedor)
         Next
 
+        ' This keeps the NOT IN list from being empty. The -1 is only a filler entry.
+        If LPKsFornecCriadosOUAlterados.Count = 0 Then LPKsFornecCriadosOUAlterados.Add(-1)
+
         'só apaga se os registos existirem
         Dim ds As DataSet = DALContab.DB.Select(DALContab.P_ProdutoFornecedor.Columns.PK_ProdutoFornecedor).
             From(DALContab.P_ProdutoFornecedor.Schema).
@@ -941,7 +944,7 @@ Public Class ProdutoService
         Dim IdsProdutos2 As IEnumerable(Of Integer)
         ' Keys go in chunks of 2000 to bound the IN list. The keys are distinct, so each product
         ' falls in a single chunk and its rows arrive in date order within that chunk.
-        For i As Integer = 0 To IdsProdutos.Count Step 2000
+        For i As Integer = 0 To IdsProdutos.Count - 1 Step 2000
             IdsProdutos2 = IdsProdutos.Skip(i).Take(2000)
             Tbl.Merge(DALContab.DB.Select(
                 "DISTINCT " & DALContab.M_EncargoProduto.Columns.FK_Produto,
