@@ -314,7 +314,7 @@ Namespace DAL
             Dim servCont As New ContasService
             Dim serContRN As New ContasRelNecessidadesService
 
-            Dim lLancAntigos As List(Of DTOLancamentoContaPOC) = serContRN.GetLancamentoContaPOC_RelNecessidades_SASE(Rel.Pk_RelacaoNecessidade, DataLancamento.Year)
+            Dim lLancAntigos As List(Of DTOLancamentoContaPOC) = serContRN.GetLancamentoContaPOC_RelNecessidades_SASE(Rel.Pk_RelacaoNecessidade, Rel.AnoEconomico)
 
 
             'para corrigir, preciso apenas da descricao do lancamento;
