@@ -175,15 +175,19 @@ Partial Public Class RelacaoNecessidadesService
             Next
 
             Dim ListProdutos As New List(Of DTORelacaoNecessidadesValor)
+            Dim PKsValorVistos As New HashSet(Of Integer)
 
-            ' Every row of the request becomes one product line. For example, a request joined to
-            ' 3 product rows gives one header and a list of 3 lines.
+            ' Every distinct PK_RelacaoNecessidadesValor of the request becomes one product line. For
+            ' example, a request joined to 3 product rows gives one header and a list of 3 lines.
             For Each drow As DataRow In dt.Select("PK_RelacaoNecessidades = " & ListNecessidades(i) & "")
                 Dim m_alinea = drow.Try("Alinea", "")
                 Dim m_subalinea = drow.Try("SubAlinea", "")
 
                 Dim eco = drow.Try(M_RelacaoNecessidadesValores.Columns.Economato, False)
                 Dim pkvalor = drow.Try(M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor, 0)
+                If Not PKsValorVistos.Add(pkvalor) Then
+                    Continue For
+                End If
                 ' A line with no economato entry gets a default DTO with zeros and empty text,
                 ' still tied to its own pkvalor.
                 Dim econv = New DTODadosEconomato(0, 0, "", "", pkvalor)
