@@ -24,7 +24,6 @@ Namespace DAL
             SQLComando += "ROUND(SUM(" & M_EncargoProdutoRelNecessidadesValor.QuantidadeUsadaColumn.QualifiedName & "),3) AS QuantidadeUsada "
             SQLComando += "FROM " & Tables.M_RelacaoNecessidades & " INNER JOIN "
             SQLComando += Tables.M_RelacaoNecessidadesValores & " ON " & M_RelacaoNecessidades.PK_RelacaoNecessidadesColumn.QualifiedName & " = " & M_RelacaoNecessidadesValores.FK_RelacaoNecessidadesColumn.QualifiedName & " INNER JOIN "
-            SQLComando += Tables.P_ProdutoFornecedor & " ON " & M_RelacaoNecessidadesValores.FK_ProdutoColumn.QualifiedName & " = " & P_ProdutoFornecedor.FK_ProdutoColumn.QualifiedName & " INNER JOIN "
             ' This inner join keeps only lines that already have at least one charge linked. A
             ' line with no charge never reaches the remaining-quantity check.
             SQLComando += Tables.M_EncargoProdutoRelNecessidadesValor & " ON " & M_RelacaoNecessidadesValores.PK_RelacaoNecessidadesValorColumn.QualifiedName & " = " & M_EncargoProdutoRelNecessidadesValor.FK_RelacaoNecessidadesValorColumn.QualifiedName & " "
@@ -33,7 +32,7 @@ Namespace DAL
             SQLComando += "WHERE (" & M_RelacaoNecessidades.FK_EscolaColumn.QualifiedName & " = @IDEscola) AND (" & M_RelacaoNecessidades.AnoEconomicoColumn.QualifiedName & " = @AnoEconomico) AND ((" & M_RelacaoNecessidadesValores.FK_RequisicaoProdutoColumn.QualifiedName & " <> 0) OR (" & M_RelacaoNecessidadesValores.FK_RegistoDiarioFaturasColumn.QualifiedName & " <> 0)) "
             ' The supplier keys are inlined into the SQL text. Only school and year are passed as
             ' parameters.
-            SQLComando += "AND (" & M_RelacaoNecessidadesValores.AutorizacaoColumn.QualifiedName & " <> 0) AND (" & P_ProdutoFornecedor.FK_FornecedorColumn.QualifiedName & " IN " & UtilService.BuildIN(LpkFornecedor, "") & ") "
+            SQLComando += "AND (" & M_RelacaoNecessidadesValores.AutorizacaoColumn.QualifiedName & " <> 0) AND EXISTS (SELECT 1 FROM " & Tables.P_ProdutoFornecedor & " WHERE " & P_ProdutoFornecedor.FK_ProdutoColumn.QualifiedName & " = " & M_RelacaoNecessidadesValores.FK_ProdutoColumn.QualifiedName & " AND " & P_ProdutoFornecedor.FK_FornecedorColumn.QualifiedName & " IN " & UtilService.BuildIN(LpkFornecedor, "") & ") "
             SQLComando += "GROUP BY " & M_RelacaoNecessidadesValores.FK_RelacaoNecessidadesColumn.QualifiedName & ", " & M_RelacaoNecessidadesValores.PK_RelacaoNecessidadesValorColumn.QualifiedName & ", " & M_RelacaoNecessidadesValores.QuantidadeColumn.QualifiedName & " "
             ' Lines with zero quantity are dropped here, before any remaining quantity is
             ' computed.
