@@ -131,7 +131,7 @@ Partial Public Class RelacaoNecessidadesService
             Dim SqlEnc As String
             SqlEnc = DALSASE.DB.Select("DISTINCT " & DALSASE.RelacaoNecessidade.Columns.Numero, DALSASE.RelacaoNecessidade.Columns.Pk_RelacaoNecessidade, DALSASE.EncargoProduto.Columns.Fk_Encargo).From(DALSASE.RelacaoNecessidadesProduto.Schema) _
            .InnerJoin(DALSASE.RelacaoNecessidade.Pk_RelacaoNecessidadeColumn, DALSASE.RelacaoNecessidadesProduto.Fk_RelacaoNecessidadeColumn) _
-           .InnerJoin(DALSASE.EncargoProduto.Pk_EncargoProdutoColumn, DALSASE.RelacaoNecessidadesProduto.Fk_RequisicaoColumn) _
+           .InnerJoin(DALSASE.EncargoProduto.Fk_RelacaoNecessidadesProdutoColumn, DALSASE.RelacaoNecessidadesProduto.Pk_RelacaoNecessidadeProdutoColumn) _
            .BuildSqlStatement()
 
             SqlEnc &= "WHERE (" & DALSASE.RelacaoNecessidade.AnoEconomicoColumn.QualifiedName & " = @AnoEconomico) AND (" & DALSASE.EncargoProduto.Fk_EncargoColumn.QualifiedName & " IN " & UtilService.BuildIN(LFKSEncargosSase, "") & ") "
@@ -279,7 +279,7 @@ Partial Public Class RelacaoNecessidadesService
         If LFKS.Count > 0 Then
             Dim StrSql As String
 
-            StrSql = DALSASE.DB.Select("DISTINCT " & DALSASE.Encargo.Columns.Fk_FolhaCofre, DALSASE.RelacaoNecessidadesProduto.Columns.Fk_RelacaoNecessidade).From(DALSASE.EncargoProduto.Schema) _
+            StrSql = DALSASE.DB.Select("DISTINCT " & DALSASE.Encargo.Columns.Fk_FolhaCofreMovimento, DALSASE.RelacaoNecessidadesProduto.Columns.Fk_RelacaoNecessidade).From(DALSASE.EncargoProduto.Schema) _
            .InnerJoin(DALSASE.RelacaoNecessidadesProduto.Pk_RelacaoNecessidadeProdutoColumn, DALSASE.EncargoProduto.Fk_RelacaoNecessidadesProdutoColumn) _
            .InnerJoin(DALSASE.Encargo.Pk_EncargoColumn, DALSASE.EncargoProduto.Fk_EncargoColumn) _
            .BuildSqlStatement()
@@ -290,8 +290,8 @@ Partial Public Class RelacaoNecessidadesService
 
             For Each drRel As DataRow In Dt.Rows
 
-                If Not LRET.Item(3).ContainsKey(DataRows.Try(drRel, "Fk_FolhaCofre", 0)) Then
-                    LRET.Item(3).Add(DataRows.Try(drRel, "Fk_FolhaCofre", 0), DataRows.Try(drRel, "Fk_RelacaoNecessidade", 0))
+                If Not LRET.Item(3).ContainsKey(DataRows.Try(drRel, "Fk_FolhaCofreMovimento", 0)) Then
+                    LRET.Item(3).Add(DataRows.Try(drRel, "Fk_FolhaCofreMovimento", 0), DataRows.Try(drRel, "Fk_RelacaoNecessidade", 0))
                 End If
 
             Next
