@@ -23,9 +23,12 @@ Partial Public Class RelacaoNecessidadesService
     ''' </summary>
     Public Sub CopiaRelacaoNecessidadesContabilidade(IDEscola As Integer, AnoOrigem As Integer, AnoNovo As Integer, UtilizadorLOG As String)
         Dim objRelacaoNecessidadesNovo As New DALContab.M_RelacaoNecessidades(M_RelacaoNecessidades.Columns.AnoEconomico, AnoNovo)
-        ' The lookup is keyed on AnoEconomico only, so any list already present in the new year
-        ' stops the whole copy. This keeps the copy from running twice.
-        If Not objRelacaoNecessidadesNovo.IsNew Then Exit Sub
+        ' Any list of this school already present in the new year stops the whole copy. This
+        ' keeps the copy from running twice.
+        If Not objRelacaoNecessidadesNovo.IsNew AndAlso DALContab.DB.Select().From(M_RelacaoNecessidades.Schema) _
+                                                    .Where(M_RelacaoNecessidades.Columns.AnoEconomico).IsEqualTo(AnoNovo) _
+                                                    .And(M_RelacaoNecessidades.Columns.FK_Escola).IsEqualTo(IDEscola) _
+                                                    .ExecuteDataSet.Tables(0).Rows.Count > 0 Then Exit Sub
 
         Dim UtilService As New UtilService
         Dim _contasService = New ContasService
@@ -143,6 +146,9 @@ Partial Public Class RelacaoNecessidadesService
                 EntityMov.ValorTotalComIva = DataRows.Try(Of Double)(Rowr, M_RelacaoNecessidadesValores.Columns.ValorTotalComIva, 0.0R)
                 Dim Cabimentacao As Boolean = DataRows.Try(Of Boolean)(Rowr, M_RelacaoNecessidadesValores.Columns.Cabimentacao, False)
                 EntityMov.Save(Mid("Novo Ano " & AnoNovo & "-" & UtilizadorLOG, 1, 50))
+                If Cabimentacao Then
+                    isantescabimentacao = True
+                End If
             Next
 
             Dim NumeroCabimento As Integer = 0
