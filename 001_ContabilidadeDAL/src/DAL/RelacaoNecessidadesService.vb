@@ -313,7 +313,7 @@ Namespace DAL
                 End If
 
                 Dim SaldoAtual As Double = ValorTotalComIva
-                If numreq <> "" OrElse numrdf <> "" Then
+                If numreq <> "0" OrElse numrdf <> "0" Then
                     SaldoAtual = GetSaldoAtualRelacaoNecessidadesValor(rcv)
                 End If
 
