@@ -78,7 +78,7 @@ Partial Public Class RelatorioCGservice
 
                 aux.InsertTableAfterSelf(tbl)
                 aux.ReplaceText("<Tabela_Receita_pessoal_FF443_rub08>", "Os vencimentos do pessoal docente foram assegurados, maioritariamente, pelo orçamento do ministério da educação, através de transferência de verbas pelo IGeFE. " _
-                                + ". A restante verba, foi disponibilizada pelos projetos financiados pelo POCH, como demonstra a tabela que se segue.")
+                                + "A restante verba, foi disponibilizada pelos projetos financiados pelo POCH, como demonstra a tabela que se segue.")
             Else
                 aux.ReplaceText("<Tabela_Receita_pessoal_FF443_rub08>", "")
             End If
@@ -141,7 +141,7 @@ Partial Public Class RelatorioCGservice
 
                 aux.InsertTableAfterSelf(tbl)
                 aux.ReplaceText("<Tabela_Orcamento_pessoal_FF443>", "Os vencimentos do pessoal docente foram pagos, maioritariamente, pelo orçamento do ministério da educação, através de transferência de verbas pelo IGeFE. " _
-                                + ". A restante verba, foi disponibilizada pelos projetos financiados pelo POCH, como demonstra a tabela que se segue.")
+                                + "A restante verba, foi disponibilizada pelos projetos financiados pelo POCH, como demonstra a tabela que se segue.")
             Else
                 aux.ReplaceText("<Tabela_Orcamento_pessoal_FF443>", "")
             End If
