@@ -411,6 +411,12 @@ Partial Public Class RelatorioCGservice
         Dim tiposPag As New HashSet(Of String)
         Dim numCol As Integer = 1
         For Each k In dictDados.Keys
+            tiposPag.UnionWith(dictDados.Item(k).Keys)
+        Next
+
+        Dim colunas = tiposPag.OrderBy(Function(x) x).ToList()
+
+        For Each k In dictDados.Keys
 
             Dim m As String = k
             ' The "PorPagar" entry is shown with the label "Saldo".
@@ -420,12 +426,11 @@ Partial Public Class RelatorioCGservice
 
             Dim col As List(Of String) = {m}.ToList()
 
-            ' Each outer key becomes one table row, despite the variable name. Inner keys are
-            ' sorted within each row, so values line up under the header only when every row holds
-            ' the same set of inner keys.
-            For Each s As String In dictDados.Item(k).Keys.OrderBy(Function(x) x)
-                tiposPag.Add(s)
-                Dim v As Double = dictDados.Item(k).Item(s)
+            ' Each outer key becomes one table row, despite the variable name. Each row follows
+            ' the sorted header columns; a missing key is shown as 0.
+            For Each s As String In colunas
+                Dim v As Double = 0
+                If dictDados.Item(k).ContainsKey(s) Then v = dictDados.Item(k).Item(s)
 
                 col.Add(v.ToString("n") & "€")
             Next
@@ -438,7 +443,7 @@ Partial Public Class RelatorioCGservice
             ' so it sits above the row-label column.
             Dim tp As List(Of String) = {""}.ToList
 
-            tp.AddRange(tiposPag)
+            tp.AddRange(colunas)
 
             dados.Insert(0, tp.ToArray)
         End If
