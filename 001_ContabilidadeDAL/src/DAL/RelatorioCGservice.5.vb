@@ -147,16 +147,25 @@ Partial Public Class RelatorioCGservice
         Dim indSaldoHeader As Integer = 1
 
         For Each keySnc In dictDados.Keys
+            For Each key In dictDados(keySnc).Keys
+                lstAux.Add(key)
+            Next
+        Next
+
+        Dim colunas = lstAux.OrderBy(Function(x) x).ToList()
+
+        For Each keySnc In dictDados.Keys
 
 
             Dim arrayTemp As New List(Of String)({keySnc})
 
-            ' Each row lists only its own keys, sorted.
-            For Each key In dictDados(keySnc).Keys.OrderBy(Function(x) x)
+            ' Each row follows the sorted header columns; a missing key is shown as 0.
+            For Each key In colunas
 
-                lstAux.Add(key)
-
-                Dim xa = dictDados(keySnc)(key)
+                Dim xa = 0R
+                If dictDados(keySnc).ContainsKey(key) Then
+                    xa = dictDados(keySnc)(key)
+                End If
 
                 arrayTemp.Add(xa.ToString("n") + "€" )
             Next
@@ -164,11 +173,11 @@ Partial Public Class RelatorioCGservice
             dadosTab.Add(arrayTemp.ToArray)
         Next
 
-        ' The header row goes in at index 0 after the loop, because its columns are only known
-        ' once every row has been read. With no values at all, the table has no header row.
+        ' The header row goes in at index 0, ahead of the rows already added. With no values at
+        ' all, the table has no header row.
         If lstAux.Count > 0 Then
             Dim hd = New List(Of String)({""})
-            hd.AddRange(lstAux)
+            hd.AddRange(colunas)
             dadosTab.Insert(0, hd.ToArray)
         End If
 
