@@ -195,7 +195,7 @@ Namespace DAL
                     ' DataPagamento stays "" when the column is null, which is always the case for
                     ' rows from GetRubricasReqFundosNovaRequisicao.
                     If dr("DataPagamento") IsNot DBNull.Value Then DataPag = dr("DataPagamento")
-                    LReq.Add(New DTORequisicaoFundosRubrica(PkReqRubrica, dr.Try("FK_RubricaContabilidade", 0), dr.Try(Of String)("Rubrica", ""), rubAlinea, dr.Try(Of String)("SubAlinea", ""), FFSaldo, dr.Try(Of String)("NumFonteFinanciamento", ""), AtivSaldo, dr.Try(Of String)("NumAtividade", ""), dr.Try(Of Double)("Valor", 0), dr.Try(Of Double)("RequisitadoAcumulado", 0), dr.Try(Of Double)("EncLiquidadosAcumulados", 0), dr.Try(Of Double)("Saldo", 0), dr.Try(Of Double)("EncargosLiquidar", 0), dr.Try(Of Double)("AplicacaoDasImportancias", 0), DataPag, rcs, compromisssos, saldoComp, classEconomica))
+                    LReq.Add(New DTORequisicaoFundosRubrica(PkReqRubrica, dr.Try("FK_RubricaContabilidade", 0), dr.Try(Of String)("Rubrica", ""), rubAlinea, dr.Try(Of String)("SubAlinea", ""), FFSaldo, If(isAnoAnterior, FFNumero, dr.Try(Of String)("NumFonteFinanciamento", "")), AtivSaldo, dr.Try(Of String)("NumAtividade", ""), dr.Try(Of Double)("Valor", 0), dr.Try(Of Double)("RequisitadoAcumulado", 0), dr.Try(Of Double)("EncLiquidadosAcumulados", 0), dr.Try(Of Double)("Saldo", 0), dr.Try(Of Double)("EncargosLiquidar", 0), dr.Try(Of Double)("AplicacaoDasImportancias", 0), DataPag, rcs, compromisssos, saldoComp, classEconomica))
                 End If
             Next
 
