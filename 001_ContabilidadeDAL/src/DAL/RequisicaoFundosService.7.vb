@@ -164,6 +164,16 @@ Namespace DAL
                 ListaMesesPermitidos.Add("8" & m)
                 ListaMesesPermitidos.Add("9" & m)
                 ListaMesesPermitidos.Add("10" & m)
+                ListaMesesPermitidos.Add("11" & m)
+                ListaMesesPermitidos.Add("12" & m)
+                ListaMesesPermitidos.Add("13" & m)
+                ListaMesesPermitidos.Add("14" & m)
+                ListaMesesPermitidos.Add("15" & m)
+                ListaMesesPermitidos.Add("16" & m)
+                ListaMesesPermitidos.Add("17" & m)
+                ListaMesesPermitidos.Add("18" & m)
+                ListaMesesPermitidos.Add("19" & m)
+                ListaMesesPermitidos.Add("20" & m)
             Next
 
 
