@@ -121,7 +121,7 @@ Partial Public Class RequisicaoFundosService
         End If
         Dim NumReqContraria As Integer = (-1 * NumeroRequisicaoOriginal)
 
-        Dim SqlQ As SqlQuery = DALContab.DB.Select(DALContab.M_RequisicaoFundos.Columns.PK_RequisicaoFundos).From(DALContab.M_RequisicaoFundos.Schema).Where(DALContab.M_RequisicaoFundos.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(DALContab.M_RequisicaoFundos.Columns.NumeroRequisicao).IsEqualTo(NumReqContraria).And(DALContab.M_RequisicaoFundos.Columns.Estorno).IsNotEqualTo(0)
+        Dim SqlQ As SqlQuery = DALContab.DB.Select(DALContab.M_RequisicaoFundos.Columns.PK_RequisicaoFundos).From(DALContab.M_RequisicaoFundos.Schema).Where(DALContab.M_RequisicaoFundos.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(DALContab.M_RequisicaoFundos.Columns.FK_Escola).IsEqualTo(IDEscola).And(DALContab.M_RequisicaoFundos.Columns.NumeroRequisicao).IsEqualTo(NumReqContraria).And(DALContab.M_RequisicaoFundos.Columns.Estorno).IsNotEqualTo(0)
 
         Dim dsNEST As DataSet = SqlQ.ExecuteDataSet
         Dim PK_ReqFundos_Estorno As Integer = 0
