@@ -63,6 +63,7 @@ Partial Public Class SNCFolhaCofreService
 
             ' Zero balances are skipped, so no zero-valued entries are posted.
             For Each desc In LGuiasDesc.Where(Function(x) x.Saldo <> 0)
+                Dim inicioLinha = Pacote.Count
 
                 Dim Rubrica = desc.Rubrica
 
@@ -255,12 +256,13 @@ Partial Public Class SNCFolhaCofreService
                     Pacote.Add(MapeadorLancamentosPoc.LancarDebito(0, idFolhaCofre, idRequisicao, Nothing, origem, ccestado, desc.Saldo, dataLancamento, Descr, -1))
                     Pacote.Add(MapeadorLancamentosPoc.LancarCredito(0, idFolhaCofre, idRequisicao, Nothing, origem, "07913", desc.Saldo, dataLancamento, Descr, -1))
 
-                    ' RemoveAll works on the whole of Pacote. That includes entries the caller
-                    ' added and entries from earlier slips and lines. Every entry whose account
-                    ' starts with "7" is dropped, as is every debit on an account starting with
-                    ' "2". It runs after the adds above, so those are filtered too.
-                    Pacote.RemoveAll(Function(x) x._ContaPOC.StartsWith("7"))
-                    Pacote.RemoveAll(Function(x) x._ContaPOC.StartsWith("2") AndAlso x._ValorDebito > 0)
+                    ' The filter works only on the entries added for this line. Every such entry
+                    ' whose account starts with "7" is dropped, as is every such debit on an
+                    ' account starting with "2". It runs after the adds above, so those are
+                    ' filtered too.
+                    Dim entradasLinha = Pacote.GetRange(inicioLinha, Pacote.Count - inicioLinha)
+                    Pacote.RemoveRange(inicioLinha, entradasLinha.Count)
+                    Pacote.AddRange(entradasLinha.Where(Function(x) Not (x._ContaPOC.StartsWith("7") OrElse (x._ContaPOC.StartsWith("2") AndAlso x._ValorDebito > 0))))
                 End If
 
                 ' Sources in the 121 and 288 families get an extra pair. The 0715 debit is chosen
