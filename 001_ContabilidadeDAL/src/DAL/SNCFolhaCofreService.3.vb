@@ -64,9 +64,9 @@ Partial Public Class SNCFolhaCofreService
         Dim Fontes As List(Of Integer)
         Fontes = LGuias.Select(Function(x) x.FK_FonteFinanciamento).Distinct.ToList
 
-        ' Only rubrics whose Nome_FF ends in "000" get entries. Every other rubric in LRubricas_D
-        ' is ignored by the loop below.
-        Dim Rubs_FF As List(Of DTORequisicaoFundosRubrica) = LRubricas_D.FindAll(Function(x) x.Nome_FF.EndsWith("000"))
+        ' Only rubrics whose Nome_FF ends in "000", "017", "019", "095" or "096" get entries. Every
+        ' other rubric in LRubricas_D is ignored by the loop below.
+        Dim Rubs_FF As List(Of DTORequisicaoFundosRubrica) = LRubricas_D.FindAll(Function(x) x.Nome_FF.EndsWith("000") OrElse x.Nome_FF.EndsWith("017") OrElse x.Nome_FF.EndsWith("019") OrElse x.Nome_FF.EndsWith("095") OrElse x.Nome_FF.EndsWith("096"))
 
         'Iremos processar cada uma das fontes de financiamento agora
         '*********************************************************************************
