@@ -12,7 +12,7 @@ Namespace DAL
             ' that year's table are found.
             Dim TabELanc As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(DataAnulacao.Year)
             Dim sqlSelect As String = CType(DALContab.DB _
-                .Select("DISTINCT " & TabELanc._NomeTabelaPCampos & "Numero", TabELanc._NomeTabelaPCampos & "AnoEconomico"), SubSonic.SqlQuery) _
+                .Select("DISTINCT " & TabELanc._NomeTabelaPCampos & "NumeroLancamento", TabELanc._NomeTabelaPCampos & "AnoEconomico"), SubSonic.SqlQuery) _
                 .From(TabELanc._NomeTabela) _
                 .BuildSqlStatement
             ' The condition is appended to the built statement, and the sheet key goes in as a
