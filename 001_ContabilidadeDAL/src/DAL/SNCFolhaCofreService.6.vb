@@ -59,7 +59,6 @@ Partial Public Class SNCFolhaCofreService
         ' those stay separate. The rubric key travels to each line as PKRubrica.
         Dim tupleRequisicaoDecreto27 = (
             From rr In rubricas
-            Where 1 = 0
             Group rr By
                 Key = New With {Key rr.Nome_Rubrica, Key rr.Nome_FF, Key rr.Nome_Atividade, Key rr.FK_Rubrica, Key rr.Alinea_Rubrica, Key rr.Sub_Alinea}
                 Into Group
@@ -381,13 +380,13 @@ Partial Public Class SNCFolhaCofreService
                 ' Revenue guides are remapped with the requisition's fiscal year (AnoEconomico),
                 ' not the posting date's year.
                 For Each rfg In listaRequisicaoReceita.Where(Function(x) x._FF = FFService.GetFF_123(reqf.AnoEconomico) OrElse x._FF = FFService.GetFF_129(reqf.AnoEconomico) OrElse
-                                                                 x._FF = FFService.GetFF_123(reqf.AnoEconomico, "019") OrElse x._FF = FFService.GetFF_129(dataLancamento.Year, "019") OrElse
+                                                                 x._FF = FFService.GetFF_123(reqf.AnoEconomico, "019") OrElse x._FF = FFService.GetFF_129(reqf.AnoEconomico, "019") OrElse
                                                                  x._FF = FFService.GetFF_282(reqf.AnoEconomico) OrElse x._FF = FFService.GetFF_243(reqf.AnoEconomico) OrElse
                                                                  x._FF = FFService.GetFF_243(reqf.AnoEconomico, "019"))
                     Select Case rfg._FF
                         Case FFService.GetFF_123(reqf.AnoEconomico), FFService.GetFF_129(reqf.AnoEconomico)
                             rfg._FF = FFService.GetFF_121(reqf.AnoEconomico)
-                        Case FFService.GetFF_123(reqf.AnoEconomico, "019"), FFService.GetFF_129(dataLancamento.Year, "019")
+                        Case FFService.GetFF_123(reqf.AnoEconomico, "019"), FFService.GetFF_129(reqf.AnoEconomico, "019")
                             rfg._FF = FFService.GetFF_121(reqf.AnoEconomico, "019")
                         Case FFService.GetFF_282(reqf.AnoEconomico), FFService.GetFF_243(reqf.AnoEconomico)
                             rfg._FF = FFService.GetFF_288(reqf.AnoEconomico)
