@@ -230,7 +230,7 @@ Public Class SNCMapaBalanco
                 Dim CodigoB As String = D.CodigoB
                 If CodigoB <> "" Then
                     Dim CodigoB_Str = CodigoB.Replace("B", "")
-                    If IsNumeric(CodigoB_Str) AndAlso CInt(CodigoB_Str) >= 24 Then TemSaldo = True  'Valor Positivo
+                    If IsNumeric(CodigoB_Str) AndAlso CInt(CodigoB_Str) >= 24 AndAlso CodigoB <> "B54" AndAlso CodigoB <> "B56" Then TemSaldo = True  'Valor Positivo
                 End If
 
 
