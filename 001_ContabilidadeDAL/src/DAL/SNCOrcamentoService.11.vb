@@ -257,7 +257,10 @@ Namespace DAL
                     End If
                     ' Outside 2023 a folio that cannot be found means the budget is skipped
                     ' without an error.
-                    If pkFolio = 0 Then Continue For
+                    If pkFolio = 0 Then
+                        index = index + 1
+                        Continue For
+                    End If
 
                     Dim csv As New DTOOrcamento(0, fkAtividade, oldNumatividade, fkFonteFinanciamento, NumFFdefault,
                                             pkFolio, TipoFolio, "", "", False, OLDFKLogImp)
