@@ -8,10 +8,11 @@ Partial Public Class SNCOrcamentoService
 
 
     ''' <summary>
-    ''' Loaded on the first call and kept for the life of this instance, so later calls reuse the
-    ''' rows loaded with the first call's AnoEconomico.
+    ''' Loaded on the first call and kept for the life of this instance; reloaded when a later
+    ''' call asks for a different AnoEconomico.
     ''' </summary>
     Dim ldesc As D_ReceitasEstadoCollection
+    Dim ldescAno As Integer
 
     Public Function GetLinhasOrcamentoReceita_2018(FKEscola As Integer, FKFonteFinanc As Integer, DataInicio As Date, DataFim As Date, AnoEconomico As Integer) As List(Of DTOOrcamentoReceitaLinha)
 
@@ -34,7 +35,10 @@ Partial Public Class SNCOrcamentoService
 
         Else
 
-            If ldesc Is Nothing Then ldesc = New D_ReceitasEstadoCollection().Where(D_ReceitasEstado.Columns.AnoEconomico, AnoEconomico).Load()
+            If ldesc Is Nothing OrElse ldescAno <> AnoEconomico Then
+                ldesc = New D_ReceitasEstadoCollection().Where(D_ReceitasEstado.Columns.AnoEconomico, AnoEconomico).Load()
+                ldescAno = AnoEconomico
+            End If
 
             Dim lRubricas2019 As List(Of DTORubricasReceita2019) = Nothing
             ' Only needed from 2023, and it stays Nothing in earlier years.
