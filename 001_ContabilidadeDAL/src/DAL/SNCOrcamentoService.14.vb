@@ -63,7 +63,7 @@ Partial Public Class SNCOrcamentoService
             If listaLancsAberto.Count > 0 Then
                 ' The effective entries are taken before the funding-source filter below. They are
                 ' later matched to a line only by PKOrcItem.
-                listaLancsEfetivados = ContasService.GetLancamentosSemAnulacoes(listaLancsAberto).FindAll(Function(x) x._AnulacaoDePK <> 0)
+                listaLancsEfetivados = ContasService.GetLancamentosSemAnulacoes(listaLancsAberto)
             End If
             listaLancsAberto = listaLancsAberto.FindAll(Function(x) x.FKFonteFinanciamento = FKFonteFinanc)
 
