@@ -64,11 +64,11 @@ Partial Public Class SNCOrcamentoService
         ' 1 - Verifico se já existe algo a anular
         If LdtoInicialAnulacao IsNot Nothing Then
             ' Only the presence of LdtoInicialAnulacao decides whether this runs; the batch
-            ' numbers to reverse come from Ldto.
-            Dim lstNumeroLanc = Ldto.Select(Function(x) x._NumeroLancamento).Distinct.ToList
+            ' numbers to reverse come from LdtoInicialAnulacao.
+            Dim lstNumeroLanc = LdtoInicialAnulacao.Select(Function(x) x._NumeroLancamento).Distinct.ToList
             If lstNumeroLanc.Count > 0 Then
-                ' The count check above means Ldto has at least one row here.
-                DataDoc = Ldto.FirstOrDefault._DataLancamento.Date    ' A data da anulação tem de ser a mesma da criação do registo! (Ainda que a data do Doc seja a mesma, podem existir lançamentos de datas inferiores que teriam de ser anulados com uma data "retro"
+                ' The count check above means LdtoInicialAnulacao has at least one row here.
+                DataDoc = LdtoInicialAnulacao.FirstOrDefault._DataLancamento.Date    ' A data da anulação tem de ser a mesma da criação do registo! (Ainda que a data do Doc seja a mesma, podem existir lançamentos de datas inferiores que teriam de ser anulados com uma data "retro"
 
                 For Each nl In lstNumeroLanc
                     ' Vou buscar o proximo numero MAIS ALTO de lançamento do orçamento (Alterações Orçamentais)
@@ -79,7 +79,7 @@ Partial Public Class SNCOrcamentoService
                     Dim VariacaoCredito As Double = 0
 
                     ' todas as contas anuladas
-                    Dim creditosAnulados = From p In Ldto Where p._NumeroLancamento = nl
+                    Dim creditosAnulados = From p In LdtoInicialAnulacao Where p._NumeroLancamento = nl
 
                     If creditosAnulados IsNot Nothing Then
                         ' The variation is the gross movement, credit plus debit, not the net;
