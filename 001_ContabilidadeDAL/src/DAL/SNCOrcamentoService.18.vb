@@ -157,6 +157,7 @@ Namespace DAL
                     ' A fund source that already has any non-zero value this year is skipped
                     ' whole, so an existing budget is never overwritten by the import.
                     If (lstLinhasOrcamento.Exists(Function(x) x._ValorOrcamentado <> 0)) Then
+                        linhaPROGRESSO += 1
                         Continue For
                     End If
 
