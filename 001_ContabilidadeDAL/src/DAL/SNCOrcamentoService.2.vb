@@ -227,7 +227,7 @@ Namespace DAL
 
             If AnoEconomico >= 2015 Then
                 Dim serBalEsc As New BalanceteService
-                If LPkEncargosComplementares Is Nothing Then
+                If LPkEncargosComplementares.Count = 0 Then
                     LPkEncargosComplementares = serBalEsc.GetListaPKEncargosFolhaCofreComplementar(IDEscola, AnoEconomico)
                 End If
             End If
@@ -401,7 +401,7 @@ Namespace DAL
                                 Dim dtoCtaBF_PagtosSanea As DTOContas = GetContaPocOficialParaOrcamento(PkCE, dtoOrc.Num_FonteFinanciamento, dtoOrc.Num_Atividade, LCPoc_As_Orc, {"0282"}.ToList)
                                 Dim PoCAbrev_PagtosSan As String = MapeadorPOC_Oficial.BuildContaPoc(AnoEconomico, dtoCtaBF_PagtosSanea, If({"095", "096"}.Contains(Right(dtoOrc.Num_FonteFinanciamento, 3)), dtoOrc.Num_FonteFinanciamento, "0"))
                                 If dtoCtaBF_PagtosSanea._FonteFinanc <> "" AndAlso dtoCtaBF_PagtosSanea._Actividade <> "" AndAlso Not LCtasPoC_ORC_DespenPagtos.Contains(PoCAbrev_PagtosSan) Then LCtasPoC_ORC_DespenPagtos.Add(PoCAbrev_PagtosSan)
-                                serOrc.CheckFFContaPoC019_OrcDespesa(AnoEconomico, NumFF, dtoCtaBF_Pagtos._FonteFinanc, PoCAbrev_PagtosSan, LCtasPoC_ORC_DespenPagtos)
+                                serOrc.CheckFFContaPoC019_OrcDespesa(AnoEconomico, NumFF, dtoCtaBF_PagtosSanea._FonteFinanc, PoCAbrev_PagtosSan, LCtasPoC_ORC_DespenPagtos)
 
                                 'Contas POC para o folio
                                 Dim PoCAbrev_Cab_Remn = MapeadorPOC_Oficial.BuildContaPoc(AnoEconomico, dtoCtaBF_CabCompr, dtoOrc._NumFolio, If({"095", "096"}.Contains(Right(dtoOrc.Num_FonteFinanciamento, 3)), dtoOrc.Num_FonteFinanciamento, "0"))
