@@ -110,10 +110,10 @@ Partial Public Class SNCOrcamentoService
         Dim lOpCompFundos = LPocEnc.Where(Function(x) x._FKSaldosIniciais <> -99 And (x._CodigoTipoLancamento = OrigemLancamento.RDFRELNEC.NomeReduzido))
         For Each cc As String In CcOficial
             Dim idLinha As String = Replace(cc, ".", "").Replace(" ", "")
-            ' A posting whose compromise and expense accounts both equal idLinha is added twice,
+            ' A posting whose compromise and expense accounts both equal idLinha is added once,
             ' and a code repeated in CcOficial adds its postings again.
             l.AddRange(lOpCompFundos.Where(Function(x) x._ContaCompromisso = idLinha))
-            l.AddRange(lOpCompFundos.Where(Function(x) x._FKContaCabimentoDespesa = idLinha))
+            l.AddRange(lOpCompFundos.Where(Function(x) x._FKContaCabimentoDespesa = idLinha AndAlso x._ContaCompromisso <> idLinha))
         Next
 
         Return l
