@@ -38,13 +38,11 @@ Partial Public Class SNCOrcamentoService
         '* Anular lançamentos existentes   
         '******
         If LdtoInicialAnulacao IsNot Nothing Then
-            ' LdtoInicialAnulacao only decides whether this step runs. The entry numbers reversed
-            ' come from Ldto.
-            Dim Lpocid As List(Of Integer) = (From c In Ldto
+            ' The entry numbers reversed come from LdtoInicialAnulacao.
+            Dim Lpocid As List(Of Integer) = (From c In LdtoInicialAnulacao
                                               Select c._NumeroLancamento).Distinct.ToList
             If Lpocid.Count > 0 Then
-                ' Ldto is non-empty here because Lpocid has items. All reversals in this loop use
-                ' the first row's date.
+                ' All reversals in this loop use the date of the first row of Ldto.
                 Dim Data As Date = Ldto.FirstOrDefault._DataLancamento.Date
 
                 For Each id In Lpocid
