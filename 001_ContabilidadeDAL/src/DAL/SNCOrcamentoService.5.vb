@@ -164,15 +164,15 @@ Namespace DAL
                     '' importação inicial. durante o ano
                     lancConta_OrcIniciaOuIns = lancOrc.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.ORCDESPINIC.NomeReduzido AndAlso x._FKOrcamento = PK_Row).ToList
 
-                    lancConta_Autoriz = lancOrc.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FOLHASVAUTPAG.NomeReduzido AndAlso x._ContaPOC = ContasPocFixas.FOLHASCUSTO_ALTAUT AndAlso x._FKOrcamento = PK_Row).ToList
+                    lancConta_Autoriz = lancConta_parafOrc.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FOLHASVAUTPAG.NomeReduzido AndAlso x._ContaPOC = ContasPocFixas.FOLHASCUSTO_ALTAUT AndAlso x._FKOrcamento = PK_Row).ToList
 
-                    lancConta_Cabimentos = lancOrc.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FOLHASVCAB.NomeReduzido AndAlso x._ContaPOC <> ContasPocFixas.VENCIMENTOSBASE AndAlso x._FKOrcamento = PK_Row).ToList
+                    lancConta_Cabimentos = lancConta_parafOrc.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FOLHASVCAB.NomeReduzido AndAlso x._ContaPOC <> ContasPocFixas.VENCIMENTOSBASE AndAlso x._FKOrcamento = PK_Row).ToList
 
                     ''---------------------------------------------
                     ''apanhar antes de pagamentos, antes de compromisso 212
-                    lancConta_Compromisso = lancOrc.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FOLHASVCOMP.NomeReduzido AndAlso x._ContaPOC <> ContasPocFixas.VENCIMENTOSBASE AndAlso x._FKOrcamento = PK_Row).ToList
+                    lancConta_Compromisso = lancConta_parafOrc.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FOLHASVCOMP.NomeReduzido AndAlso x._ContaPOC <> ContasPocFixas.VENCIMENTOSBASE AndAlso x._FKOrcamento = PK_Row).ToList
 
-                    lancConta_Pagamentos = lancOrc.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FCPAGFOLHASV.NomeReduzido AndAlso x._ContaPOC <> ContasPocFixas.VENCIMENTOSBASE AndAlso x._FKOrcamento = PK_Row).ToList
+                    lancConta_Pagamentos = lancConta_parafOrc.Where(Function(x) x._CodigoTipoLancamento = OrigemLancamento.FCPAGFOLHASV.NomeReduzido AndAlso x._ContaPOC <> ContasPocFixas.VENCIMENTOSBASE AndAlso x._FKOrcamento = PK_Row).ToList
 
                     ''---------------------------------------------
                     ''apanhar antes de importação (regularização)  211 
