@@ -305,7 +305,7 @@ Partial Public Class SNCOrcamentoService
         ' This loop runs over a Where on Ldto, so the new reversals are collected in Lanulacoes
         ' and only appended after it ends. Adding to Ldto while it is being enumerated would
         ' throw.
-        For Each reg In Ldto.Where(Function(x) LORIGINAL_DE_ANULACAO.Contains(x._PKLancamentoConta))
+        For Each reg In Ldto.Where(Function(x) x._AnulacaoDePK = 0 AndAlso Not LORIGINAL_DE_ANULACAO.Contains(x._PKLancamentoConta))
             Dim Reg_Anulacao = reg.DeepClone
             Reg_Anulacao._DataLancamento = DataAnulacao
             ' A key of -99 marks the reversal as unsaved. Elsewhere, entries with a key of zero or
