@@ -14,12 +14,15 @@ Public Class SaveInGetFromTableAnaliticaService
         If DadosAnalitica.Ano = 0 Then Exit Sub
 
         Dim ContabAnaliticaService As New ContabilidadeAnaliticaService
+        Dim PkAnaliticaLinha As Integer = DadosAnalitica.PkAnalitica
 
         For Each linhaInfoAnalitica In DadosAnalitica.GetLinhasInfoAnalitica
             'se nao tiver numero de lancamento nao gravar na analitica
             If linhaInfoAnalitica.NumeroLancamento = 0 Then Continue For
 
-            Dim AnaliticaDB As New D_Analitica(DadosAnalitica.PkAnalitica)
+            Dim AnaliticaDB As New D_Analitica(PkAnaliticaLinha)
+            ' Only the first saved line reuses the existing record; the others get new rows.
+            PkAnaliticaLinha = 0
             AnaliticaDB.FK_LancamentoPOC = DadosAnalitica.IdLancamentoPOC
             AnaliticaDB.CodNivel1 = linhaInfoAnalitica.CodNivel1
             AnaliticaDB.CodNivel2 = linhaInfoAnalitica.CodNivel2
