@@ -771,11 +771,12 @@ Public Class SaveInGetFromTableLancPocService
 
 
     ''' <summary>
-    ''' Saves a single entry without the lock and without numbering. A NumeroLancamento of 0 or less
+    ''' Saves a single entry under the lock and without numbering. A NumeroLancamento of 0 or less
     ''' is stored as given. Amounts of 0 are saved as well. The DTO passed ByRef gets back the
     ''' adjusted date and amounts and the PK.
     ''' </summary>
     Public Shared Function SaveLancPoc_saveLancamentoPOCIndividual(FKEscola As Integer, AnoEconomico As Integer, ByRef Dto As DTOLancamentoContaPOC, UtilizadorLOG As String) As Integer
+        SyncLock _semaforo
 
         DALContab.M_LancamentoPOCDummy.Schema.TableName = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)._NomeTabela
         Dim LancPoc As New M_LancamentoPOCDummy(Dto._PKLancamentoConta)
@@ -828,6 +829,7 @@ Public Class SaveInGetFromTableLancPocService
         LancPoc.Save(UtilizadorLOG)
         Dto._PKLancamentoConta = LancPoc.PK_LancamentoPOC
         Return LancPoc.PK_LancamentoPOC
+        End SyncLock
     End Function
 
 #End Region
@@ -1040,7 +1042,7 @@ Public Class SaveInGetFromTableLancPocService
                 Next
             End If
             If PBar IsNot Nothing Then
-                PBar.ReportProgress(2, "", "A processar 3 de 3")
+                PBar.ReportProgress(3, "", "A processar 3 de 3")
             End If
             For i As Integer = 0 To L.Count - 1
                 Dim a = Split(L(i), "##")
