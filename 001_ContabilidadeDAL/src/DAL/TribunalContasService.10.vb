@@ -42,7 +42,7 @@ Partial Public Class TribunalContasService
 
                 ' XDocument.ToString omits the declaration, so it is added by hand. Removing the
                 ' empty xmlns="" puts child elements in the default namespace of the root.
-                xml = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbCrLf & Replace(xDoc.ToString(), " xmlns="""">", ">")
+                xml = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbCrLf & Replace(Replace(xDoc.ToString(), " xmlns="""">", ">"), " xmlns="""" />", " />")
 
             Case Else
 
