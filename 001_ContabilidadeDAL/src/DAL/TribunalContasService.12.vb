@@ -233,12 +233,12 @@ Partial Public Class TribunalContasService
                 ' Children built with New XElement have no namespace, so inside the
                 ' default-namespaced root they print with xmlns=""; this strips that text so they
                 ' read as part of the root's namespace. It only matches where xmlns="" sits right
-                ' before the closing ">".
-                xmlTexto = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbCrLf & Replace(doc.ToString(), " xmlns="""">", ">")
+                ' before the closing ">" or the self-closing " />".
+                xmlTexto = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbCrLf & Replace(Replace(doc.ToString(), " xmlns="""">", ">"), " xmlns="""" />", " />")
             Case Else
                 Dim doc2015 = <?xml version="1.0" encoding="UTF-8"?>
                               <m1000321 xmlns="http://tempuri.org/XMLSchema.xsd" xmlns:xs="http://www.w3.org/2001/XMLSchema"><%= CreateTxLines_Pagamento_2015(L) %></m1000321>
-                xmlTexto = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbCrLf & Replace(doc2015.ToString(), " xmlns="""">", ">")
+                xmlTexto = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbCrLf & Replace(Replace(doc2015.ToString(), " xmlns="""">", ">"), " xmlns="""" />", " />")
         End Select
 
         ' The file must be written before validation, because validation reads it from this path.
