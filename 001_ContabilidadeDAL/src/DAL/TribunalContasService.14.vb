@@ -38,6 +38,7 @@ Namespace DAL
             Dim schema2 As New XmlSchema()
             ' The same handler collects both schema parse errors and document validation errors.
             schema = XmlSchema.Read(strXSD, AddressOf ValidacaoXSD)
+            strXSD.Close()
             Dim xmlSettings As New XmlReaderSettings()
             xmlSettings.ValidationType = ValidationType.Schema
             xmlSettings.Schemas.Add(schema)
@@ -47,13 +48,18 @@ Namespace DAL
 
             Dim xmlReader As XmlReader = XmlReader.Create(Reader, xmlSettings)
 
-            While xmlReader.Read()
-                ' Reading stops once twenty errors are collected. A file with exactly twenty
-                ' errors also returns False.
-                If ListaErrosComXml.Count = 20 Then
-                    Return False
-                End If
-            End While
+            Try
+                While xmlReader.Read()
+                    ' Reading stops once twenty errors are collected. A file with exactly twenty
+                    ' errors also returns False.
+                    If ListaErrosComXml.Count = 20 Then
+                        Return False
+                    End If
+                End While
+            Finally
+                xmlReader.Close()
+                Reader.Close()
+            End Try
             Return True
 
         End Function
@@ -76,7 +82,7 @@ Namespace DAL
 
             ' Keeps the window from starting before the first line of the file.
             If LinhaErro - NumeroLinhasParaErrosXML < 0 Then
-                LinhaStart = LinhaErro
+                LinhaStart = 0
             Else
                 LinhaStart = LinhaErro - NumeroLinhasParaErrosXML
             End If
@@ -143,7 +149,7 @@ Namespace DAL
 
 
             ' Only the first matching record is used, and any duplicates are ignored.
-            vx201301 = tx.Where(Function(x) x._CodigoRegistoPai = "s271000427" And x._CodigoRegisto = "c2054").FirstOrDefault._ValorMovimento
+            vx201301 = tx.Where(Function(x) x._CodigoRegistoPai = "s271000427" And x._CodigoRegisto = "c2054").Select(Function(x) x._ValorMovimento).FirstOrDefault()
 
             x201301 = New XElement("s271000427")
             x201301.Add(New XElement("c2054", Replace(UtilXml.ColocaZerosNasCasasDecimais(vx201301), ",", ".")))
@@ -199,10 +205,10 @@ Namespace DAL
 
 
             ' The variable c91 is reused here to hold the c88 value.
-            c91 = tx.Where(Function(x) x._CodigoRegistoPai = "s271000430" And x._CodigoRegisto = "c88").FirstOrDefault._ValorMovimento
-            Dim c174 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000430" And x._CodigoRegisto = "c174").FirstOrDefault._ValorMovimento
-            Dim c175 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000430" And x._CodigoRegisto = "c175").FirstOrDefault._ValorMovimento
-            Dim c176 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000430" And x._CodigoRegisto = "c176").FirstOrDefault._ValorMovimento
+            c91 = tx.Where(Function(x) x._CodigoRegistoPai = "s271000430" And x._CodigoRegisto = "c88").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c174 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000430" And x._CodigoRegisto = "c174").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c175 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000430" And x._CodigoRegisto = "c175").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c176 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000430" And x._CodigoRegisto = "c176").Select(Function(x) x._ValorMovimento).FirstOrDefault()
             Dim x273100030 As XElement
 
 
@@ -224,8 +230,8 @@ Namespace DAL
 
             retorno.Add(x2013)
 
-            Dim c1000129 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000432" And x._CodigoRegisto = "c1000129").FirstOrDefault._ValorMovimento
-            Dim c1000131 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000432" And x._CodigoRegisto = "c1000131").FirstOrDefault._ValorMovimento
+            Dim c1000129 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000432" And x._CodigoRegisto = "c1000129").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c1000131 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000432" And x._CodigoRegisto = "c1000131").Select(Function(x) x._ValorMovimento).FirstOrDefault()
 
             x2013 = New XElement("s271000432")
             x2013.Add(New XElement("c1000129", Replace(UtilXml.ColocaZerosNasCasasDecimais(c1000129), ",", ".")))
