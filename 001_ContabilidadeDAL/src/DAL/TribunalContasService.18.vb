@@ -134,7 +134,7 @@ Partial Public Class TribunalContasService
                                  XrootRegisto.Add(New XElement("c1000440", Replace(UtilXml.ColocaZerosNasCasasDecimais(t.Valor_Subtrair), ",", ".")))
                                  XrootRegisto.Add(New XElement("c1000441", Replace(UtilXml.ColocaZerosNasCasasDecimais(t.Valot_Total), ",", ".")))
                                  XrootRegisto.Add(New XElement("c2038", Replace(UtilXml.ColocaZerosNasCasasDecimais(t.Saldo_Contabilistico), ",", ".")))
-                                 XrootRegisto.Add(New XElement("c1887", Replace(UtilXml.ColocaZerosNasCasasDecimais(t.Observacoes_Banco), ",", ".")))
+                                 XrootRegisto.Add(New XElement("c1887", t.Observacoes_Banco))
                                  lista.Add(XrootRegisto)
                              End Sub)
 
