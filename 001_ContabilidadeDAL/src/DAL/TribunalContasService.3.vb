@@ -178,10 +178,10 @@ Namespace DAL
 
                     'Receitas Autarquias
                     Dim Montante123 As Double = (From u In DTOContGer.OrcamDespesas_Registos
-                                                 Where u.FF = FFService.GetFF_123(RAnoEconInicio.Ano, "")).Sum(Function(x) x.Valor_Debito)
+                                                 Where u.FF = FFService.GetFF_123(RAnoEconInicio.Ano, "") AndAlso Not (u.Tipo_Registo = "2" AndAlso u.Codigo_Registo = "11.02.00")).Sum(Function(x) x.Valor_Debito)
 
-                    ' Montante123 sums Valor_Debito of every expense-budget record with the year's
-                    ' FF 123 code, of any record type.
+                    ' Montante123 sums Valor_Debito of the expense-budget records with the year's
+                    ' FF 123 code, except type 2 refunds coded 11.02.00.
                     If (Montante123 <> 0) Then
                         DTOTCReceita.Add(New DTOTribunalContasReceita(0,
                                         "06.06.04",
@@ -202,7 +202,7 @@ Namespace DAL
                     End If
 
                     Dim Montante123Reposicao As Double = (From u In DTOContGer.OrcamDespesas_Registos
-                                                          Where u.FF = FFService.GetFF_123(RAnoEconInicio.Ano, "")).Sum(Function(x) x.Valor_Debito)
+                                                          Where u.FF = FFService.GetFF_123(RAnoEconInicio.Ano, "") AndAlso u.Tipo_Registo = "2" AndAlso u.Codigo_Registo = "11.02.00").Sum(Function(x) x.Valor_Debito)
 
                     If (Montante123Reposicao <> 0) Then
                         DTOTCReceita.Add(New DTOTribunalContasReceita(0,
