@@ -214,7 +214,7 @@ Partial Public Class TribunalContasService
                 ' only then appends a closing-only row.
                 Dim dto As DTOTribunalContasAberturaEncerr = ldto_AberturaEncerr.FirstOrDefault(Function(x) x._EncerramentoNIBBanco = contaBanco_depUltimo)
                 If dto Is Nothing Then
-                    Dim dto2 As DTOTribunalContasAberturaEncerr = ldto_AberturaEncerr.FirstOrDefault(Function(x) x._EncerramentoNIBBanco Is Nothing)
+                    Dim dto2 As DTOTribunalContasAberturaEncerr = ldto_AberturaEncerr.FirstOrDefault(Function(x) String.IsNullOrEmpty(x._EncerramentoNIBBanco))
                     If dto2 Is Nothing Then
                         'Acrescnetar entrada para conta de fecho
                         ldto_AberturaEncerr.Add(New DTOTribunalContasAberturaEncerr(PKTribunalContas,
