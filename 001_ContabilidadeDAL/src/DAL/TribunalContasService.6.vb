@@ -33,7 +33,7 @@ Partial Public Class TribunalContasService
             Dim ContaGerServ As New ContaGerenciaService
             Dim FolhaCofreServ As New FolhaCofreService
             ' Both dates stay at 1900-01-01 when the management account has no start or end date,
-            ' and the cash-book query below filters on these values.
+            ' and the cash-book query below filters on the start date and the end month.
             Dim dataini = New Date(1900, 1, 1)
             Dim datafim = New Date(1900, 1, 1)
 
@@ -126,7 +126,7 @@ Partial Public Class TribunalContasService
                             M_FolhaCofre.ColunaCaixaColumn.QualifiedName & " = 'D5') AND (YEAR(" & M_FolhaCofre.DataColumn.QualifiedName & ") = " & dataini.Year & ") AND (MONTH(" &
                             M_FolhaCofre.DataColumn.QualifiedName & ") >= " & dataini.Month & ") AND "
 
-                c2040 &= "(MONTH(" & M_FolhaCofre.DataColumn.QualifiedName & ") <= " & datafim.Month & ") "
+                c2040 &= "(MONTH(" & M_FolhaCofre.DataColumn.QualifiedName & ") <= " & _Mes & ") "
 
                 c2040 &= "GROUP BY " & D_ReceitasEstado.RubricaColumn.QualifiedName & ", " & D_ReceitasEstado.DesignacaoColumn.QualifiedName & " "
                 c2040 &= "ORDER BY " & D_ReceitasEstado.RubricaColumn.QualifiedName
