@@ -33,7 +33,7 @@ Partial Public Class TribunalContasService
             ' These defaults stand when the management account has no start or end date. The
             ' cash-sheet query below then filters on year 1900.
             Dim DataDe As Date = New Date(1900, 1, 1)
-            Dim DataAte As Date = New Date(1900, 1, 1)
+            Dim DataAte As Date = New Date(1900, 12, 31)
 
             Dim PKContaGerencia As Integer = ContaGerenciaService.GetPKContaGerencia(IDEscola, FKAnoEconomico)
             ' PKContaGerencia is an Integer, so this compares it with 0. A school and year without
