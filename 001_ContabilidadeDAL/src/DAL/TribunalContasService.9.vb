@@ -308,8 +308,8 @@ Partial Public Class TribunalContasService
                 Else
 
                     Dim _FFId = _TabelasService.GetPKFonteFinanciamentoPeloNumero(_AnoEconomico.Ano, rub)
-                    Dim Movimentos_OrcamentoEstado_Saldo As Double = DTO_ContGerencia.OrcamDespesas_Registos.Where(Function(x) x.Codigo_Registo = rub).Sum(Function(x) x.Valor_Saldo)
-                    Dim Movimentos_OrcamentoEstado_Saldo_114EscG As Double = DTO_ContGerencia.OrcamDespesas_Registos.Where(Function(x) x.Codigo_Registo = rub).Sum(Function(x) x.Valor_Saldo)
+                    Dim Movimentos_OrcamentoEstado_Saldo As Double = DTO_ContGerencia.OrcamDespesas_Registos.Where(Function(x) x.Tipo_Registo = rub And (x.Codigo_Registo <> "11.02.00")).Sum(Function(x) x.Valor_Saldo)
+                    Dim Movimentos_OrcamentoEstado_Saldo_114EscG As Double = DTO_ContGerencia.OrcamDespesas_Registos.Where(Function(x) x.Tipo_Registo = rub And (x.Codigo_Registo = "11.02.00")).Sum(Function(x) x.Valor_Saldo)
                     SaldosNaPosseTesouroEstado_OrcamentoEstado = Movimentos_OrcamentoEstado_Saldo
                     SaldosNaPosseTesouroEstado_OrcamentoEstado_ReceitaPropria_EscolaEstado = Movimentos_OrcamentoEstado_Saldo_114EscG
                     ' The balances of this source's guides up to 31 December of the year make up
