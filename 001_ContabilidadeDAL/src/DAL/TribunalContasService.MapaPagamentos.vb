@@ -109,7 +109,7 @@ Namespace DAL
                     'Cabeçalho
                     Dim Registo7 As New m1000321Registo
                     Registo7.c1002485 = DicF_F.Item(FF) 'Fundo Financiador
-                    Registo7.c1002486 = CDec((From c In FluxosFiltradosLstClassEcoFFDespesas Where c.FF = FF And c.ClEconomica.Replace(".", "") = CL).Sum(Function(x) CDec(x.Val1)))  'Saldo
+                    Registo7.c1002486 = CDec((From c In FluxosFiltradosLstClassEcoFFDespesas Where Strings.Left(c.FF, 3) = FF And Strings.Left(c.ClEconomica.Replace(".", ""), 6) = CL).Sum(Function(x) CDec(x.Val1)))  'Saldo
                     Registo7.c1484 = ClassEconomica 'Classificação Economica
                     lstXml.Add(Registo7)
                 End If
