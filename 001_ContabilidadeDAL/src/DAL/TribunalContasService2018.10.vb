@@ -215,7 +215,7 @@ Partial Public Class TribunalContasService2018
         lstValoresSoma = lstDemostracaoDesempenhoOrcamental.FindAll(Function(x) x.Codigo = DesempenhoOrcamentalService.CodRubrica.ReceitaTotal.NomeReduzido)
         lstDDORCRubricasAgregadoras.Add(CriaLinhaResumoRubricaAgregadoraDesempenhoOrcamental(lstDDORCRubricasAgregadoras.Count + 1, RubricaAgregadoraDDORC.Da19, MacroRubricaDDORC.R1, lstValoresSoma))
         lstValoresSoma = lstDemostracaoDesempenhoOrcamental.FindAll(Function(x) x.Codigo = DesempenhoOrcamentalService.CodRubrica.DespesaTotal.NomeReduzido)
-        lstDDORCRubricasAgregadoras.Add(CriaLinhaResumoRubricaAgregadoraDesempenhoOrcamental(lstDDORCRubricasAgregadoras.Count + 1, CType(MAXERROS, RubricaAgregadoraDDORC), MacroRubricaDDORC.R1, lstValoresSoma))
+        lstDDORCRubricasAgregadoras.Add(CriaLinhaResumoRubricaAgregadoraDesempenhoOrcamental(lstDDORCRubricasAgregadoras.Count + 1, RubricaAgregadoraDDORC.Da20, MacroRubricaDDORC.R1, lstValoresSoma))
 
 
         XMLObj.Resumo = lstDDORCRubricasAgregadoras.ToArray
