@@ -81,13 +81,16 @@ Namespace DAL
             Dim LstOutros As List(Of FluxosCaixa2018Service.Dados) = lstDados.FindAll(Function(x) x.Linha.Tipo = TipoItem.OutrosRecebimentos)
             LstOutros.AddRange(lstDados.FindAll(Function(x) x.Linha.Tipo = TipoItem.OutrosPagamentos))
 
-            ' If there are no such rows, the helper returns Nothing. That Nothing is still added
-            ' and still counts toward the next ID.
-            lst_auxRegistos.Add(CriaLinhaFluxosCaixaRegisto(
+            ' If there are no such rows, the helper returns Nothing. Nothing is not added and does
+            ' not count toward the next ID.
+            Dim RegistoOutros As TribunalContasModels.Ano2018.DFCRegisto = CriaLinhaFluxosCaixaRegisto(
                 ID:=lst_auxRegistos.Count + 1,
                 Rubrica:=RubricaDFC.FCO_OutrosRecebimentosPagamentos,
                 RubricaAgregadora:=RubricaAgregadoraDFC.LinhaAgreg_Level1,
-                LstInfo:=LstOutros))
+                LstInfo:=LstOutros)
+            If RegistoOutros IsNot Nothing Then
+                lst_auxRegistos.Add(RegistoOutros)
+            End If
 
             ' Each investing row becomes its own record under CabecLevel2.
             Dim LstInvestimento As List(Of FluxosCaixa2018Service.Dados) = LstDadosRubricas.FindAll(Function(x) x.Linha.Tipo.IsIn({TipoItem.PagmtoAtivosFixosTangiveis, TipoItem.PagmtoAtivosIntangiveis, TipoItem.PagmtoPropriedadesInvestimento, TipoItem.PagmtoInvestimentosFinanceiros, TipoItem.PagmtoOutrosAtivos,
