@@ -119,7 +119,7 @@ Namespace DAL
                     Linha.DataPrimeiroPagamentoSpecified = If(DataPrimeiroPagamento = Nothing, False, True)
                     Linha.FonteFinanciamento = CodGrupoFonteFinanciamento
                     Linha.ID_Contrato = XMLContrato.ID_Contrato
-                    Linha.ID_RegistoPagamento = XMLContrato.ID_Contrato
+                    Linha.ID_RegistoPagamento = LstContratosEc.Sum(Function(c) c.LstPagamentos.Length) + LstPagamentos.Count + 1
                     ' Earlier-year and N+1 to N+4 amounts are always zero, so whatever is
                     ' committed but not yet paid goes only into the following-years element.
                     Linha.PagamentosAcumuladosAteAnoAnterior = CriaValorParaXML(0)
