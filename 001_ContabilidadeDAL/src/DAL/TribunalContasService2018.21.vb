@@ -40,12 +40,15 @@ Partial Public Class TribunalContasService2018
         ' Lists are cleared so errors from an earlier file are not reported again.
         ListaErros.Clear()
         ListaErrosComXml.Clear()
-        If LstFicheirosXSDGlobalTypes IsNot Nothing AndAlso LstFicheirosXSDGlobalTypes.Count > 0 Then
-            Dim Valido As Boolean = ValidaXSD(CaminhoFicheiro, CaminhoXSD, LstFicheirosXSDGlobalTypes)
-        Else
-            Dim Valido As Boolean = ValidaXSD_SemGlobalTypes(CaminhoFicheiro, CaminhoXSD)
-        End If
-        Reader.Close()
+        Try
+            If LstFicheirosXSDGlobalTypes IsNot Nothing AndAlso LstFicheirosXSDGlobalTypes.Count > 0 Then
+                Dim Valido As Boolean = ValidaXSD(CaminhoFicheiro, CaminhoXSD, LstFicheirosXSDGlobalTypes)
+            Else
+                Dim Valido As Boolean = ValidaXSD_SemGlobalTypes(CaminhoFicheiro, CaminhoXSD)
+            End If
+        Finally
+            Reader.Close()
+        End Try
         Dim LstErros As List(Of String) = New List(Of String)()
         For i As Integer = 0 To ListaErros.Count - 1
             LstErros.Add(" » ERRO : " & ListaErros(i) & vbCr & vbLf & ListaErrosComXml(i) & vbCr & vbLf)
@@ -62,6 +65,7 @@ Partial Public Class TribunalContasService2018
         Dim SchemaIndice As XmlSchema = New XmlSchema()
 
         SchemaGrupo = XmlSchema.Read(sr, AddressOf ValidacaoXSD)
+        sr.Close()
         Dim config__1 As New XmlReaderSettings()
         config__1.ValidationType = ValidationType.Schema
 
@@ -88,6 +92,7 @@ Partial Public Class TribunalContasService2018
         Dim SchemaGrupo As XmlSchema = New XmlSchema()
 
         SchemaGrupo = XmlSchema.Read(sr, AddressOf ValidacaoXSD)
+        sr.Close()
         Dim config As New XmlReaderSettings()
         config.ValidationType = ValidationType.Schema
 
@@ -98,6 +103,7 @@ Partial Public Class TribunalContasService2018
         For Each schemaG As String In LstFichGlobalTypes
             Dim srGlobal As New StreamReader(schemaG)
             Dim SchemaGlobal As XmlSchema = XmlSchema.Read(srGlobal, AddressOf ValidacaoXSD)
+            srGlobal.Close()
             config.Schemas.Add(SchemaGlobal)
         Next
 
@@ -122,7 +128,7 @@ Partial Public Class TribunalContasService2018
         ' Reader is the field wrapped by the validating reader, so its position gives the line of
         ' the error.
         Dim LinhaAtual As Integer = Reader.LineNumber
-        Dim pLinha As Integer = LinhaAtual
+        Dim pLinha As Integer = 0
         If LinhaAtual - NumeroLinhasParaErrosXML >= 0 Then
             pLinha = LinhaAtual - NumeroLinhasParaErrosXML
         End If
