@@ -8,8 +8,9 @@ Partial Public Class TribunalContasService
 #Region "Ficheiro Anexo IV (Anterior a 2016)"
     ''' <summary>
     ''' Builds one registo per distinct pair of funding source and classification code, holding the
-    ''' sums of every tx row in that pair. An empty tx gives an empty list. All twelve amounts are
-    ''' summed as Double and rounded to 2 places only after summing.
+    ''' sums of every tx row in that pair. An empty tx gives an empty list. Eleven amounts are
+    ''' summed as Double and rounded to 2 places only after summing; the execution degree is the
+    ''' average of the rows weighted by their corrected forecasts.
     ''' </summary>
     Public Function CreateTxLines_Receita_2015(Ano As Integer, tx As List(Of DTOTribunalContasReceita)) As List(Of XElement)
 
@@ -53,8 +54,9 @@ Partial Public Class TribunalContasService
                     soma_Reembolsos_Pagos += itemLinha.Reembolsos_Pagos
                     soma_Receita_CobradaLiquidada += itemLinha.Receita_CobradaLiquidada
                     soma_ReceitaPCobrar_FimAno += itemLinha.ReceitaPCobrar_FimAno
-                    soma_Grau_Execucao += itemLinha.Grau_Execucao
+                    soma_Grau_Execucao += itemLinha.Grau_Execucao * itemLinha.Previsoes_Corrigidas
                 Next
+                soma_Grau_Execucao = If(soma_Previsoes_Corrigidas <> 0, soma_Grau_Execucao / soma_Previsoes_Corrigidas, 0)
 
                 '--Agora que temos os dados todos, vamos colocá-los no XELement--------------------------------
                 ReturnList.Add(
