@@ -61,8 +61,7 @@ Public Class TurmasDisciplinasService
         Dim rst As New DTOTurmasDisciplinas
         If Not TemProgramaAlunos Then Return rst
 
-        ' Any exception ends the loop without a message, and the rows gathered up to that point
-        ' are returned as a partial result.
+        ' Any exception is passed on to the caller, so no partial result is returned.
         Try
             Dim str As String = "SELECT Distinct Codigo_Interno, Nome as NomeCurso, NomeExtenso AS NomeDisciplina, FK_Ano, Designacao AS Turma, FK_Aluno,c.FK_Turma,m.PK_Matricula,"
             str += "m.AlunoComNEE, m.AlunoPIEF, m.AEC, C_Curso.FK_NivelEnsino, M_Turma.FK_Escola, C_Disciplina.PK_Disciplina "
@@ -157,7 +156,7 @@ Public Class TurmasDisciplinasService
             DictTurmas.Clear()
             DictTurmas = Nothing
         Catch ex As Exception
-
+            Throw
         End Try
         Return rst
     End Function
@@ -240,7 +239,7 @@ Public Class TurmasDisciplinasService
             DictTurmas.Clear()
             DictTurmas = Nothing
         Catch ex As Exception
-
+            Throw
         End Try
         Return rst
     End Function
@@ -330,7 +329,7 @@ Public Class TurmasDisciplinasService
             DictTurmas.Clear()
             DictTurmas = Nothing
         Catch ex As Exception
-
+            Throw
         End Try
         Return rst
     End Function
@@ -451,7 +450,7 @@ Public Class TurmasDisciplinasService
             DictTurmas.Clear()
             DictTurmas = Nothing
         Catch ex As Exception
-
+            Throw
         End Try
         Return rst
     End Function
