@@ -35,9 +35,9 @@ Public Module UiExtensions
         If Not IsNumeric(valor) Then
             Return 0
         End If
-        ' This relies on the current culture using a comma as the decimal separator: "10.50"
-        ' becomes "10,50" and is read as 10.5.
-        Return CDbl(valor.Replace(".", ","))
+        ' The point is replaced by the current culture's decimal separator: "10.50"
+        ' is read as 10.5 whatever that separator is.
+        Return CDbl(valor.Replace(".", System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator))
     End Function
 
     ''' <summary>
