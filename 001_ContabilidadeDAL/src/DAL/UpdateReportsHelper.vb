@@ -17,7 +17,7 @@ Namespace DAL
             Dim Dt As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, Query, SQL.EmptyParam)
             Dim SqlInsert As String = ""
 
-            For i As Integer = 0 To UBound(LinhasCSV) - 1
+            For i As Integer = 0 To UBound(LinhasCSV)
                 If Trim(LinhasCSV(i)) <> "" Then
                     Dim Linha() As String = Split(LinhasCSV(i), ";")
                     ' Quotes are removed because Codigo and Descricao are placed inside quoted
