@@ -313,9 +313,10 @@ Public Class UtilService
         Else
             consultaSQL = "SELECT CASE WHEN (Versao IS NULL) THEN '0' ELSE Versao END AS Versao "
             consultaSQL &= "FROM D_Versao "
+            consultaSQL &= "WHERE (FK_Escola = @IDEscola) "
             consultaSQL &= "ORDER BY CAST(REPLACE(CASE WHEN (Versao IS NULL) THEN '0' ELSE Versao END, '.', '') AS INT) DESC"
 
-            ds = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, consultaSQL, SQL.EmptyParam)
+            ds = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, consultaSQL, SQL.Parameter("IDEscola", IDEscola))
 
         End If
 
@@ -474,7 +475,7 @@ Public Class UtilService
                 If UCase(Nomes(1)) <> "DE" And UCase(Nomes(1)) <> "DA" And UCase(Nomes(1)) <> "DO" Then
                     Return Nomes(0) & " " & Nomes(1) & " " & Nomes(UBound(Nomes))
                 Else
-                    Return Nomes(0) & " " & Nomes(2) & " " & Nomes(UBound(Nomes))
+                    Return Nomes(0) & If(UBound(Nomes) > 2, " " & Nomes(2), "") & " " & Nomes(UBound(Nomes))
                 End If
         End Select
     End Function
@@ -1063,7 +1064,7 @@ TryAgain:
         Catch ex As Exception
             Dim Str() As String
             Str = Split(Data, " ")
-            If UBound(Str) <> 2 Then 'Esta certo
+            If UBound(Str) <> 1 AndAlso UBound(Str) <> 2 Then 'Esta certo
                 NovaData = CDateMinha(Data)
                 Return NovaData
             Else
@@ -1478,7 +1479,7 @@ TryAgain:
     Public Shared Function ConvertStreamToByteArray(ByRef stream As Stream) As Byte()
 
         Dim arrTemp As Integer = Convert.ToInt32(stream.Length)
-        Dim ByteArray(arrTemp) As Byte
+        Dim ByteArray(arrTemp - 1) As Byte
         stream.Read(ByteArray, 0, arrTemp)
         stream.Close()
         Return ByteArray
@@ -1493,7 +1494,7 @@ TryAgain:
     Public Shared Function ConvertStreamToByteArrayWithNoStreamClose(ByRef stream As Stream) As Byte()
 
         Dim arrTemp As Integer = Convert.ToInt32(stream.Length)
-        Dim ByteArray(arrTemp) As Byte
+        Dim ByteArray(arrTemp - 1) As Byte
         stream.Read(ByteArray, 0, arrTemp)
         Return ByteArray
 
@@ -1518,11 +1519,9 @@ TryAgain:
 
         Try
 
-            Using ms As New MemoryStream(byteArrayIn)
+            Dim ms As New MemoryStream(byteArrayIn)
 
-                Return Image.FromStream(ms)
-
-            End Using
+            Return Image.FromStream(ms)
 
         Catch ex As Exception
 
@@ -1650,7 +1649,7 @@ TryAgain:
                 Case 1
                     Retorno = Str2 & Retorno
                 Case 2
-                    If Str2 <> "" Then
+                    If Str2 <> "" AndAlso CInt(Str1) <> 0 Then
                         If Not (CLng(Str1) = 1 And I = Count) Then
                             Retorno = Str2 & " mil" & IIf(Retorno <> "", " e ", "") & Retorno
                         Else
@@ -1659,9 +1658,9 @@ TryAgain:
                     End If
                 Case 3
                     If Not Ok Then
-                        Retorno = Str2 & " milhão " & Trim(Retorno)
+                        Retorno = Str2 & " milhão" & IIf(Retorno <> "Zero", " " & Trim(Retorno), "")
                     Else
-                        Retorno = Str2 & " milhões " & Trim(Retorno)
+                        Retorno = Str2 & " milhões" & IIf(Retorno <> "Zero", " " & Trim(Retorno), "")
                     End If
             End Select
 
@@ -2086,12 +2085,14 @@ TryAgain:
         Using qrGenerator As New QRCodeGenerator
             Using qrData As QRCodeData = qrGenerator.CreateQrCode(Codigo, level, False)
                 Using qrCodeGrafico As QRCode = New QRCode(qrData)
-                    Dim qrCodeImage As Bitmap = qrCodeGrafico.GetGraphic(20)
-                    qrCodeImage = ResizeBitmap(qrCodeImage, size, size)
+                    Using qrCodeOriginal As Bitmap = qrCodeGrafico.GetGraphic(20)
+                        Using qrCodeImage As Bitmap = ResizeBitmap(qrCodeOriginal, size, size)
 
-                    Using imgStream As MemoryStream = New MemoryStream()
-                        qrCodeImage.Save(imgStream, Imaging.ImageFormat.Png)
-                        qrCodeImageBytes = imgStream.ToArray()
+                            Using imgStream As MemoryStream = New MemoryStream()
+                                qrCodeImage.Save(imgStream, Imaging.ImageFormat.Png)
+                                qrCodeImageBytes = imgStream.ToArray()
+                            End Using
+                        End Using
                     End Using
                 End Using
             End Using
@@ -2241,7 +2242,7 @@ TryAgain:
         Dim I As Double = Int(C / 4)
         Dim K As Integer = C Mod 4
         Dim L As Double = (32 + (2 * E) + (2 * I) - H - K) Mod 7
-        Dim M As Double = Int((A + 11 + H + (22 * L)) / 451)
+        Dim M As Double = Int((A + (11 * H) + (22 * L)) / 451)
         Dim mes As Double = Int((H + L - (7 * M) + 114) / 31)
         Dim dia As Double = 1 + ((H + L - (7 * M) + 114) Mod 31)
 
@@ -2367,7 +2368,7 @@ TryAgain:
             Return False
         End If
 
-        If Regex.IsMatch(IBAN, "^[A-Z0-9]") Then
+        If Regex.IsMatch(IBAN, "^[A-Z0-9 ]+$") Then
 
             ' Remove all spaces
             IBAN = IBAN.Replace(" ", String.Empty)
