@@ -4,6 +4,7 @@ Imports ContabilidadeDAL.SubSonicHelper
 Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data
+Imports System.Globalization
 
 Namespace DAL
 Public Class UtilsExpMovimentos
@@ -175,7 +176,7 @@ Public Class UtilsExpMovimentos
                     End If
                     If UBound(splt) >= 1 Then
                         ' The amount's own decimal comma splits it. " 2024-01-05, Valor:12,34"
-                        ' gives date "2024-01-05", 12, then "0,34" added, so 12.34.
+                        ' gives date "2024-01-05", 12, then "0.34" added, so 12.34.
                         Dim splt3() As String = Split(splt(1), ",")
                         If UBound(splt3) >= 1 Then
                             DataFatura = Trim(splt3(0))
@@ -187,11 +188,12 @@ Public Class UtilsExpMovimentos
                             End If
                         End If
                         If UBound(splt3) >= 2 Then
-                            ' "0," parses as a fraction only where the current culture's decimal
-                            ' separator is a comma.
-                            Dim ValorEncapCentS As String = "0," & splt3(2)
-                            If IsNumeric(ValorEncapCentS) Then
-                                ValorEncap += CType(ValorEncapCentS, Double)
+                            ' The cents are parsed as a fraction regardless of the current
+                            ' culture's decimal separator.
+                            Dim ValorEncapCentS As String = "0." & Trim(splt3(2))
+                            Dim ValorEncapCent As Double
+                            If Double.TryParse(ValorEncapCentS, NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture, ValorEncapCent) Then
+                                ValorEncap += ValorEncapCent
                             End If
                         End If
                     End If
@@ -281,9 +283,10 @@ Public Class UtilsExpMovimentos
                             End If
                             If UBound(arrDataFatur1) >= 1 Then
                                 If arrDataFatur1(1).Contains("€") Then
-                                    Dim Cents As String = "0," & Replace(arrDataFatur1(1), "€.", "")
-                                    If IsNumeric(Cents) Then
-                                        ValorEnc += CType(Cents, Double)
+                                    Dim Cents As String = "0." & Trim(Replace(arrDataFatur1(1), "€.", ""))
+                                    Dim CentsValor As Double
+                                    If Double.TryParse(Cents, NumberStyles.AllowDecimalPoint, CultureInfo.InvariantCulture, CentsValor) Then
+                                        ValorEnc += CentsValor
                                     End If
                                     If UBound(arrDataFatur1) >= 2 Then
                                         NumCabimento = Replace(arrDataFatur1(2), " NumeroCabimento ", "")
