@@ -94,7 +94,7 @@ Namespace DAL
 
             ' Activity "00000" is what revenue accounts get, so their description and activity
             ' field stay without an activity.
-            If designAtividade = "000" OrElse atividade = "00000" Then
+            If atividade = "000" OrElse atividade = "00000" Then
                 designAtividade = ""
                 designAtiv = ""
             Else
@@ -470,22 +470,23 @@ Namespace DAL
                 Return ""
             End If
 
-            ' The classification slice keeps its dots, matching the dotted keys of both
-            ' classification tables.
+            ' The classification slice is looked up as is and with dots after positions 2 and 4,
+            ' matching the dotted keys of both classification tables.
             Dim classif As String = conta.Substring(contaStart.Length, 10)
+            Dim classifPontos As String = classif.Insert(2, ".").Insert(5, ".")
 
             Dim dictClassif As Dictionary(Of String, ClassifSimples) = GetDictClassifAno_AnoAA(ano)
 
-            If Not dictClassif.ContainsKey(classif) Then
+            If Not dictClassif.ContainsKey(classif) AndAlso Not dictClassif.ContainsKey(classifPontos) Then
                 Dim dictClassifReceita As Dictionary(Of String, List(Of ClassifSimples)) = GetDictClassifReceitaFF(ano)
-                If Not dictClassifReceita.ContainsKey(classif) Then
+                If Not dictClassifReceita.ContainsKey(classif) AndAlso Not dictClassifReceita.ContainsKey(classifPontos) Then
                     Return ""
                 End If
             End If
 
             Dim atividade As String = conta.Substring(contaStart.Length + 10, 5)
             Dim dictAtividade As HashSet(Of String) = GetDictAno_Atividades(ano)
-            If Not dictAtividade.Contains(atividade) Then
+            If atividade <> "00000" AndAlso Not dictAtividade.Any(Function(a) a.PadLeft(5, "0"c) = atividade) Then
                 Return ""
             End If
 
