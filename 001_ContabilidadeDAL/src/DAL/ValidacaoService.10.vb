@@ -20,7 +20,7 @@ Namespace DAL
 
             Dim Query As String = ""
 
-            Query = "SELECT DISTINCT " & objTable._NomeTabelaPCampos & "FK_GuiaMaterial, " & objTable._NomeTabelaPCampos & "ValorDebito, " & objTable._NomeTabelaPCampos & "CodigoTipoLancamento "
+            Query = "SELECT " & objTable._NomeTabelaPCampos & "FK_GuiaMaterial, " & objTable._NomeTabelaPCampos & "ValorDebito, " & objTable._NomeTabelaPCampos & "CodigoTipoLancamento "
             Query &= "FROM " & objTable._NomeTabela & " "
             ' This leaves only live entries: rows that are reversals themselves are excluded here,
             ' and rows that some reversal points to are excluded below.
