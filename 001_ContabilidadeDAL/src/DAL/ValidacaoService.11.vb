@@ -321,9 +321,9 @@ Namespace DAL
             SQL &= "FolhasVencimentosDescricaoRubricas ON "
             SQL &= "FolhasVencimentosDescricao.PK_FolhasVencimentosDescricao = FolhasVencimentosDescricaoRubricas.FK_FolhaVencimentosDescricao INNER JOIN "
             SQL &= "TabelaRubricas ON FolhasVencimentosDescricaoRubricas.FK_Rubrica = TabelaRubricas.Pk_TabelaRubrica "
-            SQL &= "WHERE (FolhasVencimentos.Ano = @Ano) "
+            SQL &= "WHERE (FolhasVencimentos.Ano = @Ano) AND (FolhasVencimentos." & FolhasVencimento.Columns.Fk_Escola & " = @IDEscola) "
             SQL &= "GROUP BY FolhasVencimentosDescricao.FK_FolhaVencimentos, TabelaRubricas.ClassificacaoEconomica, FolhasVencimentos.Mes, FolhasVencimentos.FonteFinanciamento "
-            Dim dtFolhas As DataTable = MilaLia.Core.SQL.Q(ConnString.SubsonicProviderHelpers.Pessoal, SQL, MilaLia.Core.SQL.Parameter(Of Integer)("Ano", Ano))
+            Dim dtFolhas As DataTable = MilaLia.Core.SQL.Q(ConnString.SubsonicProviderHelpers.Pessoal, SQL, MilaLia.Core.SQL.Parameter(Of Integer)("Ano", Ano), MilaLia.Core.SQL.Parameter(Of Integer)("IDEscola", IDEscola))
 
             Dim DicValoresFolhasAno = New Dictionary(Of Integer, List(Of Integer))
             For Each rowPoc As DataRow In dt.Rows
