@@ -53,14 +53,15 @@ Partial Public Class ValidacaoService
             Dim fk_EncargoSASE As Integer = dRow.Try("FK_EncargoSASE", 0)
             Dim valor As Double = dRow.Try("Total", 0R)
 
-            ' Only the first row for each id is kept. Totals of later NumeroLancamento groups for
-            ' the same id are not added. A row whose SASE id is already present falls to the
-            ' ElseIf and may be stored under its FK_Encargo instead.
-            If fk_EncargoSASE > 0 And Not DcLancSASE.ContainsKey(fk_EncargoSASE) Then
-                DcLancSASE.Add(fk_EncargoSASE, valor)
+            ' Totals of all NumeroLancamento groups for the same id are added. A row with both
+            ' ids counts only under FK_EncargoSASE.
+            If fk_EncargoSASE > 0 Then
+                If Not DcLancSASE.ContainsKey(fk_EncargoSASE) Then DcLancSASE.Add(fk_EncargoSASE, 0R)
+                DcLancSASE(fk_EncargoSASE) += valor
 
-            ElseIf fk_Encargo > 0 And Not DcLancContab.ContainsKey(fk_Encargo) Then
-                DcLancContab.Add(fk_Encargo, valor)
+            ElseIf fk_Encargo > 0 Then
+                If Not DcLancContab.ContainsKey(fk_Encargo) Then DcLancContab.Add(fk_Encargo, 0R)
+                DcLancContab(fk_Encargo) += valor
 
             End If
 
@@ -214,8 +215,11 @@ Partial Public Class ValidacaoService
 
             ' Analytic rows are grouped by NumeroLancamento, so one commitment can appear in
             ' several rows. Each row's partial sum is compared against the commitment's whole
-            ' totals. This branch has no early skip, so an SASE id can be reported once per row.
+            ' totals. An SASE id already flagged is skipped, so it is reported at most once.
             If fk_EncargoSASE > 0 And DcEncSASE.ContainsKey(fk_EncargoSASE) Then
+                If DcEncSASE_COMP.ContainsKey(fk_EncargoSASE) Then
+                    Continue For
+                End If
                 Dim LinhaEnc As DTOEncargo = DcEncSASE(fk_EncargoSASE)
                 Dim ValorContab As Double = 0
                 If DcLancSASE.ContainsKey(fk_EncargoSASE) Then
