@@ -285,7 +285,7 @@ Partial Public Class ValidacaoService
                         ListResults.Add(New DTOValidadorDadosGerais(NumRdF, "RDF Nº " & NumRdF & StrLancamento, "Contabilidade - " & DescrLancamento))
                     End If
                 End If
-            ElseIf (PkCompromissoSase <> 0) Then
+            ElseIf (UsaAse AndAlso PkCompromissoSase <> 0) Then
                 Dim drsRdfComp() As DataRow = dtEncargosSase.Select("PK_Encargo = " & PkCompromissoSase & "")
                 If (drsRdfComp.Count > 0) Then
                     Dim EO As Boolean = drsRdfComp(0).Try(Of Boolean)("ExtraOrcamental", False)
