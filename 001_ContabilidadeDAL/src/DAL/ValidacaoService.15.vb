@@ -58,43 +58,43 @@ Partial Public Class ValidacaoService
         vSql = "select " & vTabLancPOC._NomeTabelaPCampos & "PK_LancamentoPOC, " & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo, " & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE, " & vTabLancPOC._NomeTabelaPCampos & "NumeroLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DataLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DescricaoLancamento, " & vTabLancPOC._NomeTabelaPCampos & "ContaPOC , " & vTabLancPOC._NomeTabelaPCampos & "ValorDebito, " & vTabLancPOC._NomeTabelaPCampos & "ValorCredito "
         vSql &= "from " & vTabLancPOC._NomeTabela & " "
         vSql &= "where (" & vTabLancPOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) and ((" & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo <>0) or (" & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE <>0)) and (" & vTabLancPOC._NomeTabelaPCampos & "CodigoTipoLancamento ='RDFRELNEC') "
-        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,3) = '026') and (" & vTabLancPOC._NomeTabelaPCampos & "ValorCredito <>0) "
+        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,3) = '026') and (" & vTabLancPOC._NomeTabelaPCampos & "ValorCredito <>0) and (" & vTabLancPOC._NomeTabelaPCampos & "FK_Escola = @IdEscola) "
         vSql &= "and (" & vTabLancPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL)  "
         vSql &= "union "
         vSql &= "select " & vTabLancPOC._NomeTabelaPCampos & "PK_LancamentoPOC, " & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo, " & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE, " & vTabLancPOC._NomeTabelaPCampos & "NumeroLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DataLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DescricaoLancamento, " & vTabLancPOC._NomeTabelaPCampos & "ContaPOC , " & vTabLancPOC._NomeTabelaPCampos & "ValorDebito, " & vTabLancPOC._NomeTabelaPCampos & "ValorCredito "
         vSql &= "from " & vTabLancPOC._NomeTabela & " "
         vSql &= "where (" & vTabLancPOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) and ((" & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo <>0) or (" & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE <>0)) and (" & vTabLancPOC._NomeTabelaPCampos & "CodigoTipoLancamento ='RDFRELNEC') "
-        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,3) = '027') and (" & vTabLancPOC._NomeTabelaPCampos & "ValorDebito <>0) "
+        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,3) = '027') and (" & vTabLancPOC._NomeTabelaPCampos & "ValorDebito <>0) and (" & vTabLancPOC._NomeTabelaPCampos & "FK_Escola = @IdEscola) "
         vSql &= "and (" & vTabLancPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL)  "
         vSql &= "union "
         vSql &= "select " & vTabLancPOC._NomeTabelaPCampos & "PK_LancamentoPOC, " & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo, " & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE, " & vTabLancPOC._NomeTabelaPCampos & "NumeroLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DataLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DescricaoLancamento, " & vTabLancPOC._NomeTabelaPCampos & "ContaPOC , " & vTabLancPOC._NomeTabelaPCampos & "ValorDebito, " & vTabLancPOC._NomeTabelaPCampos & "ValorCredito "
         vSql &= "from " & vTabLancPOC._NomeTabela & " "
         vSql &= "where (" & vTabLancPOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) and ((" & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo <>0) or (" & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE <>0)) and (" & vTabLancPOC._NomeTabelaPCampos & "CodigoTipoLancamento ='RDF') "
-        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,1) IN ('6','4','3')) and (" & vTabLancPOC._NomeTabelaPCampos & "ValorCredito <>0) "
+        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,1) IN ('6','4','3')) and (" & vTabLancPOC._NomeTabelaPCampos & "ValorCredito <>0) and (" & vTabLancPOC._NomeTabelaPCampos & "FK_Escola = @IdEscola) "
         vSql &= "and (" & vTabLancPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL)  "
         vSql &= "union "
         vSql &= "select " & vTabLancPOC._NomeTabelaPCampos & "PK_LancamentoPOC, " & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo, " & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE, " & vTabLancPOC._NomeTabelaPCampos & "NumeroLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DataLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DescricaoLancamento, " & vTabLancPOC._NomeTabelaPCampos & "ContaPOC , " & vTabLancPOC._NomeTabelaPCampos & "ValorDebito, " & vTabLancPOC._NomeTabelaPCampos & "ValorCredito "
         vSql &= "from " & vTabLancPOC._NomeTabela & " "
         vSql &= "where (" & vTabLancPOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) and ((" & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo <>0) or (" & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE <>0)) and (" & vTabLancPOC._NomeTabelaPCampos & "CodigoTipoLancamento ='RDF') "
-        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,1) = '2') and (" & vTabLancPOC._NomeTabelaPCampos & "ValorDebito <>0) "
+        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,1) = '2') and (" & vTabLancPOC._NomeTabelaPCampos & "ValorDebito <>0) and (" & vTabLancPOC._NomeTabelaPCampos & "FK_Escola = @IdEscola) "
         vSql &= "and (" & vTabLancPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL)  "
         vSql &= "union "
         vSql &= "select " & vTabLancPOC._NomeTabelaPCampos & "PK_LancamentoPOC, " & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo, " & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE, " & vTabLancPOC._NomeTabelaPCampos & "NumeroLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DataLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DescricaoLancamento, " & vTabLancPOC._NomeTabelaPCampos & "ContaPOC , " & vTabLancPOC._NomeTabelaPCampos & "ValorDebito, " & vTabLancPOC._NomeTabelaPCampos & "ValorCredito "
         vSql &= "from " & vTabLancPOC._NomeTabela & " "
         vSql &= "where (" & vTabLancPOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) and ((" & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo <>0) or (" & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE <>0)) and (" & vTabLancPOC._NomeTabelaPCampos & "CodigoTipoLancamento ='RDFLIBERTMONT') "
-        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,3) = '024') and (" & vTabLancPOC._NomeTabelaPCampos & "ValorCredito <>0) "
+        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,3) = '024') and (" & vTabLancPOC._NomeTabelaPCampos & "ValorCredito <>0) and (" & vTabLancPOC._NomeTabelaPCampos & "FK_Escola = @IdEscola) "
         vSql &= "and (" & vTabLancPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL)  "
         vSql &= "union "
         vSql &= "select " & vTabLancPOC._NomeTabelaPCampos & "PK_LancamentoPOC, " & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo, " & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE, " & vTabLancPOC._NomeTabelaPCampos & "NumeroLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DataLancamento, " & vTabLancPOC._NomeTabelaPCampos & "DescricaoLancamento, " & vTabLancPOC._NomeTabelaPCampos & "ContaPOC , " & vTabLancPOC._NomeTabelaPCampos & "ValorDebito, " & vTabLancPOC._NomeTabelaPCampos & "ValorCredito "
         vSql &= "from " & vTabLancPOC._NomeTabela & " "
         vSql &= "where (" & vTabLancPOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) and ((" & vTabLancPOC._NomeTabelaPCampos & "FK_Encargo <>0) or (" & vTabLancPOC._NomeTabelaPCampos & "FK_EncargoSASE <>0)) and (" & vTabLancPOC._NomeTabelaPCampos & "CodigoTipoLancamento ='RDFLIBERTMONT') "
-        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,3) = '025') and (" & vTabLancPOC._NomeTabelaPCampos & "ValorDebito <>0) "
+        vSql &= "and (left(" & vTabLancPOC._NomeTabelaPCampos & "ContaPOC,3) = '025') and (" & vTabLancPOC._NomeTabelaPCampos & "ValorDebito <>0) and (" & vTabLancPOC._NomeTabelaPCampos & "FK_Escola = @IdEscola) "
         vSql &= "and (" & vTabLancPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL)  "
         ' ORDER BY applies to the whole union. UNION drops identical rows, but PK_LancamentoPOC is
         ' selected, so distinct entries stay separate.
         vSql &= "order by " & vTabLancPOC._NomeTabelaPCampos & "NumeroLancamento "
 
-        Dim dtLanc As DataTable = SQL.Q(ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, vSql, SQL.Parameter("AnoEconomico", AnoEconomico))
+        Dim dtLanc As DataTable = SQL.Q(ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, vSql, SQL.Parameter("IdEscola", IdEscola), SQL.Parameter("AnoEconomico", AnoEconomico))
 
         '[COMMENT 17-02-2020]: Ajuste para ter em consideração as anulações de lançamentos da POC
         UtilsSNCService.RemovePksAnulacoesFromDataTable(dtLanc, AnoEconomico, UtilsSNCService.TiposRegistosParaAnulacao.tipoReg_EncargosSaseContab)
@@ -199,7 +199,7 @@ Partial Public Class ValidacaoService
                             vRetorno.Add(New DTOValidadorDadosGerais(FK_Encargo, "RDF Nº " & CompNumero & sDescLancamento, "Contabilidade - " & DescLancamento & sTextoContaPoc))
                         End If
                     End If
-                ElseIf FK_EncargoSase <> 0 Then
+                ElseIf FK_EncargoSase <> 0 AndAlso UsaAse Then
                     ' The same rules as the main branch apply here, against the SASE commitments.
                     Dim drComprom() As DataRow = dtComproAse.Select("PK_Encargo = " & FK_EncargoSase & " AND NotaCredito = 0")
                     If drComprom.Count > 0 Then
