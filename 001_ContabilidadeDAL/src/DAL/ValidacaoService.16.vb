@@ -182,7 +182,7 @@ Partial Public Class ValidacaoService
         UtilsSNCService.RemoveNumeroLancAnulacoesFromDataTable(dtLancContab, AnoEconomico, UtilsSNCService.TiposRegistosParaAnulacao.tipoReg_CodigoLancamento, "RDFAUT", "")
         '-----------------------------------------
         '2. SASE
-        qry = "SELECT DISTINCT FK_Encargo, NumeroLancamento, ValorDebito "
+        qry = "SELECT DISTINCT FK_EncargoSASE AS FK_Encargo, NumeroLancamento, ValorDebito "
         qry &= "FROM " & oTmp._NomeTabela & " "
         qry &= "WHERE (FK_Escola = @IdEscola) AND (AnoEconomico = @AnoEconomico) AND (CodigoTipoLancamento = 'RDFAUT') AND  "
         qry &= "(FK_EncargoSASE > 0) AND (ValorDebito > 0) AND (AnulacaoDePK_LancamentoPOC IS NULL) AND "
