@@ -42,19 +42,18 @@ Namespace DAL
                 If Not PK_EncargosCreatedOn.ContainsKey(CInt(FkEncargoStr)) Then PK_EncargosCreatedOn.Add(CInt(FkEncargoStr), dr.Try("CreatedON", New Date(1900, 1, 1, 0, 0, 0)))
             Next
 
-            ' Returning here also skips the scan for postings whose commitment no longer exists.
-            If PK_Encargos.Count = 0 Then
-                Return result
-            End If
-
             Dim TablePOCName = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
-            myQuery = "SELECT " & TablePOCName._NomeTabelaPCampos & "PK_LancamentoPOC, " & TablePOCName._NomeTabelaPCampos & "FK_Encargo, " & TablePOCName._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC, "
-            myQuery += TablePOCName._NomeTabelaPCampos & "DescricaoLancamento, " & TablePOCName._NomeTabelaPCampos & "NumeroLancamento, " & TablePOCName._NomeTabelaPCampos & "CreatedOn "
-            myQuery += "FROM " & TablePOCName._NomeTabela & " "
-            ' Only RDF postings of the logged commitments are loaded. A commitment with none of
-            ' them is never reported.
-            myQuery += "WHERE (" & TablePOCName._NomeTabelaPCampos & "FK_Encargo IN " & UtilService.BuildIN(PK_Encargos.Keys.ToList, "") & ") AND (" & TablePOCName._NomeTabelaPCampos & "CodigoTipoLancamento = 'RDF') "
-            Dim dtPocEncargos As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, myQuery, SQL.EmptyParam)
+            ' With no logged commitments this table stays empty and the first pass finds nothing.
+            Dim dtPocEncargos As New DataTable
+            If PK_Encargos.Count > 0 Then
+                myQuery = "SELECT " & TablePOCName._NomeTabelaPCampos & "PK_LancamentoPOC, " & TablePOCName._NomeTabelaPCampos & "FK_Encargo, " & TablePOCName._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC, "
+                myQuery += TablePOCName._NomeTabelaPCampos & "DescricaoLancamento, " & TablePOCName._NomeTabelaPCampos & "NumeroLancamento, " & TablePOCName._NomeTabelaPCampos & "CreatedOn "
+                myQuery += "FROM " & TablePOCName._NomeTabela & " "
+                ' Only RDF postings of the logged commitments are loaded. A commitment with none of
+                ' them is never reported.
+                myQuery += "WHERE (" & TablePOCName._NomeTabelaPCampos & "FK_Encargo IN " & UtilService.BuildIN(PK_Encargos.Keys.ToList, "") & ") AND (" & TablePOCName._NomeTabelaPCampos & "CodigoTipoLancamento = 'RDF') "
+                dtPocEncargos = SQL.Q(SubsonicProviderHelpers.Contabilidade, myQuery, SQL.EmptyParam)
+            End If
 
             For Each nkey In PK_Encargos.Keys
                 Dim drsPoc() As DataRow = dtPocEncargos.Select("FK_Encargo = " & nkey & "")
@@ -244,21 +243,24 @@ Namespace DAL
             Dim dtAnulacoesLan As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, myQuery, SQL.Parameter("IdEscola", IdEscola))
 
             Dim Lista_AnulacoesLan As List(Of Integer) = dtAnulacoesLan.Distinct("AnulacaoDePK_LancamentoPOC").ToList
-            ' Gives one row per posting group. N counts the joined analytic rows and is 0 when
-            ' there are none, because of the left join. ValorAnalitica is the sum of those rows.
+            ' Gives one row per posting group. N counts the analytic rows of its postings and is 0
+            ' when there are none. ValorAnalitica is the sum of those rows.
             myQuery = DALContab.DB.Select(nPocTabelaName._NomeTabelaPCampos & "DescricaoLancamento",
                                 nPocTabelaName._NomeTabelaPCampos & "CodigoTipoLancamento",
-                                nPocTabelaName._NomeTabelaPCampos & "ValorDebito AS Debito",
+                                "SUM(" & nPocTabelaName._NomeTabelaPCampos & "ValorDebito) AS Debito",
                                                               "SUM(" & nPocTabelaName._NomeTabelaPCampos & "ValorCredito) AS Credito",
-                                                              "SUM(" & DALContab.D_Analitica.ValorColumn.QualifiedName & ") AS ValorAnalitica",
-                                                              "COUNT(" & DALContab.D_Analitica.PK_AnaliticaColumn.QualifiedName & ") AS N",
+                                                              "SUM(AnaliticaLan.Valor) AS ValorAnalitica",
+                                                              "ISNULL(SUM(AnaliticaLan.N), 0) AS N",
                                 nPocTabelaName._NomeTabelaPCampos & "FK_BalancoValorSASE",
                                 nPocTabelaName._NomeTabelaPCampos & "Fk_BalancoExistencias").From(nPocTabelaName._NomeTabela).BuildSqlStatement
 
 
-            myQuery += "LEFT OUTER JOIN " & Tables.D_Analitica & " ON " & DALContab.D_Analitica.FK_LancamentoPOCColumn.QualifiedName & "=" &
+            myQuery += "LEFT OUTER JOIN (SELECT " & DALContab.D_Analitica.FK_LancamentoPOCColumn.QualifiedName & " AS FK_LancamentoPOC, " &
+                        DALContab.D_Analitica.AnoColumn.QualifiedName & " AS Ano, SUM(" & DALContab.D_Analitica.ValorColumn.QualifiedName & ") AS Valor, COUNT(" &
+                        DALContab.D_Analitica.PK_AnaliticaColumn.QualifiedName & ") AS N FROM " & Tables.D_Analitica & " GROUP BY " &
+                        DALContab.D_Analitica.FK_LancamentoPOCColumn.QualifiedName & ", " & DALContab.D_Analitica.AnoColumn.QualifiedName & ") AnaliticaLan ON AnaliticaLan.FK_LancamentoPOC=" &
                         nPocTabelaName._NomeTabelaPCampos & "PK_LancamentoPOC "
-            myQuery += "AND " & DALContab.D_Analitica.AnoColumn.QualifiedName & "=" & nPocTabelaName._NomeTabelaPCampos & "AnoEconomico "
+            myQuery += "AND AnaliticaLan.Ano=" & nPocTabelaName._NomeTabelaPCampos & "AnoEconomico "
             myQuery += "WHERE " & nPocTabelaName._NomeTabelaPCampos & "CodigoTipoLancamento IN " & UtilService.BuildIN(OrigemLancamentos) & ""
             myQuery += "AND " & oUtilService.SQLIsBetween("DataLancamento", DataInicio, DataFim) & " "
             myQuery += "AND " & nPocTabelaName._NomeTabelaPCampos & "FK_Escola =@IdEscola "
@@ -274,7 +276,7 @@ Namespace DAL
             myQuery += nPocTabelaName._NomeTabelaPCampos & "CodigoTipoLancamento,"
             myQuery += nPocTabelaName._NomeTabelaPCampos & "FK_BalancoValorSASE,"
             myQuery += nPocTabelaName._NomeTabelaPCampos & "Fk_BalancoExistencias,"
-            ' ValorDebito is grouped, not summed, so postings in the same group with different
+            ' ValorDebito is also grouped, so postings in the same group with different
             ' debits stay as separate rows.
             myQuery += nPocTabelaName._NomeTabelaPCampos & "ValorDebito"
 
