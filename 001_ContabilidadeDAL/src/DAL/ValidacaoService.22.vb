@@ -174,9 +174,14 @@ Namespace DAL
                 ' The key uses Pk_Inventario and CodAquisicao, in the same order as the accounting
                 ' key built below.
                 keys = item.Ano & "#" & item.Mes & "#" & item.Pk_Inventario & "#" & item.CodAquisicao & "#" & item.NumInventario
-                ' Dictionary.Add throws ArgumentException if the service returns two items with
-                ' the same key.
-                dictListaInventario.Add(keys, item)
+                ' A repeated key is reported, and only the first item is kept for the value
+                ' comparison.
+                If dictListaInventario.ContainsKey(keys) Then
+                    Dim Mensagem = "O Nº de Inventário " & item.NumInventario & ", com valor " & item.Valor.ToString("0.00") & ", Tipo Aq. " & item.DescricaoAquisicao & ", tem dados repetidos."
+                    Res.Add(New DTOValidadorDadosGerais(0, "Ano " & item.Ano & ", Mês " & item.Mes.ToString().PadLeft(2), Mensagem))
+                Else
+                    dictListaInventario.Add(keys, item)
+                End If
             Next
 
             Dim TableContab As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade,
@@ -268,7 +273,7 @@ Namespace DAL
                 Dim NIF As String = Resultado.Try(Of String)("NIF", "")
                 Dim Nome As String = Resultado.Try(Of String)("NomePessoal", "")
 
-                Dim Mensagem = "Sem turmas atribuídas"
+                Dim Mensagem = "NIF " & NIF & " - " & Nome & ": Sem turmas atribuídas"
                 Res.Add(New DTOValidadorDadosGerais(0, "Ano " & Ano & ", Mês " & Mes.ToString().PadLeft(2), Mensagem))
             Next
 
@@ -297,7 +302,7 @@ Namespace DAL
                 Dim NIF As String = Resultado.Try(Of String)("NIF", "")
                 Dim Nome As String = Resultado.Try(Of String)("NomePessoal", "")
 
-                Dim Mensagem = "Sem disciplinas atribuídas"
+                Dim Mensagem = "NIF " & NIF & " - " & Nome & ": Sem disciplinas atribuídas"
                 Res.Add(New DTOValidadorDadosGerais(0, "Ano " & Ano & ", Mês " & Mes.ToString().PadLeft(2), Mensagem))
             Next
 
