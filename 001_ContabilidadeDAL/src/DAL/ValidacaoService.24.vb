@@ -122,14 +122,14 @@ Namespace DAL
 
             sSQL = "SELECT * "
             sSQL += "FROM " & TabLanc._NomeTabela & " "
-            sSQL += "WHERE (" & TabLanc._NomeTabelaPCampos & "AnoEconomico = @AnoCivil) AND (" & TabLanc._NomeTabelaPCampos & "FK_FolhaVencimentos > 0) AND (" & TabLanc._NomeTabelaPCampos & "CodigoTipoLancamento IN ('FCPAGFOLHASV', 'FOLHASVAUTPAG')) "
+            sSQL += "WHERE (" & TabLanc._NomeTabelaPCampos & "AnoEconomico = @AnoCivil) AND (" & TabLanc._NomeTabelaPCampos & "FK_Escola = @IDEscola) AND (" & TabLanc._NomeTabelaPCampos & "FK_FolhaVencimentos > 0) AND (" & TabLanc._NomeTabelaPCampos & "CodigoTipoLancamento IN ('FCPAGFOLHASV', 'FOLHASVAUTPAG')) "
             ' Reversal rows are excluded by the query, so reversed postings are removed by the
             ' call below, which uses the same type codes.
             sSQL += " AND " & TabLanc._NomeTabelaPCampos & "FK_FolhaVencimentos NOT IN " & UtilService.BuildIN(FoosFilhasInTable, "") & " AND (" & TabLanc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL) "
             sSQL += "ORDER BY " & TabLanc._NomeTabelaPCampos & "FK_FolhaCofre "
 
 
-            Dim dtLancs = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("AnoCivil", AnoCivil))
+            Dim dtLancs = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter("AnoCivil", AnoCivil), SQL.Parameter("IDEscola", IDEscola))
             UtilsSNCService.RemovePksAnulacoesFromDataTable(dtLancs, AnoCivil, UtilsSNCService.TiposRegistosParaAnulacao.tipoReg_CodigoLancamento_IN, "('FCPAGFOLHASV', 'FOLHASVAUTPAG')", "")
 
             For Each dRow As DataRow In dtLancs.Rows
@@ -187,9 +187,8 @@ Namespace DAL
                 If nAux = 0 Then Continue For
                 If Not DcFilter.ContainsKey(nAux) Then DcFilter.Add(nAux, nAux.ToString)
             Next
-            ' With no cancelled commitments found here, this return also skips the SASE check
-            ' appended at the end.
-            If DcFilter.Count = 0 Then Return Result
+            ' With no cancelled commitments found here, only the SASE check is returned.
+            If DcFilter.Count = 0 Then Return Check_CompromissosAnuladosComValoresSASE(IdEscola, AnoEconomico)
 
 
 
