@@ -187,7 +187,7 @@ Partial Public Class ValidacaoService
 
             ' This tests the first three characters before dots are removed. The year used is the
             ' entry's own date, not the period's.
-            If IsIn(Left(mPocB, 3), "221", "261") And LinLanc._DataLancamento.Year <= 2017 Then
+            If IsIn(Left(mPocB, 3), "221", "261") And LinLanc._DataLancamento.Year < 2017 Then
                 '   2020.01.14: A conta Y.21 (Clientes) ou a conta Y.61 (Fornecedores) não pretende ser validada quando o ano é anterior a 2017. 
                 '   Esta regra deve-se ao facto de existirem contas com os códigos Z:211, Z:212 e Z:213 que, no código do Saft, ficam todos com o código Z:21
             Else
