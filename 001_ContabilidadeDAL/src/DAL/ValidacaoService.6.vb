@@ -152,8 +152,8 @@ Partial Public Class ValidacaoService
         ' The subquery keeps only AnulacaoDePK_LancamentoPOC > 0, so no NULL reaches the NOT IN
         ' list; a single NULL there would make NOT IN exclude every row. Postings that cancel
         ' another, and postings cancelled by another, are both left out.
-        SQL = SQL & "(" & M_Lanc._NomeTabelaPCampos & "FK_FolhaCofre > 0) AND (" & M_Lanc._NomeTabelaPCampos & "PK_LancamentoPOC not in (select " & M_Lanc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC "
-        SQL = SQL & "from " & M_Lanc._NomeTabela & " AS M1 where (" & M_Lanc._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) and (" & M_Lanc._NomeTabelaPCampos & "CodigoTipoLancamento = 'FCPAGFOLHASV') and (" & M_Lanc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC >0))) "
+        SQL = SQL & "(" & M_Lanc._NomeTabelaPCampos & "FK_FolhaCofre > 0) AND (" & M_Lanc._NomeTabelaPCampos & "PK_LancamentoPOC not in (select M1.AnulacaoDePK_LancamentoPOC "
+        SQL = SQL & "from " & M_Lanc._NomeTabela & " AS M1 where (M1.AnoEconomico = @AnoEconomico) and (M1.CodigoTipoLancamento = 'FCPAGFOLHASV') and (M1.AnulacaoDePK_LancamentoPOC >0))) "
 
         Dim DTotalMovFolha As DataTable = MilaLia.Core.SQL.Q( _
                 SubsonicProviderHelpers.Contabilidade, SQL, _
