@@ -86,6 +86,7 @@ Namespace DAL
                 End If
 
                 Dim contas1 As String() = Split(contas(1), "_")
+                If UBound(contas1) < 1 Then Continue For
                 Dim FF As String = contas1(0)
                 Dim Ativ As String = contas1(1)
 
