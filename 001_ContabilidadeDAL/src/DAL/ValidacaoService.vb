@@ -36,7 +36,7 @@ Partial Public Class ValidacaoService
             'Caso a conta seja terminada por "." por causa das "contas advogadas" 
             'Adiciona aos resultados para que possamos reconhecer o engodo no Front-end ao invés de estourar um erro.
             If Right(Cont, 1) = "." Then
-                Resultado.Add(vPosic(0))
+                Resultado.Add(Conta)
                 Continue For
             End If
 
