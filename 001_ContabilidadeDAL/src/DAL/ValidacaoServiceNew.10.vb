@@ -60,6 +60,7 @@ Partial Public Class ValidacaoServiceNew
                 If lstRelNecsSemCabimento_LOC.Contains(idRelNec) Then
                     Dim strInfoErro As String = "Rel.Nec. Nº{0}, Data: {1}".FormatWith(NumeroRelNec, dataRelacao.ToString("dd-MM-yyyy"))
                     lstValidacoes.Add(New DTOValidadorDadosGerais(idRelNec, strInfoErro, "RN da contabilidade sem nº de cabimento"))
+                    lstRelNecsSemCabimento_LOC.RemoveAll(Function(x) x = idRelNec)
                 End If
             Next
         End If
@@ -80,6 +81,7 @@ Partial Public Class ValidacaoServiceNew
                     Dim strInfoErro As String = "Rel.Nec. Nº{0}, Data: {1}".FormatWith(NumeroRelNec, dataRelacao.ToString("dd-MM-yyyy"))
                     ' Local and ASE ids can coincide, and the message tells the two sources apart.
                     lstValidacoes.Add(New DTOValidadorDadosGerais(idRelNec, strInfoErro, "RN do (ASE) sem nº de cabimento"))
+                    lstRelNecsSemCabimento_ASE.RemoveAll(Function(x) x = idRelNec)
                 End If
             Next
         End If
@@ -252,6 +254,7 @@ Partial Public Class ValidacaoServiceNew
 
         'ASE ASE ASE ASE 
         For Each itemRelNecASE As Integer In dcLancamentosPocPorRelNecASE.Keys
+            If Not UsaAse Then Exit For
             Dim tmpLancamentosPoc = dcLancamentosPocPorRelNecASE(itemRelNecASE)
             Dim rowsRelNecProdutosLancs As DataRow() = dtRelNecASES.Select(RelacaoNecessidade.Columns.Pk_RelacaoNecessidade & " = " & itemRelNecASE & "")
             ' Only the first row is used. An ASE request with no row in that query is left out of
