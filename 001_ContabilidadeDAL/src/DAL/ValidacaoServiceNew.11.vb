@@ -295,8 +295,8 @@ Partial Public Class ValidacaoServiceNew
                           InnerJoin(M_RelacaoNecessidadesValores.FK_RelacaoNecessidadesColumn, M_RelacaoNecessidades.PK_RelacaoNecessidadesColumn).BuildSqlStatement()
     sqlContab &= "WHERE ISNULL(" & M_RelacaoNecessidades.DataAutorizacaoColumn.QualifiedName & ",'')='' AND " & M_RelacaoNecessidadesValores.AutorizacaoColumn.QualifiedName & "=1 "
     sqlContab &= "AND " & M_RelacaoNecessidades.AnoEconomicoColumn.QualifiedName & "=@AnoEconomico AND " & M_RelacaoNecessidades.FK_EscolaColumn.QualifiedName & "=@IdEscola "
-    ' Only requests whose FK_RelacaoNecessidadeSASE equals 0 are taken here.
-    sqlContab &= "AND " & M_RelacaoNecessidades.FK_RelacaoNecessidadeSASEColumn.QualifiedName & "=0 "
+    ' Only requests whose FK_RelacaoNecessidadeSASE is 0 or null are taken here.
+    sqlContab &= "AND ISNULL(" & M_RelacaoNecessidades.FK_RelacaoNecessidadeSASEColumn.QualifiedName & ",0)=0 "
     Dim dtRelNecSNC As DataTable
     dtRelNecSNC = SQL.Q(SubsonicProviderHelpers.Contabilidade, sqlContab,
                           SQL.Parameter(Of Integer)("AnoEconomico", AnoEconomico),
