@@ -81,9 +81,9 @@ Partial Public Class ValidacaoServiceNew
         strSQL += "WHERE ISNULL(" + DALContab.M_RelacaoNecessidades.Columns.DataAutorizacao + ",'')='' "
         strSQL += "AND " + DALContab.M_RelacaoNecessidades.Columns.AnoEconomico + "=@AnoEconomico "
         strSQL += "AND " + DALContab.M_RelacaoNecessidades.Columns.FK_Escola + "=@IdEscola "
-        ' Lists with a SASE link are left out here. The equality is also false for NULL, so only
-        ' lists holding 0 are checked. SASE lists are checked in their own database further down.
-        strSQL += "AND " + DALContab.M_RelacaoNecessidades.Columns.FK_RelacaoNecessidadeSASE + "=0 "
+        ' Lists with a SASE link are left out here. A NULL link counts as 0, so lists holding
+        ' NULL or 0 are checked. SASE lists are checked in their own database further down.
+        strSQL += "AND ISNULL(" + DALContab.M_RelacaoNecessidades.Columns.FK_RelacaoNecessidadeSASE + ",0)=0 "
 
         dtRelNec = Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, Parameter(Of Integer)("AnoEconomico", AnoEconomico), _
                                                                                      {Parameter(Of Integer)("IdEscola", IdEscola)})
