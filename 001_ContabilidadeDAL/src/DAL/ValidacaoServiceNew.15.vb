@@ -126,7 +126,7 @@ Partial Public Class ValidacaoServiceNew
         sql += "WHERE " + DALContab.M_FolhaCofreGuia.Columns.GuiaPessoal + "=1" +
             " AND " + DALContab.M_FolhaCofre.Columns.AnoEconomico + "=@anoEconomico AND " +
             DALContab.M_FolhaCofreGuia.Columns.FK_Guia + ">0 AND " +
-            DALContab.M_FolhaCofre.Columns.ColunaCaixa + " IN('C@colunaCaixaValidar','D@colunaCaixaValidar')"
+            DALContab.M_FolhaCofre.Columns.ColunaCaixa + " IN('C' + CAST(@colunaCaixaValidar AS VARCHAR(10)),'D' + CAST(@colunaCaixaValidar AS VARCHAR(10)))"
         Dim dt As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql,
                                                     MilaLia.Core.SQL.Parameter("anoEconomico", anoEconomico),
                                                     MilaLia.Core.SQL.Parameter("colunaCaixaValidar", colunaCaixaValidar))
