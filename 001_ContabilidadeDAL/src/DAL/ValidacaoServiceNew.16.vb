@@ -34,6 +34,14 @@ Namespace DAL
                     End If
                 End If
             Next
+            ' The last account has no following code, so it has no children and is expected to be active.
+            If lstContasFiltro.Count > 0 Then
+                Dim contaUltima = lstContasFiltro(lstContasFiltro.Count - 1)
+                If contaUltima._ContaAtiva <> True Then
+                    Dim descricao = "Estado atual: " & "não ativo" & ", correto: " & "ativo"
+                    lstReviews.Add(New DTOValidadorDadosGerais(contaUltima._PKConta, contaUltima._CodigoConta, descricao))
+                End If
+            End If
             Return lstReviews
         End Function
 
