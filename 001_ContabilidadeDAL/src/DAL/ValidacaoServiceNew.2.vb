@@ -122,7 +122,7 @@ Namespace DAL
                         End If
 
                     End If
-                ElseIf _PkEncSase <> 0 Then 'Encargos SASE, Encargos GESPOC existiam duas vezes nos dados do POC.
+                ElseIf _PkEncSase <> 0 AndAlso UsaAse Then 'Encargos SASE, Encargos GESPOC existiam duas vezes nos dados do POC.
                     ' Same rule as above, matched against the social-services expenses.
                     Dim drEncs() As DataRow = dtEncsSASE.Select("PK_Encargo = " & _PkEncSase & "") 'Filtra encargo da query
                     If drEncs IsNot Nothing AndAlso drEncs.Count > 0 Then
@@ -266,7 +266,7 @@ Namespace DAL
 
                         End If
                     End If
-                ElseIf _PkEncSase <> 0 Then 'Encargos SASE, Encargos GESPOC existiam duas vezes nos dados do POC.
+                ElseIf _PkEncSase <> 0 AndAlso UsaAse Then 'Encargos SASE, Encargos GESPOC existiam duas vezes nos dados do POC.
                     Dim drEncs() As DataRow = dtEncsSASE.Select("PK_Encargo = " & _PkEncSase & "") 'Filtra encargo da query
                     If drEncs IsNot Nothing AndAlso drEncs.Count > 0 Then
                         Dim _Classif As String = Data.DataRows.Try(drEncs(0), "Classif", "")
