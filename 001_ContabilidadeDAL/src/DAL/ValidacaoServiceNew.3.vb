@@ -76,7 +76,7 @@ Namespace DAL
                     ' The message shows the commitment value unrounded and the ledger Total
                     ' rounded.
                     lista.Add(New DTOValidadorDadosGerais(_IdEnc, "RDF Nº " & (_rowsC(0).Try("NumeroRDF", 0)) & " (" & _tcbm & ")", _Conta & " (" & _Valor & ")"))
-                ElseIf _idEncAse <> 0 Then
+                ElseIf UsaAse AndAlso _idEncAse <> 0 Then
                     'Encontrar compromisso correspondente ASE
                     Dim _rowsC() As DataRow = DtSqlRdfASE.Select("PK_Encargo = " & _idEncAse & "")
                     If _rowsC Is Nothing OrElse _rowsC.Count = 0 Then Continue For
@@ -233,9 +233,9 @@ Namespace DAL
             'Obter as RDF correspondentes aos lançamentos de grupo SASE
             Dim DtSqlRdfGrpASE As DataTable = DtSqlRdfGrp.Clone
             ' Clone copies the columns without rows, so the PK_Encargo lookups below still work
-            ' when SASE is not queried and simply find nothing. The SASE query only runs when at
-            ' least one line links a SASE commitment.
-            If UsaSase AndAlso DtSqlGrp.Select("FK_EncargoSase > 0").Length > 0 Then
+            ' when SASE is not queried and simply find nothing. The SASE query runs whenever SASE
+            ' is in use, since both passes read it.
+            If UsaSase Then
                 _sqlGrp = "SELECT " & DALSASE.Encargo.Pk_EncargoColumn.QualifiedName & ", " & DALSASE.Encargo.NumeroRDFColumn.QualifiedName & ", " & DALSASE.Encargo.ExtraOrcamentalColumn.QualifiedName &
                     ", " & DALSASE.Encargo.NumeroDeCompromissoColumn.QualifiedName & " AS NumComp  "
                 _sqlGrp += "FROM " & DALSASE.Tables.Encargo & " "
