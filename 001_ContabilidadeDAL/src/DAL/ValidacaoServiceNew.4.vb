@@ -43,7 +43,7 @@ Partial Public Class ValidacaoServiceNew
         sqlLancs &= "FROM " & TabLanc._NomeTabela & "  "
         ' An analytic entry counts as unlinked only when every link key (SASE commitment,
         ' commitment, stock balance, SASE balance value) is null or zero.
-        sqlLancs &= "WHERE  (" & TabLanc._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (ISNULL(" & TabLanc._NomeTabelaPCampos & "FK_EncargoSASE,0) = 0) and "
+        sqlLancs &= "WHERE  (" & TabLanc._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & TabLanc._NomeTabelaPCampos & "FK_Escola = @IDEscola) AND (ISNULL(" & TabLanc._NomeTabelaPCampos & "FK_EncargoSASE,0) = 0) and "
         'Clausula adicionada na validação 006 
         sqlLancs &= "(ISNULL(" & TabLanc._NomeTabelaPCampos & "FK_Encargo,0) = 0) and (ISNULL(" & TabLanc._NomeTabelaPCampos & "Fk_BalancoExistencias,0) = 0) and (ISNULL(" & TabLanc._NomeTabelaPCampos & "FK_BalancoValorSASE,0) = 0) "
         ' A null type code becomes '0' and never matches, so untyped entries are not reported.
@@ -53,7 +53,7 @@ Partial Public Class ValidacaoServiceNew
         sqlLancs &= "ORDER BY " & TabLanc._NomeTabelaPCampos & "NumeroLancamento "
         ' The SQL drops only rows that are themselves annulments. The call below must run before
         ' the loop so entries it removes are not reported.
-        Dim dt As DataTable = SQL.Q(SubsonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sqlLancs, SQL.Parameter("AnoEconomico", AnoEconomico))
+        Dim dt As DataTable = SQL.Q(SubsonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sqlLancs, SQL.Parameter("AnoEconomico", AnoEconomico), SQL.Parameter("IDEscola", IDEscola))
         'Remover anulações
         UtilsSNCService.RemoveNumeroLancAnulacoesFromDataTable(dt, AnoEconomico, UtilsSNCService.TiposRegistosParaAnulacao.tipoReg_CodigoLancamento, "ANALITICA", "")
 
