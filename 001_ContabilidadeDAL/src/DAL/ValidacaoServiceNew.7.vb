@@ -44,8 +44,8 @@ Namespace DAL
             StrQ += "(" & TabPOC._NomeTabelaPCampos & "CodigoTipoLancamento = 'RECEITANAOCOBRADA') "
             StrQ += "AND (" & TabPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL)  "
             ' NumeroLancamento is part of the grouping, so a receipt posted under several entry
-            ' numbers gives one row per entry. Each row's partial total is compared with the full
-            ' MontanteCobrado.
+            ' numbers gives one row per entry. The rows are added up per receipt below before the
+            ' total is compared with the full MontanteCobrado.
             StrQ += "GROUP BY " & Contab.M_ReceitasNaoCobradas.PK_ReceitaNaoCobradaColumn.QualifiedName & ", " & Contab.M_ReceitasNaoCobradas.NumeroRecebimentoColumn.QualifiedName & ", " & Contab.M_ReceitasNaoCobradas.MontanteCobradoColumn.QualifiedName & ", " & TabPOC._NomeTabelaPCampos & "NumeroLancamento "
 
 
@@ -55,16 +55,26 @@ Namespace DAL
             'Aqui remover as linhas que correspondam a lançamentos de Anulação da POC.
             UtilsSNCService.RemoveNumeroLancAnulacoesFromDataTable(DtLiq, Ano, UtilsSNCService.TiposRegistosParaAnulacao.tipoReg_CodigoLancamento, "RECEITANAOCOBRADA")
 
+            Dim DcTotalPOC As New Dictionary(Of Integer, Double)
+            For Each drTot As DataRow In DtLiq.Rows
+                Dim PkTot As Integer = DataRows.Try(drTot, "PK_ReceitaNaoCobrada", 0)
+                If Not DcTotalPOC.ContainsKey(PkTot) Then DcTotalPOC.Add(PkTot, 0.0R)
+                DcTotalPOC(PkTot) += DataRows.Try(drTot, "TotalPOC", 0.0R)
+            Next
+
             For Each drLiq As DataRow In DtLiq.Rows
+                Dim PkReceitaNCobr As Integer = DataRows.Try(drLiq, "PK_ReceitaNaoCobrada", 0)
+                Dim SomaPOC As Double
+                If Not DcTotalPOC.TryGetValue(PkReceitaNCobr, SomaPOC) Then Continue For
+                DcTotalPOC.Remove(PkReceitaNCobr)
                 ' A missing or NULL value is read as 0, so a receipt with no amount is compared as
                 ' 0.
                 Dim MontanteLiq As Double = UtilService.Arredonda(DataRows.Try(drLiq, "MontanteCobrado", 0.0R), 2)
-                Dim TotalPOC As Double = UtilService.Arredonda(DataRows.Try(drLiq, "TotalPOC", 0.0R), 2)
+                Dim TotalPOC As Double = UtilService.Arredonda(SomaPOC, 2)
 
                 ' Both sides are rounded to 2 decimals, so equal amounts at cent level produce no
                 ' message.
                 If MontanteLiq = TotalPOC Then Continue For
-                Dim PkReceitaNCobr = DataRows.Try(drLiq, "PK_ReceitaNaoCobrada", 0)
                 Dim NumeroRec = DataRows.Try(drLiq, "NumeroRecebimento", 0)
                 L.Add(New DTOValidadorDadosGerais(PkReceitaNCobr, "Liquidação Nº " & NumeroRec & "", "Valor Liq:  " & MontanteLiq & " ; Valor POC: " & TotalPOC & ""))
             Next
