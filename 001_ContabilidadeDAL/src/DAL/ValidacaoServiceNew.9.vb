@@ -316,11 +316,12 @@ Namespace DAL
 
             Dim tab As TabMLancPoc = UtilsSNCService.GetTableNameLancamentosPOC(AnoEconomico)
 
-            sql = "select " & tab._NomeTabelaPCampos & "NumeroLancamento, " & tab._NomeTabelaPCampos & "FK_Encargo, " & tab._NomeTabelaPCampos & "CodigoTipoLancamento, " & tab._NomeTabelaPCampos & "FK_EncargoSASE, " & tab._NomeTabelaPCampos & "DescricaoLancamento "
+            sql = "select MAX(" & tab._NomeTabelaPCampos & "NumeroLancamento) AS NumeroLancamento, " & tab._NomeTabelaPCampos & "FK_Encargo, " & tab._NomeTabelaPCampos & "CodigoTipoLancamento, " & tab._NomeTabelaPCampos & "FK_EncargoSASE, " & tab._NomeTabelaPCampos & "DescricaoLancamento "
             sql &= "from " & tab._NomeTabela & " "
             sql &= "where (" & tab._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) "
-            sql &= "and (" & tab._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL)  "
-            sql &= "GROUP BY " & tab._NomeTabelaPCampos & "FK_Encargo, " & tab._NomeTabelaPCampos & "CodigoTipoLancamento, " & tab._NomeTabelaPCampos & "FK_EncargoSASE, " & tab._NomeTabelaPCampos & "DescricaoLancamento, " & tab._NomeTabelaPCampos & "NumeroLancamento "
+            ' Entries annulled by another entry are left out too, so only live entry numbers are counted.
+            sql &= "and (" & tab._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL) AND " & UtilsSNCService.GetQuerySemAnulacoesLancPoc(AnoEconomico, "") & " "
+            sql &= "GROUP BY " & tab._NomeTabelaPCampos & "FK_Encargo, " & tab._NomeTabelaPCampos & "CodigoTipoLancamento, " & tab._NomeTabelaPCampos & "FK_EncargoSASE, " & tab._NomeTabelaPCampos & "DescricaoLancamento "
             sql &= "HAVING (" & tab._NomeTabelaPCampos & "CodigoTipoLancamento IN ('RDFRELNEC', 'RDF', 'RDFLIBERTMONT', 'RDFTRANSFARM')) AND (COUNT(DISTINCT " & tab._NomeTabelaPCampos & "NumeroLancamento) > 1) "
             Dim dt As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.Parameter("AnoEconomico", AnoEconomico))
             ' This code list must match the one in the HAVING clause above, or annulled entries of
