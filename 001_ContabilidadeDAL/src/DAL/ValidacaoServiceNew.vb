@@ -301,9 +301,9 @@ Namespace DAL
             ' themselves.
             SQL += "WHERE (" & TabLancPOC._NomeTabelaPCampos & "CodigoTipoLancamento = 'RDFAUT') AND (" & TabLancPOC._NomeTabelaPCampos & "ValorCredito <> 0) AND (" & TabLancPOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (ISNULL(" & TabLancPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC, 0) = 0) "
             ' This also excludes postings that another RDFAUT posting of the same year cancels.
-            SQL += "AND (" & TabLancPOC._NomeTabelaPCampos & "PK_LancamentoPOC NOT IN (SELECT " & TabLancPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC "
+            SQL += "AND (" & TabLancPOC._NomeTabelaPCampos & "PK_LancamentoPOC NOT IN (SELECT M1.AnulacaoDePK_LancamentoPOC "
             SQL += "FROM " & TabLancPOC._NomeTabela & " AS M1 "
-            SQL += "WHERE (" & TabLancPOC._NomeTabelaPCampos & "CodigoTipoLancamento = 'RDFAUT') AND (" & TabLancPOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & TabLancPOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC > 0))) "
+            SQL += "WHERE (M1.CodigoTipoLancamento = 'RDFAUT') AND (M1.AnoEconomico = @AnoEconomico) AND (M1.AnulacaoDePK_LancamentoPOC > 0))) "
 
             Dim tbl As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, SQL, MilaLia.Core.SQL.Parameter("AnoEconomico", AnoEconomico))
 
