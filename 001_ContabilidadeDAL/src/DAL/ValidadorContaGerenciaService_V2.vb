@@ -1134,10 +1134,13 @@ Public Class ValidadorContaGerenciaService_V2
 		Dim request = New RestSharp.RestRequest("api/mapas/totalLiquido/" & AnoEconomico & "/12", RestSharp.Method.GET)
 		request.RequestFormat = RestSharp.DataFormat.Json
 		Dim response As RestSharp.IRestResponse(Of Double) = client.Execute(Of Double)(request)
-		' Any status other than OK leaves SaldoInventario at 0. A nonzero ledger balance is then
-		' reported as a mismatch instead of as a failed call.
+		' Any status other than OK is reported as a failed call to the inventory, and no
+		' comparison is made.
 		If response.StatusCode = System.Net.HttpStatusCode.OK Then
 			SaldoInventario = response.Data
+		Else
+			L.Add(New ErrosValidacao("Saldo da conta da classe 4 em comparação com o Inventário", "Não foi possível obter o valor liquido no Inventário"))
+			Return L
 		End If
 
 		If Saldo41 <> SaldoInventario Then
