@@ -66,10 +66,9 @@ Partial Public Class ValidadorService
                     Qry = "SELECT " & DALContab.G_GuiaRepSaldos.Columns.Valor & " "
                     Qry += "FROM " & DALContab.Tables.G_GuiaRepSaldos & " "
                     Qry += "WHERE (" & DALContab.G_GuiaRepSaldos.Columns.NGuia & " = @NumGuia) AND (YEAR(" & DALContab.G_GuiaRepSaldos.Columns.Pagamento & ") = @AnoCivil) AND (MONTH(" & DALContab.G_GuiaRepSaldos.Columns.Pagamento & ") = @Mes) "
-                    ' GROUP BY Valor merges slip rows with the same amount, so each distinct
-                    ' amount is summed once. Example: rows of 10.00, 10.00 and 5.00 give 15.00,
-                    ' not 25.00.
-                    Qry += "GROUP BY " & DALContab.G_GuiaRepSaldos.Columns.Valor
+                    ' GROUP BY Valor and the primary key keeps one row per slip line, so equal
+                    ' amounts are all summed. Example: rows of 10.00, 10.00 and 5.00 give 25.00.
+                    Qry += "GROUP BY " & DALContab.G_GuiaRepSaldos.Columns.Valor & ", " & DALContab.G_GuiaRepSaldos.Columns.PK_GuiaRepSaldos
                     Dim GuiasSel = SQL.Q(SubsonicProviderHelpers.Contabilidade, Qry, SQL.Parameter(Of Integer)("NumGuia", GuiaFolha),
                                          SQL.Parameter(Of Integer)("AnoCivil", AnoCivil),
                                          SQL.Parameter(Of Integer)("Mes", Mes))
@@ -91,7 +90,7 @@ Partial Public Class ValidadorService
                     Qry = "SELECT " & DALContab.G_GuiaCompRec.Columns.Valor & " "
                     Qry += "FROM " & DALContab.Tables.G_GuiaCompRec & " "
                     Qry += "WHERE (" & DALContab.G_GuiaCompRec.Columns.NGuia & " = @NumGuia) AND (YEAR(" & DALContab.G_GuiaCompRec.Columns.Pagamento & ") = @AnoCivil) AND (MONTH(" & DALContab.G_GuiaCompRec.Columns.Pagamento & ") = @Mes) "
-                    Qry += "GROUP BY " & DALContab.G_GuiaCompRec.Columns.Valor
+                    Qry += "GROUP BY " & DALContab.G_GuiaCompRec.Columns.Valor & ", " & DALContab.G_GuiaCompRec.Columns.PK_GuiaCompRec
                     Dim GuiasSel = SQL.Q(SubsonicProviderHelpers.Contabilidade, Qry, SQL.Parameter(Of Integer)("NumGuia", GuiaFolha),
                                          SQL.Parameter(Of Integer)("AnoCivil", AnoCivil),
                                          SQL.Parameter(Of Integer)("Mes", Mes))
@@ -109,7 +108,7 @@ Partial Public Class ValidadorService
                     Qry = "SELECT " & GuiasVencimento.Columns.Valor & " "
                     Qry += "FROM " & Tables.GuiasVencimento & " "
                     Qry += "WHERE (" & GuiasVencimento.Columns.NumeroGuia & " = @NumGuia) AND (YEAR(" & GuiasVencimento.Columns.DataPagamento & ") = @AnoCivil) AND (MONTH(" & GuiasVencimento.Columns.DataPagamento & ") = @Mes) "
-                    Qry += "GROUP BY " & GuiasVencimento.Columns.Valor
+                    Qry += "GROUP BY " & GuiasVencimento.Columns.Valor & ", " & GuiasVencimento.Columns.Pk_GuiaVencimento
                     ' Staff slips are read through the Pessoal connection, not Contabilidade, so
                     ' this query uses GuiasVencimento and Tables from the staff DAL.
                     Dim GuiasSel = SQL.Q(SubsonicProviderHelpers.Pessoal, Qry, SQL.Parameter(Of Integer)("NumGuia", GuiaFolha),
