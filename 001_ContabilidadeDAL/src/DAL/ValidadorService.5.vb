@@ -120,11 +120,12 @@ Partial Public Class ValidadorService
             SQL &= DALContab.Tables.M_FolhaCofre & " ON "
             SQL &= DALContab.M_FolhaCofreEntrada.FK_FolhaCofreColumn.QualifiedName & " = " & DALContab.M_FolhaCofre.PK_FolhaCofreColumn.QualifiedName & " "
             SQL &= "WHERE (" & DALContab.M_FolhaCofre.AnoEconomicoColumn.QualifiedName & " = @AnoCivil) "
+            SQL &= "AND (" & DALContab.M_FolhaCofre.FK_EscolaColumn.QualifiedName & " = @IDEscola) "
             SQL &= "GROUP BY " & DALContab.M_FolhaCofreEntrada.FK_RequisicaoFundosPessoalColumn.QualifiedName & ", " & DALContab.M_FolhaCofre.EscolaDebitoColumn.QualifiedName & " "
             ' Entries with no personnel request (FK = 0 or less) are dropped. One row remains per
             ' request and D3 debit pair.
             SQL &= "HAVING (" & DALContab.M_FolhaCofreEntrada.FK_RequisicaoFundosPessoalColumn.QualifiedName & " > 0) "
-            Dim dt As DataTable = MilaLia.Core.SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, SQL, MilaLia.Core.SQL.Parameter(Of Integer)("AnoCivil", AnoCivil))
+            Dim dt As DataTable = MilaLia.Core.SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, SQL, MilaLia.Core.SQL.Parameter(Of Integer)("IDEscola", IDEscola), MilaLia.Core.SQL.Parameter(Of Integer)("AnoCivil", AnoCivil))
             Dim Requisicoes As List(Of Integer) = dt.Distinct("FK_RequisicaoFundosPessoal").ToList
 
             ' The personnel query runs only when at least one request id was found, so the IN list
@@ -306,10 +307,10 @@ Partial Public Class ValidadorService
             sDescricao = UtilServ.TryGetValue(Of String)(rwFolhaCofre("Descricao"), "")
             ' Under Option Compare Text, InStr ignores case here.
             If InStr(sDescricao, mFolhaVencimentosDescricao) <> 0 Then
-                ' Mid is 1-based, and position 24 is the trailing space of the prefix. For
+                ' Mid is 1-based, and the start position is the trailing space of the prefix. For
                 ' example, "Folha de Vencimentos nº 57" gives " 57", which converts to 57. Any
                 ' non-numeric text after the number makes this conversion throw.
-                nNumeroFolha = Mid(sDescricao, mFolhaVencimentosDescricao.Length, sDescricao.Length)
+                nNumeroFolha = Mid(sDescricao, InStr(sDescricao, mFolhaVencimentosDescricao) + mFolhaVencimentosDescricao.Length - 1, sDescricao.Length)
             End If
 
             valor_JaPago = UtilServ.TryGetValue(Of Double)(rwFolhaCofre("ValorPago"), 0)
