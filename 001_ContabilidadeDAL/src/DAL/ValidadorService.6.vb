@@ -19,12 +19,16 @@ Partial Public Class ValidadorService
         Dim ListaGuiasReposicaoSaldos = ListaGuias.FindAll(Function(x) x._TipoDeGuiaRepSaldos = "RNAP")
 
         '--------- Guias Parciais--------------
-        Dim dup1 As New HashSet(Of String)
+        ' The recalculated balance of a key is taken only by the first guide that meets it, and
+        ' dupCalc keeps those keys for the whole run, so the merge below adds up the partial guides
+        ' of a source against one recalculated balance.
+        Dim dupCalc As New HashSet(Of String)
 
-        ' Keys seen by any earlier guide or group stay in dup1 for the whole run. A repeated key
+        ' Keys seen by an earlier group of the same guide stay in dup1 for that guide. A repeated key
         ' skips the lookup but still adds a row with both balances at 0 and difference 0, which
         ' the merge below then drops.
         For Each G1 In ListaGuiasReposicaoSaldos
+            Dim dup1 As New HashSet(Of String)
             Dim lG1_lines = GuiasService.GetListaGuiaDescSaldos(G1.PK_NGuia, IDEscola, AnoCivil, G1.FK_FF, UsaSase)
             ' The call with guide number 0 supplies the lines the guide is compared with
             ' (SaldoCalculado in the result). It is fetched again for every guide, even guides
@@ -78,16 +82,15 @@ Partial Public Class ValidadorService
                 Dim SaldoDevolvidoGuia2 As Double = 0
                 If Not dup1.Contains(ref) Then
                     dup1.Add(ref)
-                    ' Find returns only the first matching line, so a second line with the same
-                    ' key does not add to the balance.
-                    Dim R1 = lG1_lines.Find(Function(x) x.Actividade = B.ativ AndAlso x.FK_Rubrica = B.FK_Rubrica AndAlso x.FK_FonteFinanc = B.FK_FonteFinanc)
-                    Dim R2 = lG2_lines.Find(Function(x) x.Actividade = B.ativ AndAlso x.FK_Rubrica = B.FK_Rubrica AndAlso x.FK_FonteFinanc = B.FK_FonteFinanc)
+                    ' All lines with the same key are found, and their balances are added.
+                    Dim R1 = lG1_lines.FindAll(Function(x) x.Actividade = B.ativ AndAlso x.FK_Rubrica = B.FK_Rubrica AndAlso x.FK_FonteFinanc = B.FK_FonteFinanc)
+                    Dim R2 = lG2_lines.FindAll(Function(x) x.Actividade = B.ativ AndAlso x.FK_Rubrica = B.FK_Rubrica AndAlso x.FK_FonteFinanc = B.FK_FonteFinanc)
 
-                    If R1 Is Nothing AndAlso R2 Is Nothing Then
+                    If R1.Count = 0 AndAlso R2.Count = 0 Then
                         Continue For
                     Else
-                        If Not R1 Is Nothing Then SaldoDevolvidoGuia1 = R1.Saldo
-                        If Not R2 Is Nothing Then SaldoDevolvidoGuia2 = R2.Saldo
+                        SaldoDevolvidoGuia1 = R1.Sum(Function(x) x.Saldo)
+                        If dupCalc.Add(ref) Then SaldoDevolvidoGuia2 = R2.Sum(Function(x) x.Saldo)
 
                     End If
                 End If
@@ -113,7 +116,7 @@ Partial Public Class ValidadorService
                         Continue For
                     Else
                         If Not R1 Is Nothing Then SaldoDevolvidoGuia1 = R1.Saldo
-                        If Not R2 Is Nothing Then SaldoDevolvidoGuia2 = R2.Saldo
+                        If Not R2 Is Nothing AndAlso dupCalc.Add(ref) Then SaldoDevolvidoGuia2 = R2.Saldo
 
                     End If
                 End If
