@@ -242,7 +242,7 @@ Partial Public Class VencimentosService
         sSQL &= "FROM " & Tables.GuiasVencimento & "  INNER JOIN "
         sSQL &= " " & Tables.Desconto & " ON " & GuiasVencimento.Columns.Fk_Desconto & " = " & Desconto.Columns.Pk_Desconto & " "
         ' Both AnoCivil and the year of DataGuia must equal Ano.
-        sSQL &= "WHERE (" & GuiasVencimento.Columns.AnoCivil & " = @Ano) AND (" & GuiasVencimento.Columns.FonteFinanciamento & " = @FonteFinanc) AND (YEAR(" & GuiasVencimento.Columns.DataGuia & ") = @Ano) "
+        sSQL &= "WHERE (" & GuiasVencimento.Columns.Fk_Escola & " = @IDEscola) AND (" & GuiasVencimento.Columns.AnoCivil & " = @Ano) AND (" & GuiasVencimento.Columns.FonteFinanciamento & " = @FonteFinanc) AND (YEAR(" & GuiasVencimento.Columns.DataGuia & ") = @Ano) "
         sSQL &= "AND (MONTH(" & GuiasVencimento.Columns.DataGuia & ") >= @MesInicio) AND (MONTH(" & GuiasVencimento.Columns.DataGuia & ") <= @MesFim) "
 
         If SoIRS Then
@@ -256,7 +256,7 @@ Partial Public Class VencimentosService
         ' Grouped by guia month so each month can be checked against LMesesPagosFolhas below.
         sSQL &= "GROUP BY MONTH(" & GuiasVencimento.Columns.DataGuia & ")"
 
-        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Pessoal, sSQL, SQL.Parameter("Ano", Ano), SQL.Parameter("FonteFinanc", FonteFinanc), SQL.Parameter("MesInicio", MesInicio), SQL.Parameter("MesFim", MesFim))
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Pessoal, sSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", Ano), SQL.Parameter("FonteFinanc", FonteFinanc), SQL.Parameter("MesInicio", MesInicio), SQL.Parameter("MesFim", MesFim))
 
         For Each dr As DataRow In dt.Rows
             ' When LMesesPagosFolhas is Nothing, no row is added and the result is 0. Only months
@@ -313,7 +313,7 @@ Partial Public Class VencimentosService
             ' LMeses holds only the additional months whose pay sheets are not all paid, so their
             ' guias are left out of the totals below. When LMeses is empty, every guia of the
             ' month is counted.
-            sSQL &= "AND (" & GuiasVencimento.MesAdicionalColumn.QualifiedName & " NOT IN " & UtilService.BuildIN(LMeses, "") & ") "
+            sSQL &= "AND (ISNULL(" & GuiasVencimento.MesAdicionalColumn.QualifiedName & ",0) NOT IN " & UtilService.BuildIN(LMeses, "") & ") "
         End If
 
         Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Pessoal, sSQL, SQL.Parameter("Mes", Mes), SQL.Parameter("Ano", Ano))
