@@ -162,7 +162,7 @@ Partial Public Class VencimentosService
                 'Só as fontes não processadas poderiam ter duplicados
                 If listaFFsComLancamentos.Contains(ff) = True Then
                     For Each L As DTOLancamentoContaPOC In dicRet(ff)
-                        Dim ContaTipoLacamente As String = L._ContaPOC & "#" & L._CodigoTipoLancamento
+                        Dim ContaTipoLacamente As String = ff & "#" & L._ContaPOC & "#" & L._CodigoTipoLancamento
                         If dicContaTipoLacamentoPOC.ContainsKey(ContaTipoLacamente) = True Then
                         Else
                             ' Entries with the same account and entry type are merged into the
