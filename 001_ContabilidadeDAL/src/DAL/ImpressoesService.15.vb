@@ -86,10 +86,10 @@ Partial Public Class ImpressoesService
         dt.Columns.Add("DataRelacao", GetType(Date))
         dt.AcceptChanges()
 
-        ' Dates are concatenated as text and parsed with style 105 (dd-mm-yyyy), so the current
-        ' culture must render a Date in that form; BETWEEN includes both ends.
+        ' Dates are written day first, whatever the current culture, and parsed with style 105
+        ' (dd-mm-yyyy); BETWEEN includes both ends.
         Dim sqlRelNec = DALContab.DB.Select(DALContab.M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades, DALContab.M_RelacaoNecessidades.Columns.DataCabimento, DALContab.M_RelacaoNecessidades.Columns.DataAutorizacao, DALContab.M_RelacaoNecessidades.Columns.DataRelacao, DALContab.M_RelacaoNecessidades.Columns.NumeroRelacao).
-            From(DALContab.M_RelacaoNecessidades.Schema).BuildSqlStatement + " WHERE (" + DALContab.M_RelacaoNecessidades.Columns.FK_Escola + " = @IDEscola) AND (" + DALContab.M_RelacaoNecessidades.Columns.DataRelacao + " BETWEEN CONVERT(DATETIME,'" & DataInicio & "',105) AND CONVERT(DATETIME,'" & DataFim & "',105)) " _
+            From(DALContab.M_RelacaoNecessidades.Schema).BuildSqlStatement + " WHERE (" + DALContab.M_RelacaoNecessidades.Columns.FK_Escola + " = @IDEscola) AND (" + DALContab.M_RelacaoNecessidades.Columns.DataRelacao + " BETWEEN CONVERT(DATETIME,'" & DataInicio.ToString("dd-MM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',105) AND CONVERT(DATETIME,'" & DataFim.ToString("dd-MM-yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "',105)) " _
             + " ORDER BY " + DALContab.M_RelacaoNecessidades.Columns.NumeroRelacao
         ' Rows come ordered by request number, so each request's lines stay together.
         Dim dtRelNec = MilaLia.Core.SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, sqlRelNec, MilaLia.Core.SQL.Parameter("IDEscola", IDEscola))
