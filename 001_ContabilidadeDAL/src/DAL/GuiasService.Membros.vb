@@ -111,7 +111,7 @@ Partial Public Class GuiasService
         Dim Util As New UtilService
 
         Dim Total As Double = 0
-        Dim SQLStr As String = DB.Select(M_FolhaCofre.Columns.EscolaDebito).From(M_FolhaCofre.Schema).InnerJoin(M_FolhaCofreEntrada.FK_FolhaCofreColumn, M_FolhaCofre.PK_FolhaCofreColumn).InnerJoin(D_RubricasOrcamentais.PK_RubricaOrcamentalColumn, M_FolhaCofreEntrada.FK_RubricaOrcamentalColumn).InnerJoin(D_ReceitasEstado.PK_ReceitaEstadoColumn, D_RubricasOrcamentais.FK_ReceitaEstadoColumn).BuildSqlStatement
+        Dim SQLStr As String = DB.Select(M_FolhaCofre.PK_FolhaCofreColumn.QualifiedName, M_FolhaCofre.EscolaDebitoColumn.QualifiedName).From(M_FolhaCofre.Schema).InnerJoin(M_FolhaCofreEntrada.FK_FolhaCofreColumn, M_FolhaCofre.PK_FolhaCofreColumn).InnerJoin(D_RubricasOrcamentais.PK_RubricaOrcamentalColumn, M_FolhaCofreEntrada.FK_RubricaOrcamentalColumn).InnerJoin(D_ReceitasEstado.PK_ReceitaEstadoColumn, D_RubricasOrcamentais.FK_ReceitaEstadoColumn).BuildSqlStatement
         SQLStr += "WHERE (" & M_FolhaCofre.Columns.ColunaCaixa & " = @Coluna) "
         SQLStr += "And (" & M_FolhaCofre.AnoEconomicoColumn.QualifiedName & " = @anoeconomico) "
         SQLStr += "And (" & M_FolhaCofre.FK_EscolaColumn.QualifiedName & " = @idescola) "
@@ -119,7 +119,10 @@ Partial Public Class GuiasService
         SQLStr += "AND (" & Util.SQLDateLess(M_FolhaCofre.Columns.Data, DataFim.Value.Date) & ") "
 
         Dim dt As DataTable = SQL.Q(ConnString.SubsonicProviderHelpers.Contabilidade, SQLStr, SQL.Parameter("Coluna", Coluna), SQL.Parameter("anoeconomico", anoeconomico), SQL.Parameter("idescola", idescola))
+        Dim vistos As New HashSet(Of Integer)
         For Each dr As DataRow In dt.Rows
+            ' Each sheet is counted once, however many of its entries matched.
+            If Not vistos.Add(CInt(dr(M_FolhaCofre.Columns.PK_FolhaCofre))) Then Continue For
             If dr(M_FolhaCofre.Columns.EscolaDebito) IsNot DBNull.Value Then Total += CDbl(dr(M_FolhaCofre.Columns.EscolaDebito))
         Next
 
