@@ -177,4 +177,28 @@ Public Class TribunalContasMapasTests
         Assert.Equal(200.0.ToString("n"), valores("[Saldo_D-C_conta_12111]"))
         Assert.Equal((-30.0).ToString("n"), valores("[Saldo_D-C_conta_1311]"))
     End Sub
+
+    ' Job: before the 2017 receipts map is exported, a classifier the map would drop is listed as
+    ' invalid; the receipts map looks up the whole classifier, not its first six digits.
+    <Fact>
+    Public Sub ReceiptsPreCheckListsAClassifierLongerThanTheMapsCodes()
+        Dim linhas As New List(Of DTOFluxosCaixa.Linha) From {
+            New DTOFluxosCaixa.Linha("04.01.01", "", "10", "10", FF:="111"),
+            New DTOFluxosCaixa.Linha("04.01.01.99", "", "5", "5", FF:="111")}
+        Dim dados As New DTOFluxosCaixa(linhas, 15, 0, 2017, 12)
+        Dim invalidas = New DAL.ExportacaoTribunalContas.Ano2017.TribunalContasService().GetListaClEconomicaInvalidasParaExportacaoFluxosCaixa(dados, False)
+        Assert.Equal({"04010199"}, invalidas.ToArray())
+    End Sub
+
+    ' Job: an error found on one of the first lines of the 2017 receipts map is shown with the
+    ' lines before it and the marked error line.
+    <Fact>
+    Public Sub ReceiptsMapErrorNearTheTopShowsTheMarkedErrorLine()
+        Dim xsd As String = Path.Combine(folder, "m1000320.xsd")
+        File.WriteAllText(xsd, "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema"" targetNamespace=""http://tempuri.org/XMLSchema.xsd"" elementFormDefault=""qualified""><xs:element name=""m1000320"" type=""xs:string""/></xs:schema>")
+        Dim dados As New DTOFluxosCaixa(New List(Of DTOFluxosCaixa.Linha), 0, 0, 2017, 12)
+        Dim erros = New DAL.ExportacaoTribunalContas.Ano2017.TribunalContasService().CreateXML_MapaRecebimentos(dados, Path.Combine(folder, "rec.xml"), xsd, 2017)
+        Assert.Contains(vbNewLine & "##   <s271000420> ##", erros)
+        Assert.Contains("<?xml", erros)
+    End Sub
 End Class
