@@ -33,4 +33,23 @@ Public Class ContaGerenciaTests
         Assert.Equal(300.0, linha.Dispendido_Mes)
         Assert.Equal(-200.0, linha.Saldo_Transitar)
     End Sub
+
+    <Fact>
+    Public Sub ASinglePayrollSheetRowCarriesTheRequisitionMinusSheetDifference()
+        ' Map C044c: 500 requested for activity 190 in March and one March sheet of 400 leave 100 to show.
+        Dim dt As New DataTable
+        For Each c In {"CampoExtra3", "CampoExtra4", "Classificacao", "Dia", "Descricao", "RDF", "Valor", "DataPagamento", "CampoExtra5"}
+            dt.Columns.Add(c, If(c = "Dia", GetType(Integer), If(c.StartsWith("Campo") OrElse c = "Valor", GetType(Double), GetType(String))))
+        Next
+        Dim folhas As New DataTable
+        folhas.Columns.Add("Mes", GetType(Integer)) : folhas.Columns.Add("FK_Rubrica", GetType(Integer)) : folhas.Columns.Add("Activ190Valor", GetType(Double))
+        folhas.Columns.Add("DataPagamento", GetType(Date)) : folhas.Columns.Add("Descricao", GetType(String)) : folhas.Columns.Add("NumeroFolha", GetType(Integer))
+        folhas.Rows.Add(3, 7, 400.0, DBNull.Value, "Vencimentos", 1)
+        GetType(ContabilidadeDAL.DAL.ImpressoesServiceNew).GetMethod("PreenchelinhasC044c", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(New ContabilidadeDAL.DAL.ImpressoesServiceNew(), {dt, New List(Of Integer) From {3, 23, 33, 43}, folhas, 7, "Activ190Valor", "190", 500.0, "R"})
+
+        Dim linha = Assert.Single(dt.Rows.Cast(Of DataRow))
+        Assert.Equal(400.0, CDbl(linha("Valor")))
+        Assert.Equal(100.0, CDbl(linha("CampoExtra5")))
+    End Sub
 End Class
