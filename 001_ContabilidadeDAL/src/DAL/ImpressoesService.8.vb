@@ -61,10 +61,10 @@ Partial Public Class ImpressoesService
             sqlOrcamento &= "D_FonteFinanciamento ON E_Orcamento.FK_FonteFinanciamento = D_FonteFinanciamento.PK_FonteFinanciamento "
             ' Budgets flagged as Pessoal and zero allocations are left out, so they never add an
             ' empty row.
-            sqlOrcamento &= "WHERE (E_Orcamento.AnoEconomico = @anoEconomico) AND (ISNULL(E_Orcamento.Pessoal, 0) = 0) AND (E_OrcamentoValores.Valor <> 0) "
+            sqlOrcamento &= "WHERE (E_Orcamento.AnoEconomico = @anoEconomico) AND (E_Orcamento.FK_Escola = @idEscola) AND (ISNULL(E_Orcamento.Pessoal, 0) = 0) AND (E_OrcamentoValores.Valor <> 0) "
 
             Dim dtGrupoFundos As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sqlOrcamento,
-                                                SQL.Parameter("anoEconomico", anoEconomico)
+                                                SQL.Parameter("anoEconomico", anoEconomico), SQL.Parameter("idEscola", idEscola)
                                               )
 
             For Each row As DataRow In dtGrupoFundos.Rows
@@ -110,8 +110,8 @@ Partial Public Class ImpressoesService
                                        .BuildSqlStatement()
             ' The WHERE clause is appended as text to the built statement. Adding a Where call to
             ' the builder above would produce a second WHERE.
-            sql2 += "WHERE " + DALContab.M_Encargo.AnoEconomicoColumn.QualifiedName + " = @anoEconomico AND " + DALContab.M_Encargo.ValorTotalComIvaColumn.QualifiedName + "<>0"
-            Dim dtDespesas As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sql2, SQL.Parameter("anoEconomico", anoEconomico))
+            sql2 += "WHERE " + DALContab.M_Encargo.AnoEconomicoColumn.QualifiedName + " = @anoEconomico AND " + DALContab.M_Encargo.FK_EscolaColumn.QualifiedName + " = @idEscola AND " + DALContab.M_Encargo.ValorTotalComIvaColumn.QualifiedName + "<>0"
+            Dim dtDespesas As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sql2, SQL.Parameter("anoEconomico", anoEconomico), SQL.Parameter("idEscola", idEscola))
 
             For Each row As DataRow In dtDespesas.Rows
                 ' The selected columns keep their plain names, so they are read with the generated
