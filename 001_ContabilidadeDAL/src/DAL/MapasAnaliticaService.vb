@@ -222,6 +222,9 @@ Namespace DAL
             ' and the two results are merged.
             If Not DataInicial.Year = DataFinal.Year Then
                 dt = GetDadosLancamentosSaldosIniciais(DataInicial, New Date(DataInicial.Year, 12, 31), IdEscola)
+                For ano As Integer = DataInicial.Year + 1 To DataFinal.Year - 1
+                    dt.Merge(GetDadosLancamentosSaldosIniciais(New Date(ano, 1, 1), New Date(ano, 12, 31), IdEscola))
+                Next
                 dt.Merge(GetDadosLancamentosSaldosIniciais(New Date(DataFinal.Year, 1, 1), DataFinal, IdEscola))
             Else
                 dt = GetDadosLancamentosSaldosIniciais(DataInicial, DataFinal, IdEscola)
