@@ -255,7 +255,8 @@ Public Class MigracaoTabelasPorAno
             SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sSQL, 900, New SqlParameter() {SQL.Parameter("UtilizadorLOG", UtilizadorLOG)})
 
             '!!!!! Inserções na Tabela M_LancamentoPOCDadosExtra_2019
-            sSQL = "SET IDENTITY_INSERT " & cTabDadosExtra & " ON; "
+            sSQL = "SET XACT_ABORT ON; BEGIN TRANSACTION; "
+            sSQL &= "SET IDENTITY_INSERT " & cTabDadosExtra & " ON; "
             sSQL &= "INSERT INTO " & cTabDadosExtra & " (PK_LancamentoPOCDadosExtra, Ano, FK_Escola, NumeroLancamentoPOC, NumeroCabimento, DataCabimento, NumeroAutorizacao, DataAutorizacao, "
             sSQL &= "NumeroCompromisso, DataCompromisso, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy, DeletedOn, DeletedBy, NumAlteracaoOrcamental, NExp, NCab, NComp, "
             sSQL &= "NProc, MntDoc, NFat, DataFatura, NIFFornecedor, NacionalidadeFornecedor, ValorRDF) "
@@ -264,13 +265,12 @@ Public Class MigracaoTabelasPorAno
             sSQL &= "NProc, MntDoc, NFat, DataFatura, NIFFornecedor, NacionalidadeFornecedor, ValorRDF "
             sSQL &= "FROM dbo.M_LancamentoPOCDadosExtra "
             sSQL &= "WHERE (dbo.M_LancamentoPOCDadosExtra.FK_Escola = 1) AND (dbo.M_LancamentoPOCDadosExtra.Ano = 2019); "
-            sSQL &= "SET IDENTITY_INSERT " & cTabDadosExtra & " OFF "
-
-            SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sSQL, SQL.EmptyParam)
+            sSQL &= "SET IDENTITY_INSERT " & cTabDadosExtra & " OFF; "
 
             ' The extra details are marked the same way, with Ano = -2019 in place of
             ' AnoEconomico.
-            sSQL = "UPDATE dbo.M_LancamentoPOCDadosExtra SET FK_Escola = -1, Ano = -2019, ModifiedON = GETDATE(), ModifiedBY = @UtilizadorLOG WHERE (FK_Escola = 1) AND (Ano = 2019)"
+            sSQL &= "UPDATE dbo.M_LancamentoPOCDadosExtra SET FK_Escola = -1, Ano = -2019, ModifiedON = GETDATE(), ModifiedBY = @UtilizadorLOG WHERE (FK_Escola = 1) AND (Ano = 2019) AND PK_LancamentoPOCDadosExtra IN (SELECT PK_LancamentoPOCDadosExtra FROM " & cTabDadosExtra & "); "
+            sSQL &= "COMMIT TRANSACTION;"
 
             SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sSQL, 900, New SqlParameter() {SQL.Parameter("UtilizadorLOG", UtilizadorLOG)})
 
