@@ -74,8 +74,7 @@ Namespace DAL
                 L.AddRange(LPocEnc.Where(Function(x) x._ContaPOC.StartsWith(ccAux)))
             End If
             For Each OC As String In CcOficial
-                Dim ccOficialLimpo = Replace(If(Ano >= 2017, OC, "027." & OC), ".", "")
-                If Not LPKsClassifPQEscolar.Contains(FKClassif) Then ccOficialLimpo = ccOficialLimpo.Replace(" ", "")
+                Dim ccOficialLimpo = Replace(If(Ano >= 2017, OC, "027." & OC), ".", "").Replace(" ", "")
                 L.AddRange(LPocEnc.Where(Function(x) x._ContaPOC.StartsWith(ccOficialLimpo)))
             Next
             Return L
