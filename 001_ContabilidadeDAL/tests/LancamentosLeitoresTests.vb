@@ -111,6 +111,32 @@ Public Class LancamentosLeitoresTests
     End Sub
 
     <Fact>
+    Public Sub CashFlowOwnFundsExpenseLineSumsItsHeadingsNetOnce()
+        ' Job: the cash-flow map's own-funds expense lines (MapasFluxoService.8): debit 100 and credit 30 on one heading give 70.
+        Dim l As New List(Of DTOLancamentoContaPOC) From {Linha(OrigemLancamento.RDF, "02.01.01#111_000_02.01.01", 100, 0), Linha(OrigemLancamento.RDF, "02.01.01#111_000_02.01.01", 0, 30)}
+        l.ForEach(Sub(x) x.FF = "111")
+        Dim s As New MapasFluxoService()
+        Dim t = GetType(MapasFluxoService)
+        t.GetField("LancamentosPOC", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(s, l)
+        t.GetField("DcClassDescricao", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(s, New Dictionary(Of String, String))
+        Dim guias = Activator.CreateInstance(GetType(List(Of )).MakeGenericType(t.GetNestedType("DadosGuias", BindingFlags.NonPublic)))
+        Dim args As Object() = {"111", 0.0, 0.0, guias, 2019}
+        t.GetMethod("ProcessaDespesaFundosProprios", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(s, args)
+        Assert.Equal(70.0, CDbl(args(1)), 2)
+    End Sub
+
+    <Fact>
+    Public Sub SchoolAppropriationClosingEntryIsCountedOnceWhenTwoOfficialCodesMatchIt()
+        ' Job: the budget map's appropriation line before 2018 (OrcamentoService.3), school classification, codes 0251.02 and 0251.02.01.
+        Dim encerr As New List(Of DTOLancamentoContaPOC) From {Linha(OrigemLancamento.RELNECENCERR, "02510201", 30, 0)}
+        encerr.Single()._AnulacaoDePK = 5
+        Dim cabimentos = CType(GetType(OrcamentoService).GetMethod("GetOrcamentoDespesaLinha_Cabimento", BindingFlags.NonPublic Or BindingFlags.Instance, Nothing,
+                                                                   {GetType(Integer), GetType(Dictionary(Of String, String)), GetType(String), GetType(Integer), GetType(List(Of Integer)), GetType(List(Of DTOLancamentoContaPOC)), GetType(List(Of DTOLancamentoContaPOC)), GetType(List(Of String))}, Nothing) _
+            .Invoke(New OrcamentoService(), {2019, New Dictionary(Of String, String), "02.01.01", 7, New List(Of Integer) From {7}, New List(Of DTOLancamentoContaPOC), encerr, New List(Of String) From {"0251.02", "0251.02.01"}}), List(Of DTOLancamentoContaPOC))
+        Assert.Equal(1, cabimentos.Count)
+    End Sub
+
+    <Fact>
     Public Sub Column5RevenueFromAReceivableReadsItsPostingsAndWithoutOneKeepsTheClientsAccount()
         ' Job: a cash-sheet column 5 revenue from 2018 (MapeadorLancamentosPoc.ParaReceita).
         Dim l = MapeadorLancamentosPoc.ParaReceita(3, False, "06.03.01.01", 80, New Date(2019, 5, 2), "Receita", New List(Of DTOReceitaNaoCobrada)).Single()
