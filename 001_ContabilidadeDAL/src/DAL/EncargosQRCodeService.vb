@@ -691,9 +691,6 @@ Public Class EncargosQRCodeService
                 DALContab.Tables.M_RelacaoNecessidadesValores & " ON " &
                 DALContab.M_RelacaoNecessidades.PK_RelacaoNecessidadesColumn.QualifiedName & " = " &
                 DALContab.M_RelacaoNecessidadesValores.FK_RelacaoNecessidadesColumn.QualifiedName & " INNER JOIN " &
-                DALContab.Tables.P_ProdutoFornecedor & " ON " &
-                DALContab.M_RelacaoNecessidadesValores.FK_ProdutoColumn.QualifiedName & " = " &
-                DALContab.P_ProdutoFornecedor.FK_ProdutoColumn.QualifiedName & " INNER JOIN " &
                 DALContab.Tables.M_EncargoProdutoRelNecessidadesValor & " ON " &
                 DALContab.M_RelacaoNecessidadesValores.PK_RelacaoNecessidadesValorColumn.QualifiedName & " = " &
                 DALContab.M_EncargoProdutoRelNecessidadesValor.FK_RelacaoNecessidadesValorColumn.QualifiedName &
@@ -702,7 +699,7 @@ Public Class EncargosQRCodeService
                 " AND ((" & DALContab.M_RelacaoNecessidadesValores.FK_RequisicaoProdutoColumn.QualifiedName & " <> 0)" &
                 " OR (" & DALContab.M_RelacaoNecessidadesValores.FK_RegistoDiarioFaturasColumn.QualifiedName & " <> 0))" &
                 " AND (" & DALContab.M_RelacaoNecessidadesValores.AutorizacaoColumn.QualifiedName & " <> 0)" &
-                " AND (" & DALContab.P_ProdutoFornecedor.FK_FornecedorColumn.QualifiedName & " IN " & UtilService.BuildIN(lpkFornecedor, "") & ")" &
+                " AND EXISTS (SELECT 1 FROM " & DALContab.Tables.P_ProdutoFornecedor & " WHERE " & DALContab.P_ProdutoFornecedor.FK_ProdutoColumn.QualifiedName & " = " & DALContab.M_RelacaoNecessidadesValores.FK_ProdutoColumn.QualifiedName & " AND " & DALContab.P_ProdutoFornecedor.FK_FornecedorColumn.QualifiedName & " IN " & UtilService.BuildIN(lpkFornecedor, "") & ")" &
                 " GROUP BY " & DALContab.M_RelacaoNecessidadesValores.FK_RelacaoNecessidadesColumn.QualifiedName & ", " & DALContab.M_RelacaoNecessidadesValores.PK_RelacaoNecessidadesValorColumn.QualifiedName & ", " & DALContab.M_RelacaoNecessidadesValores.QuantidadeColumn.QualifiedName &
                 " HAVING (" & DALContab.M_RelacaoNecessidadesValores.QuantidadeColumn.QualifiedName & " <> 0) "
 
