@@ -259,9 +259,12 @@ Partial Public Class RelacaoNecessidadesService
         If TemProgramaASE = False Then
             Exit Sub
         End If
-        ' Same once-per-year guard as the accounting copy: any list in AnoNovo stops it.
+        ' Same once-per-year guard as the accounting copy: any list of this school in AnoNovo stops it.
         Dim objRelacaoNecessidadesNovo As New RelacaoNecessidade(RelacaoNecessidade.Columns.AnoEconomico, AnoNovo)
-        If Not objRelacaoNecessidadesNovo.IsNew Then
+        If Not objRelacaoNecessidadesNovo.IsNew AndAlso DalSase.DB.Select().From(RelacaoNecessidade.Schema) _
+                                                    .Where(RelacaoNecessidade.Columns.AnoEconomico).IsEqualTo(AnoNovo) _
+                                                    .And(RelacaoNecessidade.Columns.Fk_Escola).IsEqualTo(IDEscola) _
+                                                    .ExecuteDataSet.Tables(0).Rows.Count > 0 Then
             Exit Sub
         End If
         Dim _contasService = New ContasService
