@@ -169,6 +169,7 @@ Public Class SaveInGetFromTableLancPocService
     ''' A Funçao SaveLancPoc_AuxArred Grava a Correçao feita no preenchimento automatico dos arredondamentos
     ''' </summary>
     Public Shared Function SaveLancPoc_AuxArred(FKEscola As Integer, AnoEconomico As Integer, r As DTOLancamentoContaPOC) As Integer
+        SyncLock _semaforo
         ' Writes every key and amount from r as given, with no sign or date adjustment. A PK of 0
         ' or a missing PK inserts a new row, and the returned PK is the one actually saved. The
         ' user label "CORR. ARREDOND." marks the change as a rounding correction.
@@ -211,6 +212,7 @@ Public Class SaveInGetFromTableLancPocService
 
         LancPoc.Save("CORR. ARREDOND.")
         Return LancPoc.PK_LancamentoPOC
+        End SyncLock
     End Function
 
 
