@@ -55,7 +55,7 @@ Partial Public Class TribunalContasService
 
                 Dim xmlnew As XDocument = xDoc
 
-                xml = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbCrLf & Replace(xmlnew.ToString(), " xmlns="""">", ">")
+                xml = "<?xml version=""1.0"" encoding=""UTF-8""?>" & vbCrLf & Replace(Replace(xmlnew.ToString(), " xmlns="""">", ">"), " xmlns="""" />", " />")
 
         End Select
 
