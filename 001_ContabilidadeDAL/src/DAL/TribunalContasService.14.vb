@@ -156,8 +156,8 @@ Namespace DAL
             retorno.Add(x201301)
 
 
-            Dim c91 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000428" And x._CodigoRegisto = "c91").FirstOrDefault._ValorMovimento
-            Dim c92 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000428" And x._CodigoRegisto = "c92").FirstOrDefault._ValorMovimento
+            Dim c91 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000428" And x._CodigoRegisto = "c91").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c92 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000428" And x._CodigoRegisto = "c92").Select(Function(x) x._ValorMovimento).FirstOrDefault()
 
             x20130202 = New XElement("s271000428")
             x20130202.Add(New XElement("c91", Replace(UtilXml.ColocaZerosNasCasasDecimais(c91), ",", ".")))
@@ -166,8 +166,8 @@ Namespace DAL
             retorno.Add(x20130202)
 
 
-            c91 = tx.Where(Function(x) x._CodigoRegistoPai = "s271000429" And x._CodigoRegisto = "c91").FirstOrDefault._ValorMovimento
-            c92 = tx.Where(Function(x) x._CodigoRegistoPai = "s271000429" And x._CodigoRegisto = "c92").FirstOrDefault._ValorMovimento
+            c91 = tx.Where(Function(x) x._CodigoRegistoPai = "s271000429" And x._CodigoRegisto = "c91").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            c92 = tx.Where(Function(x) x._CodigoRegistoPai = "s271000429" And x._CodigoRegisto = "c92").Select(Function(x) x._ValorMovimento).FirstOrDefault()
 
             x20130202 = New XElement("s271000429")
             x20130202.Add(New XElement("c91", Replace(UtilXml.ColocaZerosNasCasasDecimais(c91), ",", ".")))
