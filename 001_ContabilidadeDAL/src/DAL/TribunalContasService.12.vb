@@ -73,22 +73,22 @@ Partial Public Class TribunalContasService
         'c88
         Dim valoritem3 = (From z In tx _
                       Where z._CodigoRegistoPai = "s271000420" _
-                      And z._CodigoRegisto = "c88").FirstOrDefault()._ValorMovimento
+                      And z._CodigoRegisto = "c88" Select z._ValorMovimento).FirstOrDefault()
 
         'c174
         Dim valoritem4 = (From z In tx _
                       Where z._CodigoRegistoPai = "s271000420" _
-                      And z._CodigoRegisto = "c174").FirstOrDefault()._ValorMovimento
+                      And z._CodigoRegisto = "c174" Select z._ValorMovimento).FirstOrDefault()
 
         'c175
         Dim valoritem5 = (From z In tx _
                       Where z._CodigoRegistoPai = "s271000420" _
-                      And z._CodigoRegisto = "c175").FirstOrDefault()._ValorMovimento
+                      And z._CodigoRegisto = "c175" Select z._ValorMovimento).FirstOrDefault()
 
         'c176
         Dim valoritem6 = (From z In tx _
                       Where z._CodigoRegistoPai = "s271000420" _
-                      And z._CodigoRegisto = "c176").FirstOrDefault()._ValorMovimento
+                      And z._CodigoRegisto = "c176" Select z._ValorMovimento).FirstOrDefault()
 
 
         'Linhas Item 1
@@ -143,7 +143,7 @@ Partial Public Class TribunalContasService
 
         Dim c2042c1c2 = (From d In tx _
                          Where d._CodigoRegistoPai = "s271000422" _
-                         And d._CodigoRegisto = "c2042").FirstOrDefault()._ValorMovimento
+                         And d._CodigoRegisto = "c2042" Select d._ValorMovimento).FirstOrDefault()
 
 
         'Linhas Item 4
@@ -156,11 +156,11 @@ Partial Public Class TribunalContasService
         'ITEM 5
         Dim c91 = (From d In tx _
                          Where d._CodigoRegistoPai = "s271000423" _
-                         And d._CodigoRegisto = "c91").FirstOrDefault()._ValorMovimento
+                         And d._CodigoRegisto = "c91" Select d._ValorMovimento).FirstOrDefault()
 
         Dim c92 = (From d In tx _
                          Where d._CodigoRegistoPai = "s271000423" _
-                         And d._CodigoRegisto = "c92").FirstOrDefault()._ValorMovimento
+                         And d._CodigoRegisto = "c92" Select d._ValorMovimento).FirstOrDefault()
 
 
         'Linhas Item 5
@@ -175,11 +175,11 @@ Partial Public Class TribunalContasService
         'ITEM 5
         Dim c9111 = (From d In tx _
                          Where d._CodigoRegistoPai = "s271000424" _
-                         And d._CodigoRegisto = "c91").FirstOrDefault()._ValorMovimento
+                         And d._CodigoRegisto = "c91" Select d._ValorMovimento).FirstOrDefault()
 
         Dim c9211 = (From d In tx _
                          Where d._CodigoRegistoPai = "s271000424" _
-                         And d._CodigoRegisto = "c92").FirstOrDefault()._ValorMovimento
+                         And d._CodigoRegisto = "c92" Select d._ValorMovimento).FirstOrDefault()
 
         'Linhas Item 5
         Dim s271000424 = New XElement("s271000424",
@@ -201,10 +201,10 @@ Partial Public Class TribunalContasService
         Dim s271000425 = New XElement("s271000425",
                 New XElement("c1000128", Replace(UtilXml.ColocaZerosNasCasasDecimais((From d In tx _
                                                                                Where d._CodigoRegistoPai = "s271000425" _
-                                                                           And d._CodigoRegisto = "c1000128").FirstOrDefault()._ValorMovimento), ",", ".")),
+                                                                           And d._CodigoRegisto = "c1000128" Select d._ValorMovimento).FirstOrDefault()), ",", ".")),
                 New XElement("c1000130", Replace(UtilXml.ColocaZerosNasCasasDecimais((From d In tx _
                                                                                Where d._CodigoRegistoPai = "s271000425" _
-                                                                           And d._CodigoRegisto = "c1000130").FirstOrDefault()._ValorMovimento), ",", "."))
+                                                                           And d._CodigoRegisto = "c1000130" Select d._ValorMovimento).FirstOrDefault()), ",", "."))
                 )
         l.Add(s271000425)
         Return l
