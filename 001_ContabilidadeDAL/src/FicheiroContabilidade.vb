@@ -155,6 +155,8 @@ Public Module FicheiroContabilidade
         ' errors in the report.
         XSDMarkup = System.Xml.Schema.XmlSchema.Read(ReaderAux1, New System.Xml.Schema.ValidationEventHandler(AddressOf ValidacaoXSD))
         XSDMarkup2 = System.Xml.Schema.XmlSchema.Read(ReaderAux2, New System.Xml.Schema.ValidationEventHandler(AddressOf ValidacaoXSD))
+        ReaderAux1.Close()
+        ReaderAux2.Close()
 
         Dim readerSettings As XmlReaderSettings = New XmlReaderSettings
         readerSettings.ValidationType = ValidationType.Schema
