@@ -148,6 +148,24 @@ Public Class LancamentosLeitoresTests
     End Sub
 
     <Fact>
+    Public Sub ReplacingStoredBudgetPostingsReversesOnlyThoseNotYetReversed()
+        ' Job: the stored postings of a budget line are queued for reversal before new ones replace them
+        ' (SNCOrcamentoService.8): posting 10 is live, posting 11 is already reversed by posting 12.
+        Dim vivo = Linha(OrigemLancamento.ORCRECINIC, "012.1", 0, 100)
+        vivo._PKLancamentoConta = 10 : vivo._NumeroLancamento = 5
+        Dim anulado = Linha(OrigemLancamento.ORCRECINIC, "012.1", 0, 50)
+        anulado._PKLancamentoConta = 11 : anulado._NumeroLancamento = 6
+        Dim anulacao = Linha(OrigemLancamento.ORCRECINIC, "012.1", 50, 0)
+        anulacao._PKLancamentoConta = 12 : anulacao._NumeroLancamento = 7 : anulacao._AnulacaoDePK = 11
+        Dim l As New List(Of DTOLancamentoContaPOC) From {vivo, anulado, anulacao}
+        Call New SNCOrcamentoService().AnulaMovimentosOrcExistentes_NovosRegistos(l, New Date(2019, 1, 1))
+        Dim nova = l.Single(Function(x) x._PKLancamentoConta = -99)
+        Assert.Equal(10, nova._AnulacaoDePK)
+        Assert.Equal(-5, nova._NumeroLancamento)
+        Assert.Equal(100.0, nova._ValorDebito)
+    End Sub
+
+    <Fact>
     Public Sub JobsThatOnlyReadTheDatabaseReachIt()
         ' Salary-sheet registration (deductions and employer charges read from the payroll database).
         Dim folha As New InovarServices.DALDTOs.DTOFolhaVencimentos With {.PK_FolhaVencimentos = 3, .FolhaVenc_Descricao = New List(Of InovarServices.DALDTOs.DTOFolhaVencimentosDescricao)}

@@ -155,6 +155,38 @@ Public Class TribunalContasMapasTests
         End Using
     End Sub
 
+    ' Job: the payments file from 2014 (TribunalContasService.14) for a school without school social
+    ' action records writes the SASE section with zeros.
+    <Fact>
+    Public Sub PaymentsFileWithoutSaseRecordsWritesTheSaseSectionWithZeros()
+        Dim l As New List(Of DTOTribunalContasRecebPagam) From {New DTOTribunalContasRecebPagam(0, "", "s271000427", "c2054", "", 10),
+            New DTOTribunalContasRecebPagam(0, "", "s271000428", "c91", "", 1), New DTOTribunalContasRecebPagam(0, "", "s271000428", "c92", "", 2),
+            New DTOTribunalContasRecebPagam(0, "", "s271000429", "c91", "", 3), New DTOTribunalContasRecebPagam(0, "", "s271000429", "c92", "", 4),
+            New DTOTribunalContasRecebPagam(0, "", "s271000430", "c88", "", 5), New DTOTribunalContasRecebPagam(0, "", "s271000430", "c174", "", 0),
+            New DTOTribunalContasRecebPagam(0, "", "s271000430", "c175", "", 6), New DTOTribunalContasRecebPagam(0, "", "s271000430", "c176", "", 7)}
+        Dim sase = New TribunalContasService().CreateTxLines_Pagamento_2015(l).Single(Function(e) e.Name.LocalName = "s271000432")
+        Assert.Equal("0.00", sase.Element("c1000129").Value)
+        Assert.Equal("0.00", sase.Element("c1000131").Value)
+    End Sub
+
+    ' Job: a payments file from 2014 with sections that have no rows passes a schema that takes only
+    ' elements of the file's namespace (TribunalContasService.12).
+    <Fact>
+    Public Sub PaymentsFileWithEmptySectionsKeepsThemInTheFilesNamespace()
+        Dim xsd As String = Path.Combine(folder, "pagamentos.xsd")
+        File.WriteAllText(xsd, "<xs:schema xmlns:xs=""http://www.w3.org/2001/XMLSchema"" targetNamespace=""http://tempuri.org/XMLSchema.xsd"" elementFormDefault=""qualified"">" &
+                          "<xs:element name=""m1000321""><xs:complexType><xs:sequence><xs:any namespace=""##targetNamespace"" processContents=""skip"" minOccurs=""0"" maxOccurs=""unbounded""/></xs:sequence></xs:complexType></xs:element></xs:schema>")
+        Dim l As New List(Of DTOTribunalContasRecebPagam) From {New DTOTribunalContasRecebPagam(0, "", "s271000427", "c2054", "", 10),
+            New DTOTribunalContasRecebPagam(0, "", "s271000428", "c91", "", 1), New DTOTribunalContasRecebPagam(0, "", "s271000428", "c92", "", 2),
+            New DTOTribunalContasRecebPagam(0, "", "s271000429", "c91", "", 3), New DTOTribunalContasRecebPagam(0, "", "s271000429", "c92", "", 4),
+            New DTOTribunalContasRecebPagam(0, "", "s271000430", "c88", "", 5), New DTOTribunalContasRecebPagam(0, "", "s271000430", "c174", "", 0),
+            New DTOTribunalContasRecebPagam(0, "", "s271000430", "c175", "", 6), New DTOTribunalContasRecebPagam(0, "", "s271000430", "c176", "", 7),
+            New DTOTribunalContasRecebPagam(0, "", "s271000432", "c1000129", "", 8), New DTOTribunalContasRecebPagam(0, "", "s271000432", "c1000131", "", 9)}
+        Dim ficheiro As String = Path.Combine(folder, "pagamentos.xml")
+        Assert.Equal("", New TribunalContasService().CreateXML_Pagamento(l, ficheiro, xsd, 2019))
+        Assert.DoesNotContain("xmlns=""""", File.ReadAllText(ficheiro))
+    End Sub
+
     ' Job: the contract-situation map names the schema of the year asked for, whatever year was
     ' asked before, in the year's list and in the full catalogue.
     <Fact>
