@@ -26,4 +26,26 @@ Public Class UtilServiceTests
         Assert.Equal(20.0, debito.Valor)
         Assert.Equal(9.99, credito.Valor)
     End Sub
+
+    <Fact>
+    Public Sub PascoaDe2049CaiA18DeAbril()
+        ' The correction term is 11 times H: 2049 is a year where adding 11 instead moves Easter a week.
+        Assert.Equal(New Date(2049, 4, 18), New UtilService().Pascoa(2049))
+    End Sub
+
+    <Fact>
+    Public Sub UmMilhaoPorExtensoNaoLevaGruposZero()
+        Assert.Equal("Um milhão", New UtilService().PorExtenso2(1000000))
+    End Sub
+
+    <Fact>
+    Public Sub ValorDoQrCodeLidoComPontoDecimalNumaCulturaComPonto()
+        Dim antes As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Assert.Equal(12.5, UiExtensions.ExtraiValorColunaQrCodeValor(New List(Of String) From {"O:12.50"}, "O:"))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = antes
+        End Try
+    End Sub
 End Class
