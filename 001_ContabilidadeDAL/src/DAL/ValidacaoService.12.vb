@@ -27,11 +27,11 @@ Partial Public Class ValidacaoService
     strSQL = "SELECT COUNT(DISTINCT " & TabNameMlancPoc._NomeTabelaPCampos & "NumeroLancamento) AS Total, " & TabNameMlancPoc._NomeTabelaPCampos & "FK_FolhaVencimentos "
     strSQL &= "FROM " & TabNameMlancPoc._NomeTabela & " "
     strSQL &= "WHERE (" & TabNameMlancPoc._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "CodigoTipoLancamento = 'FOLHASVAUTPAG') AND (" & TabNameMlancPoc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "PK_LancamentoPOC NOT IN "
-    strSQL &= "(SELECT " & TabNameMlancPoc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC "
+    strSQL &= "(SELECT M1.AnulacaoDePK_LancamentoPOC "
     strSQL &= "FROM " & TabNameMlancPoc._NomeTabela & " AS M1 "
     ' The "> 0" test keeps NULLs out of the NOT IN list; a NULL in that list would make NOT IN
     ' match no row at all.
-    strSQL &= "WHERE (" & TabNameMlancPoc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC > 0) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "CodigoTipoLancamento = 'FOLHASVAUTPAG'))) "
+    strSQL &= "WHERE (M1.AnulacaoDePK_LancamentoPOC > 0) AND (M1.AnoEconomico = @AnoEconomico) AND (M1.CodigoTipoLancamento = 'FOLHASVAUTPAG'))) "
     strSQL &= "GROUP BY " & TabNameMlancPoc._NomeTabelaPCampos & "FK_FolhaVencimentos "
     ' Keeps only sheets with two or more live authorisation entries.
     strSQL &= "HAVING (COUNT(DISTINCT " & TabNameMlancPoc._NomeTabelaPCampos & "NumeroLancamento) > 1) "
@@ -136,11 +136,11 @@ Partial Public Class ValidacaoService
     strSQL = "SELECT DISTINCT " & TabNameMlancPoc._NomeTabelaPCampos & "NumeroLancamento, " & TabNameMlancPoc._NomeTabelaPCampos & "ValorCredito + " & TabNameMlancPoc._NomeTabelaPCampos & "ValorDebito AS Total, " & TabNameMlancPoc._NomeTabelaPCampos & "FK_FolhaCofre "
     strSQL &= "FROM " & TabNameMlancPoc._NomeTabela & " "
     strSQL &= "WHERE (" & TabNameMlancPoc._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "CodigoTipoLancamento = 'FCPAGFOLHASV') AND (" & TabNameMlancPoc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "PK_LancamentoPOC NOT IN "
-    strSQL &= "(SELECT " & TabNameMlancPoc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC "
+    strSQL &= "(SELECT M1.AnulacaoDePK_LancamentoPOC "
     strSQL &= "FROM " & TabNameMlancPoc._NomeTabela & " AS M1 "
     ' The "> 0" test keeps NULLs out of the NOT IN list, which would otherwise make the outer
     ' query return nothing.
-    strSQL &= "WHERE (" & TabNameMlancPoc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC > 0) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "CodigoTipoLancamento = 'FCPAGFOLHASV'))) "
+    strSQL &= "WHERE (M1.AnulacaoDePK_LancamentoPOC > 0) AND (M1.AnoEconomico = @AnoEconomico) AND (M1.CodigoTipoLancamento = 'FCPAGFOLHASV'))) "
     strSQL &= "ORDER BY " & TabNameMlancPoc._NomeTabelaPCampos & "FK_FolhaCofre "
 
     Dim dt As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.Parameter(Of Integer)("AnoEconomico", AnoEconomico))
@@ -153,11 +153,11 @@ Partial Public Class ValidacaoService
     strSQL = "SELECT DISTINCT " & TabNameMlancPoc._NomeTabelaPCampos & "NumeroLancamento, " & TabNameMlancPoc._NomeTabelaPCampos & "FK_FolhaVencimentos "
     strSQL &= "FROM " & TabNameMlancPoc._NomeTabela & " "
     strSQL &= "WHERE (" & TabNameMlancPoc._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "CodigoTipoLancamento = 'FOLHASVAUTPAG') AND (" & TabNameMlancPoc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "PK_LancamentoPOC NOT IN "
-    strSQL &= "(SELECT " & TabNameMlancPoc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC "
+    strSQL &= "(SELECT M1.AnulacaoDePK_LancamentoPOC "
     strSQL &= "FROM " & TabNameMlancPoc._NomeTabela & " AS M1 "
     ' The "> 0" test keeps NULLs out of the NOT IN list, which would otherwise make the outer
     ' query return nothing.
-    strSQL &= "WHERE (" & TabNameMlancPoc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC > 0) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & TabNameMlancPoc._NomeTabelaPCampos & "CodigoTipoLancamento = 'FOLHASVAUTPAG'))) "
+    strSQL &= "WHERE (M1.AnulacaoDePK_LancamentoPOC > 0) AND (M1.AnoEconomico = @AnoEconomico) AND (M1.CodigoTipoLancamento = 'FOLHASVAUTPAG'))) "
     strSQL &= "ORDER BY " & TabNameMlancPoc._NomeTabelaPCampos & "FK_FolhaVencimentos"
 
     Dim dt_F_POC As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, strSQL, SQL.Parameter(Of Integer)("AnoEconomico", AnoEconomico))
