@@ -212,9 +212,9 @@ Namespace DAL
                 ' table chosen for the year limits it. It keeps authorisation packages that are
                 ' not annulments themselves and have not already been annulled by another row.
                 sql += "where " & NomeTabelaLanc._NomeTabelaPCampos & "FK_FolhaVencimentos = " & PKFolha & " AND (" & NomeTabelaLanc._NomeTabelaPCampos & "CodigoTipoLancamento = 'FOLHASVAUTPAG') AND (" & NomeTabelaLanc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL) AND (" & NomeTabelaLanc._NomeTabelaPCampos & "PK_LancamentoPOC NOT IN "
-                sql += "(SELECT " & NomeTabelaLanc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC "
+                sql += "(SELECT M1.AnulacaoDePK_LancamentoPOC "
                 sql += "FROM " & NomeTabelaLanc._NomeTabela & " AS M1 "
-                sql += "WHERE (" & NomeTabelaLanc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC > 0))) "
+                sql += "WHERE (M1.AnulacaoDePK_LancamentoPOC > 0))) "
                 Dim TabelaAux As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.EmptyParam)
                 For Each item As DataRow In TabelaAux.Rows
 
@@ -229,9 +229,9 @@ Namespace DAL
                     ' of the two has entries. For example, for authorisation 40, any live entry
                     ' numbered 41 makes the count 2, and 40 is left untouched.
                     sql += "where " & NomeTabelaLanc._NomeTabelaPCampos & "NumeroLancamento IN (" & NumLanc & ", " & (NumLanc + 1) & ") AND (" & NomeTabelaLanc._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & NomeTabelaLanc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL) AND (" & NomeTabelaLanc._NomeTabelaPCampos & "PK_LancamentoPOC NOT IN "
-                    sql += "(SELECT " & NomeTabelaLanc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC  "
+                    sql += "(SELECT M1.AnulacaoDePK_LancamentoPOC  "
                     sql += "FROM " & NomeTabelaLanc._NomeTabela & " AS M1 "
-                    sql += "WHERE (" & NomeTabelaLanc._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC > 0))) "
+                    sql += "WHERE (M1.AnulacaoDePK_LancamentoPOC > 0))) "
                     Dim TabelaAux2 As DataTable = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sql, MilaLia.Core.SQL.Parameter(Of Integer)("AnoEconomico", AnoEconomico))
                     If TabelaAux2.Rows.Count = 1 Then
                         LAnamentosToAnular.Add(NumLanc)
