@@ -113,14 +113,14 @@ Namespace DAL
             ' this list, so no posting is listed twice.
             Dim uniqueIDs As List(Of Integer) = result.Distinct(Function(x) x.PK_Registo).ToList
 
-            ' Second pass over every posting of the year linked to either kind of commitment,
+            ' Second pass over every posting of the school and year linked to either kind of commitment,
             ' leaving out reversal postings. The RDF filter does not apply here.
             myQuery = "SELECT DISTINCT " & TablePOCName._NomeTabelaPCampos & "PK_LancamentoPOC, " & TablePOCName._NomeTabelaPCampos & "FK_Encargo, " & TablePOCName._NomeTabelaPCampos & "FK_EncargoSASE, " & TablePOCName._NomeTabelaPCampos & "NumeroLancamento, " & TablePOCName._NomeTabelaPCampos & "DescricaoLancamento  "
             myQuery += "FROM " & TablePOCName._NomeTabela & "  "
-            myQuery += "WHERE  (" & TablePOCName._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND ((" & TablePOCName._NomeTabelaPCampos & "FK_Encargo > 0) OR (" & TablePOCName._NomeTabelaPCampos & "FK_EncargoSASE > 0)) "
+            myQuery += "WHERE  (" & TablePOCName._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (" & TablePOCName._NomeTabelaPCampos & "FK_Escola = @IdEscola) AND ((" & TablePOCName._NomeTabelaPCampos & "FK_Encargo > 0) OR (" & TablePOCName._NomeTabelaPCampos & "FK_EncargoSASE > 0)) "
             myQuery += "AND (" & TablePOCName._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC IS NULL)  "
             myQuery += "ORDER BY " & TablePOCName._NomeTabelaPCampos & "NumeroLancamento "
-            dtPocEncargos = SQL.Q(SubsonicProviderHelpers.Contabilidade, myQuery, SQL.Parameter("AnoEconomico", AnoEconomico))
+            dtPocEncargos = SQL.Q(SubsonicProviderHelpers.Contabilidade, myQuery, SQL.Parameter("AnoEconomico", AnoEconomico), SQL.Parameter("IdEscola", IdEscola))
 
             ' Must run before the loop below, which reads every row left in dtPocEncargos.
             UtilsSNCService.RemovePksAnulacoesFromDataTable(dtPocEncargos, AnoEconomico, UtilsSNCService.TiposRegistosParaAnulacao.tipoReg_EncargosSaseContab, "", "")
