@@ -35,9 +35,8 @@ Partial Public Class ValidacaoService
         ' least one authorised value line. Requests that point to a Sase request are left to the
         ' Sase check.
         qryString &= "WHERE (" & M_RelacaoNecessidades.FK_EscolaColumn.QualifiedName & " = @IdEscola) AND (" & M_RelacaoNecessidades.AnoEconomicoColumn.QualifiedName & " = @AnoEconomico) AND (" & M_RelacaoNecessidades.EncerradaColumn.QualifiedName & " <> 0) AND "
-        ' A null authorisation counts as not authorised. FK_RelacaoNecessidadeSASE = 0 also drops
-        ' rows where that column is NULL, because NULL = 0 is never true in SQL.
-        qryString &= "(ISNULL(" & M_RelacaoNecessidadesValores.AutorizacaoColumn.QualifiedName & ", 0) <> 0) AND (" & M_RelacaoNecessidades.FK_RelacaoNecessidadeSASEColumn.QualifiedName & " = 0) AND (" & M_RelacaoNecessidades.NumeroRelacaoColumn.QualifiedName & " > 0) AND "
+        ' A null authorisation counts as not authorised, and a null FK_RelacaoNecessidadeSASE as 0.
+        qryString &= "(ISNULL(" & M_RelacaoNecessidadesValores.AutorizacaoColumn.QualifiedName & ", 0) <> 0) AND (ISNULL(" & M_RelacaoNecessidades.FK_RelacaoNecessidadeSASEColumn.QualifiedName & ", 0) = 0) AND (" & M_RelacaoNecessidades.NumeroRelacaoColumn.QualifiedName & " > 0) AND "
         qryString &= "(" & M_RelacaoNecessidades.DataAutorizacaoColumn.QualifiedName & " IS NOT NULL) "
         qryString &= "GROUP BY " & M_RelacaoNecessidades.PK_RelacaoNecessidadesColumn.QualifiedName & ", " & M_RelacaoNecessidades.NumeroRelacaoColumn.QualifiedName & " "
         qryString &= "ORDER BY " & M_RelacaoNecessidades.NumeroRelacaoColumn.QualifiedName & " "
