@@ -149,7 +149,7 @@ Partial Public Class ValidacaoServiceNew
         ' value lines of non-zero total. The inner joins also drop value lines with no folio,
         ' funding source or activity.
         _Sql &= "WHERE " & M_RelacaoNecessidades.FK_EscolaColumn.QualifiedName & "=@IdEscola AND " & M_RelacaoNecessidades.AnoEconomicoColumn.QualifiedName & "=@AnoEconomico AND " & M_RelacaoNecessidades.Columns.DataAutorizacao & " IS NOT Null "
-        _Sql &= "AND " & M_RelacaoNecessidades.FK_RelacaoNecessidadeSASEColumn.QualifiedName & "=0 "
+        _Sql &= "AND ISNULL(" & M_RelacaoNecessidades.FK_RelacaoNecessidadeSASEColumn.QualifiedName & ",0)=0 "
         _Sql &= "AND " & M_RelacaoNecessidadesValores.AutorizacaoColumn.QualifiedName & "=1 "
         _Sql &= "AND " & M_RelacaoNecessidadesValores.ValorTotalComIvaColumn.QualifiedName & "<>0 "
         _Sql &= "ORDER BY " & M_RelacaoNecessidades.Columns.NumeroRelacao & " ASC," & M_RelacaoNecessidadesValores.Columns.PK_RelacaoNecessidadesValor & " ASC"
