@@ -54,4 +54,30 @@ Public Class MapeadoresTests
         ' A prefix of another account filters nothing of this one.
         Assert.Null(UtilsPlanoContas.GetFiltrosContaFiltrar("0252", "0261"))
     End Sub
+
+    ' The year's classifications, activities and sources, as the chart builders' caches hold them.
+    Private Shared Sub AnoPlano(ano As Integer)
+        UtilsPlanoContas.dictAnoClassifAno_AnoAA = New Dictionary(Of Integer, Dictionary(Of String, UtilsPlanoContas.ClassifSimples)) From {
+            {ano, New Dictionary(Of String, UtilsPlanoContas.ClassifSimples) From {{"12.34.567890", New UtilsPlanoContas.ClassifSimples("Despesa", "", "", False)}}}}
+        UtilsPlanoContas.dictAnoClassifReceitaFF = New Dictionary(Of Integer, Dictionary(Of String, List(Of UtilsPlanoContas.ClassifSimples))) From {
+            {ano, New Dictionary(Of String, List(Of UtilsPlanoContas.ClassifSimples))}}
+        UtilsPlanoContas.dictAno_Atividades = New Dictionary(Of Integer, HashSet(Of String)) From {{ano, New HashSet(Of String) From {"7"}}}
+        UtilsPlanoContas.dictAno_FonteFinanciamento = New Dictionary(Of Integer, HashSet(Of String)) From {{ano, New HashSet(Of String) From {"111"}}}
+    End Sub
+
+    <Fact>
+    Public Sub PlanAccountWithAThreeDigitZeroActivityHasNoActivityPart()
+        AnoPlano(2099)
+        Dim c = UtilsPlanoContas.BuildContaBase(2099, Conta("0", "", "", ""), "12.34.567890", "000", "111")
+        Assert.Equal("Despesa - FF111", c._DescricaoConta)
+        Assert.Equal("", c._Actividade)
+    End Sub
+
+    <Fact>
+    Public Sub BuiltZeroAccountWithDotlessClassificationAndPaddedActivityIsValid()
+        AnoPlano(2099)
+        ' BuildContaBase drops the dots of "12.34.567890" and pads activity "7" to "00007".
+        Dim conta = UtilsPlanoContas.BuildContaBase("0", "12.34.567890", "7", "111")
+        Assert.Equal(conta, UtilsPlanoContas.CheckContaZero(2099, "0", conta))
+    End Sub
 End Class
