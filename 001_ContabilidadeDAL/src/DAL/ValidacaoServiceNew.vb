@@ -399,7 +399,7 @@ Namespace DAL
 
                     End If
 
-                ElseIf FkEncargoSase <> 0 Then
+                ElseIf FkEncargoSase <> 0 AndAlso UsaAse Then
 
                     Dim selectLstEnc As DataRow() = dtSASE.Select("PK_Encargo = " & FkEncargoSase & "")
                     If selectLstEnc IsNot Nothing AndAlso Linq.Enumerable.Count(selectLstEnc) > 0 Then
