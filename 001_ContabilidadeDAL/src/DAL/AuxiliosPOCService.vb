@@ -374,7 +374,7 @@ Namespace DAL
 
                         End If
                     End If
-                ElseIf dto._FKEncargoSASE <> 0 Then
+                ElseIf dto._FKEncargoSASE <> 0 AndAlso UsaAse Then
 
                     Dim dr() As DataRow = LEncargosSASE.Select("PK_Encargo = " & (dto._FKEncargoSASE) & "")
                     If Not dr Is Nothing AndAlso dr.Count > 0 Then
