@@ -31,10 +31,10 @@ Partial Public Class ValidacaoService
         sWhere = sWhere & "WHERE (" & TablePOC._NomeTabelaPCampos & "CodigoTipoLancamento = 'RDFAUT') AND " & _
                     "(" & TablePOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND (ISNULL(" & TablePOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC, 0) = 0) AND " & _
                     "(" & TablePOC._NomeTabelaPCampos & "PK_LancamentoPOC NOT IN " & _
-                    "(SELECT " & TablePOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC " & _
+                    "(SELECT M1.AnulacaoDePK_LancamentoPOC " & _
                             "FROM " & TablePOC._NomeTabela & " AS M1 " & _
-                           "WHERE (" & TablePOC._NomeTabelaPCampos & "CodigoTipoLancamento = 'RDFAUT') AND (" & TablePOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND " & _
-                                 "(" & TablePOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC > 0))) "
+                           "WHERE (M1.CodigoTipoLancamento = 'RDFAUT') AND (M1.AnoEconomico = @AnoEconomico) AND " & _
+                                 "(M1.AnulacaoDePK_LancamentoPOC > 0))) "
 
         Dim dt = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sWhere, SQL.Parameter("AnoEconomico", AnoEconomico))
         Dim LstEncargoContab As New List(Of Integer)
@@ -110,9 +110,9 @@ Partial Public Class ValidacaoService
         sWhere = sWhere & "WHERE (" & TablePOC._NomeTabelaPCampos & "CodigoTipoLancamento = 'RDFAUT') AND " &
                             "(" & TablePOC._NomeTabelaPCampos & "ValorCredito <> 0) AND (" & TablePOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND " &
                             "(ISNULL(" & TablePOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC, 0) = 0) " &
-                            "AND (" & TablePOC._NomeTabelaPCampos & "PK_LancamentoPOC NOT IN (SELECT " & TablePOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC " &
-                                "FROM " & TablePOC._NomeTabela & " AS M1 WHERE (" & TablePOC._NomeTabelaPCampos & "CodigoTipoLancamento = 'RDFAUT') AND (" & TablePOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) AND " &
-                                "(" & TablePOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC > 0))) "
+                            "AND (" & TablePOC._NomeTabelaPCampos & "PK_LancamentoPOC NOT IN (SELECT M1.AnulacaoDePK_LancamentoPOC " &
+                                "FROM " & TablePOC._NomeTabela & " AS M1 WHERE (M1.CodigoTipoLancamento = 'RDFAUT') AND (M1.AnoEconomico = @AnoEconomico) AND " &
+                                "(M1.AnulacaoDePK_LancamentoPOC > 0))) "
         Dim dt = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sWhere, SQL.Parameter("AnoEconomico", AnoEconomico))
 
         ' Verificaçao RDF no módulo Contabilidade
@@ -218,8 +218,8 @@ Partial Public Class ValidacaoService
         ' AnulacaoDePK_LancamentoPOC counts as not an annulment.
         sWhere = "select * from " & TablePOC._NomeTabela & " where (" & TablePOC._NomeTabelaPCampos & "CodigoTipoLancamento ='RDFAUT') and (" & TablePOC._NomeTabelaPCampos & "AnoEconomico = @AnoEconomico) "
         sWhere = sWhere & "and (left(" & TablePOC._NomeTabelaPCampos & "ContaPOC,3)='252') and (" & TablePOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC is null) and "
-        sWhere = sWhere & "(" & TablePOC._NomeTabelaPCampos & "PK_LancamentoPOC not in (select " & TablePOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC from " & TablePOC._NomeTabela & " as M1 "
-        sWhere = sWhere & "where (" & TablePOC._NomeTabelaPCampos & "CodigoTipoLancamento ='RDFAUT') and (" & TablePOC._NomeTabelaPCampos & "AnoEconomico =@AnoEconomico)  and (" & TablePOC._NomeTabelaPCampos & "AnulacaoDePK_LancamentoPOC >0)))"
+        sWhere = sWhere & "(" & TablePOC._NomeTabelaPCampos & "PK_LancamentoPOC not in (select M1.AnulacaoDePK_LancamentoPOC from " & TablePOC._NomeTabela & " as M1 "
+        sWhere = sWhere & "where (M1.CodigoTipoLancamento ='RDFAUT') and (M1.AnoEconomico =@AnoEconomico)  and (M1.AnulacaoDePK_LancamentoPOC >0)))"
         Dim dt = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sWhere, SQL.Parameter("AnoEconomico", AnoEconomico))
 
         ' Same filters for the FCPRDF cash-sheet entries, whose ValorDebito is the reference
