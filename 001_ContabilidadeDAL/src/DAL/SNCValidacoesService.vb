@@ -536,9 +536,18 @@ Namespace DAL
             StrSql &= "GROUP BY " & M_ReceitasNaoCobradas.PK_ReceitaNaoCobradaColumn.QualifiedName & ", " & M_ReceitasNaoCobradas.NumeroRecebimentoColumn.QualifiedName & ", " & M_ReceitasNaoCobradas.MontanteCobradoColumn.QualifiedName & ", " & Tab._NomeTabelaPCampos & "NumeroLancamento "
             Dim Dt As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, StrSql, SQL.Parameter("Ano", Ano), SQL.Parameter("IdEscola", IDEscola))
             UtilsSNCService.RemoveNumeroLancAnulacoesFromDataTable(Dt, Ano, UtilsSNCService.TiposRegistosParaAnulacao.tipoReg_CodigoLancamento, "RECEITANAOCOBRADA")
+            ' The rows are per entry number, so they are added up per receipt before the comparison.
+            Dim DcTotalPOC As New Dictionary(Of Integer, Double)
             For Each Row As DataRow In Dt.Rows
+                Dim Pk As Integer = Row.Try("PK_ReceitaNaoCobrada", 0)
+                DcTotalPOC(Pk) = If(DcTotalPOC.ContainsKey(Pk), DcTotalPOC(Pk), 0.0) + Row.Try("TotalPOC", 0.0)
+            Next
+            For Each Row As DataRow In Dt.Rows
+                Dim Pk As Integer = Row.Try("PK_ReceitaNaoCobrada", 0)
+                If Not DcTotalPOC.ContainsKey(Pk) Then Continue For
                 Dim Montante As Double = UtilService.Arredonda(Row.Try("MontanteCobrado", 0.0), 2)
-                Dim TotalPOC As Double = Row.Try("TotalPOC", 0.0)
+                Dim TotalPOC As Double = UtilService.Arredonda(DcTotalPOC(Pk), 2)
+                DcTotalPOC.Remove(Pk)
                 If Montante = TotalPOC Then Continue For
                 Res.Add(New DTOValidadorDadosGerais(Row.Try("PK_ReceitaNaoCobrada", 0), "Liquidação Nº " & Row.Try("NumeroRecebimento", 0), "Valor Liq:  " & Montante & " ; Valor POC: " & TotalPOC))
             Next
