@@ -409,7 +409,7 @@ Partial Public Class VencimentosService
         sSQL = "SELECT SUM(" & Tables.GuiasVencimento & "." & GuiasVencimento.Columns.Valor & ") AS Total, MONTH(" & GuiasVencimento.Columns.DataGuia & ") AS Mes, MONTH(" & GuiasVencimento.Columns.DataPagamento & ") AS MesPagamento "
         sSQL &= "FROM " & Tables.GuiasVencimento & "  INNER JOIN "
         sSQL &= " " & Tables.Desconto & " ON " & GuiasVencimento.Columns.Fk_Desconto & " = " & Desconto.Columns.Pk_Desconto & " "
-        sSQL &= "WHERE (" & GuiasVencimento.Columns.AnoCivil & " = @Ano) AND (" & GuiasVencimento.Columns.FonteFinanciamento & " = @FonteFinanc) AND (YEAR(" & GuiasVencimento.Columns.DataGuia & ") = @Ano) "
+        sSQL &= "WHERE (" & GuiasVencimento.Columns.Fk_Escola & " = @IDEscola) AND (" & GuiasVencimento.Columns.AnoCivil & " = @Ano) AND (" & GuiasVencimento.Columns.FonteFinanciamento & " = @FonteFinanc) AND (YEAR(" & GuiasVencimento.Columns.DataGuia & ") = @Ano) "
         sSQL &= "AND (MONTH(" & GuiasVencimento.Columns.DataGuia & ") >= @MesInicio) AND (MONTH(" & GuiasVencimento.Columns.DataGuia & ") <= @MesFim) "
         ' Ano is an Integer, so it is joined into the text directly. It must already be the
         ' corrected civil year from above.
@@ -422,7 +422,7 @@ Partial Public Class VencimentosService
         ' Grouping also by payment month lets the loop filter on the month the guia was paid.
         sSQL &= "GROUP BY MONTH(" & GuiasVencimento.Columns.DataGuia & "), MONTH(" & GuiasVencimento.Columns.DataPagamento & ")"
 
-        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Pessoal, sSQL, SQL.Parameter("Ano", Ano), SQL.Parameter("FonteFinanc", FonteFinanc), SQL.Parameter("MesInicio", MesInicio), SQL.Parameter("MesFim", MesFim))
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Pessoal, sSQL, SQL.Parameter("IDEscola", IDEscola), SQL.Parameter("Ano", Ano), SQL.Parameter("FonteFinanc", FonteFinanc), SQL.Parameter("MesInicio", MesInicio), SQL.Parameter("MesFim", MesFim))
 
         For Each dr As DataRow In dt.Rows
             ' A row with no payment month cannot be matched to a paid month and is skipped.
