@@ -86,4 +86,12 @@ Public Class PlanoContasTests
         Assert.False(c2023.ContainsKey("2211"))
     End Sub
 
+    <Fact>
+    Public Sub ContasEstadoAtivoJudgesTheLastAccountOfTheChartToo()
+        Dim conta = Function(pk As Integer, codigo As String, ativa As Boolean) New DTOContas(pk, codigo, "", ativa, False, "", "", "", "", 0, "", "", "", False, "", False)
+        ' "11" has a child and is rightly inactive, "111" is rightly active; "112" comes last, has no child and is inactive.
+        Dim reviews = New ValidacaoServiceNew().Check_ContasEstadoAtivoPlanoContas({conta(1, "11", False), conta(2, "111", True), conta(3, "112", False)}.ToList)
+        Assert.Equal({3}, reviews.Select(Function(r) r.PK_Registo).ToArray)
+    End Sub
+
 End Class
