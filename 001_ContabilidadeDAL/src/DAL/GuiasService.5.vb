@@ -68,8 +68,8 @@ Namespace DAL
         If NumeroGuiaOriginal < 0 Then Return DTO_Return
 
         ' A reversed guide is stored under the negated number of the original guide with
-        ' GuiaEstorno set, so guide 15 is found as NGuia -15 in the same year.
-        Dim dsGuia As DataSet = DALContab.DB.Select(G_GuiaCompRec.Columns.PK_GuiaCompRec).From(G_GuiaCompRec.Schema).Where(G_GuiaCompRec.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(G_GuiaCompRec.Columns.NGuia).IsEqualTo(-1 * NumeroGuiaOriginal).And(G_GuiaCompRec.Columns.GuiaEstorno).IsNotEqualTo(0).ExecuteDataSet()
+        ' GuiaEstorno set, so guide 15 is found as NGuia -15 in the same year and school.
+        Dim dsGuia As DataSet = DALContab.DB.Select(G_GuiaCompRec.Columns.PK_GuiaCompRec).From(G_GuiaCompRec.Schema).Where(G_GuiaCompRec.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(G_GuiaCompRec.Columns.FK_Escola).IsEqualTo(IDEscola).And(G_GuiaCompRec.Columns.NGuia).IsEqualTo(-1 * NumeroGuiaOriginal).And(G_GuiaCompRec.Columns.GuiaEstorno).IsNotEqualTo(0).ExecuteDataSet()
         Dim IDGuia As Integer = 0
         ' Only the first match is used. An ID of 0 means no reversal was found, and the empty list
         ' is returned.
