@@ -32,7 +32,7 @@ Partial Public Class OrcamentoService
             For Each OC As String In CcOficial
                 ' From 2017 the official code is used as given. Before that it is prefixed with
                 ' "252.11.", so "1.2" becomes "2521112".
-                Dim ccOficialLimpo = Replace(If(Ano >= 2017, OC, "252.11." & OC), ".", "")
+                Dim ccOficialLimpo = Replace(If(Ano >= 2017, OC, "252.11." & OC), ".", "").Replace(" ", "")
                 L.AddRange(LPocEnc.Where(Function(x) x._ContaCabimentoCod.StartsWith(ccOficialLimpo)))
                 L.AddRange(LPocEnc.Where(Function(x) x._ContaCompromissoCod.StartsWith(ccOficialLimpo)))
             Next
@@ -73,7 +73,7 @@ Partial Public Class OrcamentoService
                 LPO.AddRange(LPocFC.Where(Function(x) x._ContaCompromissoCod.StartsWith(Replace(CC, ".", ""))))
             End If
             For Each OC As String In CcOficial
-                Dim CCOficialLimpo = Replace(If(Ano >= 2017, OC, "252.11." & OC), ".", "")
+                Dim CCOficialLimpo = Replace(If(Ano >= 2017, OC, "252.11." & OC), ".", "").Replace(" ", "")
                 LPO.AddRange(LPocFC.Where(Function(x) x._ContaCabimentoCod.StartsWith(CCOficialLimpo)))
                 LPO.AddRange(LPocFC.Where(Function(x) x._ContaCompromissoCod.StartsWith(CCOficialLimpo)))
             Next
