@@ -19,20 +19,19 @@ Namespace DAL
         ''' <summary>
         ''' Returns the sections in a fixed order: s4229, s4230, s4231, s4232, s4233, then
         ''' s271000015. Each fixed code is looked up by parent and code. Only the first match is
-        ''' used, so duplicate rows are ignored. If a code is absent, FirstOrDefault gives Nothing
-        ''' and reading _ValorMovimento throws.
+        ''' used, so duplicate rows are ignored. A code that is absent reads as 0.
         ''' </summary>
         Public Function CreateTxLines_Recebimento(tx As List(Of DTOTribunalContasRecebPagam)) As List(Of XElement)
             Dim rtr As List(Of XElement) = New List(Of XElement)
             'preencher campos de soma
-            Dim c2041 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c2041").FirstOrDefault._ValorMovimento
-            Dim c2040 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c2040").FirstOrDefault._ValorMovimento
-            Dim c86 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c86").FirstOrDefault._ValorMovimento
-            Dim c87 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c87").FirstOrDefault._ValorMovimento
-            Dim c88 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c88").FirstOrDefault._ValorMovimento
-            Dim c174 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c174").FirstOrDefault._ValorMovimento
-            Dim c175 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c175").FirstOrDefault._ValorMovimento
-            Dim c176 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c176").FirstOrDefault._ValorMovimento
+            Dim c2041 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c2041").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c2040 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c2040").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c86 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c86").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c87 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c87").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c88 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c88").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c174 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c174").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c175 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c175").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c176 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4229" And x._CodigoRegisto = "c176").Select(Function(x) x._ValorMovimento).FirstOrDefault()
             'criar 4229
             Dim l As XElement = New XElement("s4229")
             ' The formatted amount may carry a comma decimal separator, and the XML needs a dot.
@@ -85,14 +84,14 @@ Namespace DAL
             l.Add(ls4230)
             rtr.Add(l)
 
-            Dim c177 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4231" And x._CodigoRegisto = "c2042").FirstOrDefault._ValorMovimento
+            Dim c177 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4231" And x._CodigoRegisto = "c2042").Select(Function(x) x._ValorMovimento).FirstOrDefault()
             'criar 4231
             l = New XElement("s4231")
             l.Add(New XElement("c2042", Replace(UtilXml.ColocaZerosNasCasasDecimais(c177), ",", ".")))
             rtr.Add(l)
 
-            Dim c91 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4232" And x._CodigoRegisto = "c91").FirstOrDefault._ValorMovimento
-            Dim c92 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4232" And x._CodigoRegisto = "c92").FirstOrDefault._ValorMovimento
+            Dim c91 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4232" And x._CodigoRegisto = "c91").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c92 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4232" And x._CodigoRegisto = "c92").Select(Function(x) x._ValorMovimento).FirstOrDefault()
             'criar 4232
             l = New XElement("s4232")
             l.Add(New XElement("c91", Replace(UtilXml.ColocaZerosNasCasasDecimais(c91), ",", ".")))
@@ -101,16 +100,16 @@ Namespace DAL
 
             ' These use the same c91/c92 codes as s4232, and only the parent s4233 tells them
             ' apart.
-            Dim c262 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4233" And x._CodigoRegisto = "c91").FirstOrDefault._ValorMovimento
-            Dim c263 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4233" And x._CodigoRegisto = "c92").FirstOrDefault._ValorMovimento
+            Dim c262 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4233" And x._CodigoRegisto = "c91").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c263 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s4233" And x._CodigoRegisto = "c92").Select(Function(x) x._ValorMovimento).FirstOrDefault()
             'criar 4233
             l = New XElement("s4233")
             l.Add(New XElement("c91", Replace(UtilXml.ColocaZerosNasCasasDecimais(c262), ",", ".")))
             l.Add(New XElement("c92", Replace(UtilXml.ColocaZerosNasCasasDecimais(c263), ",", ".")))
             rtr.Add(l)
 
-            Dim c1000128 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000015" And x._CodigoRegisto = "c1000128").FirstOrDefault._ValorMovimento
-            Dim c1000130 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000015" And x._CodigoRegisto = "c1000130").FirstOrDefault._ValorMovimento
+            Dim c1000128 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000015" And x._CodigoRegisto = "c1000128").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+            Dim c1000130 As Double = tx.Where(Function(x) x._CodigoRegistoPai = "s271000015" And x._CodigoRegisto = "c1000130").Select(Function(x) x._ValorMovimento).FirstOrDefault()
             'criar 271000015
             l = New XElement("s271000015")
             l.Add(New XElement("c1000128", Replace(UtilXml.ColocaZerosNasCasasDecimais(c1000128), ",", ".")))

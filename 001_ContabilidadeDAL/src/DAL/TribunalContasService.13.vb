@@ -93,7 +93,7 @@ Partial Public Class TribunalContasService
 
         ' Rows are matched on both the parent section and the field code. If several rows match,
         ' only the first is used and the rest are ignored.
-        Dim A_001 = tx.Where(Function(x) x._CodigoRegistoPai = "s4245" And x._CodigoRegisto = "c2054").FirstOrDefault._ValorMovimento
+        Dim A_001 = tx.Where(Function(x) x._CodigoRegistoPai = "s4245" And x._CodigoRegisto = "c2054").Select(Function(x) x._ValorMovimento).FirstOrDefault()
         line = New XElement(XName.Get("s4245"))
         subElement = New XElement(XName.Get("c2054"))
         subElement.Add(Replace(UtilXml.ColocaZerosNasCasasDecimais(A_001), ",", "."))
@@ -102,8 +102,8 @@ Partial Public Class TribunalContasService
 
         ' The codes c91 and c92 appear in both s4246 and s4247. The parent filter is what keeps
         ' the two sections' amounts apart.
-        Dim B_002 = tx.Where(Function(x) x._CodigoRegistoPai = "s4246" And x._CodigoRegisto = "c91").FirstOrDefault._ValorMovimento
-        Dim B_003 = tx.Where(Function(x) x._CodigoRegistoPai = "s4246" And x._CodigoRegisto = "c92").FirstOrDefault._ValorMovimento
+        Dim B_002 = tx.Where(Function(x) x._CodigoRegistoPai = "s4246" And x._CodigoRegisto = "c91").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+        Dim B_003 = tx.Where(Function(x) x._CodigoRegistoPai = "s4246" And x._CodigoRegisto = "c92").Select(Function(x) x._ValorMovimento).FirstOrDefault()
         line = New XElement(XName.Get("s4246"))
         subElement = New XElement(XName.Get("c91"))
         subElement.Add(Replace(UtilXml.ColocaZerosNasCasasDecimais(B_002), ",", "."))
@@ -113,8 +113,8 @@ Partial Public Class TribunalContasService
         line.Add(subElement)
         lx.Add(line)
 
-        Dim B_004 = tx.Where(Function(x) x._CodigoRegistoPai = "s4247" And x._CodigoRegisto = "c91").FirstOrDefault._ValorMovimento
-        Dim B_005 = tx.Where(Function(x) x._CodigoRegistoPai = "s4247" And x._CodigoRegisto = "c92").FirstOrDefault._ValorMovimento
+        Dim B_004 = tx.Where(Function(x) x._CodigoRegistoPai = "s4247" And x._CodigoRegisto = "c91").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+        Dim B_005 = tx.Where(Function(x) x._CodigoRegistoPai = "s4247" And x._CodigoRegisto = "c92").Select(Function(x) x._ValorMovimento).FirstOrDefault()
         line = New XElement(XName.Get("s4247"))
         subElement = New XElement(XName.Get("c91"))
         subElement.Add(Replace(UtilXml.ColocaZerosNasCasasDecimais(B_004), ",", "."))
@@ -124,14 +124,14 @@ Partial Public Class TribunalContasService
         line.Add(subElement)
         lx.Add(line)
 
-        Dim C_006 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c2055").FirstOrDefault._ValorMovimento
-        Dim C_007 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c2040").FirstOrDefault._ValorMovimento
-        Dim C_008 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c86").FirstOrDefault._ValorMovimento
-        Dim C_009 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c87").FirstOrDefault._ValorMovimento
-        Dim C_010 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c88").FirstOrDefault._ValorMovimento
-        Dim C_011_01 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c174").FirstOrDefault._ValorMovimento
-        Dim C_011_02 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c175").FirstOrDefault._ValorMovimento
-        Dim C_011_03 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c176").FirstOrDefault._ValorMovimento
+        Dim C_006 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c2055").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+        Dim C_007 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c2040").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+        Dim C_008 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c86").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+        Dim C_009 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c87").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+        Dim C_010 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c88").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+        Dim C_011_01 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c174").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+        Dim C_011_02 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c175").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+        Dim C_011_03 = tx.Where(Function(x) x._CodigoRegistoPai = "s4248" And x._CodigoRegisto = "c176").Select(Function(x) x._ValorMovimento).FirstOrDefault()
         line = New XElement(XName.Get("s4248"))
         subElement = New XElement(XName.Get("c2055"))
         subElement.Add(Replace(UtilXml.ColocaZerosNasCasasDecimais(C_006), ",", "."))
@@ -175,8 +175,8 @@ Partial Public Class TribunalContasService
 
         ' The taxable (c1000129) and deductible (c1000131) VAT amounts are looked up separately.
         ' Each one is written with the same dot-separator conversion as the other amounts.
-        Dim IVA_ValorTributavel = tx.Where(Function(x) x._CodigoRegistoPai = "s271000016" And x._CodigoRegisto = "c1000129").FirstOrDefault._ValorMovimento
-        Dim IVA_ValorDedutivel = tx.Where(Function(x) x._CodigoRegistoPai = "s271000016" And x._CodigoRegisto = "c1000131").FirstOrDefault._ValorMovimento
+        Dim IVA_ValorTributavel = tx.Where(Function(x) x._CodigoRegistoPai = "s271000016" And x._CodigoRegisto = "c1000129").Select(Function(x) x._ValorMovimento).FirstOrDefault()
+        Dim IVA_ValorDedutivel = tx.Where(Function(x) x._CodigoRegistoPai = "s271000016" And x._CodigoRegisto = "c1000131").Select(Function(x) x._ValorMovimento).FirstOrDefault()
         line = New XElement(XName.Get("s271000016"))
         subElement = New XElement(XName.Get("c1000129"))
         subElement.Add(Replace(UtilXml.ColocaZerosNasCasasDecimais(IVA_ValorTributavel), ",", "."))
