@@ -65,10 +65,11 @@ Namespace DAL
                         row.Try("Total192", 0.0) + row.Try("Total197", 0.0) +
                         row.Try("Total198", 0.0) + row.Try("Total199", 0.0)
 
+                    dValor = UtilService.Arredonda(dValor, 2)
                     If dValor <> 0 Then
                         ' GROUP BY gives one row per funding source, so each key is added once. A
                         ' second row for the same source would make Add throw. Sources whose six
-                        ' totals sum to zero are left out.
+                        ' totals round to zero are left out.
                         Totais.Add(FF, UtilService.Arredonda(dValor, 2))
                     End If
 
@@ -144,7 +145,7 @@ Namespace DAL
                 Dim sDescricao As String = row.Try("Descricao", "")
                 Dim sDesignacao As String = row.Try("Designacao", "")
                 ' Rounds before the zero test, so a total of 0.004 is dropped here. The revenue
-                ' sum tests before rounding, so there it would be added as 0.
+                ' sum also rounds before its zero test, so there it is dropped as well.
                 Dim dTotal As Double = UtilService.Arredonda(row.Try("Total", 0.0), 2)
 
                 If dTotal = 0 Then
