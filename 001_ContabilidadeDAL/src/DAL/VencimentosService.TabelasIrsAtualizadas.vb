@@ -107,9 +107,9 @@ Partial Public Class VencimentosService
 
             Dim SomaGeral As Double = EntFuncao + EntFuncao_Soma_Func123 + EntFuncao_Soma_Func242
             ' The gap for this employee's group goes to the 111 key, unless the 242 amount is
-            ' larger. The 123 key is never picked. If the picked key is an empty string because
-            ' that contribution was zero, no entry has that key.
+            ' larger. The 123 key is picked only when the employee has no 111 or 242 key.
             Dim CodigoPessoalUsado As String = If(EntFuncao >= EntFuncao_Soma_Func242, CodigoEntFuncao, CodigoEntFuncao_Func242)
+            If CodigoPessoalUsado = "" Then CodigoPessoalUsado = If(CodigoEntFuncao <> "", CodigoEntFuncao, If(CodigoEntFuncao_Func242 <> "", CodigoEntFuncao_Func242, CodigoEntFuncao_Func123))
 
             If FlagDocente Then
                 Ent_Patronal_Docente += SomaGeral
@@ -144,10 +144,11 @@ Partial Public Class VencimentosService
             ' larger gap, such as 50.00, goes under its own "CGAD" key. That key holds no "#", so
             ' it cannot clash with an employee key.
             If DiferencaCGAD >= -30 AndAlso DiferencaCGAD <= 30 Then
-                ' If the largest entry's key was never added, a small gap is dropped and booked
-                ' nowhere.
+                ' If the largest entry's key was never added, a small gap goes under the "CGAD" key.
                 If Resultado.ContainsKey(CodigoEntFuncao_Doc) Then
                     Resultado(CodigoEntFuncao_Doc) += DiferencaCGAD
+                Else
+                    Resultado.Add("CGAD", DiferencaCGAD)
                 End If
             Else
                 Resultado.Add("CGAD", DiferencaCGAD)
@@ -160,6 +161,8 @@ Partial Public Class VencimentosService
             If DiferencaCGAND >= -30 AndAlso DiferencaCGAND <= 30 Then
                 If Resultado.ContainsKey(CodigoEntFuncao_NaoDoc) Then
                     Resultado(CodigoEntFuncao_NaoDoc) += DiferencaCGAND
+                Else
+                    Resultado.Add("CGAND", DiferencaCGAND)
                 End If
             Else
                 Resultado.Add("CGAND", DiferencaCGAND)
