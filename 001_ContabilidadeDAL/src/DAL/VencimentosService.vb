@@ -74,8 +74,6 @@ Namespace DAL
                 DTDesp = SQL.Q(SubsonicProviderHelpers.Pessoal, strSql, SQL.Parameter("Ano", Ano))
             End If
 
-            ' Months are processed in ascending order, and that order decides which total wins
-            ' when two months map to the same key.
             For i As Integer = 1 To 12
 
                 ' Rows whose Mes is this month number with a leading 2, 3, 4 or 5 are counted in
@@ -109,14 +107,14 @@ Namespace DAL
                 End If
 
                 ' With ValidaMesPagamento, several months can map to the same key. An existing key
-                ' keeps its value unless this total is nonzero, in which case it is replaced. For
+                ' keeps its value unless this total is nonzero, in which case it is added to it. For
                 ' example, if month 3 moves 50 to key 4 and month 4 then totals 100, key 4 ends at
-                ' 100.
+                ' 150.
                 If ValidaMesPagamento = True Then
                     If Result.ContainsKey(dblMes) Then
                         If dblTotal <> 0 Then
                             ' Every total is rounded to 2 decimals before it is stored.
-                            Result(dblMes) = UtilService.Arredonda(dblTotal, 2)
+                            Result(dblMes) = UtilService.Arredonda(Result(dblMes) + dblTotal, 2)
                         End If
                     Else
                         Result.Add(dblMes, UtilService.Arredonda(dblTotal, 2))
