@@ -419,7 +419,7 @@ Public Class VerificacaoContaCorrService
         Dim lstTRTot As List(Of DTOTransfSubsidiosRecebidos) = lstTSR.FindAll(Function(x) x.TipoReceita = "Total subsídios")
 
         dicResultados.Add("<total TR>", lstTRRec.Sum(Function(x) x.ReceitaRecebida).ToString("n"))
-        dicResultados.Add("<total SR>", lstTRTot.Sum(Function(x) x.ReceitaPrevista).ToString("n"))
+        dicResultados.Add("<total SR>", lstTRTot.Sum(Function(x) x.ReceitaRecebida).ToString("n"))
         dicResultados.Add("<total TSC>", lstTSC.Sum(Function(x) x.DespesasPagas).ToString("n"))
 
         pbar.ReportProgress(14)
