@@ -583,7 +583,7 @@ Namespace DALContab
                         ' never removes an item.
                         Select Case test.Comparison
                             Case SubSonic.Comparison.Equals
-                                If (Not val.Equals(test.ParameterValue)) Then
+                                If (Not Object.Equals(val, test.ParameterValue)) Then
                                     remove = True
                                 End If
                         End Select
