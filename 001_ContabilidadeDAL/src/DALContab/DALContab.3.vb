@@ -23,7 +23,7 @@ Public Class G_GuiaCompRecDescriminadaCollection
                             ' Compares with Object.Equals on the boxed property value, so the
                             ' property type must match the parameter type. For example, an Integer
                             ' 5 is not equal to a Long 5, and that item is removed.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove_Renamed = True
                             End If
 
