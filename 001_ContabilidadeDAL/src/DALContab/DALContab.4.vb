@@ -52,7 +52,7 @@ Namespace DALContab
                                 ' value must have the property's type: an Integer 5 never equals a
                                 ' Long 5. Null columns read back as 0 or 1 Jan 1900, so an Equals
                                 ' 0 condition also keeps rows whose column is null.
-                                If Not propValue.Equals(wh.ParameterValue) Then
+                                If Not System.Object.Equals(propValue, wh.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select
