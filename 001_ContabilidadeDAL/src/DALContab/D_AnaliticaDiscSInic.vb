@@ -31,7 +31,7 @@ Public Class D_AnaliticaDiscSInicCollection
                             ' carry the property's type; a boxed Long 7 never equals an Integer 7.
                             ' With a clause IdEscola = 7, a record holding 9 is dropped and one
                             ' holding 7 stays.
-                            If Not val.Equals(whereClause.ParameterValue) Then
+                            If Not Object.Equals(val, whereClause.ParameterValue) Then
                                 isMatch = True
                             End If
                     End Select
