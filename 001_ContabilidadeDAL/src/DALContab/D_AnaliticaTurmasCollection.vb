@@ -27,7 +27,7 @@ Public Class D_AnaliticaTurmasCollection
                     Dim value As Object = pi.GetValue(item, Nothing)
                     Select Case wt.Comparison
                         Case Comparison.Equals
-                            If Not value.Equals(wt.ParameterValue) Then
+                            If Not Object.Equals(value, wt.ParameterValue) Then
                                 removeItem = True
                             End If
                     End Select
