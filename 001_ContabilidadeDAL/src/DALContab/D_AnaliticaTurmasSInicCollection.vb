@@ -20,7 +20,7 @@ Public Class D_AnaliticaTurmasSInicCollection
                     ' Integer 5 does not match Long 5.
                     Select Case col.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(col.ParameterValue) Then removeItem = True
+                            If Not Object.Equals(val, col.ParameterValue) Then removeItem = True
                     End Select
                 End If
                 If removeItem Then
