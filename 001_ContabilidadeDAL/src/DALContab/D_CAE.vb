@@ -33,7 +33,7 @@ Public Class D_CAECollection
                         Case SubSonic.Comparison.Equals
                             ' Equals on boxed values also compares their types: an Integer 5 does
                             ' not equal a Long 5, so the item is dropped.
-                            If Not val.Equals(whereClause.ParameterValue) Then
+                            If Not Object.Equals(val, whereClause.ParameterValue) Then
                                 removeItem = True
                             End If
 
