@@ -30,7 +30,7 @@ Public Class D_CentroCustosCollection
                         Case SubSonic.Comparison.Equals
                             ' Boxed Equals also matches on type, so the clause value must have the
                             ' property's exact type.
-                            If Not val.Equals(whereClause.ParameterValue) Then
+                            If Not Object.Equals(val, whereClause.ParameterValue) Then
                                 removeItem = True
                             End If
 
