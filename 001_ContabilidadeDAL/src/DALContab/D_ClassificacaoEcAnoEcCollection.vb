@@ -25,7 +25,7 @@ Public Class D_ClassificacaoEcAnoEcCollection
                         Case SubSonic.Comparison.Equals
                             ' Boxed Equals needs matching types: Integer 5 never equals Long 5.
                             ' Only Equals conditions remove rows.
-                            If Not colValue.Equals(col.ParameterValue) Then
+                            If Not Object.Equals(colValue, col.ParameterValue) Then
                                 remove = true
                             End If
                     End Select
