@@ -34,7 +34,7 @@ Public Class D_ClassificacaoEconomicaCollection
                     Dim propertyValue As Object = val.GetValue(item, Nothing)
                     Select Case wc.Comparison
                         Case Comparison.Equals
-                            If Not propertyValue.Equals(wc.ParameterValue) Then
+                            If Not Object.Equals(propertyValue, wc.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
