@@ -30,7 +30,7 @@ Public Class D_ColunaCaixaCollection
                     ' Only Equals is evaluated. Other comparison types never remove an item.
                     Select Case whereClause.Comparison
                         Case Comparison.Equals
-                            If Not (val.Equals(whereClause.ParameterValue)) Then
+                            If Not (Object.Equals(val, whereClause.ParameterValue)) Then
                                 removeItem = True
                             End If
                     End Select
