@@ -28,7 +28,7 @@ Public Class D_ConfiguracaoCollection
                         ' Only equality is checked; conditions with any other comparison never
                         ' remove an item.
                         Case Comparison.Equals
-                            If Not value.Equals(condition.ParameterValue) Then
+                            If Not Object.Equals(value, condition.ParameterValue) Then
                                 shouldRemove = True
                             End If
                         Case Else
