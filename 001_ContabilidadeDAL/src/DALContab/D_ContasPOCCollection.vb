@@ -31,7 +31,7 @@ Public Partial Class D_ContasPOCCollection
                         Case Comparison.Equals
                             ' Equals compares type too, so the parameter must match the property's
                             ' type exactly.
-                            If Not val.Equals(where.ParameterValue) Then fail = True
+                            If Not Object.Equals(val, where.ParameterValue) Then fail = True
                     End Select
                 End If
                 If fail Then
