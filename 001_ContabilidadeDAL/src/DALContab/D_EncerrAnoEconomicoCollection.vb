@@ -19,7 +19,7 @@ Namespace DALContab
                             Case Comparison.Equals
                                 ' Equals also compares types, so an Integer 2020 does not match a
                                 ' Long 2020. The list is filtered in place.
-                                If Not itemValue.Equals(whereItem.ParameterValue) Then
+                                If Not Object.Equals(itemValue, whereItem.ParameterValue) Then
                                     remove = True
                                 End If
                             Case Else
