@@ -25,7 +25,7 @@ Public Class D_EncerramentoLiquidacaoCollection
                         Case Comparison.Equals
                             ' Object.Equals compares boxed values, so ParameterValue must have the
                             ' property's exact type; a Long 5 never equals an Integer 5.
-                            If Not val.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
