@@ -26,7 +26,7 @@ Namespace DALContab
                         Select Case col.Comparison
 
                             Case SubSonic.Comparison.Equals
-                                If Not value.Equals(col.ParameterValue) Then
+                                If Not Object.Equals(value, col.ParameterValue) Then
                                     remove = True
                                 End If
 
