@@ -38,7 +38,7 @@ Public Class D_ExpIGEEFE_PropOrcCollection
                             ' FK_Escola = 0 therefore also keeps rows whose school is NULL. Equals
                             ' on boxed values compares type too, so the criterion value must have
                             ' the property's exact type: an Integer 5 does not equal a Long 5.
-                            If Not val.Equals(wh.ParameterValue) Then
+                            If Not Object.Equals(val, wh.ParameterValue) Then
                                 found = True
                             End If
                     End Select
