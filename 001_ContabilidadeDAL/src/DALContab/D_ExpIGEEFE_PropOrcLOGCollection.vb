@@ -28,7 +28,7 @@ Public Class D_ExpIGEEFE_PropOrcLOGCollection
                             ' Only Equals criteria are checked, and any one mismatch removes the
                             ' row. The criterion value must have the property's exact type to
                             ' compare equal.
-                            If Not val.Equals(wh.ParameterValue) Then
+                            If Not Object.Equals(val, wh.ParameterValue) Then
                                 found = True
                             End If
                     End Select
