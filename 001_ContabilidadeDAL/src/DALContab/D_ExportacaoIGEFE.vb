@@ -51,7 +51,7 @@ Public Class D_ExportacaoIGEFECollection
                             ' A mismatch, not a match, flags the item for removal. For example,
                             ' with a condition Ano = 2015, an item with Ano 2014 is removed and
                             ' one with 2015 stays.
-                            If Not value.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(value, w.ParameterValue) Then
                                 match = True
                             End If
                     End Select
