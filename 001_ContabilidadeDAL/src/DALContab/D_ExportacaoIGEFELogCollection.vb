@@ -46,7 +46,7 @@ Public Class D_ExportacaoIGEFELogCollection
                     Select Case w.Comparison
                         Case Comparison.Equals
                             ' A mismatch marks the item for removal.
-                            If Not value.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(value, w.ParameterValue) Then
                                 match = True
                             End If
                     End Select
