@@ -40,7 +40,7 @@ Public Class D_ExportacaoMISICollection
                             ' property with value 5 matches a parameter of 5 as Integer, but not 5
                             ' as Long. Nullable integer columns read as 0, so a clause FK_Escola =
                             ' 0 also keeps rows where FK_Escola is null.
-                            If Not val.Equals(whereClause.ParameterValue) Then
+                            If Not Object.Equals(val, whereClause.ParameterValue) Then
                                 bit_remove = True
                             End If
                     End Select
