@@ -34,7 +34,7 @@ Namespace DALContab
                             Case SubSonic.Comparison.Equals
                                 ' Equals also compares boxed types, so the parameter must have the
                                 ' property's exact type to match.
-                                If Not val.Equals(whereClause.ParameterValue) Then
+                                If Not Object.Equals(val, whereClause.ParameterValue) Then
                                     bit_remove = True
                                 End If
                         End Select
