@@ -33,7 +33,7 @@ Namespace DALContab
 							Case SubSonic.Comparison.Equals
 								' A differing value sets isMatch and removes the item. Types must
 								' match too, so 3 and 3L differ.
-								If Not val.Equals(where.ParameterValue) Then
+								If Not Object.Equals(val, where.ParameterValue) Then
 									isMatch = True
 								End If
 						End Select
