@@ -31,7 +31,7 @@ Public Class D_FolioDuodecimosDiscriminacaoCollection
                         Case Comparison.Equals
                             ' Equals on boxed values also compares their types, so Integer 5 does
                             ' not match Long 5.
-                            If Not value.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(value, where.ParameterValue) Then
                                 remove = True
                             End If
 
