@@ -31,7 +31,7 @@ Namespace DALContab
                             Case SubSonic.Comparison.Equals
                                 ' Boxed Equals also compares types, so an Integer 5 against a Long
                                 ' 5 is unequal and the item is removed.
-                                If Not compareTo.Equals(test.ParameterValue) Then
+                                If Not Object.Equals(compareTo, test.ParameterValue) Then
                                     doRemove = True
                                 End If
                                 Exit Select
