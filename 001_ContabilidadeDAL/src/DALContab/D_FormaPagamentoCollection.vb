@@ -34,7 +34,7 @@ Namespace DALContab
 								' Only Equals conditions are tested. An item that differs from any
 								' one of them is removed, and its remaining conditions are
 								' skipped.
-								If Not (val.Equals(wh.ParameterValue)) Then
+								If Not (Object.Equals(val, wh.ParameterValue)) Then
 									match = True
 								End If
 						End Select
