@@ -35,7 +35,7 @@ Namespace DALContab
 		                ' Only Equals conditions are applied; any other comparison leaves the item
 		                ' in the list.
 		                Case SubSonic.Comparison.Equals
-		                    If Not pValue.Equals(colFilter.ParameterValue) Then
+		                    If Not Object.Equals(pValue, colFilter.ParameterValue) Then
 		                        bRemove = True
 		                    End If
 		                    
