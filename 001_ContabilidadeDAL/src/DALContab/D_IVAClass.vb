@@ -37,7 +37,7 @@ Namespace DALContab
                                 ' Boxed values are compared without type conversion, so the
                                 ' parameter must have the property's own type: an Integer 5 does
                                 ' not equal a Long 5.
-                                If Not val.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(val, w.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select
