@@ -33,7 +33,7 @@ Namespace DALContab
                             Case Comparison.Equals
                                 ' Equals on boxed values also compares types. An Integer 5 does
                                 ' not equal a Long 5, so the item is removed.
-                                If Not val.Equals(test.ParameterValue) Then
+                                If Not Object.Equals(val, test.ParameterValue) Then
                                     remove = True
                                 End If
                             Case Else
