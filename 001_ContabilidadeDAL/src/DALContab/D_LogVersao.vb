@@ -673,7 +673,7 @@ Public Class D_MesesAnoEconomicoCollection
                             ' Object.Equals compares the boxed values, so a condition value must
                             ' have the same type as the property. An Integer property holding 5
                             ' does not equal a Long 5, and that item is removed.
-                            If Not testVal.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(testVal, where.ParameterValue) Then
                                 bRemove = True
                             End If
                     End Select
