@@ -32,7 +32,7 @@ Namespace DALContab
 						' comparison leaves the item in the collection.
 						Select Case where.Comparison
 							Case SubSonic.Comparison.Equals
-								If Not val.Equals(where.ParameterValue) Then
+								If Not Object.Equals(val, where.ParameterValue) Then
 									removeItem = True
 								End If
 								Exit Select
