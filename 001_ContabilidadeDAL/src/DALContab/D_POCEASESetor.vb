@@ -38,7 +38,7 @@ Public Class D_POCEASESetorCollection
                             ' Object.Equals also compares the boxed types. An Integer 5 tested
                             ' against a Long 5 or the string "5" counts as different, and the item
                             ' is removed.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select
