@@ -28,7 +28,7 @@ Public Class D_POCEASESetorEscolaCollection
                     ' Only Equals conditions can remove an item; any other comparison keeps it.
                     Select Case test.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(test.ParameterValue) Then
+                            If Not Object.Equals(val, test.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
