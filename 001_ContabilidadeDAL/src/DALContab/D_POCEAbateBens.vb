@@ -31,7 +31,7 @@ Public Class D_POCEAbateBensCollection
                             ' never equals a Long or a String holding the same number. Nullable
                             ' columns read as 0 when null, so a filter on Ano = 0 also keeps rows
                             ' whose Ano is null.
-                            If Not Value.Equals(coll.ParameterValue) Then
+                            If Not Object.Equals(Value, coll.ParameterValue) Then
                                 remove = True
                             End If
                             Exit Select
