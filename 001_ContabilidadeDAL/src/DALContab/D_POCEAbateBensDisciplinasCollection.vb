@@ -22,7 +22,7 @@ Public Class D_POCEAbateBensDisciplinasCollection
                     Dim compare As Comparison = colD_POCEAbateBensDisciplinas.Comparison
                     Select Case compare
                         Case SubSonic.Comparison.Equals
-                            If Not Value.Equals(colD_POCEAbateBensDisciplinas.ParameterValue) Then
+                            If Not Object.Equals(Value, colD_POCEAbateBensDisciplinas.ParameterValue) Then
                                 remove = True
                             End If
                             Exit Select
