@@ -37,7 +37,7 @@ Namespace DALContab
 
                                 ' Object.Equals also compares types, so a boxed Integer 5 does not
                                 ' equal a Long 5. ParameterValue must have the property's type.
-                                If Not val.Equals(wh.ParameterValue) Then
+                                If Not Object.Equals(val, wh.ParameterValue) Then
                                     shouldDelete = True
                                 End If
                         End Select
