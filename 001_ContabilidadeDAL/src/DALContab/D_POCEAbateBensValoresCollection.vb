@@ -20,7 +20,7 @@ Public Class D_POCEAbateBensValoresCollection
                         Case SubSonic.Comparison.Equals
                             ' Only Equals conditions are applied. An item failing any one of them
                             ' is removed, and conditions with other comparisons keep the item.
-                            If Not val.Equals(where.ParameterValue) Then remove = True
+                            If Not Object.Equals(val, where.ParameterValue) Then remove = True
                     End Select
                 End If
                 If remove Then
