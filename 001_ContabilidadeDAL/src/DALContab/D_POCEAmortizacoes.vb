@@ -49,7 +49,7 @@ Namespace DALContab
 								' property does not match a Long parameter of the same value.
 								' Nullable columns read as 0 or 1900-01-01 here, so filtering
 								' FK_Escola = 0 also keeps rows whose FK_Escola is null.
-								If Not propertyVal.Equals(w.ParameterValue) Then
+								If Not Object.Equals(propertyVal, w.ParameterValue) Then
 									bRemove = True
 								End If
 						End Select
