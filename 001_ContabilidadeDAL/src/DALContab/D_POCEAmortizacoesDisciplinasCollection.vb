@@ -36,7 +36,7 @@ Namespace DALContab
 						Select Case w.Comparison
 							
 							Case Comparison.Equals
-								If Not propertyVal.Equals(w.ParameterValue) Then
+								If Not Object.Equals(propertyVal, w.ParameterValue) Then
 									bRemove = True
 								End If
 						End Select
