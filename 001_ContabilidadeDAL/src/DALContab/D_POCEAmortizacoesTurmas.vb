@@ -32,7 +32,7 @@ Public Class D_POCEAmortizacoesValoresCollection
                             ' Comparison uses Object.Equals on the boxed value, so the parameter
                             ' must have the same type as the property. An Integer 5 matches, but a
                             ' Long 5 or the string "5" does not.
-                            If Not val.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 remove = True
                             End If
                         Case Else
