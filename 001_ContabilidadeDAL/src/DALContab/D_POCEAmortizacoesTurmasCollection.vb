@@ -36,7 +36,7 @@ Public Class D_POCEAmortizacoesTurmasCollection
                         Case Comparison.Equals
                             ' Object.Equals is type-sensitive, so a boxed Integer 5 does not equal
                             ' a Long 5.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove = True
                             End If
                             Exit Select
