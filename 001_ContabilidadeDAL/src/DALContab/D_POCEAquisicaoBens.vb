@@ -29,7 +29,7 @@ Public Class D_POCEAquisicaoBensCollection
                             ' so a Long or String parameter never matches. Null columns read as 0
                             ' or 1900-01-01 through their properties, so a condition on those
                             ' values keeps null rows.
-                            If Not val.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(val, Where.ParameterValue) Then
                                 remove = True
                             End If
                         ' Any comparison other than Equals is ignored here and never removes an
