@@ -23,7 +23,7 @@ Public Class D_POCEAquisicaoBensValoresCollection
                         Case SubSonic.Comparison.Equals
                             ' This is an exact-type match: a boxed Integer equals only an Integer
                             ' parameter.
-                            If Not val.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(val, Where.ParameterValue) Then
                                 remove = True
                             End If
                         ' Comparisons other than Equals leave items in place.
