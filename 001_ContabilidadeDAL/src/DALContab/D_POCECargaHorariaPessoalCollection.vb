@@ -24,7 +24,7 @@ Namespace DALContab
                         Dim value As Object = propInfo.GetValue(item, Nothing)
                         Select Case w.Comparison
                             Case SubSonic.Comparison.Equals
-                                If Not value.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(value, w.ParameterValue) Then
                                     remove = True
                                 End If
                                 Exit Select
