@@ -25,7 +25,7 @@ Public Partial Class D_POCECargaHorariaPessoalDisciplinasCollection
                     Dim val As Object = piInfo.GetValue(item, Nothing)
                     Select Case whereItem.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(whereItem.ParameterValue) Then
+                            If Not System.Object.Equals(val, whereItem.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
