@@ -35,7 +35,7 @@ Public Class D_POCECustAuxTipoEnsEscolaCollection
                         Case Comparison.Equals
                             ' Equals on boxed values also compares types, so the parameter must
                             ' have the property's type; an Integer 5 does not equal a Long 5.
-                            If Not val.Equals(col.ParameterValue) Then
+                            If Not Object.Equals(val, col.ParameterValue) Then
                                 removeItem = True
                             End If
                         Case Else
