@@ -27,7 +27,7 @@ Public Class D_POCECustAuxTipoEnsEscolaCustoCollection
                     ' Only Equals conditions remove items; others leave them in place.
                     Select Case col.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(col.ParameterValue) Then
+                            If Not Object.Equals(val, col.ParameterValue) Then
                                 removeItem = True
                             End If
                         Case Else
