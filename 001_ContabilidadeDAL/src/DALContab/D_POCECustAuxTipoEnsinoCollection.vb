@@ -32,7 +32,7 @@ Public Class D_POCECustAuxTipoEnsinoCollection
                             ' Object.Equals compares boxed values by runtime type, so an Integer
                             ' property never equals a Long parameter. Only Equals conditions
                             ' remove items.
-                            If Not testVal.Equals(wh.ParameterValue) Then
+                            If Not Object.Equals(testVal, wh.ParameterValue) Then
                                 shouldDelete = True
                             End If
                     End Select
