@@ -635,7 +635,7 @@ Namespace DALContab
                                 ' Equals on boxed values compares type as well as value. An
                                 ' Integer property holding 5 compared with a Long parameter of 5
                                 ' is not equal, so that item is removed.
-                                If Not value.Equals(where.ParameterValue) Then
+                                If Not Object.Equals(value, where.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select
