@@ -37,7 +37,7 @@ Public Class D_POCECustosNaoImputCollection
                         Case SubSonic.Comparison.Equals
                             ' Boxed Equals also compares types, so Integer 5 does not equal Long
                             ' 5.
-                            If Not value.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(value, w.ParameterValue) Then
                                 remove = True
                             End If
 
