@@ -26,7 +26,7 @@ Public Class D_POCECustosNaoImputTipoEnsinoCollection
                     ' type, so a Long 5 does not match an Integer 5.
                     Select Case condition.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(condition.ParameterValue) Then
+                            If Not Object.Equals(val, condition.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select
