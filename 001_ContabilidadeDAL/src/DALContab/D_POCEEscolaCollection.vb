@@ -28,7 +28,7 @@ Public Class D_POCEEscolaCollection
                     ' parameter value. Other comparisons keep every item.
                     Select Case where.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not propVal.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(propVal, where.ParameterValue) Then
                                 match = True
                             End If
                         Case Else
