@@ -31,7 +31,7 @@ Public Class D_POCEEscolaTipoEnsinoCollection
                     Dim val As Object = propertyInfo.GetValue(item, Nothing)
                     Select Case whereClause.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(whereClause.ParameterValue) Then
+                            If Not Object.Equals(val, whereClause.ParameterValue) Then
                                 foundMatch = True
                             End If
                     End Select
