@@ -35,7 +35,7 @@ Namespace DALContab
                         Dim testValue As Object = prop.GetValue(item, Nothing)
                         Select Case w.Comparison
                             Case Comparison.Equals
-                                If testValue.Equals(w.ParameterValue) = False Then
+                                If Object.Equals(testValue, w.ParameterValue) = False Then
                                     bRemove = True
                                 End If
                         End Select
