@@ -31,7 +31,7 @@ Public Class D_POCEEscolaTurmaDisciplinaCollection
                         Case Comparison.Equals
                             ' Object.Equals also compares type: an Integer 5 does not equal a Long
                             ' 5.
-                            If Not (val.Equals(testWhere.ParameterValue)) Then
+                            If Not (Object.Equals(val, testWhere.ParameterValue)) Then
                                 removeItem = True
                             End If
                     End Select
