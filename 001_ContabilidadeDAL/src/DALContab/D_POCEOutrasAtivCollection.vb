@@ -26,7 +26,7 @@ Public Class D_POCEOutrasAtivCollection
                     Select Case where.Comparison
                         Case SubSonic.Comparison.Equals
                             ' check for equality
-                            If Not val.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
