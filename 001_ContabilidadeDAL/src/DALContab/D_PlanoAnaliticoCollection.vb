@@ -22,7 +22,7 @@ Namespace DALContab
                         ' in place.
                         Select Case condition.Comparison
                             Case SubSonic.Comparison.Equals
-                                If Not value.Equals(condition.ParameterValue) Then
+                                If Not Object.Equals(value, condition.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
