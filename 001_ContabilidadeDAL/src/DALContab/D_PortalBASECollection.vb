@@ -25,7 +25,7 @@ Namespace DALContab
 						Dim val As Object = p.GetValue(item, Nothing)
 						Select Case whereClause.Comparison
 							Case SubSonic.Comparison.Equals
-								If Not val.Equals(whereClause.ParameterValue) Then
+								If Not Object.Equals(val, whereClause.ParameterValue) Then
 									removeItem = True
 								End If
 						End Select
