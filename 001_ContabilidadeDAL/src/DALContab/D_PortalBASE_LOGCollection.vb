@@ -37,7 +37,7 @@ Public Class D_PortalBASE_LOGCollection
                     Select Case colValue.Comparison
 
                         Case Comparison.Equals
-                            If Not val.Equals(colValue.ParameterValue) Then
+                            If Not Object.Equals(val, colValue.ParameterValue) Then
                                 remove = True
                             End If
 
