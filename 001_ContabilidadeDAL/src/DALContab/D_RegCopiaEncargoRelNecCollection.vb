@@ -28,7 +28,7 @@ Public Class D_RegCopiaEncargoRelNecCollection
                     Dim propValue As Object = property_.GetValue(item, Nothing)
                     Select Case whereClause.Comparison
                         Case Comparison.Equals
-                            If (Not propValue.Equals(whereClause.ParameterValue)) Then
+                            If (Not Object.Equals(propValue, whereClause.ParameterValue)) Then
                                 isMatch = True
                             End If
                     End Select
