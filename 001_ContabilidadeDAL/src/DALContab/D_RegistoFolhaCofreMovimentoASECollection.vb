@@ -24,7 +24,7 @@ Public Class D_RegistoFolhaCofreMovimentoASECollection
                     Dim compare As Comparison = w.Comparison
                     Select Case compare
                         Case Comparison.Equals
-                            If Not (val.Equals(w.ParameterValue)) Then
+                            If Not (Object.Equals(val, w.ParameterValue)) Then
                                 isMatch = False
                             End If
                     End Select
