@@ -24,7 +24,7 @@ Namespace DALContab
 						' Only Equals conditions remove rows; other comparisons keep everything.
 						Select Case w.Comparison
 							Case Comparison.Equals
-								If Not val.Equals(w.ParameterValue) Then
+								If Not Object.Equals(val, w.ParameterValue) Then
 									remove = True
 								End If
 						End Select
