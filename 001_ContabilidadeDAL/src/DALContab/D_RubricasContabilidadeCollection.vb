@@ -34,7 +34,7 @@ Namespace DALContab
                                 ' Equals uses the property value's own type. An Integer property
                                 ' holding 5 does not equal a Long 5 or the string "5", so that
                                 ' item is removed.
-                                If Not val.Equals(Where.ParameterValue) Then
+                                If Not Object.Equals(val, Where.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
