@@ -37,7 +37,7 @@ Namespace DALContab
                             Case SubSonic.Comparison.Equals
                                 ' Object.Equals on the boxed value needs ParameterValue of the
                                 ' property's exact type: an Integer 5 does not equal a Long 5.
-                                If Not val.Equals(col.ParameterValue) Then
+                                If Not Object.Equals(val, col.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
