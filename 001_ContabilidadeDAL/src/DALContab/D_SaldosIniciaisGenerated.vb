@@ -48,7 +48,7 @@ Namespace DALContab
                                 ' of 2020 does not equal a Long 2020 or the string "2020". Values
                                 ' come through the properties, so a NULL AnoEconomico compares as
                                 ' 0 and a NULL date as 1 Jan 1900.
-                                If Not colValue.Equals(col.ParameterValue) Then
+                                If Not Object.Equals(colValue, col.ParameterValue) Then
                                     remove = True
                                 End If
 
