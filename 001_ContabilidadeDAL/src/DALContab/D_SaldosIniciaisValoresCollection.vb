@@ -39,7 +39,7 @@ Namespace DALContab
                             Case SubSonic.Comparison.Equals
                                 ' Boxed Equals also compares types, so the parameter value must
                                 ' have the property's exact type.
-                                If Not colValue.Equals(col.ParameterValue) Then
+                                If Not Object.Equals(colValue, col.ParameterValue) Then
                                     remove = True
                                 End If
 
