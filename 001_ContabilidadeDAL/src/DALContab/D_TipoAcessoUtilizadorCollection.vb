@@ -37,7 +37,7 @@ Partial Public Class D_TipoAcessoUtilizadorCollection
                         Case Comparison.Equals
                             ' Equals on a boxed value also compares types, so the parameter must
                             ' have the property's exact type.
-                            If Not val.Equals(wh.ParameterValue) Then
+                            If Not Object.Equals(val, wh.ParameterValue) Then
                                 shouldDelete = True
                             End If
                     End Select
