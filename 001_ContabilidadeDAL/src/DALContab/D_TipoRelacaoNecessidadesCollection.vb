@@ -31,7 +31,7 @@ Public Class D_TipoRelacaoNecessidadesCollection
                     ' the item.
                     Select Case test.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not itemValue.Equals(test.ParameterValue) Then shouldRemove = True
+                            If Not Object.Equals(itemValue, test.ParameterValue) Then shouldRemove = True
                     End Select
                 End If
 
