@@ -39,7 +39,7 @@ Public Class D_VersaoCollection
                     Dim val As Object = runProp.GetValue(item, Nothing)
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 shouldDelete = True
                             End If
                     End Select
