@@ -868,7 +868,7 @@ Namespace DALContab
                                 ' Object.Equals compares the boxed runtime types as well as the
                                 ' values. An Integer property holding 5 does not equal a parameter
                                 ' of Long 5, so the parameter must have the property's exact type.
-                                If Not compare.Equals(whereItem.ParameterValue) Then bRemove = True
+                                If Not Object.Equals(compare, whereItem.ParameterValue) Then bRemove = True
                         End Select
 
                     End If
