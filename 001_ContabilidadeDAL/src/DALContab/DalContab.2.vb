@@ -796,7 +796,7 @@ Namespace DALContab
                                 ' The property value is compared with Object.Equals, so the boxed
                                 ' types must match as well as the values. For example, an Integer
                                 ' 5 is not equal to a Long 5, and that item is removed.
-                                If (Not val.Equals(colValue.ParameterValue)) Then
+                                If (Not Object.Equals(val, colValue.ParameterValue)) Then
                                     Me.Remove(item)
                                     Exit For
                                 End If
