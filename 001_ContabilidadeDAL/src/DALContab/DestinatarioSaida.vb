@@ -35,7 +35,7 @@ Public Class D_DestinatarioSaidaCollection
                             ' This compares boxed values, so the types must match as well. For
                             ' example, Int32 5 against Int64 5 is not equal, and the item is
                             ' removed.
-                            If Not val.Equals(col.ParameterValue) Then
+                            If Not Object.Equals(val, col.ParameterValue) Then
                                 removeItem = True
                             End If
                     End Select
