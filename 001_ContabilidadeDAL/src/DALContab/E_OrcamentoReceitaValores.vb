@@ -644,7 +644,7 @@ Namespace DALContab
 								' property compared with a Long parameter of 5 is not equal and
 								' the item is removed. The parameter must carry the property's own
 								' type.
-								If Not val.Equals(w.ParameterValue) Then
+								If Not Object.Equals(val, w.ParameterValue) Then
 									shouldRemove = True
 								End If
 						End Select
