@@ -31,7 +31,7 @@ Namespace DALContab
 						' everything.
 						Select Case w.Comparison
 							Case SubSonic.Comparison.Equals
-								If Not val.Equals(w.ParameterValue) Then
+								If Not Object.Equals(val, w.ParameterValue) Then
 									removeItem = True
 								End If
 						End Select
