@@ -31,7 +31,7 @@ Namespace DALContab
                         Case Comparison.Equals
                             ' The comparison uses Object.Equals, so the types must match. A boxed
                             ' Integer 5 does not equal a boxed Long 5, and the item is removed.
-                            If Not val.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(val, Where.ParameterValue) Then
                                 remove = True
                             End If
                         End Select
