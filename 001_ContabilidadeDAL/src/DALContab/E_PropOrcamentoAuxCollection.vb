@@ -41,7 +41,7 @@ Public Class E_PropOrcamentoAuxCollection
                             ' Object.Equals also compares types: an Integer 5 against a
                             ' ParameterValue of "5" or of a Long 5 is not equal, and the item is
                             ' removed.
-                            If Not val.Equals(test.ParameterValue) Then remove = True
+                            If Not Object.Equals(val, test.ParameterValue) Then remove = True
 
                     End Select
 
