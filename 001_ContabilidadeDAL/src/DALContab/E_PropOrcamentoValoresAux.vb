@@ -39,7 +39,7 @@ Namespace DALContab
                                 ' Object.Equals on boxed values also compares types, so the
                                 ' parameter must have the property's type. For example, an Integer
                                 ' property holding 5 matches a boxed Integer 5, but not 5L or 5.0.
-                                If Not val.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(val, w.ParameterValue) Then
                                     compare = True
                                 End If
                         End Select
