@@ -21,7 +21,7 @@ Public Class F_FornecedorApagadoCollection
                     ' Only Equals conditions can exclude an item; other comparisons keep it.
                     Select Case w.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 [match] = False
                             End If
                             Exit Select
