@@ -34,7 +34,7 @@ Namespace DALContab
                             Case SubSonic.Comparison.Equals
                                 ' The parameter must box to the property's exact type for Equals
                                 ' to match.
-                                If Not val.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(val, w.ParameterValue) Then
                                     compare = True
                                 End If
                         End Select
