@@ -43,7 +43,7 @@ Public Class M_SalaCollection
                         Case Comparison.Equals
                             ' Compares with Object.Equals, so the boxed types must match: an
                             ' Integer 1 does not equal a Long 1.
-                            If Not itemValue.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(itemValue, Where.ParameterValue) Then
                                 ThinksRemove = True
                             End If
                     End Select
