@@ -23,7 +23,7 @@ Namespace DALContab
                         ' it.
                         Select Case where.Comparison
                             Case Comparison.Equals
-                                If Not propertyValue.Equals(where.ParameterValue) Then
+                                If Not Object.Equals(propertyValue, where.ParameterValue) Then
                                     remove = True
                                 End If
                                 Exit Select
