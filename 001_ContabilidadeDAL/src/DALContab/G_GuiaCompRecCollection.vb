@@ -25,7 +25,7 @@ Namespace DALContab
 						' Only Equals conditions can drop a record; other comparisons keep it.
 						Select Case w.Comparison
   						Case Comparison.Equals
-  							If Not val.Equals(w.ParameterValue) Then
+  							If Not Object.Equals(val, w.ParameterValue) Then
 								remove = true
 							End If
 						End Select
