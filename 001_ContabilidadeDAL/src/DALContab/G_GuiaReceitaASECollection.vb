@@ -31,7 +31,7 @@ Public Class G_GuiaReceitaASECollection
                     Case Comparison.Equals
                         ' match means a mismatch, so a record whose value differs is removed;
                         ' other comparison types never remove anything.
-                        If Not val.Equals(w.ParameterValue) Then match = True
+                        If Not Object.Equals(val, w.ParameterValue) Then match = True
                         
                 End Select
                 
