@@ -39,7 +39,7 @@ Namespace DALContab
                                 ' must have the property's exact type: an Int32 of 5 does not
                                 ' match a Long of 5. A nullable column that reads as 0 matches a
                                 ' parameter of 0 even when the stored value is null.
-                                If Not val.Equals(col.ParameterValue) Then
+                                If Not Object.Equals(val, col.ParameterValue) Then
                                     removeItem = True
                                 End If
                         End Select
