@@ -28,7 +28,7 @@ Namespace DALContab
                         Select Case col.Comparison
                             Case Comparison.Equals
                                 ' Values must have the exact same type to compare equal.
-                                If Not val.Equals(col.ParameterValue) Then
+                                If Not Object.Equals(val, col.ParameterValue) Then
                                     removeItem = True
                                 End If
                         End Select
