@@ -29,7 +29,7 @@ Public Class G_GuiaReceitaPOCHCollection
                         Case Comparison.Equals
                             ' Equals on boxed values also compares types, so an Integer 5 does not
                             ' match a Long 5.
-                            If Not val.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(val, Where.ParameterValue) Then
                                 shouldRemove = True
 										End If
                                     End Select
