@@ -34,7 +34,7 @@ Namespace DALContab
 						' in place.
 						Select Case Where.Comparison
 							Case SubSonic.Comparison.Equals
-								If Not val.Equals(Where.ParameterValue) Then
+								If Not Object.Equals(val, Where.ParameterValue) Then
 									remove = True
 								End If
 						End Select
