@@ -28,7 +28,7 @@ Public Class G_GuiaRepSaldosDiscriminadaCollection
 					' Only Equals conditions can remove a record; other comparisons keep it.
 					Select Case w.Comparison
 						Case Comparison.Equals
-							If Not val.Equals(w.ParameterValue) Then
+							If Not Object.Equals(val, w.ParameterValue) Then
 								remove = True
 							End If
 					End Select
