@@ -39,7 +39,7 @@ Public Class G_GuiasValoresReceitasAnosCollection
                             ' not equal a Long 5, so a condition with a differently typed value
                             ' removes every item. Nullable getters return 0 for null, so a
                             ' condition of 0 keeps null rows as well.
-                            If Not value.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(value, where.ParameterValue) Then
                                 ' Despite its name, isMatch is True when the item fails the
                                 ' condition.
                                 isMatch = True
