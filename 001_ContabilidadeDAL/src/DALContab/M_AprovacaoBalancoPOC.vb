@@ -30,7 +30,7 @@ Public Class M_AprovacaoContasCollection
                             ' Object.Equals compares the boxed values with their types, so an
                             ' Integer 5 and a Long 5 do not count as equal and the item is
                             ' removed.
-                            If Not val.Equals(wh.ParameterValue) Then
+                            If Not Object.Equals(val, wh.ParameterValue) Then
                                 removeItem = True
                             End If
                     End Select
