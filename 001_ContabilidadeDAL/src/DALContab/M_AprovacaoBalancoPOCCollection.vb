@@ -28,7 +28,7 @@ Public Class M_AprovacaoBalancoPOCCollection
                         Case Comparison.Equals
                             ' Boxed Equals compares types too, so a value of another numeric type
                             ' never matches.
-                            If Not value.Equals(where.ParameterValue) Then
+                            If Not System.Object.Equals(value, where.ParameterValue) Then
                                 isMatch = True
                             End If
                     End Select
