@@ -38,7 +38,7 @@ Namespace DALContab
                                 ' Object.Equals compares boxed values, so the condition value must
                                 ' be of the property's type; boxed Integer 5 does not equal boxed
                                 ' Long 5. A null date column reads as 1900-01-01 here.
-                                If Not val.Equals(whereItem.ParameterValue) Then
+                                If Not Object.Equals(val, whereItem.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
