@@ -29,7 +29,7 @@ Namespace DALContab
 						If pi.CanRead Then
 							Dim val As Object = pi.GetValue(obj, Nothing)
 							If binding.Comparison = Comparison.Equals Then
-								If Not val.Equals(binding.ParameterValue) Then
+								If Not Object.Equals(val, binding.ParameterValue) Then
 									contains = True
 								End If
 							End If
