@@ -31,7 +31,7 @@ Namespace DALContab
                         Dim val As Object = propInfo.GetValue(entry, Nothing)
                         Select Case whereItem.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(whereItem.ParameterValue) Then
+                                If Not Object.Equals(val, whereItem.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
