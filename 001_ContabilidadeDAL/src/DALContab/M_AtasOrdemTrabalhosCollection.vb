@@ -35,7 +35,7 @@ Public Class M_AtasOrdemTrabalhosCollection
 
                     Select Case condition.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not value.Equals(condition.ParameterValue) Then
+                            If Not Object.Equals(value, condition.ParameterValue) Then
                                 removeItem = True
                             End If
                     End Select
