@@ -30,7 +30,7 @@ Namespace DALContab
                         Dim val As Object = pi.GetValue(item, Nothing)
                         Select Case wh.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(wh.ParameterValue) Then
+                                If Not Object.Equals(val, wh.ParameterValue) Then
                                     compare = True
                                 End If
                         End Select
