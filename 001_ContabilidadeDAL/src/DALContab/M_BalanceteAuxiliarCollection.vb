@@ -27,7 +27,7 @@ Public Class M_BalanceteAuxiliarCollection
                     ' fails, and other comparison kinds never remove anything.
                     Select Case w.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 bRemove = True
                             End If
                     End Select
