@@ -31,7 +31,7 @@ Public Class M_BalanceteAuxiliarMovimentoCollection
                             Dim value As Object = property_.GetValue(item, Nothing)
                             Select Case column.Comparison
                                 Case SubSonic.Comparison.Equals
-                                    If Not value.Equals(column.ParameterValue) Then
+                                    If Not Object.Equals(value, column.ParameterValue) Then
                                         remove = True
                                     End If
                             End Select
