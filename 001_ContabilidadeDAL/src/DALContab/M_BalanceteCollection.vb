@@ -26,7 +26,7 @@ Public Class M_BalanceteCollection
                     Select Case whereItem.Comparison
 
                         Case Comparison.Equals
-                            If Not colValue.Equals(whereItem.ParameterValue) Then
+                            If Not Object.Equals(colValue, whereItem.ParameterValue) Then
                                 removeItem = True
                             End If
 
