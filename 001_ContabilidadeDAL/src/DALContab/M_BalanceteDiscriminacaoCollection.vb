@@ -21,7 +21,7 @@ Namespace DALContab
 						Dim val As Object = prop.GetValue(item, Nothing)
 						Select Case column.Comparison
 							Case SubSonic.Comparison.Equals
-								If Not val.Equals(column.ParameterValue) Then
+								If Not Object.Equals(val, column.ParameterValue) Then
 									removeItem = True
 								End If
 							
