@@ -32,7 +32,7 @@ Namespace DALContab
                         Case Comparison.Equals
                             ' bMatch here means the condition is not met, so a differing value
                             ' marks the item for removal.
-                            If Not colValue.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(colValue, w.ParameterValue) Then
                                 bMatch = True
                             End If
                     End Select
