@@ -25,7 +25,7 @@ Namespace DALContab
                     Dim colValue As Object = pInfo.GetValue(item, Nothing)
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not colValue.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(colValue, w.ParameterValue) Then
                                 bMatch = True
                             End If
                     End Select
