@@ -32,7 +32,7 @@ Namespace DALContab
 						Case Comparison.Equals
 							' Boxed Equals also compares types, so an Integer 5 property does not
 							' match a Long 5 criterion.
-							If Not val.Equals(w.ParameterValue)  Then
+							If Not Object.Equals(val, w.ParameterValue)  Then
 								bRemove = True
 							End If
 					End Select
