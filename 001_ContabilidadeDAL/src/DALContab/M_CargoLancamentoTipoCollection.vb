@@ -36,7 +36,7 @@ Namespace DALContab
                             Case SubSonic.Comparison.Equals
                                 ' Only Equals clauses are checked. Boxed values must match in
                                 ' type, so an Integer 5 does not equal a Long 5.
-                                If Not val.Equals(where.ParameterValue) Then
+                                If Not System.Object.Equals(val, where.ParameterValue) Then
                                     bRemove = True
                                 End If
                         End Select
