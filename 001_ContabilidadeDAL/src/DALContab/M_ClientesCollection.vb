@@ -30,7 +30,7 @@ Namespace DALContab
 						Dim value As Object = val.GetValue(item, Nothing)
 						Select Case wc.Comparison
 							Case Comparison.Equals
-								If Not value.Equals(wc.ParameterValue) Then
+								If Not Object.Equals(value, wc.ParameterValue) Then
 									shouldRemove = True
 								End If
 						End Select
