@@ -36,8 +36,8 @@ Namespace DALContab
                             Case Comparison.Equals
                                 ' Equals compares type as well as value, so an Integer property
                                 ' holding 5 does not equal a Long 5, and the item is removed. A
-                                ' property whose value is Nothing throws here.
-                                If Not val.Equals(whereItem.ParameterValue) Then
+                                ' property whose value is Nothing equals only a Nothing parameter.
+                                If Not Object.Equals(val, whereItem.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
