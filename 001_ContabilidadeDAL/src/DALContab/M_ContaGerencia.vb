@@ -39,7 +39,7 @@ Namespace DALContab
                                 ' Object.Equals also compares types. A boxed Integer 5 does not
                                 ' equal a Long 5 or a Double 5.0, so ParameterValue must have the
                                 ' property's exact type or the item is dropped.
-                                If Not value.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(value, w.ParameterValue) Then
                                     removeItem = True
                                 End If
                         End Select
