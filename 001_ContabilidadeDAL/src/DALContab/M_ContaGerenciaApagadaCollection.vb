@@ -29,7 +29,7 @@ Namespace DALContab
                         Dim value As Object = p.GetValue(item, Nothing)
                         Select Case w.Comparison
                             Case SubSonic.Comparison.Equals
-                                If Not value.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(value, w.ParameterValue) Then
                                     removeItem = True
                                 End If
                         End Select
