@@ -33,7 +33,7 @@ Namespace DALContab
 						Select Case w.Comparison
 						Case  _
 						SubSonic.Comparison.Equals 
-						    If Not value.Equals( w.ParameterValue ) Then
+						    If Not Object.Equals( value, w.ParameterValue ) Then
 							    remove = True
 							End If
 						End Select
