@@ -26,7 +26,7 @@ Namespace DALContab
                         Select Case wt.Comparison
                             Case Comparison.Equals
                                 ' Equals also compares type: Integer 5 does not equal Long 5.
-                                If Not val.Equals(wt.ParameterValue) Then
+                                If Not Object.Equals(val, wt.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
