@@ -28,7 +28,7 @@ Namespace DALContab
 						' item.
 						Select Case w.Comparison
 							Case Comparison.Equals
-								If (Not value.Equals(w.ParameterValue)) Then
+								If (Not Object.Equals(value, w.ParameterValue)) Then
 									remove = True
 								End If
 						End Select
