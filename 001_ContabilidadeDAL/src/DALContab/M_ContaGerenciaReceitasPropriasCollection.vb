@@ -24,7 +24,7 @@ Namespace DALContab
                                 ' Uses Object.Equals, so the types must match as well as the
                                 ' values: a boxed Integer 5 is not equal to a Long 5. Conditions
                                 ' other than Equals never remove anything.
-                                If Not value.Equals(wh.ParameterValue) Then
+                                If Not Object.Equals(value, wh.ParameterValue) Then
                                     remove = True
                                 End If
                                 Exit Select
