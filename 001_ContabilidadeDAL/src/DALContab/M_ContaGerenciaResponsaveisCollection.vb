@@ -26,7 +26,7 @@ Public Class M_ContaGerenciaResponsaveisCollection
 
                     Select Case colWhere.Comparison
                         Case Comparison.Equals
-                            If Not itemValue.Equals(colWhere.ParameterValue) Then
+                            If Not System.Object.Equals(itemValue, colWhere.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
