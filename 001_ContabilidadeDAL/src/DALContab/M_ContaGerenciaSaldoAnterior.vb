@@ -35,7 +35,7 @@ Public Class M_ContaGerenciaSaldoAnteriorCollection
                             ' This compares boxed values, so the types must match as well as the
                             ' values: a Long 5 parameter does not equal an Integer 5 column, and
                             ' the item is removed.
-                            If Not ColumnValue.Equals(Where.ParameterValue) Then
+                            If Not System.Object.Equals(ColumnValue, Where.ParameterValue) Then
                                 remove = True
                             End If
 
