@@ -26,7 +26,7 @@ Public Class M_ContaGerenciaSaldoSeguinteCollection
 
                     Select Case Where.Comparison
                         Case Comparison.Equals
-                            If Not ColumnValue.Equals(Where.ParameterValue) Then
+                            If Not System.Object.Equals(ColumnValue, Where.ParameterValue) Then
                                 remove = True
                             End If
 
