@@ -29,7 +29,7 @@ Namespace DALContab
                         ' keeps the item.
                         Select Case wh.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(wh.ParameterValue) Then
+                                If Not Object.Equals(val, wh.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select
