@@ -22,7 +22,7 @@ Public Class M_DemonstracaoResultadoPOCCollection
                         Case Comparison.Equals
                             ' Uses the field value's own Equals, so the stored value must be the
                             ' same type: a boxed Integer 5 does not equal a Long 5.
-                            If Not val.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 remove = True
                             End If
                         Case Else
