@@ -28,7 +28,7 @@ Public Class M_DespesaAlunosCollection
                     Select Case colvalue.Comparison
                         Case SubSonic.Comparison.Equals
                             ' Object Equals is type-sensitive: Integer 5 does not equal Long 5.
-                            If Not val.Equals(colvalue.ParameterValue) Then
+                            If Not System.Object.Equals(val, colvalue.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
