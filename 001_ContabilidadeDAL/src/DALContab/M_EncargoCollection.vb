@@ -32,8 +32,8 @@ Public Class M_EncargoCollection
                         Case SubSonic.Comparison.Equals
                             ' Equals on boxed values needs the same type as well as the same
                             ' value: an Integer 5 against a Long 5 does not match, so that item is
-                            ' removed. A property value of Nothing fails this call.
-                            If Not itemValue.Equals(where.ParameterValue) Then
+                            ' removed. A property value of Nothing matches only a Nothing parameter.
+                            If Not Object.Equals(itemValue, where.ParameterValue) Then
                                 removeItem = True
                             End If
                     End Select
