@@ -40,7 +40,7 @@ Public Class M_EncargoRubricasEOCollection
                         Case Comparison.Equals
                             ' Equals is type-strict. The parameter value must have the property's
                             ' exact type, or the item is removed.
-                            If Not propertyValue.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(propertyValue, Where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
