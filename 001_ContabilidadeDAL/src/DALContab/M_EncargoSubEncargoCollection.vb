@@ -33,7 +33,7 @@ Namespace DALContab
                     ' an item.
                     Select Case w.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not (val.Equals(w.ParameterValue)) Then
+                            If Not (Object.Equals(val, w.ParameterValue)) Then
                                 remove = True
                             End If
                     End Select
