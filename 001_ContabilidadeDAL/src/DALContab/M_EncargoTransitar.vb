@@ -35,7 +35,7 @@ Namespace DALContab
                         ' an item.
                         Select Case condition.Comparison
                             Case Comparison.Equals
-                                If Not value.Equals(condition.ParameterValue) Then
+                                If Not Object.Equals(value, condition.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select
