@@ -24,7 +24,7 @@ Public Class M_EstadoContratoCollection
                     ' are kept.
                     Select Case Where.Comparison
                         Case Comparison.Equals
-                            If Not value.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(value, Where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
