@@ -30,7 +30,7 @@ Public Class M_FolhaCofreApagadaCollection
                     ' Only Equals conditions can drop an item; any other comparison keeps it.
                     Select Case condition.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(condition.ParameterValue) Then
+                            If Not Object.Equals(val, condition.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select
