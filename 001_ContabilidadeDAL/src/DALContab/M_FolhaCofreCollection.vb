@@ -34,7 +34,7 @@ Public Class M_FolhaCofreCollection
                     ' Only Equals conditions can remove an item; every other comparison keeps it.
                     Select Case wc.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(wc.ParameterValue) Then
+                            If Not Object.Equals(val, wc.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select
