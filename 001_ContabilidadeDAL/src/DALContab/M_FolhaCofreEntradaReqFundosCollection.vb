@@ -27,7 +27,7 @@ Public Class M_FolhaCofreEntradaReqFundosCollection
                         Case Comparison.Equals
                             ' Only Equals clauses are tested, and the boxed value must have the
                             ' parameter's exact type to match.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select
