@@ -34,7 +34,7 @@ Namespace DALContab
 						' Only Equals removes items; any other comparison leaves the item in.
 						Select Case wh.Comparison
 							Case Comparison.Equals
-								If Not propValue.Equals(wh.ParameterValue) Then
+								If Not Object.Equals(propValue, wh.ParameterValue) Then
 									shouldRemove = True
 								End If
 
