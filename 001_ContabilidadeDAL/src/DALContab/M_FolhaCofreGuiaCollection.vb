@@ -37,7 +37,7 @@ Namespace DALContab
 	                        ' comparison never removes an item.
 	                        Select Case where.Comparison
 	                            Case SubSonic.Comparison.Equals
-	                                If Not val.Equals(where.ParameterValue) Then
+	                                If Not Object.Equals(val, where.ParameterValue) Then
 	                                    [continue] = True
 	                                End If
 	                        End Select
