@@ -43,7 +43,7 @@ Namespace DALContab
                             Case SubSonic.Comparison.Equals
                                 ' Object.Equals also compares types, so an Integer property never
                                 ' equals a Long or String parameter with the same digits.
-                                If Not compareTo.Equals(colFilter.ParameterValue) Then
+                                If Not Object.Equals(compareTo, colFilter.ParameterValue) Then
                                     remove = True
                                 End If
                                 Exit Select
