@@ -36,7 +36,7 @@ Public Class M_LancamentoPOCDadosExtraDummyCollection
                     Dim val As Object = propertyInfo.GetValue(item, Nothing)
                     Select Case column.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(column.ParameterValue) Then
+                            If Not Object.Equals(val, column.ParameterValue) Then
                                 remove = True
                             End If
                         Case Else
