@@ -39,7 +39,7 @@ Public Class M_LancamentoPOCDadosExtra_2023Collection
                     Dim v As Object = c.GetValue(item, Nothing)
                     Select Case wc.Comparison
                         Case SubSonic.Comparison.Equals
-                            If v.Equals(wc.ParameterValue) Then
+                            If Object.Equals(v, wc.ParameterValue) Then
                             Else
                                 remove = True
                             End If
