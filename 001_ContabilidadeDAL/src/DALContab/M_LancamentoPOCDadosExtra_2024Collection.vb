@@ -31,7 +31,7 @@ Namespace DALContab
 						' place.
 						Select Case where.Comparison
 							Case Comparison.Equals
-								If Not compareTo.Equals(where.ParameterValue) Then
+								If Not Object.Equals(compareTo, where.ParameterValue) Then
 									isMatch = True
 								End If
 						End Select
