@@ -37,7 +37,7 @@ Public Class M_LancamentoPOCDadosExtra_2025Collection
                     ' Only Equals conditions can remove a row; any other comparison keeps it.
                     Select Case w.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
