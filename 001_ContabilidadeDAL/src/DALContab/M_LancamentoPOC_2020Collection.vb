@@ -24,7 +24,7 @@ Public Class M_LancamentoPOC_2020Collection
                     ' Only Equals conditions remove items; other comparisons keep them.
                     Select Case condition.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(condition.ParameterValue) Then
+                            If Not Object.Equals(val, condition.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select
