@@ -20,7 +20,7 @@ Public Class M_LancamentoPOC_2022Collection
                     ' Only Equals conditions remove items; other comparisons keep them.
                     Select Case where.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(where.ParameterValue) Then remove = True
+                            If Not Object.Equals(val, where.ParameterValue) Then remove = True
                     End Select
                 End If
                 If remove Then
