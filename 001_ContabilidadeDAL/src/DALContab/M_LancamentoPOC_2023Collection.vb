@@ -32,7 +32,7 @@ Public Class M_LancamentoPOC_2023Collection
                             Case Comparison.NotEquals
 
                             Case Comparison.Equals
-                                If dinners.Equals(Where.ParameterValue) = False Then
+                                If Object.Equals(dinners, Where.ParameterValue) = False Then
                                     remove = True
                                 End If
                         End Select
