@@ -35,7 +35,7 @@ Namespace DALContab
                             ' Only equality conditions can remove an entry; any other comparison
                             ' leaves it in place.
                             Case Comparison.Equals
-                                If Not val.Equals(where.ParameterValue) Then
+                                If Not Object.Equals(val, where.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select
