@@ -34,7 +34,7 @@ Public Class M_LogProdInovarSIGECollection
                     Dim columnValue As Object = propInfo.GetValue(l_M_LogProdInovarSIGE, Nothing)
                     Select Case [where].Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not columnValue.Equals([where].ParameterValue) Then remove = True
+                            If Not Object.Equals(columnValue, [where].ParameterValue) Then remove = True
                             Exit Select
                     End Select
                 End If
