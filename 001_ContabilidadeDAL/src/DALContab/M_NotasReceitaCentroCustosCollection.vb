@@ -27,7 +27,7 @@ Public Class M_NotasReceitaCentroCustosCollection
                     value = propertyInfo.GetValue(item, Nothing)
                     Select Case column.Comparison
                         Case Comparison.Equals
-                            If Not value.Equals(column.ParameterValue) Then
+                            If Not Object.Equals(value, column.ParameterValue) Then
                                 remove = True
                             End If
                     End Select
