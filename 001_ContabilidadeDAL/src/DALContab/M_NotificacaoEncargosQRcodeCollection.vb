@@ -34,7 +34,7 @@ Namespace DALContab
 						Select Case wh.Comparison
 						
 							Case SubSonic.Comparison.Equals
-								If Not testValue.Equals(wh.ParameterValue) Then
+								If Not Object.Equals(testValue, wh.ParameterValue) Then
 									willDelete = True
 								End If
 							
