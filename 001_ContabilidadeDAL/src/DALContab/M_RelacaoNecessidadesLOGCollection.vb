@@ -28,7 +28,7 @@ Public Class M_RelacaoNecessidadesLOGCollection
                     ' place.
                     Select Case where.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(paramVal) Then
+                            If Not Object.Equals(val, paramVal) Then
                                 remove = True
                             End If
 
