@@ -24,7 +24,7 @@ Public Class M_RelacaoNecessidadesValoresCollection
                     Select Case wc.Comparison
                         Case Comparison.Equals
                             ' Equals also compares types, so Integer 5 never matches Long 5.
-                            If Not val.Equals(wc.ParameterValue) Then
+                            If Not Object.Equals(val, wc.ParameterValue) Then
                                 found = True
                             End If
                             Exit Select
