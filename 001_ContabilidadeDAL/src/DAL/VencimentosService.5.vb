@@ -119,15 +119,17 @@ Partial Public Class VencimentosService
             End If
 
             Dim ValorBaseMaior As Double = ValorBaseAPCDaPessoa + ValorBaseAPQZDaPessoa + ValorBaseAPRDaPessoa
-            ' The person's total covers all three sources, but the difference can only go to the
-            ' 111 or the 242/243 key. The 123 key is never chosen, and a tie goes to 111.
+            ' The person's total covers all three sources, but the difference goes to the 111 or
+            ' the 242/243 key, and a tie goes to 111. The 123 key is chosen only when the person has
+            ' no 111 or 242/243 key.
             Dim FFMaior As String = If(ValorBaseAPCDaPessoa >= ValorBaseAPRDaPessoa, FFBaseAPCDaPessoa, FFBaseAPRDaPessoa)
+            If FFMaior = "" Then FFMaior = If(FFBaseAPCDaPessoa <> "", FFBaseAPCDaPessoa, If(FFBaseAPRDaPessoa <> "", FFBaseAPRDaPessoa, FFBaseAPQZDaPessoa))
 
             If IsDocente Then
                 DocenteValorContabilizado += ValorBaseMaior
                 ' Strictly greater, so on a tie the first person read keeps the slot. If no person
-                ' has a positive total, the key stays empty and a small difference is added
-                ' nowhere.
+                ' has a positive total, the key stays empty and a small difference goes to "ADSED"
+                ' or "ADSEND".
                 If ValorBaseMaior > DocenteValorMaiorFFDocente Then
                     DocenteFFDocente = FFMaior
                     DocenteValorMaiorFFDocente = ValorBaseMaior
@@ -151,6 +153,8 @@ Partial Public Class VencimentosService
                 'colocar a diferença no colaborador com FF existente com maior valor de contrataação
                 If DicValores.ContainsKey(DocenteFFDocente) Then
                     DicValores(DocenteFFDocente) += DiferencaDocente
+                Else
+                    DicValores.Add("ADSED", DiferencaDocente)
                 End If
             Else
                 'colocar numa FF especial
@@ -164,6 +168,8 @@ Partial Public Class VencimentosService
                 'colocar a diferença no colaborador com FF existente com maior valor de contrataação
                 If DicValores.ContainsKey(pessoalFFDocente) Then
                     DicValores(pessoalFFDocente) += DiferencaPessoal
+                Else
+                    DicValores.Add("ADSEND", DiferencaPessoal)
                 End If
             Else
                 'colocar numa FF especial
@@ -252,9 +258,10 @@ Partial Public Class VencimentosService
             End If
 
             Dim ValorBaseMaior As Double = ValorBaseAPBDeDaPessoa + ValorBaseAPBEDaPessoa + ValorBaseDBDaPessoa
-            ' Same choice as in the ADSE version: only the 111 and 242/243 keys can receive the
-            ' difference.
+            ' Same choice as in the ADSE version: the 123 key receives the difference only when the
+            ' person has no 111 or 242/243 key.
             Dim FFMaior As String = If(ValorBaseAPBDeDaPessoa >= ValorBaseDBDaPessoa, FFBaseAPBDeDaPessoa, FFBaseDBDaPessoa)
+            If FFMaior = "" Then FFMaior = If(FFBaseAPBDeDaPessoa <> "", FFBaseAPBDeDaPessoa, If(FFBaseDBDaPessoa <> "", FFBaseDBDaPessoa, FFBaseAPBEDaPessoa))
 
             'Calculo do valores para as diferenças
             If IsDocente Then
@@ -280,6 +287,8 @@ Partial Public Class VencimentosService
                 'colocar a diferença no colaborador com FF existente com maior valor de contrataação
                 If DicValores.ContainsKey(DocenteFFDocente) Then
                     DicValores(DocenteFFDocente) += DiferencaDocente
+                Else
+                    DicValores.Add("SSD", DiferencaDocente)
                 End If
             Else
                 'colocar numa FF especial
@@ -293,6 +302,8 @@ Partial Public Class VencimentosService
                 'colocar a diferença no colaborador com FF existente com maior valor de contrataação
                 If DicValores.ContainsKey(pessoalFFDocente) Then
                     DicValores(pessoalFFDocente) += DiferencaPessoal
+                Else
+                    DicValores.Add("SSND", DiferencaPessoal)
                 End If
             Else
                 'colocar numa FF especial
