@@ -511,7 +511,7 @@ Namespace DALContab
 								' This is the boxed value's own Equals, so the types must match:
 								' an Integer property holding 5 is not equal to a parameter value
 								' of 5 held as a Long.
-								isDeletable = (Not val.Equals(w.ParameterValue))
+								isDeletable = (Not Object.Equals(val, w.ParameterValue))
 						End Select
 					End If
 					If isDeletable Then

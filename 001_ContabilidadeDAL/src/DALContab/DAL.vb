@@ -35,8 +35,8 @@ Namespace DALContab
                             Case Comparison.Equals
                                 ' Despite the name, isMatch marks a mismatch, which is what
                                 ' triggers removal. Comparisons other than Equals never remove an
-                                ' item. A property value of Nothing makes this call throw.
-                                If Not propertyVal.Equals(where.ParameterValue) Then
+                                ' item. A property value of Nothing matches only a Nothing parameter.
+                                If Not Object.Equals(propertyVal, where.ParameterValue) Then
                                     isMatch = True
                                 End If
                         End Select
@@ -701,7 +701,7 @@ Namespace DALContab
                             Case Comparison.Equals
                                 ' Again, isMatch means "not equal". Only Equals comparisons can
                                 ' remove an item.
-                                If Not propertyVal.Equals(where.ParameterValue) Then
+                                If Not Object.Equals(propertyVal, where.ParameterValue) Then
                                     isMatch = True
                                 End If
                         End Select

@@ -697,7 +697,7 @@ Public Class G_GuiaCompRecDescriminada_DocsCollection
                         Case Comparison.Equals
                             ' Boxed Object.Equals is type-sensitive here too, so a parameter of a
                             ' different numeric type removes the item.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove_Renamed = True
                             End If
 

@@ -698,7 +698,7 @@ Namespace DALContab
                         Dim propValue As Object = pi.GetValue(item, Nothing)
                         Select Case wh.Comparison
                             Case SubSonic.Comparison.Equals
-                                If Not propValue.Equals(wh.ParameterValue) Then
+                                If Not Object.Equals(propValue, wh.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select

@@ -40,7 +40,7 @@ Namespace DALContab
                                 ' Object.Equals compares the boxed values, so the parameter must
                                 ' have the property's own type: an Integer 5 does not equal a Long
                                 ' 5.
-                                If (Not val.Equals(wc.ParameterValue)) Then remove = True
+                                If (Not Object.Equals(val, wc.ParameterValue)) Then remove = True
                         End Select
                     End If
                     If remove Then

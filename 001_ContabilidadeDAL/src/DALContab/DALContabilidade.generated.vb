@@ -697,7 +697,7 @@ Namespace DALContab
                                 ' Equals on the boxed property value is type-sensitive. An Integer
                                 ' property holding 5 does not equal a Long parameter of 5, so that
                                 ' item would be removed.
-                                If Not val.Equals(Where.ParameterValue) Then
+                                If Not Object.Equals(val, Where.ParameterValue) Then
                                     remove = True
                                 End If
                             ' Comparisons other than Equals are ignored here, so such clauses keep

@@ -42,7 +42,7 @@ Namespace DALContab
 					        Case SubSonic.Comparison.Equals
 	                                ' Here isMatch means the item fails the criterion: a differing
 	                                ' value marks it for removal.
-	                                If (Not val.Equals(where.ParameterValue)) Then
+	                                If (Not Object.Equals(val, where.ParameterValue)) Then
 	                                    isMatch = True
 	                                End If
 					    End Select
@@ -90,7 +90,7 @@ Public Class D_AnaliticaDiscSInicCollection
                             ' carry the property's type; a boxed Long 7 never equals an Integer 7.
                             ' With a clause IdEscola = 7, a record holding 9 is dropped and one
                             ' holding 7 stays.
-                            If Not val.Equals(whereClause.ParameterValue) Then
+                            If Not Object.Equals(val, whereClause.ParameterValue) Then
                                 isMatch = True
                             End If
                     End Select

@@ -18,7 +18,7 @@ Public Class D_AnaliticaDisciplinasCollection
                     Dim val As Object = prop.GetValue(item, Nothing)
                     Select Case whereClause.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(whereClause.ParameterValue) Then
+                            If Not Object.Equals(val, whereClause.ParameterValue) Then
                                 isMatch = True
                             End If
                     End Select

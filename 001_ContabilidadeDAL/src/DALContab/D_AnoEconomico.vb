@@ -756,7 +756,7 @@ Public Class D_AnoEconomicoCollection
                             ' Object.Equals also compares the boxed types, so the parameter value
                             ' must have the property's exact type. A boxed Integer 2020 does not
                             ' equal a boxed Long 2020, and that item is removed.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

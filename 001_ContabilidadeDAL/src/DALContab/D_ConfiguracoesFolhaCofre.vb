@@ -40,7 +40,7 @@ Public Partial Class D_ConfiguracoesFolhaCofreCollection
                         ' equal a Long 5, so the item would be removed. The parameter must have
                         ' the property's type.
                         Case Comparison.Equals
-                            If Not val.Equals(where.ParameterValue) Then fail = True
+                            If Not Object.Equals(val, where.ParameterValue) Then fail = True
                     End Select
                 End If
                 If fail Then

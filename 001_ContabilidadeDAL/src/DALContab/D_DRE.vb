@@ -37,7 +37,7 @@ Namespace DALContab
                         compare = prop.GetValue(item, Nothing)
                         Select Case test.Comparison
                             Case Comparison.Equals
-                                If Not compare.Equals(test.ParameterValue) Then removeItem = True
+                                If Not Object.Equals(compare, test.ParameterValue) Then removeItem = True
                         End Select
                     End If
                     If removeItem Then

@@ -26,7 +26,7 @@ Public Class D_DisciplinasCollection
                     Dim val As Object = colValue.GetValue(item, Nothing)
                     Select Case col.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(col.ParameterValue) Then
+                            If Not Object.Equals(val, col.ParameterValue) Then
                                 removeItem = True
                             End If
                     End Select

@@ -43,7 +43,7 @@ Partial Public Class D_EncerramentoCabimentoCollection
                             ' Equals on boxed values also compares their types: a boxed Integer 5
                             ' does not equal a boxed Long 5. The parameter must have the
                             ' property's own type to match.
-                            If Not val.Equals(w.ParameterValue) Then remove = True
+                            If Not Object.Equals(val, w.ParameterValue) Then remove = True
                     End Select
                 End If
                 If remove Then

@@ -32,7 +32,7 @@ Partial Public Class D_EncerramentoCompromissoCollection
 
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then remove = True
+                            If Not Object.Equals(val, w.ParameterValue) Then remove = True
                     End Select
                 End If
                 If remove Then

@@ -36,7 +36,7 @@ Public Class D_ExpIGEEFE_RecBancariaCollection
                             ' Object.Equals checks the type as well as the value. An Integer
                             ' property compared with a Long 5 is not equal to an Integer 5, and
                             ' the row is removed.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select

@@ -24,7 +24,7 @@ Namespace DALContab
 					Select Case wh.Comparison
 						' Only Equals conditions filter; any other comparison keeps the item.
 						Case Comparison.Equals
-							If Not propValue.Equals(wh.ParameterValue) Then
+							If Not Object.Equals(propValue, wh.ParameterValue) Then
 								shouldRemove = True
 							End If
 					End Select

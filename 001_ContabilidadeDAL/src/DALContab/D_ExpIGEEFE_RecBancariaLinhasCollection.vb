@@ -29,7 +29,7 @@ Public Class D_ExpIGEEFE_RecBancariaLinhasCollection
                     ' as value.
                     Select Case w.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select

@@ -30,7 +30,7 @@ Namespace DALContab
                         Dim val As Object = prop.GetValue(item, Nothing)
                         Select Case w.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(val, w.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select

@@ -41,8 +41,8 @@ Namespace DALContab
 								' only if it equals every Equals criterion. Boxed values also
 								' compare by type: a Mes of 3 against a parameter of 3L is
 								' unequal, so the item is removed. A property value of Nothing
-								' throws here.
-								If Not val.Equals(where.ParameterValue) Then
+								' matches only a Nothing parameter.
+								If Not Object.Equals(val, where.ParameterValue) Then
 									isMatch = True
 								End If
 						End Select

@@ -38,7 +38,7 @@ Namespace DALContab
                             Case Comparison.Equals
                                 ' This uses Object.Equals on the boxed values, so types must match
                                 ' as well as values. An Integer 5 does not equal a Long 5.
-                                If Not val.Equals(wh.ParameterValue) Then
+                                If Not Object.Equals(val, wh.ParameterValue) Then
                                     shouldDelete = True
                                 End If
                         End Select

@@ -49,7 +49,7 @@ Namespace DALContab
                                 ' The value is compared with Object.Equals, so a boxed Integer
                                 ' does not equal a boxed Long or a String holding the same number,
                                 ' and the item is removed.
-                                If Not val.Equals(where.ParameterValue) Then
+                                If Not Object.Equals(val, where.ParameterValue) Then
                                     compare = True
                                 End If
                         End Select

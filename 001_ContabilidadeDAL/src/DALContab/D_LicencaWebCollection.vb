@@ -28,7 +28,7 @@ Namespace DALContab
                         Dim val As Object = pi.GetValue(item, Nothing)
                         Select Case w.Comparison
                             Case SubSonic.Comparison.Equals
-                                If Not val.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(val, w.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select

@@ -36,7 +36,7 @@ Namespace DALContab
                         Dim val = key.GetValue(item, Nothing)
                         Select Case Where.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(Where.ParameterValue) Then
+                                If Not Object.Equals(val, Where.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select

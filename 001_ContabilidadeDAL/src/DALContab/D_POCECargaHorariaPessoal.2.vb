@@ -753,7 +753,7 @@ Public Class D_POCECargaHorariaPessoalLancamLOGCollection
                             ' Object.Equals also compares the boxed types, so the parameter must
                             ' have the property's exact type. For example, an Integer 5 does not
                             ' equal a Long 5.
-                            If Not itemValue.Equals([where].ParameterValue) Then
+                            If Not Object.Equals(itemValue, [where].ParameterValue) Then
                                 removeItem = True
                             End If
                             Exit Select

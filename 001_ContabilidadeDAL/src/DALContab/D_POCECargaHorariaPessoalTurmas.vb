@@ -727,7 +727,7 @@ Namespace DALContab
 								' Object.Equals also compares the runtime type, so the parameter
 								' must be boxed as the property's type. An Integer property
 								' holding 5 does not equal a Long 5, and the item is removed.
-								If Not val.Equals(wh.ParameterValue) Then
+								If Not Object.Equals(val, wh.ParameterValue) Then
 									remove = True
 								End If
 						End Select

@@ -26,7 +26,7 @@ Public Class D_POCECargaHorariaPessoalTurmasCollection
 
 
                         Case Comparison.Equals
-                            If Not value.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(value, where.ParameterValue) Then
 
                                 remove = True
                             End If

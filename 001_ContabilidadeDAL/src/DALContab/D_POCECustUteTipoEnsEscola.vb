@@ -41,7 +41,7 @@ namespace DALContab
 			Select Case  wt.Comparison
 			
 			Case Comparison.Equals 
-				If  Not val.Equals(compareTo) then
+				If  Not Object.Equals(val, compareTo) then
 					removeItem=True
 				End If 
 			End Select

@@ -595,7 +595,7 @@ Public Class D_POCECustUtenteTipoEnsinoCollection
                         Case Comparison.Equals
                             ' The equality check uses the property value as read, so an Integer
                             ' property set to 5 does not match the Int64 value 5.
-                            If Not colValue.Equals(col.ParameterValue) Then
+                            If Not Object.Equals(colValue, col.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

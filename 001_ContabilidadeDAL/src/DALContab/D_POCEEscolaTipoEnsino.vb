@@ -31,7 +31,7 @@ Public Class D_POCEEscolaTipoEnsinoCustosCollection
                     Dim value = prop.GetValue(item, Nothing)
                     Select Case whereItem.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not value.Equals(whereItem.ParameterValue) Then
+                            If Not Object.Equals(value, whereItem.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

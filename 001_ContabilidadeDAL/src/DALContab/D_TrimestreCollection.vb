@@ -26,7 +26,7 @@ Public Class D_TrimestreCollection
                     Dim FilteredValue = piInfo.GetValue(item, Nothing)
                     Select Case Where.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not FilteredValue.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(FilteredValue, Where.ParameterValue) Then
                                 removeItem = True
                             End If
                     End Select

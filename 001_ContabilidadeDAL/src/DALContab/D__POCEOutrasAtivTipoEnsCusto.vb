@@ -31,7 +31,7 @@ Namespace DALContab
                         ' comparison types stays in the list.
                         Select Case wh.Comparison
 							Case Comparison.Equals
-								If Not colvalue.Equals(wh.ParameterValue) Then
+								If Not Object.Equals(colvalue, wh.ParameterValue) Then
 									remove = True
 								End If
 						End Select

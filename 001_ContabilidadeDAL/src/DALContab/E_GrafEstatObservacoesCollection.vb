@@ -38,7 +38,7 @@ Namespace DALContab
                         Dim val As Object = p.GetValue(item, Nothing)
                         Select Case anX.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(anX.ParameterValue) Then
+                                If Not Object.Equals(val, anX.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select

@@ -37,7 +37,7 @@ Public Class E_OrcamentoCollection
                     Select Case col.Comparison
                         Case Comparison.Equals
                             ' Boxed values must share a type: Integer 5 does not equal Long 5.
-                            If Not val.Equals(col.ParameterValue) Then
+                            If Not Object.Equals(val, col.ParameterValue) Then
                                 removeItem = True
                             End If
                     End Select

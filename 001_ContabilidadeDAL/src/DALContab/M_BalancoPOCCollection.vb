@@ -32,7 +32,7 @@ Namespace DALContab
 					Dim val As Object = pInfo.GetValue(item, Nothing)
 					Select Case w.Comparison
 						Case Comparison.Equals
-							If Not val.Equals(w.ParameterValue)  Then
+							If Not Object.Equals(val, w.ParameterValue)  Then
 								bRemove = True
 							End If
 					End Select

@@ -44,7 +44,7 @@ Namespace DALContab
                                 ' Object.Equals compares boxed values by type as well as value, so
                                 ' an Integer property of 5 does not equal a Long parameter of 5,
                                 ' and the item is removed.
-                                If Not val.Equals(where.ParameterValue) Then
+                                If Not Object.Equals(val, where.ParameterValue) Then
                                     bRemove = True
                                 End If
                         End Select

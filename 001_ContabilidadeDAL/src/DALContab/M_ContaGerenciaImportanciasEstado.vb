@@ -689,7 +689,7 @@ Namespace DALContab
                                 ' Object.Equals on boxed values is type-sensitive, so
                                 ' ParameterValue must have the property's exact type: an Integer 5
                                 ' does not equal a Long 5, and the row would be dropped.
-                                If Not val.Equals(wh.ParameterValue) Then found = True
+                                If Not Object.Equals(val, wh.ParameterValue) Then found = True
                         End Select
                     End If
 

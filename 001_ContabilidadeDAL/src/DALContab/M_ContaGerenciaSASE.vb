@@ -44,7 +44,7 @@ Namespace DALContab
                         Select Case t.Comparison
                             Case SubSonic.Comparison.Equals
 	
-		                         If (Not val.Equals(t.ParameterValue)) Then
+		                         If (Not Object.Equals(val, t.ParameterValue)) Then
                                     wasRemoved = True
                                 End If
                         End Select

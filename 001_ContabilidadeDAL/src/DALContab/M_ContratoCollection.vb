@@ -30,7 +30,7 @@ Public Class M_ContratoCollection
                     ' Only Equals conditions can drop a record; other comparisons keep it.
                     Select Case compare
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

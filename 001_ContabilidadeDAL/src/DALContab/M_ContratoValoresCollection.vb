@@ -22,7 +22,7 @@ Public Class M_ContratoValoresCollection
                         Case Comparison.Equals
                             ' Only Equals conditions can drop a row; any other comparison keeps
                             ' it.
-                            If Not val.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 remove = True
                             End If
                         Case Else

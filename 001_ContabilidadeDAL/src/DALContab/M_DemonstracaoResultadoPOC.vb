@@ -35,7 +35,7 @@ Namespace DALContab
                         ' never removes an item.
                         Select Case whereSql.Comparison
                             Case Comparison.Equals
-                                If Not propValue.Equals(whereSql.ParameterValue) Then
+                                If Not Object.Equals(propValue, whereSql.ParameterValue) Then
                                     moveNext = True
                                 End If
                         End Select

@@ -35,9 +35,9 @@ Public Class M_DespesaAlunosValoresCollection
                     Select Case where.Comparison
                         Case Comparison.Equals
                             ' Object.Equals compares by type as well as value, so a boxed Integer
-                            ' 5 does not equal a Long 5. Such an item is removed. The property
-                            ' value must not be Nothing here, because the call is made on it.
-                            If Not val.Equals(where.ParameterValue) Then
+                            ' 5 does not equal a Long 5. Such an item is removed. A property
+                            ' value of Nothing matches only a Nothing parameter.
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

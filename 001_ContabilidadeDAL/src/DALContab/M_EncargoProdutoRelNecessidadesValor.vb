@@ -46,7 +46,7 @@ Public Class M_EncargoProdutoRelNecessidadesValorCollection
                             ' property holding 5 does not equal a Long parameter 5, so the
                             ' parameter value must have the property's exact type or the item is
                             ' removed.
-                            If Not propertyValue.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(propertyValue, Where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

@@ -49,7 +49,7 @@ Public Class M_FolhaCofreEntradaCollection
                             ' boxed Long 5, so the parameter must have the property's own type.
                             ' Nullable columns read as 0 or 1900-01-01 when null, so filtering on
                             ' 0 keeps both null rows and rows that store 0.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select

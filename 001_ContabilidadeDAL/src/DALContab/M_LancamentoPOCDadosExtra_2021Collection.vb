@@ -23,7 +23,7 @@ Namespace DALContab
                         ' Other comparison types never remove a record.
                         Select Case colName.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(colName.ParameterValue) Then remove = True
+                                If Not Object.Equals(val, colName.ParameterValue) Then remove = True
                         End Select
                     End If
                     If remove Then

@@ -20,7 +20,7 @@ Public Class M_LancamentoPOCDadosExtra_2022Collection
                     Select Case Where.Comparison
                         Case SubSonic.Comparison.Equals
                             'this is for equal
-                            If (Not val.Equals(Where.ParameterValue)) Then
+                            If (Not Object.Equals(val, Where.ParameterValue)) Then
                                 isMatch = True
                             End If
                     End Select

@@ -45,7 +45,7 @@ Public Class M_LiquidacaoCentroCustosCollection
                             ' equal a Long 5. Nullable columns are read through their non-nullable
                             ' properties, so a NULL FK_ReceitaNC reads as 0 and matches a
                             ' condition of 0.
-                            If Not columnValue.Equals([where].ParameterValue) Then remove = True
+                            If Not Object.Equals(columnValue, [where].ParameterValue) Then remove = True
                             Exit Select
                     End Select
                 End If

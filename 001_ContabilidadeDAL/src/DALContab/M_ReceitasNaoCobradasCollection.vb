@@ -26,7 +26,7 @@ Partial Public Class M_ReceitasNaoCobradasCollection
                     Dim val = pi.GetValue(item,nothing)
                     Select Case w.Comparison
                         Case SubSonic.Comparison.Equals
-                            if not val.Equals(w.ParameterValue)
+                            if not Object.Equals(val, w.ParameterValue)
                                     remove=true
                             End If
                     End Select

@@ -38,7 +38,7 @@ Namespace DALContab
                                 ' Object.Equals on the boxed value is type-sensitive: an Integer
                                 ' column holding 5 does not equal a ParameterValue of Long 5 or
                                 ' String "5", so the item is removed.
-                                If Not x.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(x, w.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select

@@ -19,7 +19,7 @@ Public Class M_RelacaoNecessidadesValoresLOGCollection
                         Case Comparison.Equals
                             ' Only a mismatched Equals condition marks the item for removal; other
                             ' comparisons keep it.
-                            If Not val.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 bOK = True
                             End If
                     End Select

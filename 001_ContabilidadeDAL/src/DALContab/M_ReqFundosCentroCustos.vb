@@ -40,7 +40,7 @@ Public Class M_ReqFundosCentroCustosCollection
                     ' comparison keeps it.
                     Select Case where.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

@@ -34,7 +34,7 @@ Public Class M_RequisicaoFundosCollection
                     Dim val As Object = pi.GetValue(obj, Nothing)
                     Select Case where.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(val, where.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

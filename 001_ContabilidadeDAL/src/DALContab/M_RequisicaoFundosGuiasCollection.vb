@@ -16,7 +16,7 @@ Public Class M_RequisicaoFundosGuiasCollection
                     ' Only Equals conditions can drop an item. Any other comparison keeps it.
                     Select Case whereItem.Comparison
                         Case Comparison.Equals
-                            If (Not value.Equals(whereItem.ParameterValue)) Then
+                            If (Not Object.Equals(value, whereItem.ParameterValue)) Then
                                 shouldRemove = True
                             End If
                     End Select

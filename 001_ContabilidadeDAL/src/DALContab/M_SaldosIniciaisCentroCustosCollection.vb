@@ -34,7 +34,7 @@ Public Class M_SaldosIniciaisCentroCustosCollection
 
                     Select Case Where.Comparison
                         Case Comparison.Equals
-                            If Not itemValue.Equals(Where.ParameterValue) Then
+                            If Not Object.Equals(itemValue, Where.ParameterValue) Then
                                 ThinksRemove = True
                             End If
                     End Select

@@ -554,7 +554,7 @@ Namespace DALContab
                                 ' Object.Equals also compares the boxed type, so a parameter of 5
                                 ' as Int64 does not equal a property value of 5 as Int32. The
                                 ' parameter must have the property's own type.
-                                If value.Equals(var.ParameterValue) = False Then
+                                If Object.Equals(value, var.ParameterValue) = False Then
                                     shouldRemove = True
                                 End If
                                 Exit Select

@@ -34,7 +34,7 @@ Public Class M_ObjectoContratoCollection
                             ' This compares the boxed property value with Object.Equals, so a
                             ' parameter of another numeric type counts as unequal: a Long 5 does
                             ' not equal the Integer 5.
-                            If Not val.Equals(w.ParameterValue) Then remove = True
+                            If Not Object.Equals(val, w.ParameterValue) Then remove = True
                     End Select
 
                 End If
@@ -574,7 +574,7 @@ Public Class M_PagamentoDescricaoCollection
                     Dim val = pi.GetValue(item, Nothing)
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then remove = True
+                            If Not Object.Equals(val, w.ParameterValue) Then remove = True
                     End Select
 
                 End If

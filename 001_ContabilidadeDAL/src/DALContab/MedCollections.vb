@@ -28,8 +28,8 @@ Public Class M_EncargoCentroCustosCollection
                     Select Case clause.Comparison
                         Case Comparison.Equals
                             ' Equals is type-sensitive: a boxed Integer 5 does not equal a Long 5,
-                            ' so such an item is removed. The property value must not be Nothing.
-                            If Not val.Equals(clause.ParameterValue) Then
+                            ' so such an item is removed. A value of Nothing matches only a Nothing parameter.
+                            If Not Object.Equals(val, clause.ParameterValue) Then
                                 isMatch = True
                             End If
                         Case Else
@@ -71,7 +71,7 @@ Public Class M_EncargoIRSTipoBCollection
                     Dim val As Object = pi.GetValue(item, Nothing)
                     Select Case clause.Comparison
                         Case Comparison.Equals
-                            If Not val.Equals(clause.ParameterValue) Then
+                            If Not Object.Equals(val, clause.ParameterValue) Then
                                 isMatch = True
                             End If
                         Case Else

@@ -28,7 +28,7 @@ Public Class E_OrcamentoReceitaCollection
                     Dim surrogateValue As Object = _propertyInfo.GetValue(instance, Nothing)
                     Select Case where.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not surrogateValue.Equals(where.ParameterValue) Then
+                            If Not Object.Equals(surrogateValue, where.ParameterValue) Then
                                 ' The flag is set when the values differ. An item is kept only if
                                 ' it equals the parameter of every Equals condition, and it is
                                 ' dropped on the first mismatch.

@@ -38,7 +38,7 @@ Namespace DALContab
                             Case SubSonic.Comparison.Equals
                                 ' The flag marks a mismatch, not a match. A record whose property
                                 ' value differs from the where value is the one that gets removed.
-                                If Not propValue.Equals(wh.ParameterValue) Then foundMatch = True
+                                If Not Object.Equals(propValue, wh.ParameterValue) Then foundMatch = True
                         End Select
 
                     End If

@@ -23,7 +23,7 @@ Namespace DALContab
                         ' Other comparisons never remove a record.
                         Select Case where.Comparison
                             Case Comparison.Equals
-                                If Not (temp.Equals(where.ParameterValue)) Then
+                                If Not (Object.Equals(temp, where.ParameterValue)) Then
                                     remove = True
                                 End If
 

@@ -45,7 +45,7 @@ Namespace DALContab
                                 ' Object.Equals on boxed values also compares types. For example,
                                 ' a property holding Integer 5 does not equal a condition value of
                                 ' Long 5, so that item is removed.
-                                If Not propertyValue.Equals(condition.ParameterValue) Then
+                                If Not Object.Equals(propertyValue, condition.ParameterValue) Then
                                     isMatch = True
                                 End If
                         End Select

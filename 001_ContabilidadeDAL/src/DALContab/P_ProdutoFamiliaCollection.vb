@@ -32,7 +32,7 @@ Namespace DALContab
                         Dim comp = whereClause.Comparison
                         ' Only Equals clauses filter; other comparisons are ignored. Types must
                         ' match, so a boxed Integer 5 never equals a Long 5.
-                        If [Enum].Equals(comp, Comparison.Equals) AndAlso Not val.Equals(whereClause.ParameterValue) Then
+                        If [Enum].Equals(comp, Comparison.Equals) AndAlso Not Object.Equals(val, whereClause.ParameterValue) Then
                             removeItem = True
                         End If
                     End If

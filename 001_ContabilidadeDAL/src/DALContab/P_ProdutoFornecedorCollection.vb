@@ -31,7 +31,7 @@ Namespace DALContab
                             Case Comparison.Equals
                                 ' Object.Equals on the boxed value, so an Integer property never
                                 ' equals a Long parameter of the same number.
-                                If Not val.Equals(condition.ParameterValue) Then shouldRemove = True
+                                If Not Object.Equals(val, condition.ParameterValue) Then shouldRemove = True
 
                         End Select
                     End If

@@ -26,7 +26,7 @@ Public Class P_ProdutoSaidaCollection
                     ' to be removed.
                     Select Case w.Comparison
                         Case Comparison.Equals
-                            shouldRemove = Not val.Equals(w.ParameterValue)
+                            shouldRemove = Not Object.Equals(val, w.ParameterValue)
                     End Select
                 End If
                 If shouldRemove Then

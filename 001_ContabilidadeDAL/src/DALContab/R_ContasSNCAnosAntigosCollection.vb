@@ -30,7 +30,7 @@ Public Class R_ContasSNCAnosAntigosCollection
                     Dim val As Object = prop.GetValue(o, Nothing)
                     Select Case w.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(w.ParameterValue) Then remove = True
+                            If Not Object.Equals(val, w.ParameterValue) Then remove = True
                     End Select
                 End If
                 If remove Then

@@ -32,7 +32,7 @@ Namespace DALContab
                         Dim val As Object = compare.GetValue(item, Nothing)
                         Select Case whereClause.Comparison
                             Case Comparison.Equals
-                                If Not val.Equals(whereClause.ParameterValue) Then
+                                If Not Object.Equals(val, whereClause.ParameterValue) Then
                                     isMatch = True
                                 End If
                         End Select

@@ -766,7 +766,7 @@ Namespace DALContab
                             
                             Case Comparison.Equals
                                 'use equals
-                                If Not value.Equals(w.ParameterValue) Then
+                                If Not Object.Equals(value, w.ParameterValue) Then
                                     remove = True
                                 End If
                         End Select

@@ -16,7 +16,7 @@ Public Class R_DiferencaCollection
                     ' Only Equals conditions remove items; other comparisons keep them.
                     Select Case whereClause.Comparison
                         Case Comparison.Equals
-                            If Not columnValue.Equals(whereClause.ParameterValue) Then
+                            If Not Object.Equals(columnValue, whereClause.ParameterValue) Then
                                 shouldRemove = True
                             End If
                     End Select

@@ -38,8 +38,8 @@ Namespace DALContab
                             ' Only equality conditions can remove an item. A where with any other
                             ' comparison leaves every item in place.
                             Case SubSonic.Comparison.Equals
-                                'warning, nulls not taken into account
-                                If Not value.Equals(w.ParameterValue) Then
+                                ' A value of Nothing matches only a Nothing parameter.
+                                If Not Object.Equals(value, w.ParameterValue) Then
                                     shouldRemove = True
                                 End If
                         End Select

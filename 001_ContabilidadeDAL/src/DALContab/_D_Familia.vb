@@ -27,7 +27,7 @@ Namespace DALContab
 						Dim val As Object = pi.GetValue(item, Nothing)
 						Select Case o.Comparison
 							Case Comparison.Equals
-								If Not val.Equals(o.ParameterValue) Then
+								If Not Object.Equals(val, o.ParameterValue) Then
 									bRemove = True
 								End If
 						End Select

@@ -32,7 +32,7 @@ Public Class CybeLio_DocEncargosCollection
                     Dim value As Object = pi.GetValue(item, Nothing)
                     Select Case whereItem.Comparison
                     Case Comparison.Equals
-                        If Not value.Equals(whereItem.ParameterValue) Then remove = True
+                        If Not Object.Equals(value, whereItem.ParameterValue) Then remove = True
                     End Select
                 End If
                 If remove Then

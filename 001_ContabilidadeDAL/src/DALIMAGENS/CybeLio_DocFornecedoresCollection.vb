@@ -34,7 +34,7 @@ Public Class CybeLio_DocFornecedoresCollection
                         Case Comparison.Equals
                             ' Equals compares boxed values, so a parameter of a different type
                             ' never matches. For example, a Long 5 does not equal an Integer 5.
-                            If Not val.Equals(w.ParameterValue) Then
+                            If Not Object.Equals(val, w.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

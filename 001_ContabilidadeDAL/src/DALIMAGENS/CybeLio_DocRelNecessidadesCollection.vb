@@ -37,7 +37,7 @@ Namespace DALIMAGENS
             Dim val As Object = item.GetType().GetProperty(col.ColumnName).GetValue(item, Nothing)
             Select Case col.Comparison
               Case SubSonic.Comparison.Equals
-                If val.Equals(col.ParameterValue) Then
+                If Object.Equals(val, col.ParameterValue) Then
                   'include
                 Else
                   Me.Remove(item)

@@ -211,7 +211,7 @@ Namespace DALIMAGENS
                                 ' parameter value must have the property's exact type. A boxed
                                 ' Integer 5 does not equal a boxed Long 5, and the row would be
                                 ' removed.
-                                If Not value.Equals(whereClause.ParameterValue) Then
+                                If Not Object.Equals(value, whereClause.ParameterValue) Then
                                     removeItem = True
                                 End If
                             Case Else

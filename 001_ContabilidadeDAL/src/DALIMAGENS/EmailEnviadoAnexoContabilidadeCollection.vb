@@ -26,7 +26,7 @@ Public Class EmailEnviadoAnexoContabilidadeCollection
                     Dim value As Object = pi.GetValue(item, Nothing)
                     Select Case wh.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not value.Equals(wh.ParameterValue) Then
+                            If Not Object.Equals(value, wh.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

@@ -21,7 +21,7 @@ Public Class LogotiposRelatoriosContabilidadeCollection
 
                     Select Case wv.Comparison
                         Case SubSonic.Comparison.Equals
-                            If Not val.Equals(wv.ParameterValue) Then
+                            If Not Object.Equals(val, wv.ParameterValue) Then
                                 remove = True
                             End If
                     End Select

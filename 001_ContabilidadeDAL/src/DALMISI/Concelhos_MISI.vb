@@ -34,7 +34,7 @@ Partial Public Class Concelhos_MISICollection
                         Case Comparison.Equals
                             ' Object.Equals on boxed values also compares type, so an Integer
                             ' property never equals a Long or a String parameter such as "5".
-                            If Not propValue.Equals(wh.ParameterValue) Then shouldDelete = True
+                            If Not Object.Equals(propValue, wh.ParameterValue) Then shouldDelete = True
                     End Select
                 End If
                 If shouldDelete Then

@@ -34,7 +34,7 @@ Partial Public Class EscolasPrivado_MisiCollection
                         Case Comparison.Equals
                             ' Object.Equals on boxed values also compares type, so a String
                             ' property never equals a numeric parameter such as 5.
-                            If Not propValue.Equals(wh.ParameterValue) Then shouldDelete = True
+                            If Not Object.Equals(propValue, wh.ParameterValue) Then shouldDelete = True
                     End Select
                 End If
                 If shouldDelete Then

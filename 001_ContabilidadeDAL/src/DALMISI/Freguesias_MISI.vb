@@ -32,7 +32,7 @@ Namespace DALMISI
 						Dim val As Object = pi.GetValue(item, Nothing)
 						Select case anObj.Comparison
 							Case Comparison.Equals
-								If Not val.Equals(anObj.ParameterValue) Then
+								If Not Object.Equals(val, anObj.ParameterValue) Then
 									bRemove = True
 								End If    
 						End Select

@@ -41,7 +41,7 @@ Namespace DALMISI
               Case SubSonic.Comparison.Equals
                 ' Equals on a boxed value also compares types. An Integer 5 does not equal a Long
                 ' 5 or the string "5", so the parameter must have the property's type.
-                If Not colValue.Equals(whereItem.ParameterValue) Then
+                If Not Object.Equals(colValue, whereItem.ParameterValue) Then
                   remove = True
                 End If
             End Select
