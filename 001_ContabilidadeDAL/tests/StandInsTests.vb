@@ -59,4 +59,14 @@ Public Class StandInsTests
         Assert.Equal(78L, dto.PBase.idprocedimento)
     End Sub
 
+    <Fact>
+    Public Sub FilterKeepsTheMatchingItemAndDropsOneWhoseValueIsNothing()
+        ' Filter applies the Equals wheres in memory; the second ata has no NumeroAta, so it reads Nothing.
+        Dim atas As New M_ContaGerenciaAtaCollection()
+        atas.Add(New M_ContaGerenciaAta() With {.NumeroAta = "12"})
+        atas.Add(New M_ContaGerenciaAta())
+        Dim ficou = atas.Where(M_ContaGerenciaAta.Columns.NumeroAta, "12").Filter()
+        Assert.Equal("12", Assert.Single(ficou).NumeroAta)
+    End Sub
+
 End Class
