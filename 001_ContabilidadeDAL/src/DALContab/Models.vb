@@ -44,7 +44,7 @@ Namespace DALContab
                         ' equality and inequality.
                         Select Case col.Comparison
                             Case Comparison.Equals
-                                If compareTo IsNot Nothing Then
+                                If compareTo IsNot Nothing AndAlso compareTo IsNot DBNull.Value Then
                                     Me.Remove(item)
                                     Exit For
                                 End If
