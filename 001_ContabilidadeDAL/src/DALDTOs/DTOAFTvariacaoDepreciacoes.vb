@@ -79,7 +79,7 @@ Namespace DALDTOs
             Dim fim_Perdas As Double = 0
             ' Each column is summed unrounded and rounded once at the end, so rounding errors do
             ' not add up row by row.
-            For Each item In ListaDados
+            For Each item In listafilhos
                 inicio_qBruta += item.Inicio_QuantiaBruta
                 inicio_Deprec += item.Inicio_DeprecAcumuladas
                 inicio_Perdas += item.Inicio_PerdasImpAcumul
