@@ -61,7 +61,7 @@ Public Class DTOAIvariacaoDepreciacoes
 
         Dim lista = ListaDados.FindAll(Function(x) x.Rubrica IsNot Nothing)
 
-        For Each item In ListaDados
+        For Each item In lista
             soma_Inicio_QuantiaBruta += item.Inicio_QuantiaBruta
             soma_Inicio_Depreciacoes += item.Inicio_Depreciacoes
             soma_Inicio_PerdasImparidade += item.Inicio_PerdasImparidade
