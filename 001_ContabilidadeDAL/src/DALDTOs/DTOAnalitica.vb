@@ -142,6 +142,7 @@ Public Class DTOAnalitica
         NLancamento.FkBalancoSASE = FkBalancoSASE
         NLancamento.FkEncargoSASE = FkEncargoSASE
         NLancamento.FkAbateBens = FkAbateBens
+        NLancamento.FkExistencias = FkExistencias
         NLancamento.LinhasInfo = New List(Of Linha)
         For Each x In LinhasInfo
             NLancamento.LinhasInfo.Add(x.Clone)
