@@ -175,7 +175,7 @@ Public Class DTOCargaHoraria
             wLin.DescricaoRubrica = Me.DescricaoRubrica
             wLin.ListaDisciplinasSel = Me.ListaDisciplinasSel.Clone
             wLin.ListaTurmasSel = Me.ListaTurmasSel.Clone
-            wLin.TodasDisciplinas = wLin.ListaDisciplinasSel.Clone
+            wLin.TodasDisciplinas = Me.TodasDisciplinas.Clone
             wLin.FkFolhaVencimentos = Me.FkFolhaVencimentos
             wLin.ValorAcerto = Me.ValorAcerto
             wLin.FkLancPOCOrig = Me.FkLancPOCOrig
