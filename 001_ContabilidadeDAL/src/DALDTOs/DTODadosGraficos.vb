@@ -92,8 +92,8 @@ Public Class DTODadosGraficos
     End Function
 
     ''' <summary>
-    ''' Column 0 is skipped as the row label. A column with no numeric cell adds no entry, so later
-    ''' totals move left and no longer line up with their columns. Example: columns
+    ''' Column 0 is skipped as the row label. A column with no numeric cell gets a total of 0, so
+    ''' later totals still line up with their columns. Example: columns
     ''' {"Rubrica","Jan","Fev"} and rows {"A",10.5,"x"}, {"B",4.25,"3"} give {14.75, 3}.
     ''' </summary>
     Private Function GetTotaisTabela(ByVal NomeDasColunas As List(Of String), LinhasTabela As List(Of DTODadosGraficos.Linha)) As List(Of Double)
@@ -113,7 +113,7 @@ Public Class DTODadosGraficos
                     encontrouNumero = True
                 End If
             Next
-            If (encontrouNumero) Then totais.Add(ContabilidadeDAL.DAL.UtilService.Arredonda(total, 2))
+            If (encontrouNumero) Then totais.Add(ContabilidadeDAL.DAL.UtilService.Arredonda(total, 2)) Else totais.Add(0)
         Next
 
         Return totais
