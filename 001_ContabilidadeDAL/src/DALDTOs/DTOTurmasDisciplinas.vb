@@ -309,7 +309,7 @@ Namespace DALDTOs
 
             For Each Matricula In LstMatriculasTurma
                 Dim IdTurma = Matricula.IdTurma
-                Dim Turma As New DTOTurmas(0, Matricula.IdTurma, Matricula.IdEscola, Matricula.IdAnoEscolar, Matricula.NomeTurma, IdNivel)
+                Dim Turma As New DTOTurmas(0, Matricula.IdTurma, Matricula.IdEscola, Matricula.IdAnoEscolar, Matricula.NomeTurma, Matricula.IdNivel)
                 Turma.TipoEnsino = Matricula.TipoEnsino
                 Dto.ListaTurmas.Add(Turma)
 
