@@ -131,8 +131,8 @@ Public Class Agrupamentos_MisiCollection
             For Each filterWhere As Where In wheres
                 Dim removeItem As Boolean = False
                 ' The Where's column name is used as a property name, so it must match a property
-                ' of Agrupamentos_Misi exactly.
-                Dim propertyInfo As Reflection.PropertyInfo = item.GetType().GetProperty(filterWhere.ColumnName)
+                ' of Agrupamentos_Misi, ignoring case.
+                Dim propertyInfo As Reflection.PropertyInfo = item.GetType().GetProperty(filterWhere.ColumnName, Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase)
                 If propertyInfo.CanRead Then
                     Dim val As Object = propertyInfo.GetValue(item, Nothing)
                     ' Only Equals conditions can remove an item. Any other comparison leaves the
