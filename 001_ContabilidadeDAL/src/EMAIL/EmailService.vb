@@ -146,19 +146,19 @@ Public Class EmailService
 
             'ENVIAR O EMAIL
             Dim smtpParaUsar As String = Get_SMTP(smtp)
-            Dim smtpCliente As New SmtpClient(smtpParaUsar)
+            Using smtpCliente As New SmtpClient(smtpParaUsar)
             smtpCliente.Port = Get_Port(portaSMTP)
             Dim Login As String = Get_Login(loginSMTP)
-            ' This passes the raw loginSMTP, so when it is empty From falls back to _EmailDe, not
-            ' to the default login.
-            Dim EmailFrom As String = GetFromAddress(loginSMTP, DadosEmail._EmailDe)
+            ' This passes the resolved Login, so when loginSMTP is empty From is the default login,
+            ' the account that authenticates.
+            Dim EmailFrom As String = GetFromAddress(Login, DadosEmail._EmailDe)
             smtpCliente.EnableSsl = Get_SSL(usaSSL, Login)
             smtpCliente.UseDefaultCredentials = False
             smtpCliente.DeliveryMethod = SmtpDeliveryMethod.Network
 
             smtpCliente.Credentials = New NetworkCredential(Login, Get_Pass(passwSMTP))
 
-            Dim msgEmail As New MailMessage(EmailFrom, DadosEmail._EmailPara, DadosEmail._AssuntoEmail, DadosEmail._TextoEmail)
+            Using msgEmail As New MailMessage(EmailFrom, DadosEmail._EmailPara, DadosEmail._AssuntoEmail, DadosEmail._TextoEmail)
             msgEmail.ReplyToList.Add(New MailAddress(DadosEmail._EmailDe, nomeEscola))
             msgEmail.IsBodyHtml = True
 
@@ -171,6 +171,8 @@ Public Class EmailService
 
             SetMessageId(msgEmail, smtpCliente)
             smtpCliente.Send(msgEmail)
+            End Using
+            End Using
 
             EnvioComSucesso = True
         Catch ex As Exception
