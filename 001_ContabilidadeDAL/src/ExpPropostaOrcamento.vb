@@ -72,7 +72,7 @@ Public Class ExpPropostaOrcamento
                 End If
 
             Else
-                Dim somaDSP_REG As Double = itens.Sum(Function(x) x.Proposta.DSP_REG.Value)
+                Dim somaDSP_REG As Double = itens.Sum(Function(x) x.Proposta.DSP_REG.GetValueOrDefault())
                 linha.DSP_REG = somaDSP_REG
             End If
 

@@ -26,7 +26,7 @@ Public Class JS_ControloOrcamental
 
         ''' <summary>
         ''' Null is kept as is only when a key has a single row. For larger groups, CarregaDados
-        ''' sums DSP_REG.Value, so a null there raises an exception.
+        ''' sums DSP_REG with a null counted as 0.
         ''' </summary>
         Property DSP_REG As Nullable(Of Double)
         Property DSP_COR As Double
