@@ -76,7 +76,7 @@ Public Class JS_GuiasDepositoReceitasPropriasTesouro
         Public Overrides Function Equals(obj As Object) As Boolean
 
             ' Exact type test, so an instance of a type derived from Eco never equals an Eco.
-            If obj.GetType() IsNot GetType(Eco) Then
+            If obj Is Nothing OrElse obj.GetType() IsNot GetType(Eco) Then
                 Return False
             End If
 
