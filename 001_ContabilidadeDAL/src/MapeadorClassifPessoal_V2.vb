@@ -183,8 +183,8 @@ Public Class MapeadorClassifPessoal_V2
     Public Shared C010310ACB9_111 As New MapeadorClassifPessoal_V2("010310ACB9_111", "646.2#111_000_010310ACB9")
     Public Shared C010310SDA0_111 As New MapeadorClassifPessoal_V2("010310SDA0_111", "642.351#111_000_010310SDA0")
     Public Shared C010310SDA9_111 As New MapeadorClassifPessoal_V2("010310SDA9_111", "642.351#111_000_010310SDA9")
-    Public Shared C010310SDB0_111 As New MapeadorClassifPessoal_V2("010310SDA0_111", "642.352#111_000_010310SDB0")
-    Public Shared C010310SDB9_111 As New MapeadorClassifPessoal_V2("010310SDA9_111", "642.352#111_000_010310SDB9")
+    Public Shared C010310SDB0_111 As New MapeadorClassifPessoal_V2("010310SDB0_111", "642.352#111_000_010310SDB0")
+    Public Shared C010310SDB9_111 As New MapeadorClassifPessoal_V2("010310SDB9_111", "642.352#111_000_010310SDB9")
 
     ''' <summary>
     ''' Keys under 0408 are kept in this table too. Both map to 642.91, the account also used by
