@@ -110,8 +110,8 @@ Partial Public Class MapeadorDescontosPessoal_SNC
     End Function
     ''' <summary>
     ''' Returns the entry for a deduction code, choosing between teaching ("_D") and non-teaching
-    ''' ("_ND") accounts. The matching reads only TipoDesconto and the ContaPOC suffix, and entries
-    ''' are scanned in list order.
+    ''' ("_ND") accounts. The matching reads TipoDesconto and the ContaPOC suffix, and from 2021 also
+    ''' the funding source in ContaPOC; entries are scanned in list order.
     ''' </summary>
     Public Shared Function GetContaDesconto(TipoDesconto As String, FF As String, Docente As Boolean, Ano As Integer) As MapeadorDescontosPessoal_SNC
         Select Case Ano
@@ -144,7 +144,7 @@ Partial Public Class MapeadorDescontosPessoal_SNC
                 Next
             Case Else
                 For Each Item In (From Todos_2021 In Todos_2021
-                                  Where Todos_2021.TipoDesconto = TipoDesconto)
+                                  Where Todos_2021.TipoDesconto = TipoDesconto AndAlso Todos_2021.ContaPOC.Contains("#" & FF & "_"))
                     If Docente = True Then
                         If Item.ContaPOC.EndsWith("_D") Then
                             Return Item
