@@ -263,6 +263,65 @@ Partial Public Class MapeadorDescontosPessoal_SNC
                 End If
 
 
+            Case FFService.GetFF_123(Ano, "")
+                If Docente Then
+                    Valor = {ADSE_D_123_2019,
+                             ADSEF_D_123_2019,
+                             CGA_D_123_2019,
+                             IRS_D_123_2019,
+                             IRSS_D_123_2019,
+                             SS_D_123_2019,
+                             SINDICATO_D_123_2019,
+                             SEGURO_D_123_2019,
+                             CPME_D_123_2019,
+                             CPMF_D_123_2019,
+                             ASSP_D_123_2019,
+                             CES_D_123_2019,
+                             PENH_D_123_2019,
+                             PA_D_123_2019,
+                             DGI_D_123_2019,
+                             REPN_D_123_2019,
+                             IRSI_D_123_2019,
+                             DIV_D_123_2019,
+                             CREL_D_123_2019,
+                             SADPSP_D_123_2019,
+                             ADM_D_123_2019,
+                             SADGNR_D_123_2019,
+                             SADSMJ_D_123_2019,
+                             OUT_D_123_2019,
+                             ADSE_D_PATRONAL_123_2019,
+                             CGA_D_PATRONAL_123_2019,
+                             SS_D_PATRONAL_123_2019}.ToList()
+                Else
+                    Valor = {ADSE_ND_123_2019,
+                             ADSEF_ND_123_2019,
+                             CGA_ND_123_2019,
+                             IRS_ND_123_2019,
+                             IRSS_ND_123_2019,
+                             SS_ND_123_2019,
+                             SINDICATO_ND_123_2019,
+                             SEGURO_ND_123_2019,
+                             CPME_ND_123_2019,
+                             CPMF_ND_123_2019,
+                             ASSP_ND_123_2019,
+                             CES_ND_123_2019,
+                             PENH_ND_123_2019,
+                             PA_ND_123_2019,
+                             DGI_ND_123_2019,
+                             REPN_ND_123_2019,
+                             IRSI_ND_123_2019,
+                             DIV_ND_123_2019,
+                             CREL_ND_123_2019,
+                             SADPSP_ND_123_2019,
+                             ADM_ND_123_2019,
+                             SADGNR_ND_123_2019,
+                             SADSMJ_ND_123_2019,
+                             OUT_ND_123_2019,
+                             ADSE_ND_PATRONAL_123_2019,
+                             CGA_ND_PATRONAL_123_2019,
+                             SS_ND_PATRONAL_123_2019}.ToList()
+                End If
+
             Case FFService.GetFF_243(Ano, "")
 
                 If Docente Then
