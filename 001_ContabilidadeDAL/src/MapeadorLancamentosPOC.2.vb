@@ -102,6 +102,7 @@ Partial Public Class MapeadorLancamentosPoc
                 L.Add(LancarCredito(0, idFolhaCofre, 0, 0, origem, ContaOrcamentoExercicio, valor, dataLancamento, descricao))
             Else
 
+                If LDTOReceitasNC Is Nothing Then LDTOReceitasNC = New List(Of DTOReceitaNaoCobrada)
                 'Passo 1 incrementar a 211141. Aqui já não fazemos distinção de rubrica. Esta operação é feita no passo 3.
                 For Each reccob As DTOReceitaNaoCobrada In LDTOReceitasNC
                     Dim contasCredito As String() = BuildMapaRubricasReceitaColuna5(dataLancamento.Year, ff, reccob).Try(rubrica.GetClassifReceitaParaPOC(), {})
@@ -185,7 +186,10 @@ Partial Public Class MapeadorLancamentosPoc
                 End If
 
 
-                Dim l2 As List(Of DTOLancamentoContaPOC) = New ReceitaNaoCobradaService().GetLancamentoContaPOC_ReceitasNC(LDTOReceitasNC.FirstOrDefault()._PKReceitaNaoCobrada, dataLancamento.Year)
+                Dim l2 As List(Of DTOLancamentoContaPOC) = New List(Of DTOLancamentoContaPOC)
+                If LDTOReceitasNC.Count > 0 Then
+                    l2 = New ReceitaNaoCobradaService().GetLancamentoContaPOC_ReceitasNC(LDTOReceitasNC.FirstOrDefault()._PKReceitaNaoCobrada, dataLancamento.Year)
+                End If
 
                 Dim cpre As String = ""
                 ' Looks for the first class 2 posting of the receivable that is not itself an
@@ -342,7 +346,7 @@ Partial Public Class MapeadorLancamentosPoc
 
         m("06.03.07.01") = New String() {"728"}
         m("06.03.07.07") = New String() {"74121"}
-        m("06.03.07.99") = New String() {"74121", "741911", "741912", "741913", "741914", "74192", "74193", "74194", "74195", "74196", "94197"}
+        m("06.03.07.99") = New String() {"74121", "741911", "741912", "741913", "741914", "74192", "74193", "74194", "74195", "74196", "74197"}
         m("06.05.01.01") = New String() {"7432"}
 
         m("06.06.03.01") = New String() {"7439"}
