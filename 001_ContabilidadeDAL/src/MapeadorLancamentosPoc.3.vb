@@ -63,7 +63,7 @@ Partial Public Class MapeadorLancamentosPoc
 
         mapaRubricasReceita("08.02.09.01") = New String() {"7439"}
         mapaRubricasReceita("06.09.01.99") = New String() {"7439"}
-        mapaRubricasReceita("06.03.07.99") = New String() {"74121", "741911", "741912", "741913", "741914", "74192", "74193", "74194", "74195", "74196", "94197"}
+        mapaRubricasReceita("06.03.07.99") = New String() {"74121", "741911", "741912", "741913", "741914", "74192", "74193", "74194", "74195", "74196", "74197"}
         If FF = "0" Then
             mapaRubricasReceita("06.03.01.01") = New String() {"74271", "74151"}
         Else
