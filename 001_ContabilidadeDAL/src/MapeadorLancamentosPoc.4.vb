@@ -145,7 +145,7 @@ Partial Public Class MapeadorLancamentosPoc
         ' Lines sharing rubric, source and activity are summed into one posting. Group values are
         ' not rounded; only the total is.
         For Each linha In (From rr In rubricas
-                           Group rr By Key = New With {rr.Nome_Rubrica, rr.Nome_FF, rr.Nome_Atividade} Into Group
+                           Group rr By Key = New With {Key rr.Nome_Rubrica, Key rr.Nome_FF, Key rr.Nome_Atividade} Into Group
                            Select New LinhaRequisicaoMaterial With {.Rubrica = Key.Nome_Rubrica,
                                                                     .FonteFinanciamento = Key.Nome_FF,
                                                                     .Atividade = Key.Nome_Atividade,
