@@ -253,7 +253,7 @@ Partial Public Class MapeadorPOC_Oficial
             ' Otherwise it must match exactly.
             candidatos = mapeador.Ativas.FindAll(Function(x) x._Classificacao.StartsWith(fClassif))
             candidatos = candidatos.FindAll(Function(s) s._OfNome = s._OfNome.Trim)
-            If candidatos.Count = 0 Then
+            If candidatos.Count = 0 AndAlso ContaInicial.Count > 0 Then
                 ' Only the first starting account is passed to the package read.
                 ret = EncontraContaNoPlano(mapeador, Ano, {ContaInicial(0)}.ToList, Function(x) x._Classificacao.StartsWith(fClassif))
                 If Not ret Is Nothing Then
@@ -289,8 +289,8 @@ Partial Public Class MapeadorPOC_Oficial
             candidatos = mapeador.Ativas.FindAll(Function(x) LClassificacao.Exists(Function(c) x._Classificacao.StartsWith(c)))
             Dim pred As Predicate(Of DTOContas) = Function(s) s._OfNome = s._OfNome.Trim
             candidatos = candidatos.FindAll(pred)
-            If candidatos.Count = 0 Then
-                candidatos = EncontraContasNoPlano(mapeador, Ano, {ContaInicial(0)}.ToList, pred)
+            If candidatos.Count = 0 AndAlso ContaInicial.Count > 0 Then
+                candidatos = EncontraContasNoPlano(mapeador, Ano, {ContaInicial(0)}.ToList, Function(s) pred(s) AndAlso LClassificacao.Exists(Function(c) s._Classificacao.StartsWith(c)))
                 candidatos = candidatos.OrderBy(Function(x) x._CodigoConta).ToList
             End If
         Else
@@ -325,17 +325,17 @@ Partial Public Class MapeadorPOC_Oficial
         End If
 
 
-        ' When ContaInicial is Nothing, every active account is a candidate. An empty list leaves
-        ' no candidates, so the "other" account is built.
+        ' When ContaInicial is Nothing, every active account of the classification is a candidate.
+        ' An empty list leaves no candidates, so the "other" account is built.
         If Not ContaInicial Is Nothing Then
             If ContaInicial.Count > 0 Then
-                candidatos = mapeador.Ativas.FindAll(Function(x) ContaInicial.Exists(Function(i) x._CodigoConta.StartsWith(i)))
+                candidatos = mapeador.Ativas.FindAll(Function(x) x._Classificacao.StartsWith(fClassif) AndAlso ContaInicial.Exists(Function(i) x._CodigoConta.StartsWith(i)))
 
 
                 candidatos = candidatos.FindAll(Function(s) s._OfNome = s._OfNome.Trim)
 
                 If candidatos.Count = 0 OrElse candidatos.Count < ContaInicial.Count Then
-                    ret = EncontraContaNoPlano(mapeador, Ano, ContaInicial, Function(x) x._CodigoConta.StartsWith(ContaInicial.Last))
+                    ret = EncontraContaNoPlano(mapeador, Ano, ContaInicial, Function(x) x._CodigoConta.StartsWith(ContaInicial.Last) AndAlso x._Classificacao.StartsWith(fClassif))
 
                     If Not ret Is Nothing Then
                         candidatos.Add(ret)
@@ -344,7 +344,7 @@ Partial Public Class MapeadorPOC_Oficial
                 End If
             End If
         Else
-            candidatos = mapeador.Ativas.FindAll(Function(x) True)
+            candidatos = mapeador.Ativas.FindAll(Function(x) x._Classificacao.StartsWith(fClassif))
         End If
 
         If candidatos.Count > 0 Then
