@@ -344,13 +344,15 @@ Partial Public Class MapeadorPOC_Oficial
 
     End Function
 
+    Private Shared AnoListaContasSNC_ASE As Integer = 0
+
     Public Shared Function GetMapeadorContasSNC_SASE(Ano As Integer) As List(Of LConta)
 
-        ' This cache ignores Ano. Once it is filled, every later call returns the list built for
-        ' the first year asked. An empty result is not cached, so the file is read again on the
-        ' next call.
+        ' The cached list is reused only when it was built for the same Ano. A call for another
+        ' year reads the file again. An empty result is not cached, so the file is read again on
+        ' the next call.
         If ListaContasSNC_ASE IsNot Nothing Then
-            If ListaContasSNC_ASE.Count > 0 Then
+            If ListaContasSNC_ASE.Count > 0 AndAlso AnoListaContasSNC_ASE = Ano Then
                 Return ListaContasSNC_ASE
             End If
         End If
@@ -463,6 +465,7 @@ Partial Public Class MapeadorPOC_Oficial
         Next
 
         ListaContasSNC_ASE = L
+        AnoListaContasSNC_ASE = Ano
 
         Return L
 
