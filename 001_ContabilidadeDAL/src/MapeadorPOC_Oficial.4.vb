@@ -12,6 +12,8 @@ Partial Public Class MapeadorPOC_Oficial
 
 #Region "Propriedades - Estáticas"
 
+    Private Shared _AnoDictContasGalmelio_IGEFE As Integer
+
 #End Region
 
 
@@ -25,8 +27,9 @@ Partial Public Class MapeadorPOC_Oficial
         Dim ContaOficialIGEFE As String
 
         'Inicializa a Dicionário com todas as contas do Plano de Contas Oficial
-        If _DictContasGalmelio_IGEFE Is Nothing OrElse _DictContasGalmelio_IGEFE.Count = 0 Then
+        If _DictContasGalmelio_IGEFE Is Nothing OrElse _DictContasGalmelio_IGEFE.Count = 0 OrElse _AnoDictContasGalmelio_IGEFE <> ano Then
             _DictContasGalmelio_IGEFE = New Dictionary(Of String, String)
+            _AnoDictContasGalmelio_IGEFE = ano
 
             'Começa por incluir as contas do plano de contas Oficial
             For Each conta As DTOContas In DCixm.Ativas
