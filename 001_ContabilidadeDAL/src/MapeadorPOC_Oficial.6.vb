@@ -126,14 +126,16 @@ Partial Public Class MapeadorPOC_Oficial
 
             If Not DcContas.ContainsKey(infoConta._CodigoConta) Then DcContas.Add(infoConta._CodigoConta, infoConta)
 
-            If Not String.IsNullOrEmpty(infoConta._Classificacao) Then
-                If Not DcClassif.ContainsKey(infoConta._Classificacao) Then DcClassif.Add(infoConta._Classificacao, New List(Of DTOContas))
-                DcClassif(infoConta._Classificacao).Add(infoConta)
+            Dim strClassif As String = UCase(Replace(infoConta._Classificacao, " ", ""))
+            If Not String.IsNullOrEmpty(strClassif) Then
+                If Not DcClassif.ContainsKey(strClassif) Then DcClassif.Add(strClassif, New List(Of DTOContas))
+                DcClassif(strClassif).Add(infoConta)
             End If
 
-            If Not String.IsNullOrEmpty(infoConta._ClassificacaoAA) Then
-                If Not DcClassifAA.ContainsKey(infoConta._ClassificacaoAA) Then DcClassifAA.Add(infoConta._ClassificacaoAA, New List(Of DTOContas))
-                DcClassifAA(infoConta._ClassificacaoAA).Add(infoConta)
+            Dim strClassifAA As String = UCase(Replace(infoConta._ClassificacaoAA, " ", ""))
+            If Not String.IsNullOrEmpty(strClassifAA) Then
+                If Not DcClassifAA.ContainsKey(strClassifAA) Then DcClassifAA.Add(strClassifAA, New List(Of DTOContas))
+                DcClassifAA(strClassifAA).Add(infoConta)
             End If
         End Sub
 
