@@ -23,9 +23,8 @@ Public Class MovimentosSeacher
 
         Dim lvrb = xFile.p_exp.SelectMany(Of EXP_POCE.PVrb)(Function(x) x.p_vrb).ToList
         Dim expo = xFile.p_exp.Where(Function(x) x.p_vrb.Any(Function(y) y.n_vrb = n_vrb)).[Select](Function(z) z.n_exp)
-        ' Set again on every call, so it reflects only the last file searched and becomes Nothing
-        ' if that file lacks the voucher.
-        _N_Exp = expo.FirstOrDefault
+        ' Kept from the first file searched that holds the voucher.
+        If _N_Exp = "" Then _N_Exp = expo.FirstOrDefault
 
         Dim vrbs = lvrb.Where(Function(l) l.n_vrb = n_vrb).Select(Function(l) New With {l.n_cab, l.n_comp, l.n_proc, l.mnt_doc, l.dt_doc, l.n_doc_terc, l.dt_doc_terc, l.nif_terc, l.nac_terc, l.mnt_doc_terc}).Distinct
 
@@ -54,6 +53,8 @@ Public Class MovimentosSeacher
     Public Function Filled() As Boolean
 
         If _mnt_doc = 0 Then Return False
+        If _Valor_RDF = 0 Then Return False
+        If Not _Nif.HasValue Then Return False
 
         ' Array Contains uses Equals, where Nothing and "" differ, so both are checked.
         If {_n_cab, _n_comp, _n_proc, _dt_doc, _n_Fat, _Data_Fatura, _Nac_Fornc}.Contains(Nothing) Then Return False

@@ -48,13 +48,13 @@ Public Class MovimentosSearcherTests
         Assert.Equal("K2", r._n_comp)
         Assert.Equal(150.5, r._mnt_doc)
         Assert.Equal(501234567, r._Nif)
-        ' f3 was never searched: its amount and number are not taken.
-        Assert.Equal(0.0, r._Valor_RDF)
-        Assert.Equal("E2", r._N_Exp)
+        ' f2 has no third-party amount, so f3 is searched and gives it; the number stays f1's.
+        Assert.Equal(7.0, r._Valor_RDF)
+        Assert.Equal("E1", r._N_Exp)
     End Sub
 
     <Fact>
-    Public Sub WhenNoFileFillsItEveryFileIsSearchedAndNExpIsTheLastOnes()
+    Public Sub WhenNoFileFillsItEveryFileIsSearchedAndNExpIsKept()
         Dim f1 = Ficheiro("E1", Vrb("V1", n_cab:="C1", mnt_doc:=10))
         Dim f2 = Ficheiro("E2", Vrb("V2", n_cab:="C9", mnt_doc:=20))
 
@@ -63,7 +63,7 @@ Public Class MovimentosSearcherTests
         Assert.Equal("C1", r._n_cab)
         Assert.Equal(10.0, r._mnt_doc)
         ' The last file searched lacks the voucher.
-        Assert.Null(r._N_Exp)
+        Assert.Equal("E1", r._N_Exp)
     End Sub
 
     <Fact>
