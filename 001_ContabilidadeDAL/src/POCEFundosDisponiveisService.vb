@@ -420,7 +420,7 @@ Public Class POCEFundosDisponiveisService
                         FF.GetFF_121(Ano),
                         FF.GetFF_119(Ano),
                         FF.GetFF_123(Ano, "019"),
-                        FF.GetFF_129(Ano),
+                        FF.GetFF_129(Ano, "019"),
                         FF.GetFF_113(Ano),
                         FF.GetFF_243(Ano),
                         FF.GetFF_243(Ano, "019"),
@@ -513,6 +513,7 @@ Public Class POCEFundosDisponiveisService
                     ' Inside this branch FF is the row's funding string, hiding the FFService
                     ' alias imported as FF.
                     Dim FF As String = x.FonteDeFinaciamento
+                    Dim CFAntes As Double = CF1 + CF2 + CF3 + CF4 + CF5 + CF6 + CF7 + CF8 + CF9 + CF10 + CF11 + CF12
 
                     If Dados.Exists(Function(y) y.Tipo = DALDTOs.TipoDeFundo.ReceitaRecebia AndAlso y.FonteDeFinaciamento = FF AndAlso y.Meses(1) = 0) Then
                         CF1 += x.Meses(1)
@@ -562,7 +563,7 @@ Public Class POCEFundosDisponiveisService
                         CF12 += x.Meses(12)
                     End If
 
-                    CFT += CF1 + CF2 + CF3 + CF4 + CF5 + CF6 + CF7 + CF8 + CF9 + CF10 + CF11 + CF12
+                    CFT += (CF1 + CF2 + CF3 + CF4 + CF5 + CF6 + CF7 + CF8 + CF9 + CF10 + CF11 + CF12) - CFAntes
                 Else
                     CF1 += x.Meses(1)
                     CF2 += x.Meses(2)
