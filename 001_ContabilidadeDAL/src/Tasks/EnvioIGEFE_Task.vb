@@ -142,7 +142,7 @@ Namespace Tasks
                 Next
 
             End If
-            Me.Observations = Me.Observations.TrimEnd(vbCrLf)
+            Me.Observations = Me.Observations.TrimEnd(vbCrLf.ToCharArray())
             If ModoSimulacao = False Then
                 utilDal.SaveRegistoLOG(anoEconomico, Me.ID, "Fim exportação automática IGEFE", Nothing, LogUtilizadorIP)
             End If
