@@ -12,20 +12,17 @@ Public Class Zip
     ''' <param name="targetPath">Caminho completo para descomprimir</param>
     ''' <param name="password">Password do zip</param>
     Public Shared Sub DeCompress(ByVal zipFilePath As String, ByVal targetPath As String, ByVal password As String)
-        Dim zf As New ZipFile(zipFilePath) ' ' string path to Zip file
-        ' An empty password is not set, so plain archives open without one.
-        If Not String.IsNullOrEmpty(password) Then
-            zf.Password = password
-        End If ' ' Set Password
-        Dim inputStream As Stream = Nothing
-        For Each zipEntry As ZipEntry In zf
-            inputStream = zf.GetInputStream(zipEntry) '[ZipEntry Object]
-            ExtractFile(inputStream, zipEntry, targetPath)
-        Next
-        If inputStream IsNot Nothing Then
-            inputStream.Dispose()
-        End If
-        zf.Close()
+        Using zf As New ZipFile(zipFilePath) ' ' string path to Zip file
+            ' An empty password is not set, so plain archives open without one.
+            If Not String.IsNullOrEmpty(password) Then
+                zf.Password = password
+            End If ' ' Set Password
+            For Each zipEntry As ZipEntry In zf
+                Using inputStream As Stream = zf.GetInputStream(zipEntry) '[ZipEntry Object]
+                    ExtractFile(inputStream, zipEntry, targetPath)
+                End Using
+            Next
+        End Using
     End Sub
 
     Public Shared Sub DeCompress(ByVal zipFilePath As String, ByVal targetPath As String)
@@ -117,6 +114,7 @@ Public Class Zip
         ' -------------------
         ' Criar stream de output para o zipfile
         strmZipOutputStream = New ZipOutputStream(File.Create(strFile))
+        Try
 
         'Compression Level: 0-9
         '0: no(Compression)
@@ -161,7 +159,9 @@ Public Class Zip
         'Finalizes the Zip File Previously Opened With ZipOutputStream and
         'Makes It Ready For Saving
         strmZipOutputStream.Finish()
-        strmZipOutputStream.Close()
+        Finally
+            strmZipOutputStream.Close()
+        End Try
 
         ' There is no false path; any failure throws instead.
         Return True
