@@ -25,8 +25,8 @@ Partial Public Class EscolasPrivado_MisiCollection
             For Each wh As Where In wheres
                 Dim shouldDelete As Boolean = False
                 ' The condition's column name is looked up as a public property name of the
-                ' record, so it has to match a property name exactly, including case.
-                Dim pi as System.Reflection.PropertyInfo= rec.GetType.GetProperty(wh.ColumnName)
+                ' record, so it has to match a property name, ignoring case.
+                Dim pi as System.Reflection.PropertyInfo= rec.GetType.GetProperty(wh.ColumnName, System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.IgnoreCase)
                 
                 If Pi.CanRead then
                     Dim propValue As Object = pi.GetValue(rec, Nothing)
