@@ -29,7 +29,7 @@ Namespace DALMISI
 				Dim item as Escolas_Misi = Me(i)
 				For Each anObj As Where In wheres
 					Dim bRemove As Boolean = False
-					Dim pi As PropertyInfo = item.GetType().GetProperty(anObj.ColumnName)
+					Dim pi As PropertyInfo = item.GetType().GetProperty(anObj.ColumnName, BindingFlags.Public Or BindingFlags.Instance Or BindingFlags.IgnoreCase)
 					If pi.CanRead
 						Dim val As Object = pi.GetValue(item, Nothing)
 						Select case anObj.Comparison
