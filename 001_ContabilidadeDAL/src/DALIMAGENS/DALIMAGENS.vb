@@ -197,8 +197,8 @@ Namespace DALIMAGENS
                 For Each whereClause As SubSonic.Where In Me.wheres
                     Dim removeItem As Boolean = False
                     ' The clause's column name is looked up as a public property name on the
-                    ' record. GetProperty matches it case-sensitively by default.
-                    Dim columnProperty As System.Reflection.PropertyInfo = item.GetType().GetProperty(whereClause.ColumnName)
+                    ' record, ignoring case.
+                    Dim columnProperty As System.Reflection.PropertyInfo = item.GetType().GetProperty(whereClause.ColumnName, System.Reflection.BindingFlags.Public Or System.Reflection.BindingFlags.Instance Or System.Reflection.BindingFlags.IgnoreCase)
                     If columnProperty.CanRead Then
                         ' Reading through reflection calls the property getter, so any logic in
                         ' that getter runs once per row and clause.
