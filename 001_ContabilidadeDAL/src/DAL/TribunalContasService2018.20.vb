@@ -433,16 +433,16 @@ Namespace DAL
         End Function
 
         Public Function Get_PlanoContasCentral(AnoEconomico As Integer) As List(Of ContaPlanoCentral)
-            ' The cached list is returned whatever year is asked for, so the first call's year
-            ' decides which chart every later call gets, in every instance of the class, because
-            ' the field is Shared.
-            If (LstPlanoContasCentral IsNot Nothing) Then
+            ' The cached list is reused only when it was built for the same year; the field is
+            ' Shared, so every instance of the class gets it.
+            If (LstPlanoContasCentral IsNot Nothing AndAlso AnoPlanoContasCentral = AnoEconomico) Then
                 Return LstPlanoContasCentral
             End If
 
             ' The shared list is assigned before the resource is parsed. If loading throws, later
             ' calls get this empty or partly filled list and never try again.
             LstPlanoContasCentral = New List(Of ContaPlanoCentral)
+            AnoPlanoContasCentral = AnoEconomico
 
             Dim doc As New System.Xml.XmlDocument()
 

@@ -24,6 +24,7 @@ Partial Public Class TribunalContasService2018
     Private Projeto As String = "00000"
 
     Public Shared LstPlanoContasCentral As List(Of ContaPlanoCentral)
+    Private Shared AnoPlanoContasCentral As Integer
 
     Public Const MAXERROS As Integer = 20
 
