@@ -30,7 +30,7 @@ Partial Public Class MapeadorLancamentosPoc
 
         ' Vamos agrupar por rubrica e fonte aqui 
         Dim linhasProcessamento = From rstCF In rubricas
-                                  Group By Key = New With {rstCF.Nome_Rubrica, rstCF.Nome_FF, rstCF.Nome_Atividade} Into Group
+                                  Group By Key = New With {Key rstCF.Nome_Rubrica, Key rstCF.Nome_FF, Key rstCF.Nome_Atividade} Into Group
                                   Select New LinhaRequisicaoMaterial With {.Rubrica = Key.Nome_Rubrica, .FonteFinanciamento = Key.Nome_FF, .Atividade = Key.Nome_Atividade, .Valor = Group.Sum(Function(l) l.Valor_Rubrica)}
 
         ' This grouping also keys on FK_Rubrica, Alinea_Rubrica and Sub_Alinea. Two lines with the
@@ -38,7 +38,7 @@ Partial Public Class MapeadorLancamentosPoc
         ' groups. Only the 2017 path uses it, because it needs PKRubrica for the account lookup.
         Dim linhasProcessamento_Porrubrica = From rstCF In rubricas
                                   Where 1 = 1
-                                  Group By Key = New With {rstCF.Nome_Rubrica, rstCF.Nome_FF, rstCF.Nome_Atividade, rstCF.FK_Rubrica, rstCF.Alinea_Rubrica, rstCF.Sub_Alinea} Into Group
+                                  Group By Key = New With {Key rstCF.Nome_Rubrica, Key rstCF.Nome_FF, Key rstCF.Nome_Atividade, Key rstCF.FK_Rubrica, Key rstCF.Alinea_Rubrica, Key rstCF.Sub_Alinea} Into Group
                                   Select New LinhaRequisicaoMaterial With {.Rubrica = Key.Nome_Rubrica, .FonteFinanciamento = Key.Nome_FF, .Atividade = Key.Nome_Atividade, .PKRubrica = Key.FK_Rubrica, .Valor = Group.Sum(Function(l) l.Valor_Rubrica)}
 
 
