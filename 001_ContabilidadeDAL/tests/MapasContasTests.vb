@@ -59,9 +59,29 @@ Public Class MapasContasTests
     End Sub
 
     <Fact>
+    Public Sub SASEListCachedWithoutThisYearIsReadAgain()
+        MapeadorPOC_Oficial.ListaContasSNC_ASE = {New MapeadorPOC_Oficial.LConta("7522", "", 132)}.ToList
+        Try
+            ' A list not built for 2021 is not returned for it: the loader reads again and stops at the connection.
+            Assert.ThrowsAny(Of Data.SqlClient.SqlException)(Function() MapeadorPOC_Oficial.GetMapeadorContasSNC_SASE(2021))
+        Finally
+            MapeadorPOC_Oficial.ListaContasSNC_ASE = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub MigrationPairsLoadBeforeTheJobReachesTheDatabase()
         ' Both jobs read their pairs first: a missing or short row would stop them before the connection.
         Assert.ThrowsAny(Of Data.SqlClient.SqlException)(Sub() Call New MigracaoSNC_V1().StartMigracao_V1(1, 2017, "teste"))
         Assert.ThrowsAny(Of Data.SqlClient.SqlException)(Sub() Call New AuxiliosContasService().CorrigeContasSNC_V2(2019, 1, "teste"))
+    End Sub
+
+    ' A text-only column keeps its place in the chart table's totals, so later totals stay under their columns.
+    <Fact>
+    Public Sub ChartTableTotalsKeepATextOnlyColumnsPlace()
+        Dim linhas As New List(Of DALDTOs.DTODadosGraficos.Linha) From {New DALDTOs.DTODadosGraficos.Linha(New List(Of Object) From {"A", 10.5, "x", 2}),
+                                                                     New DALDTOs.DTODadosGraficos.Linha(New List(Of Object) From {"B", 4.25, "y", "3"})}
+        Dim d As New DALDTOs.DTODadosGraficos(New List(Of String) From {"Rubrica", "Jan", "Obs", "Fev"}, linhas, Nothing, True, False, "", Nothing, Nothing, "", "")
+        Assert.Equal({14.75, 0, 5}, d.GetTotaisTabela1().ToArray())
     End Sub
 End Class

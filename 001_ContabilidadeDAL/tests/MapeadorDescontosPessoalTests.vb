@@ -19,4 +19,17 @@ Public Class MapeadorDescontosPessoalTests
         Assert.Equal("252.721.12#111_000_OUTROS", MapeadorDescontosPessoal.GetContaPOC_Autorizacao_PagamentoGuia(99, "111").ContaPOC)
         Assert.Equal("252.721.12#242_000_OUTROS", MapeadorDescontosPessoal.GetContaPOC_Autorizacao_PagamentoGuia(99, "242").ContaPOC)
     End Sub
+
+    <Fact>
+    Public Sub Fund243TaxAndNonTeachingCgaUseTheAccountsOfTheOtherFunds()
+        Assert.Equal("242.111#243_000_IRS_D", MapeadorDescontosPessoal.GetContaDesconto("5", "243", True).ContaPOC)
+        Assert.Equal("245.222.422#242_000_CGA_ND", MapeadorDescontosPessoal.GetContaDesconto("4", "242", False).ContaPOC)
+    End Sub
+
+    <Fact>
+    Public Sub StaffGroupListFor123IsThatGroupsShareOfTheFullList()
+        Dim Todos = MapeadorDescontosPessoal_SNC.MapeadorDescontosPessoal_SNCPelaFF("123", 2019)
+        Assert.Equal(Todos.Where(Function(x) x.ContaPOC.EndsWith("_D")), MapeadorDescontosPessoal_SNC.MapeadorDescontosPessoal_SNCPelaFF("123", True, 2019))
+        Assert.Equal(Todos.Where(Function(x) x.ContaPOC.EndsWith("_ND")), MapeadorDescontosPessoal_SNC.MapeadorDescontosPessoal_SNCPelaFF("123", False, 2019))
+    End Sub
 End Class

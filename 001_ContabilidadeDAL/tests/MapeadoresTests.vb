@@ -80,4 +80,26 @@ Public Class MapeadoresTests
         Dim conta = UtilsPlanoContas.BuildContaBase("0", "12.34.567890", "7", "111")
         Assert.Equal(conta, UtilsPlanoContas.CheckContaZero(2099, "0", conta))
     End Sub
+    <Fact>
+    Public Sub RequisitionLinesOfOneRubricSourceAndActivityPostOneCredit()
+        ' Job: a material requisition before 2016 (MapeadorLancamentosPoc.ParaEntradaRequisicaoMaterial).
+        Dim linha = Function(v As Double) New DTORequisicaoFundosRubrica(0, 0, "06.02.03", "", "", 0, "111", 0, "A1", v, 0, 0, 0, 0, 0, "", Nothing, 0, 0, 0)
+        Dim l = MapeadorLancamentosPoc.ParaEntradaRequisicaoMaterial(1, 2, New List(Of DTORequisicaoFundosRubrica) From {linha(40), linha(60)}, New Date(2015, 3, 2))
+        Assert.Equal({0.0, 100, 0, 100}, l.Select(Function(x) x._ValorCredito).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub SubTotalOf129019CountsEachRowOnceAndTotalsItsMonths()
+        ' Job: the available-funds map's SubTotal row (POCEFundosDisponiveisService.CalculaSubTotal), 2017.
+        Dim linha = Function(t As TipoDeFundo, jan As Double, fev As Double)
+                        Dim d As New DtoFundoDisponivel With {.Ano = 2017, .Tipo = t, .FonteDeFinaciamento = "FF 129019", .Meses = DtoFundoDisponivel.HashMeses()}
+                        d.Meses(1) = jan : d.Meses(2) = fev : d.Total = jan + fev
+                        Return d
+                    End Function
+        ' A forecast counts in the months the revenue received is still 0: here February only.
+        Dim dados As New List(Of DtoFundoDisponivel) From {linha(TipoDeFundo.SubTotal, 0, 0), linha(TipoDeFundo.Duodecimo, 100, 0),
+            linha(TipoDeFundo.PrevisaoDaReceita, 50, 30), linha(TipoDeFundo.ReceitaRecebia, 20, 0)}
+        POCEFundosDisponiveisService.CalculaSubTotal(dados)
+        Assert.Equal({120.0, 30, 150}, {dados(0).Meses(1), dados(0).Meses(2), dados(0).Total})
+    End Sub
 End Class

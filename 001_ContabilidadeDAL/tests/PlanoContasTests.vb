@@ -60,6 +60,16 @@ Public Class PlanoContasTests
     End Sub
 
     <Fact>
+    Public Sub InsertedAccountIsIndexedUnderTheClassificationKeyTheRebuildUses()
+        Dim conta = Function(codigo As String) New DTOContas(0, codigo, "", True, False, "01.02 a", "01.01 b", "", "", 0, "", "", "", False, "", False)
+        Dim plano As New MapeadorPOC_Oficial.PlanoDeContas({conta("621")}.ToList)
+        plano.InsereConta(conta("622"))
+        ' Spaces dropped and upper case, as ControiDados keys the first account.
+        Assert.Equal(2, plano.DcClassif("01.02A").Count)
+        Assert.Equal(2, plano.DcClassifAA("01.01B").Count)
+    End Sub
+
+    <Fact>
     Public Sub InsertPlanoContasSNCLoadsTheYearsChartBeforeWritingIt()
         Dim pbar As New ProgressReporter
         Assert.ThrowsAny(Of Data.SqlClient.SqlException)(Sub() Call New ContasSNCService().InsertPlanoContasSNCBaseDados(1, 2018, False, "teste", pbar, 1))

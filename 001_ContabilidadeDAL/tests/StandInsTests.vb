@@ -69,4 +69,14 @@ Public Class StandInsTests
         Assert.Equal("12", Assert.Single(ficou).NumeroAta)
     End Sub
 
+    <Fact>
+    Public Sub FilterOnAKeyWhoseColumnNameDiffersInCaseFromItsProperty()
+        ' Columns.Pk_AgrupamentoMISI holds "PK_AgrupamentoMISI"; the property is Pk_AgrupamentoMISI.
+        Dim agrupamentos As New ContabilidadeDAL.DALMISI.Agrupamentos_MisiCollection()
+        agrupamentos.Add(New ContabilidadeDAL.DALMISI.Agrupamentos_Misi() With {.Pk_AgrupamentoMISI = 3})
+        agrupamentos.Add(New ContabilidadeDAL.DALMISI.Agrupamentos_Misi() With {.Pk_AgrupamentoMISI = 4})
+        Dim ficou = agrupamentos.Where(ContabilidadeDAL.DALMISI.Agrupamentos_Misi.Columns.Pk_AgrupamentoMISI, 4).Filter()
+        Assert.Equal(4, Assert.Single(ficou).Pk_AgrupamentoMISI)
+    End Sub
+
 End Class

@@ -76,6 +76,17 @@ Public Class TribunalContasMapasTests
         End Using
     End Sub
 
+    ' A line without a heading (an account the maps leave out) stays out of the totals line too.
+    <Fact>
+    Public Sub DepreciationVariationTotalsLeaveOutLinesWithoutAHeading()
+        Dim aft As New List(Of DTOAFTvariacaoDepreciacoes) From {New DTOAFTvariacaoDepreciacoes("431", Nothing, Rubrica(Of c1002703)("431"), 100, 10, 0, 100, 20, 0, True),
+                                                                New DTOAFTvariacaoDepreciacoes("430", Nothing, Nothing, 50, 5, 0, 50, 5, 0, True)}
+        Assert.Equal(100.0, DTOAFTvariacaoDepreciacoes.CalculaLinhaTotais(aft).Inicio_QuantiaBruta)
+        Dim ai As New List(Of DTOAIvariacaoDepreciacoes) From {New DTOAIvariacaoDepreciacoes("443", Rubrica(Of c1002775)("443"), 100, 10, 0, 100, 20, 0),
+                                                               New DTOAIvariacaoDepreciacoes("440", Nothing, 50, 5, 0, 50, 5, 0)}
+        Assert.Equal(80.0, DTOAIvariacaoDepreciacoes.CalculaLinhaTotais(ai).Fim_QuantiaEscriturada)
+    End Sub
+
     ' Job: every line of the statement of changes in net equity has a Court code, so the DAPL map
     ' writes it instead of stopping at it.
     <Fact>

@@ -32,4 +32,16 @@ Public Class ZipTests
         Assert.Throws(Of InvalidDataException)(Sub() Zip.DeCompress(zipPath, Path.Combine(folder, "dest")))
         Assert.False(File.Exists(Path.Combine(folder, "fora.txt")))
     End Sub
+
+    <Fact>
+    Public Sub FailedCompressOrExtractionLeavesTheZipFileClosed()
+        Assert.Throws(Of FileNotFoundException)(Function() Zip.Compress(folder, "falta.txt", "falta.zip", ""))
+        File.Open(Path.Combine(folder, "falta.zip"), FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
+        Dim zipPath As String = Path.Combine(folder, "evil.zip")
+        Using zos As New ZipOutputStream(File.Create(zipPath))
+            Zip.AddFileToZip(zos, "x", "../fora.txt")
+        End Using
+        Assert.Throws(Of InvalidDataException)(Sub() Zip.DeCompress(zipPath, Path.Combine(folder, "dest")))
+        File.Open(zipPath, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Dispose()
+    End Sub
 End Class
