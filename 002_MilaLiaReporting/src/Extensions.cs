@@ -75,10 +75,10 @@ namespace MilaLia.Reporting
             }
             
             var instanceReportSource = new InstanceReportSource { ReportDocument = report };
-            var reportToBeProcessed = new ReportProcessor();
+            var reportProcessor = new ReportProcessor();
             // Rendering uses an empty device-info table, so each format renders with default
             // settings.
-            var renderingResults = reportToBeProcessed.RenderReport(formatUpperCase, instanceReportSource, new Hashtable());
+            var renderingResults = reportProcessor.RenderReport(formatUpperCase, instanceReportSource, new Hashtable());
 
             return renderingResults.DocumentBytes;
         }
