@@ -78,9 +78,9 @@ namespace MilaLia.Reporting
             var reportProcessor = new ReportProcessor();
             // Rendering uses an empty device-info table, so each format renders with default
             // settings.
-            var renderingResults = reportProcessor.RenderReport(formatUpperCase, instanceReportSource, new Hashtable());
+            var renderingResult = reportProcessor.RenderReport(formatUpperCase, instanceReportSource, new Hashtable());
 
-            return renderingResults.DocumentBytes;
+            return renderingResult.DocumentBytes;
         }
 
         private static string[] allowedFormats = new string[] { "PDF", "DOCX", "XLS", "XLSX", "CSV", "RTF", "PPTX", "IMAGE"};
