@@ -1,4 +1,4 @@
-' Stands in for the Cont_2012239 step the update calls that the first commit does not hold.
+' Stands in for the Cont_2012239 step the update calls.
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
 Imports MilaLia.Core
 

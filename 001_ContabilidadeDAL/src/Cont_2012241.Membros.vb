@@ -1,4 +1,4 @@
-' Stands in for the Cont_2012241 step the update calls that the first commit does not hold.
+' Stands in for the Cont_2012241 step the update calls.
 Imports MilaLia.Core
 
 Partial Friend Class Cont_2012241

@@ -1,4 +1,4 @@
-' Stands in for the OrigemLancamento members its callers use that the first commit does not hold.
+' Stands in for the OrigemLancamento members its callers use.
 Partial Public Structure OrigemLancamento
 
     ''' <summary>

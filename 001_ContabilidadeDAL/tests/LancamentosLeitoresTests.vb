@@ -5,7 +5,7 @@ Imports ContabilidadeDAL
 Imports ContabilidadeDAL.DAL
 Imports ContabilidadeDAL.DALDTOs
 
-' Written postings read back by the first-commit readers that sum them (the budget maps, the payroll
+' Written postings read back by the readers that sum them (the budget maps, the payroll
 ' details); jobs that only run against the database are shown reaching it.
 Public Class LancamentosLeitoresTests
 

@@ -5,7 +5,7 @@ Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.ServiceReferencePortalBASE
 
-''' <summary>Jobs of the first commit that run through the stand-ins of stubs/ (issue 21).</summary>
+''' <summary>Jobs that run through the stand-ins of stubs/.</summary>
 Public Class StandInsTests
 
     <Fact>

@@ -1,4 +1,4 @@
-' Stands in for the ActualizacoesFuncoes members the update steps call that the first commit does not hold.
+' Stands in for the ActualizacoesFuncoes members the update steps call.
 Imports MilaLia.Core
 
 Namespace DAL

@@ -1,4 +1,4 @@
-' Fixed assets service (AtivosFixosService) that the first commit calls and no file holds, written from its callers in TribunalContasService2018 and ImpressoesService.
+' Fixed assets service (AtivosFixosService), written from its callers in TribunalContasService2018 and ImpressoesService.
 Imports ContabilidadeDAL.DALDTOs
 Imports TribunalContasModels.Ano2018
 

@@ -1,4 +1,4 @@
-' Stands in for the AuxiliosService member its callers use that the first commit does not hold.
+' Stands in for the AuxiliosService member its callers use.
 Imports MilaLia.Core.SQL
 
 Namespace DAL

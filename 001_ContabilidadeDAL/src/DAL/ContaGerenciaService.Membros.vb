@@ -1,4 +1,4 @@
-' Stands in for the members of ContaGerenciaService its callers use and no first-commit file declares.
+' Stands in for the members of ContaGerenciaService its callers use.
 Imports ContabilidadeDAL.DALDTOs
 
 Namespace DAL

@@ -1,4 +1,4 @@
-' POCE accounting service (ContabilidadePOCEService) that the first commit calls and no file holds, written from its caller in ContabilidadeAnaliticaService.9.
+' POCE accounting service (ContabilidadePOCEService), written from its caller in ContabilidadeAnaliticaService.9.
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data

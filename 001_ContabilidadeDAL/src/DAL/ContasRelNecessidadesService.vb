@@ -1,4 +1,4 @@
-' Stands in for ContasRelNecessidadesService, the needs-report (relação de necessidades) postings service its callers use and no first-commit file declares.
+' Stands in for ContasRelNecessidadesService, the needs-report (relação de necessidades) postings service its callers use.
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
 Imports ContabilidadeDAL.DALDTOs
 Imports MilaLia.Core

@@ -1,4 +1,4 @@
-' Stands in for ContasSNCService, the SNC chart-of-accounts service its callers use and no first-commit file declares.
+' Stands in for ContasSNCService, the SNC chart-of-accounts service its callers use.
 Imports MilaLia.Core
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.SubSonicHelper.ConnString

@@ -1,4 +1,4 @@
-' Stands in for ContasSaldoFinalService, the account final-balance service its callers use and no first-commit file declares.
+' Stands in for ContasSaldoFinalService, the account final-balance service its callers use.
 Imports MilaLia.Core
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs

@@ -1,4 +1,4 @@
-' Stands in for ContasServiceNew, the chart-of-accounts service its callers use and no first-commit file declares.
+' Stands in for ContasServiceNew, the chart-of-accounts service its callers use.
 Imports ContabilidadeDAL.DALDTOs
 
 Namespace DAL

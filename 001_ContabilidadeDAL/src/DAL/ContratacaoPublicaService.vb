@@ -1,4 +1,4 @@
-' Stands in for ContratacaoPublicaService, the public-contracts service its callers use and no first-commit file declares.
+' Stands in for ContratacaoPublicaService, the public-contracts service its callers use.
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
 Imports MilaLia.Core

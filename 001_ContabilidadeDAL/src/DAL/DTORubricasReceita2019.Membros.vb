@@ -1,4 +1,4 @@
-' Stands in for the DTORubricasReceita2019 members its callers use that the first commit does not hold.
+' Stands in for the DTORubricasReceita2019 members its callers use.
 Namespace DAL
 Partial Public Class DTORubricasReceita2019
 

@@ -1,4 +1,4 @@
-' Stands in for the DesempenhoOrcamentalService members its callers use that the first commit does not hold.
+' Stands in for the DesempenhoOrcamentalService members its callers use.
 Imports ContabilidadeDAL.DALDTOs
 Imports MilaLia.Core.Extensions
 Imports MilaLia.Core.Extensions.Collections

@@ -1,4 +1,4 @@
-' Stands in for EstatisticaOrcamentoService, the budget statistics RelatorioCGservice reads and no first-commit file declares.
+' Stands in for EstatisticaOrcamentoService, the budget statistics RelatorioCGservice reads.
 Imports ContabilidadeDAL.DALContab
 Imports MilaLia.Core
 Namespace DAL

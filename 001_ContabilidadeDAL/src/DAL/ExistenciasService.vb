@@ -1,4 +1,4 @@
-' Stock service (ExistenciasService) that the first commit calls and no file holds, written from its callers in ValidacaoService.21 and ValidacaoServiceNew.5.
+' Stock service (ExistenciasService), written from its callers in ValidacaoService.21 and ValidacaoServiceNew.5.
 Imports ContabilidadeDAL.DALContab
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data

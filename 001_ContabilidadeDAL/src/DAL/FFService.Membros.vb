@@ -1,4 +1,4 @@
-' Stands in for the FFService members its callers use that the first commit does not hold.
+' Stands in for the FFService members its callers use.
 Imports ContabilidadeDAL.DALDTOs
 Namespace DAL
 Partial Public Class FFService

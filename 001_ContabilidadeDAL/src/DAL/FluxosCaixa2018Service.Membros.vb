@@ -1,4 +1,4 @@
-' Stands in for the FluxosCaixa2018Service members its callers use that the first commit does not hold (TipoLinha, ValoresConta.Data).
+' Stands in for the FluxosCaixa2018Service members its callers use (TipoLinha, ValoresConta.Data).
 Imports MilaLia.Core.Extensions.Collections
 
 Namespace DAL

@@ -1,4 +1,4 @@
-' Stands in for FolhaCofreServiceNew, the cash-sheet service its callers use and no first-commit file declares.
+' Stands in for FolhaCofreServiceNew, the cash-sheet service its callers use.
 Imports System.Data.SqlClient
 Imports MilaLia.Core
 Imports ContabilidadeDAL.DALContab

@@ -1,4 +1,4 @@
-' Stands in for the members of GuiasService its callers use and no first-commit file declares.
+' Stands in for the members of GuiasService its callers use.
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports MilaLia.Core.Extensions.Data

@@ -1,4 +1,4 @@
-' Members of ImpressoesService that the first commit calls and no file holds, written from their callers.
+' Members of ImpressoesService, written from their callers.
 Imports ContabilidadeDAL.DALDTOs
 
 Namespace DAL

@@ -1,4 +1,4 @@
-' Stands in for MapaBalancoService, the POC balance-sheet service its callers use and no first-commit file declares.
+' Stands in for MapaBalancoService, the POC balance-sheet service its callers use.
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
 Imports MilaLia.Core

@@ -1,4 +1,4 @@
-' Stands in for the OrcamentoService members its callers use that the first commit does not hold.
+' Stands in for the OrcamentoService members its callers use.
 Imports ContabilidadeDAL.DALDTOs
 Imports MilaLia.Core
 Imports ContabilidadeDAL.DALContab

@@ -1,4 +1,4 @@
-' Stands in for RecBancService, the bank-reconciliation service its callers use and no first-commit file declares.
+' Stands in for RecBancService, the bank-reconciliation service its callers use.
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper.ConnString

@@ -1,4 +1,4 @@
-' Stands in for RelNecessidadesLOGService, the needs-report (relação de necessidades) log service its callers use and no first-commit file declares.
+' Stands in for RelNecessidadesLOGService, the needs-report (relação de necessidades) log service its callers use.
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 

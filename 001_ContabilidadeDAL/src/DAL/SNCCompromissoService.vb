@@ -1,4 +1,4 @@
-' Stands in for SNCCompromissoService, the SNC-AP commitment (compromisso/obrigação) postings service its callers use and no first-commit file declares.
+' Stands in for SNCCompromissoService, the SNC-AP commitment (compromisso/obrigação) postings service its callers use.
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.DALContab
 

@@ -1,4 +1,4 @@
-' Stands in for the SNCFolhaCofreService members its callers use that no first-commit file declares.
+' Stands in for the SNCFolhaCofreService members its callers use.
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports MilaLia.Core.Extensions.Collections

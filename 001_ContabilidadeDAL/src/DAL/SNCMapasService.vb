@@ -1,4 +1,4 @@
-' Stands in for SNCMapasService, the SNC statements service its callers use and no first-commit file declares.
+' Stands in for SNCMapasService, the SNC statements service its callers use.
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper.ConnString
 Imports MilaLia.Core

@@ -1,4 +1,4 @@
-' Stands in for SNCRelacaoNecService, the SNC-AP needs-report (cabimento) extra-data builder its callers use and no first-commit file declares.
+' Stands in for SNCRelacaoNecService, the SNC-AP needs-report (cabimento) extra-data builder its callers use.
 Imports ContabilidadeDAL.DALDTOs
 
 Namespace DAL

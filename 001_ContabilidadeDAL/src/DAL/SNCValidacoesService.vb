@@ -1,4 +1,4 @@
-' Stands in for SNCValidacoesService, the 2018+ (SNC) validation checks service its callers use and no first-commit file declares.
+' Stands in for SNCValidacoesService, the 2018+ (SNC) validation checks service its callers use.
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports MilaLia.Core

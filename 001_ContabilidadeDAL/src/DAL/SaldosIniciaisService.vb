@@ -1,4 +1,4 @@
-' Opening balances service (SaldosIniciaisService) that the first commit calls and no file holds, written from its caller in ValidacaoService.21.
+' Opening balances service (SaldosIniciaisService), written from its caller in ValidacaoService.21.
 Imports System.Net
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs

@@ -1,4 +1,4 @@
-' Stands in for SaldosIniciaisServiceV2, the opening-balances (SNC, from 2018) service its callers use and no first-commit file declares.
+' Stands in for SaldosIniciaisServiceV2, the opening-balances (SNC, from 2018) service its callers use.
 Imports ContabilidadeDAL.DALContab
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper.ConnString

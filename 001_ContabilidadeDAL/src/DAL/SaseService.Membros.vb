@@ -1,4 +1,4 @@
-' Stands in for the SaseService members its callers use that no first-commit file declares.
+' Stands in for the SaseService members its callers use.
 Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data

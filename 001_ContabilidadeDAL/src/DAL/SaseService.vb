@@ -1,4 +1,4 @@
-' Stands in for SaseService, the school social action (SASE) service its callers use and no first-commit file declares.
+' Stands in for SaseService, the school social action (SASE) service its callers use.
 Namespace DAL
     Public Class SaseService
 

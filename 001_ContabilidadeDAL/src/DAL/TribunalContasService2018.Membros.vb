@@ -1,4 +1,4 @@
-' Members of TribunalContasService2018 that the first commit calls and no file holds (the AFT and AI maps), written from the map's case in TribunalContasService2018.20 and the AFT/AI row and summary builders beside it.
+' Members of TribunalContasService2018 (the AFT and AI maps), written from the map's case in TribunalContasService2018.20 and the AFT/AI row and summary builders beside it.
 Imports System.IO
 Imports System.Xml.Serialization
 Imports ContabilidadeDAL.DALDTOs

@@ -1,4 +1,4 @@
-' Stands in for the UiExtensions members its callers use that the first commit does not hold.
+' Stands in for the UiExtensions members its callers use.
 Namespace DAL
 Partial Public Module UiExtensions
 

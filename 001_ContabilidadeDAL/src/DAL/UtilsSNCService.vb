@@ -1,4 +1,4 @@
-' Stands in for the UtilsSNCService members its callers use that the first commit does not hold.
+' Stands in for the UtilsSNCService members its callers use.
 Imports System.Data.SqlClient
 Imports ContabilidadeDAL.DALDTOs
 Imports ContabilidadeDAL.SubSonicHelper.ConnString

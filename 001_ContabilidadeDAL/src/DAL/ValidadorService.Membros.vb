@@ -1,4 +1,4 @@
-' Stands in for the ValidadorService members its callers use that the first commit does not hold.
+' Stands in for the ValidadorService members its callers use.
 Imports InovarDal
 Imports MilaLia.Core
 Imports MilaLia.Core.Extensions.Data

@@ -1,4 +1,4 @@
-' Stands in for the VencimentosService members its callers use that the first commit does not hold.
+' Stands in for the VencimentosService members its callers use.
 Imports InovarDal.DALPESSOAL
 Imports MilaLia.Core
 Imports ContabilidadeDAL.SubSonicHelper.ConnString

@@ -1,4 +1,4 @@
-' Stands in for the DTOBalancete members its callers use that the first commit does not hold.
+' Stands in for the DTOBalancete members its callers use.
 Namespace DALDTOs
 Partial Public Class DTOBalancete
 

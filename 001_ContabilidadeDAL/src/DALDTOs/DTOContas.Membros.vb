@@ -1,4 +1,4 @@
-' Stands in for the DTOContas and DTOContGerenciaRegisto members their callers use that the first commit does not hold.
+' Stands in for the DTOContas and DTOContGerenciaRegisto members their callers use.
 Namespace DALDTOs
 Partial Public Class DTOContas
 

@@ -1,4 +1,4 @@
-' Stands in for the DTOFluxosCaixa.Linha members its callers use that the first commit does not hold.
+' Stands in for the DTOFluxosCaixa.Linha members its callers use.
 Namespace DALDTOs
 Partial Public Class DTOFluxosCaixa
     Partial Public Class Linha

@@ -1,4 +1,4 @@
-' Stands in for the DTOGuias members its callers use that the first commit does not hold.
+' Stands in for the DTOGuias members its callers use.
 Namespace DALDTOs
 Partial Public Class DTOGuias
     Public Property FFN As String

@@ -1,4 +1,4 @@
-' Stands in for the DTOMesAnoEconomico member its callers use and the first commit does not hold.
+' Stands in for the DTOMesAnoEconomico member its callers use.
 Namespace DALDTOs
 Partial Public Class DTOMesAnoEconomico
 

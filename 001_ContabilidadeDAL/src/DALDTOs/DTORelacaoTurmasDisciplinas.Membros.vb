@@ -1,4 +1,4 @@
-' Stands in for the DTORelacaoTurmasDisciplinas members its callers use that the first commit does not hold.
+' Stands in for the DTORelacaoTurmasDisciplinas members its callers use.
 Namespace DALDTOs
     Partial Public Class DTORelacaoTurmasDisciplinas
         ''' <summary>

@@ -1,4 +1,4 @@
-' Stands in for the DTOTribunalContasRecBancaria members the reconciliation file (m1000148) reads that the first commit does not hold.
+' Stands in for the DTOTribunalContasRecBancaria members the reconciliation file (m1000148) reads.
 Namespace DALDTOs
 Partial Public Class DTOTribunalContasRecBancaria
     Public Property Conta_Identificacao_Bancaria As String

@@ -1,4 +1,4 @@
-' The member of DTOTurmas that the analytic maps read and the first commit does not hold.
+' The member of DTOTurmas that the analytic maps read.
 Namespace DALDTOs
     Partial Public Class DTOTurmas
         ''' <summary>The subjects taught in the class.</summary>

@@ -1,4 +1,4 @@
-' Stands in for the cpvcontrato2018Type member its caller (PortalBaseService) uses that the first commit does not hold.
+' Stands in for the cpvcontrato2018Type member its caller (PortalBaseService) uses.
 Namespace ServiceReferencePortalBASE
 
     Partial Public Class cpvcontrato2018Type
