@@ -11,12 +11,12 @@ Namespace DAL
         Function GetPKEncargoExtraOrcPeloNumGuia(ByVal IDEscola As Integer, ByVal AnoEconomico As Integer, ByVal NumeroGuia As String) As Integer
             Dim UtilService As New UtilService
             Dim PkEncargo As Integer = 0
-            Dim dr As DataSet = DALContab.DB.Select(M_Encargo.Columns.PK_Encargo).From(M_Encargo.Schema) _
+            Dim ds As DataSet = DALContab.DB.Select(M_Encargo.Columns.PK_Encargo).From(M_Encargo.Schema) _
                                                                                .Where(M_Encargo.Columns.AnoEconomico).IsEqualTo(AnoEconomico).And(M_Encargo.Columns.FK_Escola).IsEqualTo(IDEscola) _
                                                                                .And(M_Encargo.Columns.ExtraOrcamental).IsEqualTo(True) _
                                                                                .And(M_Encargo.Columns.NumeroGuiaExtraOrcamental).IsEqualTo(NumeroGuia).ExecuteDataSet()
-            If dr.Tables(0).Rows.Count <> 0 Then
-                PkEncargo = UtilService.TryGetValue(dr.Tables(0).Rows(0)(0), 0)
+            If ds.Tables(0).Rows.Count <> 0 Then
+                PkEncargo = UtilService.TryGetValue(ds.Tables(0).Rows(0)(0), 0)
             End If
 
             Return PkEncargo
