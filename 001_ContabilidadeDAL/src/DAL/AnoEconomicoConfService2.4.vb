@@ -96,7 +96,7 @@ Partial Public Class AnoEconomicoConfService2
             ' kept.
             For Each LinhaNova In lstRubricasR.Where(Function(l) l._PK = 0)
 
-                Dim rowlinhasPFR As DataRow() = RubrFF.Select(CStr("NumFonteFinanciamento = " & cnx & " AND Rubrica = " & "'" & LinhaNova._RubricaParaMenus & "'"))
+                Dim rowlinhasPFR As DataRow() = RubrFF.Select("NumFonteFinanciamento = " & cnx & " AND Rubrica = " & "'" & LinhaNova._RubricaParaMenus & "'")
                 If rowlinhasPFR Is Nothing OrElse rowlinhasPFR.Count = 0 Then
                     'DADOS NOVOS
                     Dim AbreviaturaLimpa As String = LinhaNova._Abreviatura
@@ -116,7 +116,7 @@ Partial Public Class AnoEconomicoConfService2
 
             ' Every heading of this source, matched or not. The ones whose key is not in
             ' InfoRubricasEstadoAtuais are retired.
-            Dim linhasP As DataRow() = RubrFF.Select(CStr("NumFonteFinanciamento = " & cnx & ""))
+            Dim linhasP As DataRow() = RubrFF.Select("NumFonteFinanciamento = " & cnx & "")
             Dim irs As Integer = 0
             While irs < linhasP.Length
                 Dim Linhax As DataRow = linhasP(irs)
@@ -315,7 +315,7 @@ Partial Public Class AnoEconomicoConfService2
 
             ' Matches against the table loaded before the loop. Classifications created earlier in
             ' this loop are not in it.
-            Dim rowlinhasr As DataRow() = ClassfifAnoTB.Select(CStr("Classif1 = '" & classif1 & "' AND Classif2 = '" & classif2 & "' AND Classif3 = '" & Classif3 & "' AND Alinea = '" & Alinea & "' AND SubAlinea = '" & SubAlinea & "'"))
+            Dim rowlinhasr As DataRow() = ClassfifAnoTB.Select("Classif1 = '" & classif1 & "' AND Classif2 = '" & classif2 & "' AND Classif3 = '" & Classif3 & "' AND Alinea = '" & Alinea & "' AND SubAlinea = '" & SubAlinea & "'")
             Dim IDCE As Integer = 0
             If rowlinhasr Is Nothing OrElse rowlinhasr.Count = 0 Then
                 'criar nova Classif Economica

@@ -202,7 +202,7 @@ SegueFor:
                         ' listed when its supplier has the same NIF as the requested one. If that
                         ' supplier is not in the dictionary, the row is kept.
                         If dicFornec.ContainsKey(dto._DTOEncargoSASE.FK_Fornecedor) Then
-                            If CStr(dicFornec.Item(dto._DTOEncargoSASE.FK_Fornecedor)) <> numcontFornec Then
+                            If dicFornec.Item(dto._DTOEncargoSASE.FK_Fornecedor) <> numcontFornec Then
                                 GoTo SegueEnc
                             End If
                         End If

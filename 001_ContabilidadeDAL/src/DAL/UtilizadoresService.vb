@@ -520,7 +520,7 @@ Public Class UtilizadoresService
         sqlQuery &= "WHERE " & D_TipoAcessoUtilizador.Fk_UtilizadorColumn.QualifiedName & "=@IdUtilizador "
         sqlQuery &= "AND " & D_TipoAcesso.CodigoColumn.QualifiedName & "=@CodigoTipoAcesso"
 
-        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sqlQuery, SQL.Parameter("IdUtilizador", IdUtilizador), SQL.Parameter("CodigoTipoAcesso", If(CStr(TipoAc.Codigo), "")))
+        Dim dt As DataTable = SQL.Q(SubsonicProviderHelpers.Contabilidade, sqlQuery, SQL.Parameter("IdUtilizador", IdUtilizador), SQL.Parameter("CodigoTipoAcesso", If(TipoAc.Codigo, "")))
         Return (dt.Rows.Count > 0)
     End Function
 
