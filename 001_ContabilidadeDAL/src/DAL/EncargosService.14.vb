@@ -230,7 +230,7 @@ Partial Public Class EncargosService
                 newEncargo.ValorTotalComIvaInicial = MilaLia.Core.Extensions.Data.DataRows.Try(Of Double)(row, "ValorTotalComIvaInicial", 0)
 
                 newEncargo.ObservacoesEncargo = MilaLia.Core.Extensions.Data.DataRows.Try(Of String)(row, "ObservacoesEncargo", "")
-                newEncargo.ExtraOrcamental = CBool(MilaLia.Core.Extensions.Data.DataRows.Try(Of Boolean)(row, "ExtraOrcamental", False))
+                newEncargo.ExtraOrcamental = MilaLia.Core.Extensions.Data.DataRows.Try(Of Boolean)(row, "ExtraOrcamental", False)
                 newEncargo.FK_EncargoSASE = CType(MilaLia.Core.Extensions.Data.DataRows.Try(row, "FK_EncargoSASE", 0), Integer)
 
                 Dim pkRubOrc As Integer = MilaLia.Core.Extensions.Data.DataRows.Try(Of Integer)(row, "FK_RubricaOrcamental", 0)
@@ -343,7 +343,7 @@ Partial Public Class EncargosService
                     newProdEncargo.QuantidadeRequisitada = UtilServ.TryGetValue(Of Double)(rowProduto("QuantidadeRequisitada"), 0)
                     newProdEncargo.PrecoSemIva = UtilServ.TryGetValue(Of Double)(rowProduto("PrecoSemIva"), 0)
                     newProdEncargo.FK_Iva = UtilServ.TryGetValue(Of Integer)(rowProduto("FK_Iva"), 0)
-                    newProdEncargo.NotaCredito = CBool(UtilServ.TryGetValue(Of Boolean)(rowProduto("NotaCredito"), False))
+                    newProdEncargo.NotaCredito = UtilServ.TryGetValue(Of Boolean)(rowProduto("NotaCredito"), False)
 
                     ' The initial values are taken from the copied values, not from the old row's
                     ' initial values.

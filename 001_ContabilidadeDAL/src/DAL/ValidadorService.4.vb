@@ -52,9 +52,9 @@ Partial Public Class ValidadorService
             If (IsNumeric(separar(0))) Then
                 GuiaFolha = CInt(separar(0))
             End If
-            Dim FolhaRepSaldos = uService.TryGetValue(LinhaFolha("GuiaRepSaldo"), CBool(False))
-            Dim FolhaCompRec = uService.TryGetValue(LinhaFolha("GuiaCompRec"), CBool(False))
-            Dim FolhaPessoal = uService.TryGetValue(LinhaFolha("GuiaPessoal"), CBool(False))
+            Dim FolhaRepSaldos = uService.TryGetValue(LinhaFolha("GuiaRepSaldo"), False)
+            Dim FolhaCompRec = uService.TryGetValue(LinhaFolha("GuiaCompRec"), False)
+            Dim FolhaPessoal = uService.TryGetValue(LinhaFolha("GuiaPessoal"), False)
             ' A null credit becomes 0 before rounding to 2 decimals.
             Dim EscolaCredito = UtilService.Arredonda(uService.TryGetValue(LinhaFolha("EscolaCredito"), CDbl(0)), 2)
             Dim Data = uService.TryGetValue(LinhaFolha("Data"), "")
