@@ -184,7 +184,7 @@ Namespace DAL
                 ' empty ones added there.
                 Dim compromisssos As Double = dr.Try(M_RequisicaoFundosRubricas.Columns.Compromisssos, CDbl(0))
                 Dim saldoComp As Double = dr.Try(M_RequisicaoFundosRubricas.Columns.SaldoComp, CDbl(0))
-                Dim classEconomica As Integer = dr.Try(M_RequisicaoFundosRubricas.Columns.Fk_ClEconomica, CInt(0))
+                Dim classEconomica As Integer = dr.Try(M_RequisicaoFundosRubricas.Columns.Fk_ClEconomica, 0)
 
                 ' A new request keeps only its structure: id 0 and all amounts 0. FFNumero is the
                 ' number after any 2017 remapping. The direct dr(...) reads here need non-null
@@ -333,7 +333,7 @@ Namespace DAL
 
                 Dim compromisssos As Double = dr.Try(M_RequisicaoFundosRubricas.Columns.Compromisssos, CDbl(0))
                 Dim saldoComp As Double = dr.Try(M_RequisicaoFundosRubricas.Columns.SaldoComp, CDbl(0))
-                Dim classEconomica As Integer = dr.Try(M_RequisicaoFundosRubricas.Columns.Fk_ClEconomica, CInt(0))
+                Dim classEconomica As Integer = dr.Try(M_RequisicaoFundosRubricas.Columns.Fk_ClEconomica, 0)
                 'Requisição de fundos com Medidas
                 lReq.Add(New DTORequisicaoFundosRubrica(
                              0, dr.Try(Of Integer)("FK_RubricaContabilidade", 0), dr.Try(Of String)("Rubrica", ""), rubAlinea, dr.Try(Of String)("SubAlinea", ""),

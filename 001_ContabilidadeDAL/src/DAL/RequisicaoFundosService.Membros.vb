@@ -63,7 +63,7 @@ Namespace DAL
                                                         dr.Try("FK_FonteFinanciamento", 0), dr.Try(Of String)("NumFonteFinanciamento", ""), dr.Try("FK_Atividade", 0), dr.Try(Of String)("NumAtividade", ""),
                                                         dr.Try(Of Double)("Valor", 0), dr.Try(Of Double)("RequisitadoAcumulado", 0), dr.Try(Of Double)("EncLiquidadosAcumulados", 0), dr.Try(Of Double)("Saldo", 0),
                                                         dr.Try(Of Double)("EncargosLiquidar", 0), dr.Try(Of Double)("AplicacaoDasImportancias", 0), DataPag, rcs,
-                                                        dr.Try(M_RequisicaoFundosRubricas.Columns.Compromisssos, CDbl(0)), dr.Try(M_RequisicaoFundosRubricas.Columns.SaldoComp, CDbl(0)), dr.Try(M_RequisicaoFundosRubricas.Columns.Fk_ClEconomica, CInt(0))))
+                                                        dr.Try(M_RequisicaoFundosRubricas.Columns.Compromisssos, CDbl(0)), dr.Try(M_RequisicaoFundosRubricas.Columns.SaldoComp, CDbl(0)), dr.Try(M_RequisicaoFundosRubricas.Columns.Fk_ClEconomica, 0)))
             Next
 
             Return LReq

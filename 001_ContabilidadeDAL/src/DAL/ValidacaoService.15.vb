@@ -300,8 +300,8 @@ Partial Public Class ValidacaoService
 
         For Each dr As DataRow In ds.Tables(0).Rows
             Dim Total As Double = dr.Try("Total", CDbl(0))
-            Dim PK_RelacaoNecessidades As Integer = dr.Try("PK_RelacaoNecessidades", CInt(0))
-            Dim NumeroRelacao As Integer = dr.Try("NumeroRelacao", CInt(0))
+            Dim PK_RelacaoNecessidades As Integer = dr.Try("PK_RelacaoNecessidades", 0)
+            Dim NumeroRelacao As Integer = dr.Try("NumeroRelacao", 0)
 
             If Not lPKsNecessidadesComLanc.Contains(PK_RelacaoNecessidades) Then
                 vRetorno.Add(New DTOValidadorDadosGerais(PK_RelacaoNecessidades, "REL. NEC. Nº " & NumeroRelacao, "Contabilidade"))
@@ -315,8 +315,8 @@ Partial Public Class ValidacaoService
             If Total = 0 Then
                 Continue For
             End If
-            Dim PK_RelacaoNecessidades As Integer = dr.Try("Pk_RelacaoNecessidade", CInt(0))
-            Dim NumeroRelacao As Integer = dr.Try("Numero", CInt(0))
+            Dim PK_RelacaoNecessidades As Integer = dr.Try("Pk_RelacaoNecessidade", 0)
+            Dim NumeroRelacao As Integer = dr.Try("Numero", 0)
 
             ' SASE keys are compared only with FK_RelacaoNecessidadeSASE values, never with the
             ' main list.

@@ -36,8 +36,8 @@ Namespace DAL
                 Dim TotalFF111 As Double = DataRows.Try(Row, "TotalFF111", CDbl(0))
                 Dim TotalFF123 As Double = DataRows.Try(Row, "TotalFF123", CDbl(0))
                 Dim TotalFF242 As Double = DataRows.Try(Row, "TotalFF242", CDbl(0))
-                Dim Mesguia As Integer = DataRows.Try(Row, "MesGuia", CInt(0))
-                Dim AnoGuia As Integer = DataRows.Try(Row, "AnoGuia", CInt(0))
+                Dim Mesguia As Integer = DataRows.Try(Row, "MesGuia", 0)
+                Dim AnoGuia As Integer = DataRows.Try(Row, "AnoGuia", 0)
                 Dim FKFonteFinanciamento = 0
                 Dim FonteFinanciamento = "0"
                 Dim SomaTotal As Double = 0

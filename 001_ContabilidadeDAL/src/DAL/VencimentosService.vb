@@ -100,8 +100,8 @@ Namespace DAL
                     'Existem alguma guias pagas no mes seguinte, temos de ver se alguma delas tem pagamento nesse mês
                     Dim ListaMesPag = DTDesp.Select("MesGuia = " & i & "")
                     If Not ListaMesPag Is Nothing AndAlso ListaMesPag.Count > 0 Then
-                        If ListaMesPag(0).Try("MesPag", CInt(0)) <> 0 Then
-                            dblMes = ListaMesPag(0).Try("MesPag", CInt(0))
+                        If ListaMesPag(0).Try("MesPag", 0) <> 0 Then
+                            dblMes = ListaMesPag(0).Try("MesPag", 0)
                         End If
                     End If
                 End If
