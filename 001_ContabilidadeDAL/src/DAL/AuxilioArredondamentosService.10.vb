@@ -140,7 +140,7 @@ Partial Public Class AuxilioArredondamentosService
             ' The application revision number is appended after "r" so the sending build can be
             ' identified.
             Dim mail_body = "<b>{0} ({1})</b> <br /><br /> {2} <br /><br /> r{3}".FormatWith(DadosEscola.NomeEscola, CStr(DadosEscola.NIF), body_, My.Application.Info.Version.Revision)
-            EmailService_.Send(cf.Smtp, cf.LoginSMTP, cf.PasswSMTP, CInt(cf.PortaSMTP), cf.SMTPEnableSSL, dest1, mail_body, New String() {dest}, New String() {from})
+            EmailService_.Send(cf.Smtp, cf.LoginSMTP, cf.PasswSMTP, cf.PortaSMTP, cf.SMTPEnableSSL, dest1, mail_body, New String() {dest}, New String() {from})
         End If
     End Sub
 

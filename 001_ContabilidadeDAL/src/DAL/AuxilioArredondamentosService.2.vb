@@ -396,7 +396,7 @@ Namespace DAL
             ' number.
             bodystr = "<b>{0} ({1})</b> <br /><br /> {2} <br /><br /> r{3}".FormatWith(dadosEscola.NomeEscola, CStr(dadosEscola.NIF), bodystr, My.Application.Info.Version.Revision)
 
-            Mail_.Send(Conf.Smtp, Conf.LoginSMTP, Conf.PasswSMTP, CInt(Conf.PortaSMTP), Conf.SMTPEnableSSL, subjectStr, bodystr, {e_mail_galmelio}, {strbd})
+            Mail_.Send(Conf.Smtp, Conf.LoginSMTP, Conf.PasswSMTP, Conf.PortaSMTP, Conf.SMTPEnableSSL, subjectStr, bodystr, {e_mail_galmelio}, {strbd})
 
         End Sub
 

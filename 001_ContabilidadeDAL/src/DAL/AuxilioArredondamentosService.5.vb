@@ -238,7 +238,7 @@ Namespace DAL
                 Dim EmailService As New EmailService()
                 Dim o = New Configuracao(1)
 
-                EmailService.Send(o.Smtp, o.LoginSMTP, o.PasswSMTP, CInt(o.PortaSMTP), o.SMTPEnableSSL, _
+                EmailService.Send(o.Smtp, o.LoginSMTP, o.PasswSMTP, o.PortaSMTP, o.SMTPEnableSSL, _
                                   "Lista de amortizações que não foi feita correção completa de cêntimos no ano " & AnoEconomico, _
                                   "<b>{0} ({1})</b> <br /><br /> {2} <br /><br /> r{3}".FormatWith(Escola.NomeEscola, CStr(Escola.NIF), "Na Escola " & Escola.NomeEscola & ", NIF " & Escola.NIF & ", o auxilio de correção de cêntimos, não conseguiu retificar as seguintes amortizações:<br />" & Msg, My.Application.Info.Version.Revision), _
                                   New String() {"geral@fornecedor.example"}, _

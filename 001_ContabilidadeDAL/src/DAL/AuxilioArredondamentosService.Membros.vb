@@ -157,7 +157,7 @@ Namespace DAL
             Dim bodystr As String = "Na Escola " & dadosEscola.NomeEscola & ", NIF " & dadosEscola.NIF & ", o auxilio de correção de cêntimos, não conseguiu retificar os seguintes vencimentos:<br />" & VencPorCorrigir
             bodystr = "<b>{0} ({1})</b> <br /><br /> {2} <br /><br /> r{3}".FormatWith(dadosEscola.NomeEscola, CStr(dadosEscola.NIF), bodystr, My.Application.Info.Version.Revision)
 
-            Mail_.Send(Conf.Smtp, Conf.LoginSMTP, Conf.PasswSMTP, CInt(Conf.PortaSMTP), Conf.SMTPEnableSSL, subjectStr, bodystr, {"geral@suporte.example"}, {Nothing})
+            Mail_.Send(Conf.Smtp, Conf.LoginSMTP, Conf.PasswSMTP, Conf.PortaSMTP, Conf.SMTPEnableSSL, subjectStr, bodystr, {"geral@suporte.example"}, {Nothing})
 
         End Sub
 

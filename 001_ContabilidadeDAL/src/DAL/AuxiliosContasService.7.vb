@@ -80,7 +80,7 @@ Namespace DAL
                 Dim EMAIL_TO As String = "alertas.contabilidade@suporte.example"
                 Dim Obs As String = "Na Escola " & dadosEscola.NomeEscola & ", NIF " & dadosEscola.NIF & "<br />" & Erros
                 Dim Body As String = "<b>{0} ({1})</b> <br /><br /> {2} <br /><br /> r{3}".FormatWith(dadosEscola.NomeEscola, CStr(dadosEscola.NIF), Obs, My.Application.Info.Version.Revision)
-                Service.Send(config.Smtp, config.LoginSMTP, config.PasswSMTP, CInt(config.PortaSMTP), config.SMTPEnableSSL, Subject, Body, New String() {EMAIL_TO}, New String() {Copia})
+                Service.Send(config.Smtp, config.LoginSMTP, config.PasswSMTP, config.PortaSMTP, config.SMTPEnableSSL, Subject, Body, New String() {EMAIL_TO}, New String() {Copia})
             End If
         End Sub
 

@@ -206,7 +206,7 @@ Namespace DAL
                 Dim Mensagem As String = "<b>{0} ({1})</b> <br /><br /> {2} <br /><br /> r{3}".FormatWith(DadosEscola.NomeEscola, CStr(DadosEscola.NIF), m, My.Application.Info.Version.Revision)
 
 
-                Dim resultado As Boolean = Email.Send(Config.Smtp, Config.LoginSMTP, Config.PasswSMTP, CInt(Config.PortaSMTP), Config.SMTPEnableSSL, Titulo _
+                Dim resultado As Boolean = Email.Send(Config.Smtp, Config.LoginSMTP, Config.PasswSMTP, Config.PortaSMTP, Config.SMTPEnableSSL, Titulo _
                                              , Mensagem, New String() {emailDestinatario}, New String() {Assunto})
 
             End If

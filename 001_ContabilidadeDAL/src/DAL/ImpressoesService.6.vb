@@ -370,7 +370,7 @@ Namespace DAL
             DTo = New DateTime(Orcamento.AnoEconomico, 12, 31)
 
             Dim _Orcamento_Despesa = OrcamentoService.GetOrcamentosDespesa(PKOrc)
-            Dim _Orcamento_Despesa_Dic As Dictionary(Of String, List(Of DTOOrcamentoLinha)) = OrcamentoService.GetOrcamentosDespesaLinhas(CInt(Orcamento.FK_Escola), _Orcamento_Despesa, CInt(Orcamento.AnoEconomico), DFrom, DTo, False, UsaSase, 0, Nothing, Nothing, Nothing, True)
+            Dim _Orcamento_Despesa_Dic As Dictionary(Of String, List(Of DTOOrcamentoLinha)) = OrcamentoService.GetOrcamentosDespesaLinhas(Orcamento.FK_Escola, _Orcamento_Despesa, Orcamento.AnoEconomico, DFrom, DTo, False, UsaSase, 0, Nothing, Nothing, Nothing, True)
 
             For Each Item As String In _Orcamento_Despesa_Dic.Keys
                 Dim Header As String = Item

@@ -116,7 +116,7 @@ Namespace DAL
                     If LidsDisc Is Nothing Then LidsDisc = New List(Of Integer)
                 End If
 
-                Dim linha As DTOLancamentoTipo.Linha = New DTOLancamentoTipo.Linha(CInt(PK_LancamentosTipo_Linhas), _
+                Dim linha As DTOLancamentoTipo.Linha = New DTOLancamentoTipo.Linha(PK_LancamentosTipo_Linhas, _
                       FK_LancamentoTipo, _
                       ContaRefletida, _
                       CodNivel1, _
@@ -176,7 +176,7 @@ Namespace DAL
                     If LidsDisc Is Nothing Then LidsDisc = New List(Of Integer)
                 End If
 
-                Dim linha As DTOLancamentoTipo.Linha = New DTOLancamentoTipo.Linha(CInt(PK_LancamentosTipo_Linhas), _
+                Dim linha As DTOLancamentoTipo.Linha = New DTOLancamentoTipo.Linha(PK_LancamentosTipo_Linhas, _
                       FK_LancamentoTipo, _
                       ContaRefletida, _
                       CodNivel1, _

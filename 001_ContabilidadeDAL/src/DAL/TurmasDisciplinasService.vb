@@ -720,7 +720,7 @@ Public Class TurmasDisciplinasService
         Dim anoletivoP As New InovarProfissionalDAL.DAL.AnoLectivo(InovarProfissionalDAL.DAL.AnoLectivo.Columns.Ano, anoletivo)
         ' 0 stands for "not configured": the year row is missing or the minutes are unset.
         If anoletivoP.IsNew OrElse Not anoletivoP.NumMinutosTempoLetivoHasValue Then Return 0
-        Return CInt(anoletivoP.NumMinutosTempoLetivo)
+        Return anoletivoP.NumMinutosTempoLetivo
     End Function
     Function GetTemposSumarioRecorrente(TemRecorrente As Boolean) As Integer
         If Not TemRecorrente Then Return 0

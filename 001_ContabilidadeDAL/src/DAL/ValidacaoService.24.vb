@@ -289,7 +289,7 @@ Namespace DAL
                     Continue For
                 End If
 
-                Dim MyEncargo = New Encargo(CInt(nPkEnc))
+                Dim MyEncargo = New Encargo(nPkEnc)
                 ' Skips a commitment with no RDF number only when it is explicitly marked as not
                 ' extra-budgetary. A null ExtraOrcamental flag still gets reported.
                 If MyEncargo.NumeroRDF = 0 AndAlso (MyEncargo.ExtraOrcamentalHasValue AndAlso Not MyEncargo.ExtraOrcamental) Then
