@@ -132,11 +132,11 @@ Partial Public Class EncargosService
 
                 ' Charges linked to SASE are not copied. Because of this, FK_EncargoSASE below is
                 ' always 0.
-                If CInt(MilaLia.Core.Extensions.Data.DataRows.Try(row, "FK_EncargoSASE", 0)) > 0 Then
+                If MilaLia.Core.Extensions.Data.DataRows.Try(row, "FK_EncargoSASE", 0) > 0 Then
                     Continue For
                 End If
 
-                Dim numRDFOriginal As Integer = CInt(MilaLia.Core.Extensions.Data.DataRows.Try(row, "NumeroRDF", 0))
+                Dim numRDFOriginal As Integer = MilaLia.Core.Extensions.Data.DataRows.Try(row, "NumeroRDF", 0)
 
                 ' A charge that already has an RDF is copied only if it had ledger entries in the
                 ' old year. Charges without an RDF are copied either way.
@@ -231,7 +231,7 @@ Partial Public Class EncargosService
 
                 newEncargo.ObservacoesEncargo = MilaLia.Core.Extensions.Data.DataRows.Try(Of String)(row, "ObservacoesEncargo", "")
                 newEncargo.ExtraOrcamental = MilaLia.Core.Extensions.Data.DataRows.Try(Of Boolean)(row, "ExtraOrcamental", False)
-                newEncargo.FK_EncargoSASE = CType(MilaLia.Core.Extensions.Data.DataRows.Try(row, "FK_EncargoSASE", 0), Integer)
+                newEncargo.FK_EncargoSASE = MilaLia.Core.Extensions.Data.DataRows.Try(row, "FK_EncargoSASE", 0)
 
                 Dim pkRubOrc As Integer = MilaLia.Core.Extensions.Data.DataRows.Try(Of Integer)(row, "FK_RubricaOrcamental", 0)
                 ' The rubric is mapped to its counterpart in the new year. A zero stays zero

@@ -89,12 +89,12 @@ Partial Public Class ValidacaoServiceNew
                                                                                      {Parameter(Of Integer)("IdEscola", IdEscola)})
 
         For Each dataRelacaoNecessidades As DataRow In dtRelNec.Rows
-            Dim PkRelNec As Integer = CInt(dataRelacaoNecessidades.Try(DALContab.M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades, 0))
+            Dim PkRelNec As Integer = dataRelacaoNecessidades.Try(DALContab.M_RelacaoNecessidades.Columns.PK_RelacaoNecessidades, 0)
 
             ' A list without authorisation is reported only if it has a counted posting in the
             ' ledger for this year and school.
             If Not dicRNs_PKContab_Autorizado.ContainsKey(PkRelNec) Then Continue For
-            Dim CodigoRN As Integer = CInt(dataRelacaoNecessidades.Try(DALContab.M_RelacaoNecessidades.Columns.NumeroRelacao, 0))
+            Dim CodigoRN As Integer = dataRelacaoNecessidades.Try(DALContab.M_RelacaoNecessidades.Columns.NumeroRelacao, 0)
             Dim DataRN As Date = dataRelacaoNecessidades.Try(Of Date)(DALContab.M_RelacaoNecessidades.Columns.DataRelacao, New Date(1900, 1, 1))
 
             Dim CodigoError As String = "Rel.Nec. Nº{0}".FormatWith(CodigoRN)
@@ -122,11 +122,11 @@ Partial Public Class ValidacaoServiceNew
                                                                                          {Parameter(Of Integer)("IdEscola", IdEscola)})
 
             For Each drNec As DataRow In dtRelNec.Rows
-                Dim PkRelNec As Integer = CInt(drNec.Try(InovarDal.DALSASE.RelacaoNecessidade.Columns.Pk_RelacaoNecessidade, 0))
+                Dim PkRelNec As Integer = drNec.Try(InovarDal.DALSASE.RelacaoNecessidade.Columns.Pk_RelacaoNecessidade, 0)
 
                 If Not dicRNs_PKSASE_Autorizado.ContainsKey(PkRelNec) Then Continue For
                 Dim DataRN As Date = drNec.Try(Of Date)(InovarDal.DALSASE.RelacaoNecessidade.Columns.DataRelacao, New Date(1900, 1, 1))
-                Dim CodigoRN As Integer = CInt(drNec.Try(InovarDal.DALSASE.RelacaoNecessidade.Columns.Numero, 0))
+                Dim CodigoRN As Integer = drNec.Try(InovarDal.DALSASE.RelacaoNecessidade.Columns.Numero, 0)
                 Dim CodigoError As String = "Rel.Nec. Nº{0}".FormatWith(CodigoRN)
                 Dim MsgError As String = "Sem data de autorização (SASE)"
 
@@ -208,8 +208,8 @@ Partial Public Class ValidacaoServiceNew
         End If
 
         For Each drLancPoc As DataRow In dtLancPOC.Rows
-            Dim PK_Encargo As Integer = CInt(drLancPoc.Try("FK_Encargo", 0))
-            Dim PK_EncargoASE As Integer = CInt(drLancPoc.Try("FK_EncargoSASE", 0))
+            Dim PK_Encargo As Integer = drLancPoc.Try("FK_Encargo", 0)
+            Dim PK_EncargoASE As Integer = drLancPoc.Try("FK_EncargoSASE", 0)
 
             'Se o referido registo já foi transitado, não haverá ligação aos valores do POC, pois estes foram zerados/anulados
             If hashPkEncargosTransitados.Contains(PK_Encargo) Then
@@ -328,10 +328,10 @@ Partial Public Class ValidacaoServiceNew
                             })
 
         For Each drEncargos As DataRow In dtEncargos.Rows
-            Dim PkEncargo As Integer = CInt(drEncargos.Try(DALContab.M_Encargo.Columns.PK_Encargo, 0))
-            Dim NumeroCompromisso As Integer = CInt(drEncargos.Try(DALContab.M_Encargo.Columns.NumeroCompromisso, 0))
-            Dim NumeroRDF As Integer = CInt(drEncargos.Try(DALContab.M_Encargo.Columns.NumeroRDF, 0))
-            Dim CodigoRN As Integer = CInt(drEncargos.Try(DALContab.M_RelacaoNecessidades.Columns.NumeroRelacao, 0))
+            Dim PkEncargo As Integer = drEncargos.Try(DALContab.M_Encargo.Columns.PK_Encargo, 0)
+            Dim NumeroCompromisso As Integer = drEncargos.Try(DALContab.M_Encargo.Columns.NumeroCompromisso, 0)
+            Dim NumeroRDF As Integer = drEncargos.Try(DALContab.M_Encargo.Columns.NumeroRDF, 0)
+            Dim CodigoRN As Integer = drEncargos.Try(DALContab.M_RelacaoNecessidades.Columns.NumeroRelacao, 0)
 
             Dim CodigoError As String = "Nº Comp.{0}".FormatWith(NumeroCompromisso)
             Dim MsgError As String = "Nº Comp.{0}, NºRDF {1}, com Folio diferente da RN Nº{2}".FormatWith(NumeroCompromisso, NumeroRDF, CodigoRN)
