@@ -195,7 +195,7 @@ Namespace DAL
                 If ImprimeMapaAntigo AndAlso RubricaGuia = "06.02.03" AndAlso Registo.Tipo_Registo = FFService.GetFF_123(A_AnoEconomico, "") Then '123
                     ' For example, a debit of 5000 and a credit of 3500 reduced by a 300 guia
                     ' balance gives a saldo of 1800.
-                    SaldoFF123 = Math.Round(CDbl(Registo.Valor_Debito) - CDbl(Valor_Credito), 2)
+                    SaldoFF123 = Math.Round(Registo.Valor_Debito - Valor_Credito, 2)
                 End If
 
                 If N_registos = ContaGerencia.OrcamDespesas_Registos.Count Then

@@ -89,7 +89,7 @@ Namespace DAL
                 .Where(Function(o) Contas.Any(Function(c) o.Length > c.Length AndAlso o.StartsWith(c))).ToArray
             Dim Total As Double = 0
             For Each b In LdtoBal.Where(Function(x) Contas.Any(Function(c) x._ContaPoc.StartsWith(c)) AndAlso Not Especificas.Any(Function(o) x._ContaPoc.StartsWith(o)))
-                Dim Saldo As Double = CDbl(b._SaldoDebito) - CDbl(b._SaldoCredito)
+                Dim Saldo As Double = b._SaldoDebito - b._SaldoCredito
                 If Ambos AndAlso (Saldo > 0) <> Devedor Then Continue For
                 Total += Saldo
             Next
@@ -222,7 +222,7 @@ Namespace DAL
         Public Function ProcessaLancamentosMesFinal(IdEscola As Integer, AnoEconomico As Integer) As List(Of DALDTOs.DTOLancamentoContaPOC)
             Dim ret As New List(Of DALDTOs.DTOLancamentoContaPOC)
             Dim Lanc881 = New MapaDemoResultadosService().Get_LancamentosMesFinalConta881(IdEscola, AnoEconomico)
-            Dim Saldo As Double = UtilService.Arredonda(Lanc881.Sum(Function(x) CDbl(x._ValorCredito) - CDbl(x._ValorDebito)), 2)
+            Dim Saldo As Double = UtilService.Arredonda(Lanc881.Sum(Function(x) x._ValorCredito - x._ValorDebito), 2)
             If Saldo = 0 Then Return ret
             Dim Data As New Date(AnoEconomico, 12, 31)
             Dim Descricao As String = OrigemLancamento.BALANCOPOCMES13.NomeLongo

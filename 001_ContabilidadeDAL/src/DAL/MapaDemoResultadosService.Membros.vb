@@ -57,7 +57,7 @@ Partial Public Class MapaDemoResultadosService
         Dim Descricao As String = OrigemLancamento.DEMORESULTADOSMES13.NomeLongo
         Dim Total881 As Double = 0
         For Each b In LdtoBal.Where(Function(x) Left(x._ContaPoc, 1) = "6" OrElse Left(x._ContaPoc, 1) = "7")
-            Dim Saldo As Double = UtilService.Arredonda(CDbl(b._SaldoDebito) - CDbl(b._SaldoCredito), 2)
+            Dim Saldo As Double = UtilService.Arredonda(b._SaldoDebito - b._SaldoCredito, 2)
             If Saldo = 0 Then Continue For
             If Saldo > 0 Then
                 ret.Add(MapeadorLancamentosPoc.LancarCredito(0, 0, 0, 0, OrigemLancamento.DEMORESULTADOSMES13, b._ContaPoc, Saldo, Data, Descricao))

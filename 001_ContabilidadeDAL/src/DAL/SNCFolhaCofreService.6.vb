@@ -273,7 +273,7 @@ Partial Public Class SNCFolhaCofreService
                 ' Drops every guide for which ValidarFF_ExisteNasRubricas returns True. The last
                 ' argument is False for return guides and True for the balance-replacement and
                 ' revenue guides below.
-                listaRequisicaoGuiasRetorno.RemoveAll(Function(rfg) ValidarFF_ExisteNasRubricas(dataLancamento.Year, CDbl(rfg.Valor_Guia), rubricas, listaFontesFinanciamentoRubricasGuias, rfg.Nome_FF, False))
+                listaRequisicaoGuiasRetorno.RemoveAll(Function(rfg) ValidarFF_ExisteNasRubricas(dataLancamento.Year, rfg.Valor_Guia, rubricas, listaFontesFinanciamentoRubricasGuias, rfg.Nome_FF, False))
             End If
 
             Dim listaRequisicaoGuiasRetornoTxilo As New List(Of DTORequisicaoFundosGuia)
@@ -317,7 +317,7 @@ Partial Public Class SNCFolhaCofreService
                             ' 288. Its funding source key is then reloaded for the posting year so
                             ' it matches the new name.
                             Case FFService.GetFF_288(dataLancamento.Year)
-                                Dim ValorGuiaAux = CDbl(rfg.Valor_Guia)
+                                Dim ValorGuiaAux = rfg.Valor_Guia
                                 If rubricas.Exists(Function(r) r.Nome_FF = FFService.GetFF_288(dataLancamento.Year)) Then
                                     rfg.Nome_FF = FFService.GetFF_282(dataLancamento.Year)
                                     rfg.FK_FonteFinanciamento = (New TabelasService).GetPKFonteFinanciamentoPeloNumero(dataLancamento.Year, rfg.Nome_FF)
@@ -328,7 +328,7 @@ Partial Public Class SNCFolhaCofreService
                             ' are moved to the posting year's equivalent, and the key is reloaded.
                             ' For 288 "019" this only happens when a rubric already uses it.
                             Case FFService.GetFF_288(rfg._GuiaAnosAnteriores_Ano, "019")
-                                Dim ValorGuiaAux = CDbl(rfg.Valor_Guia)
+                                Dim ValorGuiaAux = rfg.Valor_Guia
                                 If rubricas.Exists(Function(r) r.Nome_FF = FFService.GetFF_288(dataLancamento.Year, "019")) Then
                                     rfg.Nome_FF = FFService.GetFF_288(dataLancamento.Year, "019")
                                     rfg.FK_FonteFinanciamento = (New TabelasService).GetPKFonteFinanciamentoPeloNumero(dataLancamento.Year, rfg.Nome_FF)
@@ -341,7 +341,7 @@ Partial Public Class SNCFolhaCofreService
                                 rfg.FK_FonteFinanciamento = (New TabelasService).GetPKFonteFinanciamentoPeloNumero(dataLancamento.Year, rfg.Nome_FF)
                         End Select
                     Next
-                    listaRequisicaoGuiasRepSaldos.RemoveAll(Function(rfg) ValidarFF_ExisteNasRubricas(dataLancamento.Year, CDbl(rfg.Valor_Guia), rubricas, listaFontesFinanciamentoRubricasGuias, rfg.Nome_FF, True))
+                    listaRequisicaoGuiasRepSaldos.RemoveAll(Function(rfg) ValidarFF_ExisteNasRubricas(dataLancamento.Year, rfg.Valor_Guia, rubricas, listaFontesFinanciamentoRubricasGuias, rfg.Nome_FF, True))
                 End If
 
 
@@ -394,7 +394,7 @@ Partial Public Class SNCFolhaCofreService
                             rfg._FF = FFService.GetFF_288(reqf.AnoEconomico, "019")
                     End Select
                 Next
-                listaRequisicaoReceita.RemoveAll(Function(rfg) ValidarFF_ExisteNasRubricas(dataLancamento.Year, CDbl(rfg._Valor), rubricas, listaFontesFinanciamentoRubricasGuias, rfg._FF, True))
+                listaRequisicaoReceita.RemoveAll(Function(rfg) ValidarFF_ExisteNasRubricas(dataLancamento.Year, rfg._Valor, rubricas, listaFontesFinanciamentoRubricasGuias, rfg._FF, True))
             End If
 
             If listaRequisicaoReceita IsNot Nothing AndAlso listaRequisicaoReceita.Count > 0 Then
