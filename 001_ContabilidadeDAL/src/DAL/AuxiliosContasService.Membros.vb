@@ -60,7 +60,7 @@ Namespace DAL
                 Dim LLancamentosAutorizRetificar = LCompraPagto.Distinct(Function(x) x._NumeroLancamento).ToList
 
                 If uService.CheckMesesBloqueado(IDEscola, DataLancAP.Year, DataLancAP.Month) Then DataLancAP = Date.Now.Date
-                If DataLancAP.Year > Ano Then DataLancAP = CDate(New Date(Ano, 12, 31)).Date
+                If DataLancAP.Year > Ano Then DataLancAP = New Date(Ano, 12, 31).Date
 
                 LLancamentosAutorizRetificar = LLancamentosAutorizRetificar.OrderByDescending(Function(x) x).ToList
 

@@ -65,7 +65,7 @@ Namespace DAL
                 If uService.CheckMesesBloqueado(IDEscola, DataLancAU.Year, DataLancAU.Month) Then DataLancAU = Date.Now.Date
                 ' This runs after the blocked-month check, so a date pulled back to 31 Dec is not
                 ' checked again. With Ano 2017 and today 5 Mar 2019, the date becomes 31 Dec 2017.
-                If DataLancAU.Year > Ano Then DataLancAU = CDate(New Date(Ano, 12, 31)).Date
+                If DataLancAU.Year > Ano Then DataLancAU = New Date(Ano, 12, 31).Date
 
                 '----
 
@@ -176,7 +176,7 @@ Namespace DAL
                 'Verifica se o mês onde irá ser feita a retificação está bloqueado
 
                 If uService.CheckMesesBloqueado(IDEscola, DataLancAU.Year, DataLancAU.Month) Then DataLancAU = Date.Now.Date
-                If DataLancAU.Year > Ano Then DataLancAU = CDate(New Date(Ano, 12, 31)).Date
+                If DataLancAU.Year > Ano Then DataLancAU = New Date(Ano, 12, 31).Date
 
                 '--------------------------------------------------------------------------
                 'CONTA FORNECEDOR
@@ -279,7 +279,7 @@ Namespace DAL
                 If uService.CheckMesesBloqueado(IDEscola, DataLancAP.Year, DataLancAP.Month) Then DataLancAP = Date.Now.Date
                 ' This runs after the blocked-month check, so a date clamped to 31 Dec of Ano is
                 ' not checked again.
-                If DataLancAP.Year > Ano Then DataLancAP = CDate(New Date(Ano, 12, 31)).Date
+                If DataLancAP.Year > Ano Then DataLancAP = New Date(Ano, 12, 31).Date
 
                 '--------------------------------------------------------------------------
                 'Cria reversões dos lançamentos de ativação e autorização de pagamento

@@ -102,7 +102,7 @@ Namespace DAL
 
                     ' 1 January 1900 is the "no date given" value. Any other date replaces the
                     ' movement date as the POC reversal date for salary-sheet payments.
-                    If CDate(DataAnulacaoPOC.Date) <> CDate(New Date(1900, 1, 1).Date) Then
+                    If DataAnulacaoPOC.Date <> New Date(1900, 1, 1).Date Then
                         DataAnulPOCFolhas = DataAnulacaoPOC
                     End If
                     'Saidas Pagamento de Folhas Vencimento
@@ -187,7 +187,7 @@ Namespace DAL
             ' not the initial record's.
             Dim DataAnulPOCFolhas As Date = m.Data.Date
 
-            If CDate(DataAnulacaoPOC.Date) <> CDate(New Date(1900, 1, 1).Date) Then
+            If DataAnulacaoPOC.Date <> New Date(1900, 1, 1).Date Then
                 DataAnulPOCFolhas = DataAnulacaoPOC.Date
             End If
 
@@ -242,7 +242,7 @@ Namespace DAL
             Dim cs As New ContasService    ' Alterada instância de ContabilidadeService.Dll
             Dim DataAnulPOCRDF As Date = m.Data.Date
 
-            If CDate(DataAnulacaoPOC.Date) <> CDate(New Date(1900, 1, 1).Date) Then
+            If DataAnulacaoPOC.Date <> New Date(1900, 1, 1).Date Then
                 DataAnulPOCRDF = DataAnulacaoPOC.Date
             End If
 
@@ -378,7 +378,7 @@ Namespace DAL
 
             ' This check is written the other way round but has the same effect: with no date
             ' given, the movement date is used.
-            If CDate(DataAnulPOC.Date) = CDate(New Date(1900, 1, 1).Date) Then
+            If DataAnulPOC.Date = New Date(1900, 1, 1).Date Then
                 DataAnulPOC = m.Data.Date
             End If
             'Estorno - Desfazer Saida dos Guias pagos sobre repartições

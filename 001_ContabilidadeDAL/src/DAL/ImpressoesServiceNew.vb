@@ -240,7 +240,7 @@ Partial Public Class ImpressoesServiceNew
 
                 Dim DataPag As String = ""
                 If Not DR("DataPagamento") Is DBNull.Value Then
-                    Dim DatePag As Date = CType(DataRows.Try(Of Date)(DR, "DataPagamento", New Date(1900, 1, 1)), Date).Date
+                    Dim DatePag As Date = DataRows.Try(Of Date)(DR, "DataPagamento", New Date(1900, 1, 1)).Date
                     ' An expense picked by its RDF month but paid in a later month shows no
                     ' payment date yet.
                     If DatePag.Month <= Mes Then
