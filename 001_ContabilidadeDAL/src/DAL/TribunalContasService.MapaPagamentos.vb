@@ -109,7 +109,7 @@ Namespace DAL
                     'Cabeçalho
                     Dim Registo7 As New m1000321Registo
                     Registo7.c1002485 = DicF_F.Item(FF) 'Fundo Financiador
-                    Registo7.c1002486 = CDec((From c In FluxosFiltradosLstClassEcoFFDespesas Where Strings.Left(c.FF, 3) = FF And Strings.Left(c.ClEconomica.Replace(".", ""), 6) = CL).Sum(Function(x) CDec(x.Val1)))  'Saldo
+                    Registo7.c1002486 = (From c In FluxosFiltradosLstClassEcoFFDespesas Where Strings.Left(c.FF, 3) = FF And Strings.Left(c.ClEconomica.Replace(".", ""), 6) = CL).Sum(Function(x) CDec(x.Val1))  'Saldo
                     Registo7.c1484 = ClassEconomica 'Classificação Economica
                     lstXml.Add(Registo7)
                 End If
@@ -171,7 +171,7 @@ Namespace DAL
                 If DicF_F.ContainsKey(FF) Then
                     Dim Registo6 As New m1000321Registo2
                     Registo6.c1002485 = DicF_F.Item(FF)
-                    Registo6.c1002487 = CDec((From c In FluxosFiltradosSaldoGerenciaSguinteFF Where Strings.Left(c.FF, 3) = FF).Sum(Function(x) CDec(x.Val1)))  'Saldo
+                    Registo6.c1002487 = (From c In FluxosFiltradosSaldoGerenciaSguinteFF Where Strings.Left(c.FF, 3) = FF).Sum(Function(x) CDec(x.Val1))  'Saldo
                     lst2.Add(Registo6)
                 End If
 
