@@ -246,7 +246,7 @@ Namespace DAL
             )
 
             If Dt.Rows.Count > 0 Then
-                Return DirectCast(Dt.Rows(0), DataRow).Try("PK_GrupoReportReport", 0)
+                Return Dt.Rows(0).Try("PK_GrupoReportReport", 0)
             Else
                 Return 0
             End If
