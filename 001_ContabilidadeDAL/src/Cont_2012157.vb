@@ -196,8 +196,7 @@ Friend Class Cont_2012157
 
   Public ReadOnly Property CreatedOn As Date Implements IUpdateBD.CreatedOn
     Get
-      Dim Dt = New Date(2016, 8, 5, 16, 40, 0)
-      Return Dt
+      Return New Date(2016, 8, 5, 16, 40, 0)
     End Get
   End Property
 

@@ -52,8 +52,7 @@ Friend Class Cont_2012159
 
   Public ReadOnly Property CreatedOn As Date Implements IUpdateBD.CreatedOn
     Get
-      Dim Dt = New Date(2016, 8, 9, 13, 0, 0)
-      Return Dt
+      Return New Date(2016, 8, 9, 13, 0, 0)
     End Get
   End Property
 

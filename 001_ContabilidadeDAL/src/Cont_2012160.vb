@@ -20,8 +20,7 @@ Friend Class Cont_2012160
 
   Public ReadOnly Property CreatedOn As Date Implements IUpdateBD.CreatedOn
     Get
-      Dim Dt = New Date(2016, 8, 12, 11, 0, 0)
-      Return Dt
+      Return New Date(2016, 8, 12, 11, 0, 0)
     End Get
   End Property
 

@@ -14,8 +14,7 @@ Friend Class Cont_2012161
 
   Public ReadOnly Property CreatedOn As Date Implements IUpdateBD.CreatedOn
     Get
-      Dim Dt = New Date(2016, 8, 31, 20, 0, 0)
-      Return Dt
+      Return New Date(2016, 8, 31, 20, 0, 0)
     End Get
   End Property
 

@@ -28,8 +28,7 @@ Friend Class Cont_2012162
 
   Public ReadOnly Property CreatedOn As Date Implements IUpdateBD.CreatedOn
     Get
-      Dim Dt = New Date(2016, 9, 6, 10, 30, 0)
-      Return Dt
+      Return New Date(2016, 9, 6, 10, 30, 0)
     End Get
   End Property
 

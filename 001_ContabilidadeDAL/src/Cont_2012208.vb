@@ -29,8 +29,7 @@ Friend Class Cont_2012208
 
     Public ReadOnly Property CreatedOn() As DateTime Implements IUpdateBD.CreatedOn
         Get
-            Dim x = New Date(2017, 2, 10, 17, 43, 0)
-            Return x
+            Return New Date(2017, 2, 10, 17, 43, 0)
         End Get
     End Property
 

@@ -75,8 +75,7 @@ Friend Class Cont_2012209
 
     Public ReadOnly Property CreatedOn() As DateTime Implements IUpdateBD.CreatedOn
         Get
-            Dim x = New Date(2017, 2, 13, 11, 55, 0)
-            Return x
+            Return New Date(2017, 2, 13, 11, 55, 0)
         End Get
     End Property
 

@@ -23,8 +23,7 @@ Friend Class Cont_2012211
 
     Public ReadOnly Property CreatedOn() As DateTime Implements IUpdateBD.CreatedOn
         Get
-            Dim x = New Date(2017, 2, 16, 11, 10, 0)
-            Return x
+            Return New Date(2017, 2, 16, 11, 10, 0)
         End Get
     End Property
 

@@ -48,8 +48,7 @@ Friend Class Cont_2012212
 
     Public ReadOnly Property CreatedOn() As DateTime Implements IUpdateBD.CreatedOn
         Get
-            Dim x = New Date(2017, 2, 16, 13, 0, 0)
-            Return x
+            Return New Date(2017, 2, 16, 13, 0, 0)
         End Get
     End Property
 

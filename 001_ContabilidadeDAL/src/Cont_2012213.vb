@@ -42,8 +42,7 @@ Friend Class Cont_2012213
 
     Public ReadOnly Property CreatedOn() As DateTime Implements IUpdateBD.CreatedOn
         Get
-            Dim x = New Date(2017, 2, 20, 18, 36, 0)
-            Return x
+            Return New Date(2017, 2, 20, 18, 36, 0)
         End Get
     End Property
 

@@ -55,8 +55,7 @@ Friend Class Cont_2012214
 
     Public ReadOnly Property CreatedOn() As DateTime Implements IUpdateBD.CreatedOn
         Get
-            Dim x = New Date(2017, 2, 20, 19, 40, 0)
-            Return x
+            Return New Date(2017, 2, 20, 19, 40, 0)
         End Get
     End Property
 
