@@ -772,9 +772,7 @@ Public Class AgregadorExportacaoIgefe
                 Return res
             End If
 
-            Dim ResInfo = IM.GetDocumentoReceita(codigoEscola, AnoEconomico, NIFEscola, NGuia)
-
-            Return ResInfo
+            Return IM.GetDocumentoReceita(codigoEscola, AnoEconomico, NIFEscola, NGuia)
         Catch ex As Exception
             res.Msg = ex.ToString
             Return res
