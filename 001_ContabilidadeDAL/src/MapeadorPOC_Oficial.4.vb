@@ -570,8 +570,7 @@ Partial Public Class MapeadorPOC_Oficial
         ' Read advances one node before the text is taken, so the reader must sit on the node just
         ' before the target element.
         reader.Read()
-        Dim valor = reader.ReadString()
-        Return valor
+        Return reader.ReadString()
     End Function
 
 #End Region
