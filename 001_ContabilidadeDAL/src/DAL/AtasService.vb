@@ -339,13 +339,11 @@ Public Class AtasService
     End Sub
 
     Public Function DaListaDeSalas(Activas As Boolean) As List(Of DTOSala)
-        Dim q = DALContab.DB.Select.From(M_Sala.Schema).Where(M_Sala.Columns.Ativa).IsEqualTo(Activas).OrderAsc(M_Sala.Columns.Abreviatura).ExecuteTypedList(Of DTOSala)
-        Return q
+        Return DALContab.DB.Select.From(M_Sala.Schema).Where(M_Sala.Columns.Ativa).IsEqualTo(Activas).OrderAsc(M_Sala.Columns.Abreviatura).ExecuteTypedList(Of DTOSala)
     End Function
 
     Public Function DaListaDeSalas() As List(Of DTOSala)
-        Dim q = DALContab.DB.Select.From(M_Sala.Schema).OrderAsc(M_Sala.Columns.Abreviatura).ExecuteTypedList(Of DTOSala)
-        Return q
+        Return DALContab.DB.Select.From(M_Sala.Schema).OrderAsc(M_Sala.Columns.Abreviatura).ExecuteTypedList(Of DTOSala)
     End Function
 
     Public Function VerificaPodeApagarSala(pkSala As Integer) As Boolean
@@ -485,8 +483,7 @@ Public Class AtasService
     End Sub
 
     Public Function DaListaDeAssuntos() As List(Of DTOAtasOutrosAssuntos)
-        Dim q = DALContab.DB.Select.From(M_AtasAssuntos.Schema).OrderAsc(M_AtasAssuntos.Columns.Descricao).ExecuteTypedList(Of DTOAtasOutrosAssuntos)
-        Return q
+        Return DALContab.DB.Select.From(M_AtasAssuntos.Schema).OrderAsc(M_AtasAssuntos.Columns.Descricao).ExecuteTypedList(Of DTOAtasOutrosAssuntos)
     End Function
 
 #End Region
