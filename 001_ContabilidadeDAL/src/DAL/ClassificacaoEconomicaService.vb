@@ -958,8 +958,7 @@ Namespace DAL
                 Classif3 = Left(Classif3, 2)
             End If
 
-            Dim ClassifCompleta As String = (QC.Classif1 + QC.Classif2 + Classif3 + QC.Alinea + QC.SubAlinea).PadRight(10, "0"c)
-            Return ClassifCompleta
+            Return (QC.Classif1 + QC.Classif2 + Classif3 + QC.Alinea + QC.SubAlinea).PadRight(10, "0"c)
         End Function
 
 
