@@ -47,9 +47,7 @@ Public Class ClientesService
     Public Function GetCliente(IdCliente As Integer) As DTOCliente
         Dim DAL As New M_Clientes(IdCliente)
 
-        Dim Cli As DTOCliente = New DTOCliente(DAL.PK_Clientes, DAL.Nome, DAL.NIF, DAL.Ativo)
-
-        Return Cli
+        Return New DTOCliente(DAL.PK_Clientes, DAL.Nome, DAL.NIF, DAL.Ativo)
     End Function
 
     ''' <summary>
