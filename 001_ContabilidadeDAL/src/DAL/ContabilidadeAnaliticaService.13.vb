@@ -339,9 +339,7 @@ Namespace DAL
             ' default means "never saved" in both paths.
             If R.Rows.Count = 0 Then Return New Date(1900, 1, 1)
 
-            Dim Data As Date = R.Rows(0).Try("DataGravacao", New Date(1900, 1, 1))
-
-            Return Data
+            Return R.Rows(0).Try("DataGravacao", New Date(1900, 1, 1))
 
         End Function
 
