@@ -999,9 +999,7 @@ Public Class EncargosQRCodeService
         Dim strQrCode As String = GeraQrCodeTexto(enderecoSite, userId)
 
         ' ECC level M lets a QR reader recover about 15% damaged codewords.
-        Dim byt = UtilService.GeraImagemQrCode(strQrCode, size, QRCoder.QRCodeGenerator.ECCLevel.M)
-
-        Return byt
+        Return UtilService.GeraImagemQrCode(strQrCode, size, QRCoder.QRCodeGenerator.ECCLevel.M)
     End Function
 
     ''' <summary>
