@@ -302,9 +302,7 @@ Namespace DAL
 
             Dim DtEncargos As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sSQL, SQL.Parameter(Of Integer)("IDEscola", IDEscola), New SqlClient.SqlParameter() {SQL.Parameter(Of Integer)("AnoEconomico", AnoEconomico)})
 
-            Dim llsPKEncargo = DtEncargos.Distinct("PK_Encargo").ToList
-
-            Return llsPKEncargo
+            Return DtEncargos.Distinct("PK_Encargo").ToList
 
         End Function
 
