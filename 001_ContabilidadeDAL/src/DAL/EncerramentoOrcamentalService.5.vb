@@ -168,8 +168,7 @@ Partial Public Class EncerramentoOrcamentalService
         ctSvc.SaveLancamentoContasPOC(IdEscola, AnoAbertura, LancContaPOCAbertura, True, NomeParaLOG, Nothing, Nothing)
 
         ' On success the result carries the new-year receipt with its saved key.
-        Dim RcObj = New ResultadoOperacao(ListaErros, dtoReceitaAnoN1, Nothing, Nothing)
-        Return RcObj
+        Return New ResultadoOperacao(ListaErros, dtoReceitaAnoN1, Nothing, Nothing)
 
     End Function
 
