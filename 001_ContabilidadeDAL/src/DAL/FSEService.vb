@@ -190,8 +190,7 @@ Public Class FSEService
         ' Returns before the commitment check, so listaErrosRN is always empty when it is reused
         ' below.
         If listaErrosRN.Count > 0 Then
-            Dim msg As String = "Contas inválidas para a Rel. Necessidades:" & vbNewLine & String.Join(vbNewLine, listaErrosRN)
-            Return msg
+            Return "Contas inválidas para a Rel. Necessidades:" & vbNewLine & String.Join(vbNewLine, listaErrosRN)
         End If
 
         ' Dados dos contas POC ( Parte 2 ) 
@@ -211,8 +210,7 @@ Public Class FSEService
             End If
         Next
         If listaErrosRN.Count > 0 Then
-            Dim msg As String = "Contas inválidas para o compromisso:" & vbNewLine & String.Join(vbNewLine, listaErrosRN)
-            Return msg
+            Return "Contas inválidas para o compromisso:" & vbNewLine & String.Join(vbNewLine, listaErrosRN)
         End If
 
 
@@ -632,8 +630,7 @@ Public Class FSEService
             End If
         Next
         If listaErrosRN.Count > 0 Then
-            Dim msg As String = "Contas inválidas para o compromisso:" & vbNewLine & String.Join(vbNewLine, listaErrosRN)
-            Return msg
+            Return "Contas inválidas para o compromisso:" & vbNewLine & String.Join(vbNewLine, listaErrosRN)
         End If
         Return ""
     End Function
@@ -685,8 +682,7 @@ Public Class FSEService
         Dim strSql As String = ""
         strSql = "SELECT NomeImpressao AS Escola, Telefone, Fax, Email, Morada, LocalidadeImpressao AS Localidade, FK_CodigoPostal AS ID_CODIGO_POSTAL, '' AS LOCAL, NIB, NIF, IBAN, BICSWIFT "
         strSql += "FROM " & DALContab.Tables.D_Escola
-        Dim x = SQL.Q(SubsonicProviderHelpers.Contabilidade, strSql, SQL.EmptyParam)
-        Return x
+        Return SQL.Q(SubsonicProviderHelpers.Contabilidade, strSql, SQL.EmptyParam)
     End Function
     ''' <summary>
     ''' Students map to type "A" code -1, others to "P" code -2. Returns 0 when that supplier is
@@ -856,9 +852,7 @@ Public Class FSEService
         ' 45 --> Pagamento
         Dim contaPOC As String = getContaPOCPeloTipoDocFSE(TipoDoc, AnoEconomico)
         Dim multiRDF As String = "Documento FSE (RDF " & NumRDF & ")"
-        Dim ListaPOCEN = objServiceContas.CreateLancamentoPOC_Encargos(AnoEconomico, 1, IDEncargo, IdFolio, FKClassificacao, ClassifEcon, DataRegisto, FKFornecedor, 0, PKAluno, LProd, Valor, multiRDF, Valor, contaPOC)
-
-        Return ListaPOCEN
+        Return objServiceContas.CreateLancamentoPOC_Encargos(AnoEconomico, 1, IDEncargo, IdFolio, FKClassificacao, ClassifEcon, DataRegisto, FKFornecedor, 0, PKAluno, LProd, Valor, multiRDF, Valor, contaPOC)
     End Function
     ''' <summary>
     ''' Returns an empty list for key 0. Otherwise returns only RDF and RDFRELNEC postings from the
