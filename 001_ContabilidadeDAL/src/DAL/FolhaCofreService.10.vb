@@ -128,9 +128,7 @@ Partial Public Class FolhaCofreService
         If dt.Rows.Count = 0 Then Return 0
 
         ' With several rows and no ORDER BY, which liquidation comes first is not fixed.
-        Dim pkLiquidacao As Integer = dt.Rows(0).Try(M_ReceitasNaoCobradas.Columns.PK_ReceitaNaoCobrada, 0)
-
-        Return pkLiquidacao
+        Return dt.Rows(0).Try(M_ReceitasNaoCobradas.Columns.PK_ReceitaNaoCobrada, 0)
     End Function
 
     Public Function GetIdEncargoExtraOrcamentalAssociado(idFolhaCofre As Integer) As Integer

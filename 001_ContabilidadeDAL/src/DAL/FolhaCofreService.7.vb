@@ -69,8 +69,7 @@ Namespace DAL
             End If
             ' Dispendido goes in the eighth argument and Requisitado in the ninth. All other
             ' arguments are zero, empty or False.
-            Dim VRes As DTOFolhaCofre = New DTOFolhaCofre(0, 0, "", "", 0, "", "", VDispendido, VRequisitado, 0.0, 0.0, 0, "", False, "", "", False, "", "")
-            Return VRes
+            Return New DTOFolhaCofre(0, 0, "", "", 0, "", "", VDispendido, VRequisitado, 0.0, 0.0, 0, "", False, "", "", False, "", "")
         End Function
 
         ''' <summary>
@@ -181,8 +180,7 @@ Namespace DAL
                 VRequisitado = UtilService.Arredonda(TABRes.Rows(0).Try(Of Double)("Requisitado", 0.0), 2)
                 VDispendido = UtilService.Arredonda(TABRes.Rows(0).Try(Of Double)("Dispendido", 0.0), 2)
             End If
-            Dim VRes As DTOFolhaCofre = New DTOFolhaCofre(0, 0, "", "", 0, "", "", VDispendido, VRequisitado, 0.0, 0.0, 0, "", False, "", "", False, "", "")
-            Return VRes
+            Return New DTOFolhaCofre(0, 0, "", "", 0, "", "", VDispendido, VRequisitado, 0.0, 0.0, 0, "", False, "", "", False, "", "")
         End Function
 
         ''' <summary>
