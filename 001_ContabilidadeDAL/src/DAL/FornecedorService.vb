@@ -549,8 +549,7 @@ Namespace DAL
 
                 ' With no linked accounting row, the data comes straight from the SASE service.
                 Dim SASEService = New InovarServices.SASE.FornecedoresService()
-                Dim DTOF As InovarServices.DALDTOs.DTOFornecedor = SASEService.GetDadosFornecedor(IDFornecedorSase, 0)
-                Return DTOF
+                Return SASEService.GetDadosFornecedor(IDFornecedorSase, 0)
             Else
                 ''''''-------------Obtem Localidade--------------------
                 Dim lCP = dt.Tables(0).Distinct(Of Integer)("Fk_CodigoPostal")
@@ -1043,8 +1042,7 @@ Namespace DAL
         Public Function GetUltimoPK() As Integer
             ' MAX runs across all schools, so this is the highest PK, not necessarily the row this
             ' caller just created.
-            Dim Ultimo As Integer = DALContab.DB.Select("MAX(" & F_Fornecedor.Columns.PK_Fornecedor & ")").From(F_Fornecedor.Schema).ExecuteScalar(Of Integer)
-            Return Ultimo
+            Return DALContab.DB.Select("MAX(" & F_Fornecedor.Columns.PK_Fornecedor & ")").From(F_Fornecedor.Schema).ExecuteScalar(Of Integer)
         End Function
 
         ''' <summary>
@@ -1069,8 +1067,7 @@ Namespace DAL
                 ' The manual-products supplier (-3) is created on the first request in a school:
                 ' type "M", inactive, NIF "999999999". Code -3 makes SaveFornecedor skip code
                 ' generation, and later calls find the row.
-                Dim pkNew As Integer = SaveFornecedor(FornDTO, IDEscola, "C. F. M.", False).Item1
-                Return pkNew
+                Return SaveFornecedor(FornDTO, IDEscola, "C. F. M.", False).Item1
             End If
             ' Any other code with no row returns 0.
             Return 0
