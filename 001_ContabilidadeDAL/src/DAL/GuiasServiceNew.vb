@@ -148,9 +148,7 @@ Public Class GuiasServiceNew
         Dim TotalGuias = dt.Rows(0).Try(Of Double)("Total", 0)
 
         ' Both TotalGuias and ValorTotalReqFundos are rounded to two places before comparing.
-        Dim DiferencaValor = UtilService.Arredonda(TotalGuias, 2) = UtilService.Arredonda(ValorTotalReqFundos, 2)
-
-        Return DiferencaValor
+        Return UtilService.Arredonda(TotalGuias, 2) = UtilService.Arredonda(ValorTotalReqFundos, 2)
 
     End Function
 
@@ -186,9 +184,7 @@ Public Class GuiasServiceNew
         Next
 
         ' Both the request total and the note total are rounded to two places before comparing.
-        Dim DiferencaValor = UtilService.Arredonda(ValorTotalReqFundos, 2) = UtilService.Arredonda(ValorNotaReceita, 2)
-
-        Return DiferencaValor
+        Return UtilService.Arredonda(ValorTotalReqFundos, 2) = UtilService.Arredonda(ValorNotaReceita, 2)
     End Function
 
 
