@@ -73,13 +73,11 @@ Namespace DAL
             ' The columns are aliased Content and ContentType, with an empty content type.
             Dim campos As String() = New String() {LogotiposRelatoriosContabilidade.Columns.LogotipoEscola & " AS [Content], '' AS ContentType"}
             ' The caller owns the open reader and must close it.
-            Dim DR As IDataReader = DB.Select(campos).From(LogotiposRelatoriosContabilidade.Schema).Where(LogotiposRelatoriosContabilidade.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteReader()
-            Return DR
+            Return DB.Select(campos).From(LogotiposRelatoriosContabilidade.Schema).Where(LogotiposRelatoriosContabilidade.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteReader()
         End Function
         Public Function DaFotoLogotipoMinisterioEducacao(IDEscola As Integer) As IDataReader
             Dim campos As String() = New String() {LogotiposRelatoriosContabilidade.Columns.LogotipoMinisterio & " AS [Content], '' AS ContentType"}
-            Dim DR As IDataReader = DB.Select(campos).From(LogotiposRelatoriosContabilidade.Schema).Where(LogotiposRelatoriosContabilidade.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteReader()
-            Return DR
+            Return DB.Select(campos).From(LogotiposRelatoriosContabilidade.Schema).Where(LogotiposRelatoriosContabilidade.Columns.FK_Escola).IsEqualTo(IDEscola).ExecuteReader()
         End Function
 
         Public Function GetFicheirosDocumentosEncargos(LPks As List(Of Integer)) As IDictionary(Of Integer, String)
