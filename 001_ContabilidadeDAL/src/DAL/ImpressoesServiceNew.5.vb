@@ -263,8 +263,7 @@ Partial Public Class ImpressoesServiceNew
             contaDTO.TotalLinha = contaDTO.PessoalDocenteMes + contaDTO.PessoalNdocenteMes + contaDTO.PessoalDocenteAcumulado + contaDTO.PessoalNdocenteAcumulado
         Next
 
-        Dim lstF = lstAllContas.Select(Function(x) x.Value).ToList()
-        Return lstF
+        Return lstAllContas.Select(Function(x) x.Value).ToList()
 
     End Function
 

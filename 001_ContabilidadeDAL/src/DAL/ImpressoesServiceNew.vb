@@ -274,9 +274,7 @@ Partial Public Class ImpressoesServiceNew
         Next
 
         ' Sorting on Classificacao keeps lines of the same classification together.
-        Dim dt2 As DataTable = DataTables.Sort(tb, "Classificacao", True).ToTable
-
-        Return dt2
+        Return DataTables.Sort(tb, "Classificacao", True).ToTable
     End Function
 
 End Class
