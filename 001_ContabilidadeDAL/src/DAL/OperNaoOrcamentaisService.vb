@@ -48,8 +48,7 @@ Partial Public Class OperNaoOrcamentaisService
         ' new header". If several headers match, only the first row is used.
         If dtTabPOCEAmortizacoes.Rows.Count = 0 Then Return 0
 
-        Dim IdAmortiz As Integer = DataRows.Try(dtTabPOCEAmortizacoes.Rows(0), D_POCEAmortizacoes.Columns.PK_POCEAmortizacoes, 0)
-        Return IdAmortiz
+        Return DataRows.Try(dtTabPOCEAmortizacoes.Rows(0), D_POCEAmortizacoes.Columns.PK_POCEAmortizacoes, 0)
 
     End Function
 
