@@ -1116,8 +1116,7 @@ Public Class ProdutoService
             And(DALContab.D_DestinatarioSaida.Columns.Destinatario).IsEqualTo(Nome).
             OrderAsc(DALContab.D_DestinatarioSaida.Columns.Destinatario).
             ExecuteDataSet
-        Dim ret As Boolean = (Ds.Tables(0).Rows.Count > 0)
-        Return ret
+        Return (Ds.Tables(0).Rows.Count > 0)
     End Function
 
     Public Sub SaveDestinatarioSaida(ByVal IDEscola As Integer, ByVal L As List(Of DALDTOs.DTODestinatarioSaida), LogUtilizador As String)
