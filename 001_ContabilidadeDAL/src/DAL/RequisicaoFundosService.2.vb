@@ -410,9 +410,7 @@ Namespace DAL
 
             Dim LPK As List(Of Integer) = Me.GetListaPKRequisicaoFundos(IDEscola, AnoAnterior, MesAnterior)
 
-            Dim ds As DataSet = Me.GetRubricasReqFundosNovaRequisicao(LPK)
-
-            Return ds
+            Return Me.GetRubricasReqFundosNovaRequisicao(LPK)
         End Function
 
     End Class
