@@ -374,9 +374,7 @@ Namespace DAL
 
             ' Each message spans several lines, so messages are told apart only by the "Fólio"
             ' prefix.
-            Dim msgFirt = String.Join(vbNewLine, lstErros)
-
-            Return msgFirt
+            Return String.Join(vbNewLine, lstErros)
         End Function
 
     End Class

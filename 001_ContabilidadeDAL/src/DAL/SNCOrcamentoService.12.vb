@@ -106,9 +106,7 @@ Partial Public Class SNCOrcamentoService
 
         ' Initial 1000 + reinforcement 200 - cancellation 50 + special credits 30 gives 1180.00,
         ' rounded to cents.
-        Dim ValorOrcamento = UtilService.Arredonda(ValorTotalOrcamentoInicial + ValorTotalCreditosReforco - ValorTotalOrcamentoAnulacao + ValorTotalCreditosEspeciais, 2)
-
-        Return ValorOrcamento
+        Return UtilService.Arredonda(ValorTotalOrcamentoInicial + ValorTotalCreditosReforco - ValorTotalOrcamentoAnulacao + ValorTotalCreditosEspeciais, 2)
 
 
     End Function

@@ -176,9 +176,7 @@ Partial Public Class SNCOrcamentoService
         Dim CabimentosNaoAnulados = UtilService.Arredonda(DevolucoesOrcamento - CabimentosOrcamento, 2)
         Dim DevolucoesNEC = UtilService.Arredonda(CreditosNEC - DebitosNEC, 2)
 
-        Dim valor = UtilService.Arredonda(CabimentosNaoAnulados - DevolucoesNEC, 2)
-
-        Return valor
+        Return UtilService.Arredonda(CabimentosNaoAnulados - DevolucoesNEC, 2)
     End Function
 
 

@@ -108,9 +108,7 @@ Namespace DAL
 
             subsonicQ.OrderAsc(D_ClassificacaoEcAnoEc.Columns.Bloco).OrderAsc(D_ClassificacaoEconomica.Columns.Classificacao)
 
-            Dim dt = subsonicQ.ExecuteDataSet().Tables(0)
-
-            Return dt
+            Return subsonicQ.ExecuteDataSet().Tables(0)
 
         End Function
 
