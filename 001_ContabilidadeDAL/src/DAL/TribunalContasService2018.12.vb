@@ -250,9 +250,7 @@ Namespace DAL
             End Using
 
             ' The file stays on disk even when this returns errors.
-            Dim Erros As String = GetErrosValidacao(CaminhoFicheiro, CaminhoXSD, LstFicheiroXSDGlobalTypes)
-
-            Return Erros
+            Return GetErrosValidacao(CaminhoFicheiro, CaminhoXSD, LstFicheiroXSDGlobalTypes)
 
         End Function
 

@@ -149,8 +149,7 @@ Namespace DAL
 
             ' The result is whatever the schema check of the written file reports, rather than
             ' anything built from the data above.
-            Dim ListaErros As String = GetErrosValidacao(CaminhoFicheiro, CaminhoXSD, LstFicheiroXSDGlobalTypes)
-            Return ListaErros
+            Return GetErrosValidacao(CaminhoFicheiro, CaminhoXSD, LstFicheiroXSDGlobalTypes)
         End Function
 
 #End Region

@@ -110,8 +110,7 @@ Namespace DAL
 
             ' Validation reads the file back from disk, so it runs only after the Using block has
             ' closed the writer and flushed the content.
-            Dim Erros As String = GetErrosValidacao(caminhoFicheiro, caminhoXSD, Nothing)
-            Return Erros
+            Return GetErrosValidacao(caminhoFicheiro, caminhoXSD, Nothing)
 
         End Function
         'OK
@@ -192,8 +191,7 @@ Namespace DAL
                 serializer.Serialize(writer, m3000012)
             End Using
 
-            Dim Erros As String = GetErrosValidacao(caminhoFicheiro, caminhoXSD, Nothing)
-            Return Erros
+            Return GetErrosValidacao(caminhoFicheiro, caminhoXSD, Nothing)
 
         End Function
         'OK

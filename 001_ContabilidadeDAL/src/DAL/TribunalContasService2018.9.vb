@@ -143,9 +143,7 @@ Namespace DAL
 
                 ' Returns the validation result for the file just written, so it is the caller's
                 ' only sign of success.
-                Dim msgErrosXML As String = GetErrosValidacao(CaminhoFicheiro, CaminhoXSD, LstFicheiroXSDGlobalTypes)
-
-                Return msgErrosXML
+                Return GetErrosValidacao(CaminhoFicheiro, CaminhoXSD, LstFicheiroXSDGlobalTypes)
             End If
 
 
