@@ -36,8 +36,7 @@ Partial Public Class ValidacaoService
         ' only for earlier years.
         If AnoEconomico >= 2018 Then
             Dim V = New SNCValidacoesService()
-            Dim l = V.Check_CompromissosComLancamentosPOCInvalidos(IdEscola, AnoEconomico, UsaAse, _hashPkEncargosTransitados, _hashPkEncargosTransitadosASE)
-            Return l
+            Return V.Check_CompromissosComLancamentosPOCInvalidos(IdEscola, AnoEconomico, UsaAse, _hashPkEncargosTransitados, _hashPkEncargosTransitadosASE)
         End If
 
 
