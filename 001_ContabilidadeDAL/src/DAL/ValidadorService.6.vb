@@ -156,9 +156,7 @@ Partial Public Class ValidadorService
         Next
         Dim lista = dico.Values.ToList
 
-        Dim lf = lista.FindAll(Function(x) x.DifSaldo <> 0.0)
-
-        Return lf
+        Return lista.FindAll(Function(x) x.DifSaldo <> 0.0)
 
     End Function
 
