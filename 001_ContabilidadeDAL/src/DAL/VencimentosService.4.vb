@@ -260,8 +260,7 @@ Partial Public Class VencimentosService
         '1) Será passada a POC com o AnoILetivoCivil
         Dim Service As New UtilVencimentosFolhas
         Ano = UtilService.GetAnoCivilCorreto(Ano)
-        Dim Pk As Integer = Service.DaIDFolhaVencimentos(IDEscola, Ano, Mes, CInt(FF))
-        Return Pk
+        Return Service.DaIDFolhaVencimentos(IDEscola, Ano, Mes, CInt(FF))
     End Function
 
     Private Function BuildListaMesesInferiores(Mes As Integer) As String
