@@ -70,9 +70,7 @@ Public Class DTOAIvariacaoDepreciacoes
             soma_Fim_Depreciacoes += item.Fim_Depreciacoes
             soma_Fim_PerdasImparidade += item.Fim_PerdasImparidade
         Next
-        Dim itemTotais = New DTOAIvariacaoDepreciacoes("", Nothing, UtilService.Arredonda(soma_Inicio_QuantiaBruta, 2), UtilService.Arredonda(soma_Inicio_Depreciacoes, 2), UtilService.Arredonda(soma_Inicio_PerdasImparidade, 2), UtilService.Arredonda(soma_Fim_QuantiaBruta, 2), UtilService.Arredonda(soma_Fim_Depreciacoes, 2), UtilService.Arredonda(soma_Fim_PerdasImparidade, 2))
-
-        Return itemTotais
+        Return New DTOAIvariacaoDepreciacoes("", Nothing, UtilService.Arredonda(soma_Inicio_QuantiaBruta, 2), UtilService.Arredonda(soma_Inicio_Depreciacoes, 2), UtilService.Arredonda(soma_Inicio_PerdasImparidade, 2), UtilService.Arredonda(soma_Fim_QuantiaBruta, 2), UtilService.Arredonda(soma_Fim_Depreciacoes, 2), UtilService.Arredonda(soma_Fim_PerdasImparidade, 2))
     End Function
 
 

@@ -133,8 +133,7 @@ Public Class DTOAlteracoesOrcamentais
         ' Six spaces per tab level, so NumTabs 3 gives 18 spaces. A negative NumTabs makes PadLeft
         ' throw.
         Dim Esp As String = "".PadLeft(NumTabs * 6, " "c)
-        Dim Resultado = Esp & Texto
-        Return Resultado
+        Return Esp & Texto
     End Function
 
     ''' <summary>
@@ -183,8 +182,7 @@ Public Class DTOAlteracoesOrcamentais
         If LstIniciaisConta.Count = 0 Then Return 0.0R
         Dim ListaFiltrada = Lst.FindAll(Function(x) x._ContaPOC.Replace(".", "").StartsWithAny(LstIniciaisConta))
         ' Positive when debits exceed credits.
-        Dim Res = UtilService.Arredonda(ListaFiltrada.Sum(Function(x) x._ValorDebito - x._ValorCredito), 2)
-        Return Res
+        Return UtilService.Arredonda(ListaFiltrada.Sum(Function(x) x._ValorDebito - x._ValorCredito), 2)
     End Function
 
     ''' <summary>
@@ -198,8 +196,7 @@ Public Class DTOAlteracoesOrcamentais
         ' exceed debits.
         If LstIniciaisConta.Count = 0 Then Return 0.0R
         Dim ListaFiltrada = Lst.FindAll(Function(x) x._ContaPOC.Replace(".", "").StartsWithAny(LstIniciaisConta))
-        Dim Res = UtilService.Arredonda(ListaFiltrada.Sum(Function(x) x._ValorCredito - x._ValorDebito), 2)
-        Return Res
+        Return UtilService.Arredonda(ListaFiltrada.Sum(Function(x) x._ValorCredito - x._ValorDebito), 2)
     End Function
 
     ''' <summary>

@@ -251,9 +251,7 @@ Public Class DTOCargaHoraria
             If Me.ListaDisciplinasSel Is Nothing Then Return New List(Of String)
 
             ' Unlike the description methods, this keeps duplicate names.
-            Dim wListaDisc = (From x In Me.ListaDisciplinasSel Select x.NomeDisciplina).ToList
-
-            Return wListaDisc
+            Return (From x In Me.ListaDisciplinasSel Select x.NomeDisciplina).ToList
 
         End Function
 
