@@ -228,7 +228,7 @@ Namespace DAL
             ' type appears twice, the later name wins.
             For Each Dado In DTO.Relacao_Responsaveis
                 Select Case Dado.Tipo_Cargo
-                    Case 1
+                    Case DTOContaGerenciaReponsavel.TipoCargoENUM.PresidenteConselhoAdministracao
                         Presidente = Dado.Nome_Responsavel
                     Case 2
                         VPresidente = Dado.Nome_Responsavel

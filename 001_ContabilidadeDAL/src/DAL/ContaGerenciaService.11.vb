@@ -56,7 +56,7 @@ Namespace DAL
             ' in the list wins.
             For Each itemR As DTOContaGerenciaReponsavel In DTO.Relacao_Responsaveis
                 Select Case itemR.Tipo_Cargo
-                    Case 1
+                    Case DTOContaGerenciaReponsavel.TipoCargoENUM.PresidenteConselhoAdministracao
                         NomePresidente = itemR.Nome_Responsavel
                     Case 2
                         NomeVicePresidente = itemR.Nome_Responsavel

@@ -284,7 +284,7 @@ Partial Public Class TribunalContasService2018
     ' appear in the same file. For example, one person of each of types 1, 2 and 3 in 2023 gives 5
     ' records. One person of each of types 2, 3 and 4 in 2024 also gives 5.
     If AnoEconomico < 2024 Then
-      RespInline = CG.Relacao_Responsaveis.FindAll(Function(x) x.Tipo_Cargo = 1)
+      RespInline = CG.Relacao_Responsaveis.FindAll(Function(x) x.Tipo_Cargo = DTOContaGerenciaReponsavel.TipoCargoENUM.PresidenteConselhoAdministracao)
       For Each r In RespInline
         ' Each type 1 person is written twice, once with Item1 and once with Item2.
         Rps.Add(CriaRegistoResponsaveisDemoFinanceiras(r, CG, TribunalContasModels.Ano2018.c1003213.Item1))
@@ -307,7 +307,7 @@ Partial Public Class TribunalContasService2018
 
 
     If AnoEconomico >= 2024 Then
-      RespInline = CG.Relacao_Responsaveis.FindAll(Function(x) x.Tipo_Cargo = 4)
+      RespInline = CG.Relacao_Responsaveis.FindAll(Function(x) x.Tipo_Cargo = DTOContaGerenciaReponsavel.TipoCargoENUM.DiretorAgrupamento)
       For Each r In RespInline
         Rps.Add(CriaRegistoResponsaveisDemoFinanceiras(r, CG, TribunalContasModels.Ano2018.c1003213.Item1))
         Rps.Add(CriaRegistoResponsaveisDemoFinanceiras(r, CG, TribunalContasModels.Ano2018.c1003213.Item2))
