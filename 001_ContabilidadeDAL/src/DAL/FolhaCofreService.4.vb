@@ -27,10 +27,10 @@ Partial Public Class FolhaCofreService
         ' Movement types not listed leave the description empty. The principal entry is then saved
         ' with "".
         Select Case IDTipoMovimento
-            Case 11, 14
+            Case enumFolhaCofreTipoMovimento.PagamentoSubsidioFerias, enumFolhaCofreTipoMovimento.PagamentoGuias
                 Descricao = "Cheque Nº " & NumeroCheque
 
-            Case 12, 15
+            Case enumFolhaCofreTipoMovimento.TransferenciaBancariaSubFerias, enumFolhaCofreTipoMovimento.TransferenciaBancariaGuias
                 Descricao = "Transferência Bancária"
                 ' Trim turns Nothing into "", so a missing extra text is just left out.
                 If Trim(DescricaoTransfBancaria) <> "" Then
@@ -44,7 +44,7 @@ Partial Public Class FolhaCofreService
         Dim lRequis As List(Of Integer) = lDtoGuias.Distinct(Function(x) x._NGuia).ToList
 
 
-        If IDTipoMovimento = 13 Or IDTipoMovimento = 16 Then
+        If IDTipoMovimento = enumFolhaCofreTipoMovimento.PagamentoGeraisSubFerias Or IDTipoMovimento = enumFolhaCofreTipoMovimento.PagamentoGeraisGuia Then
 
             If NovoNumeroDoc = 0 Then
                 ' Without the +1 here, because the loop below adds 1 before each save. With 40 as

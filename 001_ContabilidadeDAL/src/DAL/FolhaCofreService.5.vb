@@ -207,7 +207,7 @@ Namespace DAL
             Dim m As New M_FolhaCofre(IDFolhaCofre)
             ' Only type 10 clears the charge payment for the record itself. It uses its own ID,
             ' read before the ID is switched to the initial record below.
-            If m.FK_TipoMovimentoFolhaCofre = 10 Then
+            If m.FK_TipoMovimentoFolhaCofre = enumFolhaCofreTipoMovimento.PagamentoGeraisEncargos Then
                 'Pagamento RDF - o que tem data de pagamento preenchida
                 eSvc.UpdatePagamentoEncargo(0, IDFolhaCofre, "", 0, Mid(Utilizador, 1, 50))
             End If
@@ -286,7 +286,7 @@ Namespace DAL
             ' Only types 13 and 16 have their own guide links undone here. Linked records below
             ' always have theirs undone. A guide with several flags set goes into several of the
             ' lists.
-            If (m.FK_TipoMovimentoFolhaCofre = 13 Or m.FK_TipoMovimentoFolhaCofre = 16) Then
+            If (m.FK_TipoMovimentoFolhaCofre = enumFolhaCofreTipoMovimento.PagamentoGeraisSubFerias Or m.FK_TipoMovimentoFolhaCofre = enumFolhaCofreTipoMovimento.PagamentoGeraisGuia) Then
                 'Desfazer Alteração em FolhaCofreGuia
                 Dim rows As DataTable = DALContab.DB.Select(M_FolhaCofreGuia.Columns.PK_FolhaCofreGuia, M_FolhaCofreGuia.Columns.FK_Guia, M_FolhaCofreGuia.Columns.GuiaCompRec, M_FolhaCofreGuia.Columns.GuiaRepSaldo, M_FolhaCofreGuia.Columns.GuiaPessoal).From(M_FolhaCofreGuia.Schema).Where(M_FolhaCofreGuia.Columns.FK_FolhaCofre).IsEqualTo(IDFolhaCofre).ExecuteDataSet().Tables(0)
 
