@@ -190,7 +190,7 @@ Namespace DAL
                 ' The post-2016 routine takes over only when the economic year is 2016 or later,
                 ' no guide has _NReqFundos -3, and more than one guide is given. A single guide is
                 ' always posted here.
-                If lDtoGuias.Where(Function(x) x._NReqFundos = -3).Count = 0 Then
+                If lDtoGuias.Where(Function(x) x._NReqFundos = enumTipoGuia.CaixaSNIProLar).Count = 0 Then
                     _ApartirV2016 = (lDtoGuias.Count > 1)
                 End If
             End If
