@@ -248,7 +248,7 @@ Namespace DAL
             Dim VTMP As New DALContab.M_FolhaCofre(IDFolhaCofre)
 
             ' A type 10 entry contributes its own charge first.
-            If VTMP.FK_TipoMovimentoFolhaCofre = 10 Then
+            If VTMP.FK_TipoMovimentoFolhaCofre = enumFolhaCofreTipoMovimento.PagamentoGeraisEncargos Then
                 Dim enc As New M_Encargo(M_Encargo.Columns.FK_FolhaCofre, IDFolhaCofre)
                 result.Add(enc.PK_Encargo)
             End If
