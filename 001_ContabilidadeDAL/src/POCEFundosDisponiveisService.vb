@@ -276,7 +276,7 @@ Public Class POCEFundosDisponiveisService
                     ' month stays 0, and months with no key in DcPrevisaoReceita are never filled.
                     If val = 0 Then
                         'se nao tem info nas contas 242 e subcentas... buscar 
-                        Dim Lst = Lista.Where(Function(x) x.CodigoTipo = 20).ToList
+                        Dim Lst = Lista.Where(Function(x) x.CodigoTipo = DALDTOs.TipoDeFundo.PrevisaoDaReceita).ToList
                         Dim fd = Lst.FirstOrDefault(Function(x) x.FonteFinaciamento = FFc)
                         If fd IsNot Nothing Then
                             Select Case Mes
@@ -504,7 +504,7 @@ Public Class POCEFundosDisponiveisService
 
             ' Only rows of these type codes add to the subtotal; rows of any other type never
             ' contribute.
-            For Each x In Dados.Where(Function(z) {10, 20, 30, 73, 50, 60, 70}.Contains(CInt(z.Tipo)) And z.FonteDeFinaciamento = "FF " & ListaFFSubTotal(xx))
+            For Each x In Dados.Where(Function(z) {DALDTOs.TipoDeFundo.Duodecimo, DALDTOs.TipoDeFundo.PrevisaoDaReceita, DALDTOs.TipoDeFundo.ReceitaRecebia, DALDTOs.TipoDeFundo.CorrecoesDeReceitas, DALDTOs.TipoDeFundo.TransferenciasQRENAindaNaoEfetuadas, DALDTOs.TipoDeFundo.AutorizadoIGEFEReceitaEfetivaPropria, DALDTOs.TipoDeFundo.AutorizadoIGEFEAplicacaoDeSaldosDaGerencia}.Contains(z.Tipo) And z.FonteDeFinaciamento = "FF " & ListaFFSubTotal(xx))
                 ' A forecast month counts only while a ReceitaRecebia row for the same FF shows 0
                 ' in that month. Once money is received, the forecast stops counting, and with no
                 ' ReceitaRecebia row for the FF the forecast never counts.
@@ -742,48 +742,48 @@ Public Class POCEFundosDisponiveisService
             Dim req12ond11 As Double = 0
             Dim req12ond12 As Double = 0
 
-            Dim REQCUSTO1 = GetValor(Dados, 10, ListaFFAtual, 1)
-            Dim REQCUSTO2 = GetValor(Dados, 10, ListaFFAtual, 2)
-            Dim REQCUSTO3 = GetValor(Dados, 10, ListaFFAtual, 3)
-            Dim REQCUSTO4 = GetValor(Dados, 10, ListaFFAtual, 4)
-            Dim REQCUSTO5 = GetValor(Dados, 10, ListaFFAtual, 5)
-            Dim REQCUSTO6 = GetValor(Dados, 10, ListaFFAtual, 6)
-            Dim REQCUSTO7 = GetValor(Dados, 10, ListaFFAtual, 7)
-            Dim REQCUSTO8 = GetValor(Dados, 10, ListaFFAtual, 8)
-            Dim REQCUSTO9 = GetValor(Dados, 10, ListaFFAtual, 9)
-            Dim REQCUSTO10 = GetValor(Dados, 10, ListaFFAtual, 10)
-            Dim REQCUSTO11 = GetValor(Dados, 10, ListaFFAtual, 11)
-            Dim REQCUSTO12 = GetValor(Dados, 10, ListaFFAtual, 12)
+            Dim REQCUSTO1 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 1)
+            Dim REQCUSTO2 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 2)
+            Dim REQCUSTO3 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 3)
+            Dim REQCUSTO4 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 4)
+            Dim REQCUSTO5 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 5)
+            Dim REQCUSTO6 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 6)
+            Dim REQCUSTO7 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 7)
+            Dim REQCUSTO8 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 8)
+            Dim REQCUSTO9 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 9)
+            Dim REQCUSTO10 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 10)
+            Dim REQCUSTO11 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 11)
+            Dim REQCUSTO12 = GetValor(Dados, DALDTOs.TipoDeFundo.Duodecimo, ListaFFAtual, 12)
 
-            Dim COMPROMI1 = GetValor(Dados, 20, ListaFFAtual, 1)
-            Dim COMPROMI2 = GetValor(Dados, 20, ListaFFAtual, 2)
-            Dim COMPROMI3 = GetValor(Dados, 20, ListaFFAtual, 3)
-            Dim COMPROMI4 = GetValor(Dados, 20, ListaFFAtual, 4)
-            Dim COMPROMI5 = GetValor(Dados, 20, ListaFFAtual, 5)
-            Dim COMPROMI6 = GetValor(Dados, 20, ListaFFAtual, 6)
-            Dim COMPROMI7 = GetValor(Dados, 20, ListaFFAtual, 7)
-            Dim COMPROMI8 = GetValor(Dados, 20, ListaFFAtual, 8)
-            Dim COMPROMI9 = GetValor(Dados, 20, ListaFFAtual, 9)
-            Dim COMPROMI10 = GetValor(Dados, 20, ListaFFAtual, 10)
-            Dim COMPROMI11 = GetValor(Dados, 20, ListaFFAtual, 11)
-            Dim COMPROMI12 = GetValor(Dados, 20, ListaFFAtual, 12)
+            Dim COMPROMI1 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 1)
+            Dim COMPROMI2 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 2)
+            Dim COMPROMI3 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 3)
+            Dim COMPROMI4 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 4)
+            Dim COMPROMI5 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 5)
+            Dim COMPROMI6 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 6)
+            Dim COMPROMI7 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 7)
+            Dim COMPROMI8 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 8)
+            Dim COMPROMI9 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 9)
+            Dim COMPROMI10 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 10)
+            Dim COMPROMI11 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 11)
+            Dim COMPROMI12 = GetValor(Dados, DALDTOs.TipoDeFundo.PrevisaoDaReceita, ListaFFAtual, 12)
 
-            Dim EMPENHOS1 = GetValor(Dados, 30, ListaFFAtual, 1)
-            Dim EMPENHOS2 = GetValor(Dados, 30, ListaFFAtual, 2)
-            Dim EMPENHOS3 = GetValor(Dados, 30, ListaFFAtual, 3)
-            Dim EMPENHOS4 = GetValor(Dados, 30, ListaFFAtual, 4)
-            Dim EMPENHOS5 = GetValor(Dados, 30, ListaFFAtual, 5)
-            Dim EMPENHOS6 = GetValor(Dados, 30, ListaFFAtual, 6)
-            Dim EMPENHOS7 = GetValor(Dados, 30, ListaFFAtual, 7)
-            Dim EMPENHOS8 = GetValor(Dados, 30, ListaFFAtual, 8)
-            Dim EMPENHOS9 = GetValor(Dados, 30, ListaFFAtual, 9)
-            Dim EMPENHOS10 = GetValor(Dados, 30, ListaFFAtual, 10)
-            Dim EMPENHOS11 = GetValor(Dados, 30, ListaFFAtual, 11)
-            Dim EMPENHOS12 = GetValor(Dados, 30, ListaFFAtual, 12)
+            Dim EMPENHOS1 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 1)
+            Dim EMPENHOS2 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 2)
+            Dim EMPENHOS3 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 3)
+            Dim EMPENHOS4 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 4)
+            Dim EMPENHOS5 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 5)
+            Dim EMPENHOS6 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 6)
+            Dim EMPENHOS7 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 7)
+            Dim EMPENHOS8 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 8)
+            Dim EMPENHOS9 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 9)
+            Dim EMPENHOS10 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 10)
+            Dim EMPENHOS11 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 11)
+            Dim EMPENHOS12 = GetValor(Dados, DALDTOs.TipoDeFundo.ReceitaRecebia, ListaFFAtual, 12)
 
             Dim CTotal As Double
 
-            For Each x In Dados.Where(Function(z) {75, 80}.Contains(CInt(z.Tipo)) And ListaFFAtual.Contains(z.FonteDeFinaciamento))
+            For Each x In Dados.Where(Function(z) {DALDTOs.TipoDeFundo.SubTotal, DALDTOs.TipoDeFundo.CompromissosAssumidos}.Contains(z.Tipo) And ListaFFAtual.Contains(z.FonteDeFinaciamento))
 
                 Select Case x.Tipo
                     ' This Case writes the running receipts into the SubTotal row itself,
