@@ -526,7 +526,7 @@ Public Class AtasService
         ata.MesBalancete = mes
         ata.NumeroAta = row.Try(M_BalanceteAta.Columns.NumeroAta, 0)
         ' The migrated minute gets the board agenda below, built for the same month.
-        ata.TipoAta = 1
+        ata.TipoAta = DTOTipoAta.Tipo.ConselhoAdmin
         ata.Hora = ""
         ata.Save(utilizadorLog)
 
@@ -597,7 +597,7 @@ Public Class AtasService
             ata.FK_Secretario = 0
             ata.MesBalancete = 0
             ata.NumeroAta = row.Try(M_ContaGerenciaAta.Columns.NumeroAta, 0)
-            ata.TipoAta = 2
+            ata.TipoAta = DTOTipoAta.Tipo.ContaGerencia
             ata.Hora = ""
             ata.Save(utilizadorLog)
 
