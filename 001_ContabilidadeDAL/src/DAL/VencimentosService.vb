@@ -82,7 +82,7 @@ Namespace DAL
                 Dim MesesRem As String = "(" & i & ", 2" & i & ", 3" & i & ", 4" & i & ", 5" & i & ")"
 
                 Dim dblTotal As Double = 0
-                Dim dblMes As Integer = i
+                Dim intMes As Integer = i
 
                 ' DataTable.Select filters on the unqualified result column name Mes, so the
                 ' SELECT must keep that column name.
@@ -101,7 +101,7 @@ Namespace DAL
                     Dim ListaMesPag = DTDesp.Select("MesGuia = " & i & "")
                     If Not ListaMesPag Is Nothing AndAlso ListaMesPag.Count > 0 Then
                         If ListaMesPag(0).Try("MesPag", 0) <> 0 Then
-                            dblMes = ListaMesPag(0).Try("MesPag", 0)
+                            intMes = ListaMesPag(0).Try("MesPag", 0)
                         End If
                     End If
                 End If
@@ -111,18 +111,18 @@ Namespace DAL
                 ' example, if month 3 moves 50 to key 4 and month 4 then totals 100, key 4 ends at
                 ' 150.
                 If ValidaMesPagamento = True Then
-                    If Result.ContainsKey(dblMes) Then
+                    If Result.ContainsKey(intMes) Then
                         If dblTotal <> 0 Then
                             ' Every total is rounded to 2 decimals before it is stored.
-                            Result(dblMes) = UtilService.Arredonda(Result(dblMes) + dblTotal, 2)
+                            Result(intMes) = UtilService.Arredonda(Result(intMes) + dblTotal, 2)
                         End If
                     Else
-                        Result.Add(dblMes, UtilService.Arredonda(dblTotal, 2))
+                        Result.Add(intMes, UtilService.Arredonda(dblTotal, 2))
                     End If
                 Else
                     ' Without ValidaMesPagamento, each i is added exactly once, so the keys are
                     ' always 1 to 12.
-                    Result.Add(dblMes, UtilService.Arredonda(dblTotal, 2))
+                    Result.Add(intMes, UtilService.Arredonda(dblTotal, 2))
                 End If
 
             Next
