@@ -504,15 +504,15 @@ Partial Public Class AnoEconomicoConfService2
         'ControloAcessosContabilidade
         ActualizacoesContabilidadeService.CriaTabela("ControloAcessosContabilidade")
 
-        Dim strDic As New Dictionary(Of String, String)
-        strDic.Clear()
-        strDic("FK_EmailEnviado") = "INT NULL"
-        strDic("NomeAnexo") = "VARCHAR(150) NULL"
-        strDic("FicheiroAnexo") = "IMAGE NULL"
+        Dim campos As New Dictionary(Of String, String)
+        campos.Clear()
+        campos("FK_EmailEnviado") = "INT NULL"
+        campos("NomeAnexo") = "VARCHAR(150) NULL"
+        campos("FicheiroAnexo") = "IMAGE NULL"
 
         ' This table goes into the Imagens database, not Contabilidade, with PK_EmailEnviadoAnexo
         ' as key.
-        AtualizacaoHelper.CriaTabelaComConnection("EmailEnviadoAnexoContabilidade", strDic, SubSonicHelper.ConnString.SubsonicProviderHelpers.Imagens, "PK_EmailEnviadoAnexo")
+        AtualizacaoHelper.CriaTabelaComConnection("EmailEnviadoAnexoContabilidade", campos, SubSonicHelper.ConnString.SubsonicProviderHelpers.Imagens, "PK_EmailEnviadoAnexo")
 
 
         ' Fk_Aluno is added only when F_Fornecedor exists in the Ident database.

@@ -1496,8 +1496,8 @@ Namespace DAL
                 ' is found.
                 If PKAse > 0 AndAlso FaturasCheckASE.ContainsKey(PKAse) Then NAutFat = FaturasCheckASE(PKAse)
                 '------------------------
-                Dim strENC As DTOEncargo = New DTOEncargo(PKEncargo, NumeroCompromisso, DtCompromisso, dr.Try("NumeroRequisicao", 0), "", dr.Try("NumeroRDF", 0), "", DtReq, DtRDf, PKFornecedor, "", 0, 0, dr.Try(Of Double)("ValorTotalSemIva", 0), dr.Try(Of Double)("ValorTotalIva", 0), dr.Try(Of Double)("ValorTotalComIva", 0), 0, TF, NA, NFF, 0, CL, 0, 0, DtFat, NAutFat, 0, "", DtPag, "", 0, 0, 0, New List(Of DTOEncargoCentroCusto), "", "", dr.Try(Of Boolean)("ExtraOrcamental", False), PKAse, NAutEnc, dr.Try("FK_RubricaOrcamental", 0), dr.Try("FK_EncargoEstornado", 0), dr.Try("FK_EncargoSaseEstornado", 0), Nothing, NumExtraOrc, dr.Try(Of String)("EncargoSimplificadoKey", ""), FKcliente, dr.Try(Of String)("NumeroGuiaExtraOrcamental", ""), dr.Try(Of String)("DUCGuiaExtraOrcamental", ""), GuiaExtraO)
-                Res.Add(strENC)
+                Dim Enc As DTOEncargo = New DTOEncargo(PKEncargo, NumeroCompromisso, DtCompromisso, dr.Try("NumeroRequisicao", 0), "", dr.Try("NumeroRDF", 0), "", DtReq, DtRDf, PKFornecedor, "", 0, 0, dr.Try(Of Double)("ValorTotalSemIva", 0), dr.Try(Of Double)("ValorTotalIva", 0), dr.Try(Of Double)("ValorTotalComIva", 0), 0, TF, NA, NFF, 0, CL, 0, 0, DtFat, NAutFat, 0, "", DtPag, "", 0, 0, 0, New List(Of DTOEncargoCentroCusto), "", "", dr.Try(Of Boolean)("ExtraOrcamental", False), PKAse, NAutEnc, dr.Try("FK_RubricaOrcamental", 0), dr.Try("FK_EncargoEstornado", 0), dr.Try("FK_EncargoSaseEstornado", 0), Nothing, NumExtraOrc, dr.Try(Of String)("EncargoSimplificadoKey", ""), FKcliente, dr.Try(Of String)("NumeroGuiaExtraOrcamental", ""), dr.Try(Of String)("DUCGuiaExtraOrcamental", ""), GuiaExtraO)
+                Res.Add(Enc)
             Next
             Return Res
         End Function

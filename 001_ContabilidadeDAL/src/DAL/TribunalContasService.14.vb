@@ -32,13 +32,13 @@ Namespace DAL
             Reader.XmlResolver = Nothing
 
 
-            Dim strXSD As New StreamReader(FichStruct)
+            Dim srXSD As New StreamReader(FichStruct)
             Dim schema As New XmlSchema()
 
             Dim schema2 As New XmlSchema()
             ' The same handler collects both schema parse errors and document validation errors.
-            schema = XmlSchema.Read(strXSD, AddressOf ValidacaoXSD)
-            strXSD.Close()
+            schema = XmlSchema.Read(srXSD, AddressOf ValidacaoXSD)
+            srXSD.Close()
             Dim xmlSettings As New XmlReaderSettings()
             xmlSettings.ValidationType = ValidationType.Schema
             xmlSettings.Schemas.Add(schema)
