@@ -90,11 +90,11 @@ Partial Public Class SNCOrcamentoService
                           E_OrcamentoReceitaValores.Columns.Rubrica, E_OrcamentoReceitaValores.Columns.Descricao, E_OrcamentoReceitaValores.Columns.ValorOrcamentado) _
                           .From(E_OrcamentoReceitaValores.Schema).Where(E_OrcamentoReceitaValores.Columns.FK_OrcamentoReceita).IsEqualTo(FK_Orcamento).OrderAsc(E_OrcamentoReceitaValores.Columns.Rubrica).ExecuteDataSet()
 
-                Dim dsRubricas As List(Of Integer) = DataTables.Distinct(ds.Tables(0), E_OrcamentoReceitaValores.Columns.FK_ReceitaEstado).ToList
+                Dim lRubricas As List(Of Integer) = DataTables.Distinct(ds.Tables(0), E_OrcamentoReceitaValores.Columns.FK_ReceitaEstado).ToList
 
                 ' Each state revenue item of this source that has no budget row gets a row with PK
                 ' 0 and value 0, so every item gets a line.
-                For Each dr As D_ReceitasEstado In ldesc.Where(Function(x) x.FK_FonteFinanciamento = FKFonteFinanc And Not dsRubricas.Contains(x.PK_ReceitaEstado))
+                For Each dr As D_ReceitasEstado In ldesc.Where(Function(x) x.FK_FonteFinanciamento = FKFonteFinanc And Not lRubricas.Contains(x.PK_ReceitaEstado))
                     ds.Tables(0).Rows.Add(0, FK_Orcamento, dr.PK_ReceitaEstado, dr.Rubrica, dr.Designacao, 0)
                 Next
                 ds.AcceptChanges()

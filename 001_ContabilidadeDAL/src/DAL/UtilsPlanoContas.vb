@@ -103,15 +103,15 @@ Namespace DAL
 
 
             If dictClassif.ContainsKey(classificacao) Then
-                Dim dt As ClassifSimples = dictClassif.Item(classificacao)
-                classifAA = dt.ClassifAA
-                designConta = dt.Descricao
+                Dim classif As ClassifSimples = dictClassif.Item(classificacao)
+                classifAA = classif.ClassifAA
+                designConta = classif.Descricao
             ElseIf dictClassifReceita.ContainsKey(classificacao) Then
                 Dim lClass As List(Of ClassifSimples) = dictClassifReceita.Item(classificacao)
                 If lClass.Count > 0 Then
-                    Dim dt As ClassifSimples = lClass.First
-                    classifAA = dt.ClassifAA
-                    designConta = dt.Descricao
+                    Dim classif As ClassifSimples = lClass.First
+                    classifAA = classif.ClassifAA
+                    designConta = classif.Descricao
                 End If
 
             End If
