@@ -1275,10 +1275,10 @@ Public Class POCEFundosDisponiveisService
                 listaLancContas.Add(ListaAllContas.FirstOrDefault(Function(x) x._PKLancamentoConta = PK))
             Next
 
-            Dim lstReq As New DuodecimosFundosDisponiveis(AnoEconomico, numMes, ContabilidadeDAL.DAL.UtilService.Arredonda(Total, 2), FF.GetFF_111(AnoEconomico), listaLancContas)
+            Dim duodecimo As New DuodecimosFundosDisponiveis(AnoEconomico, numMes, ContabilidadeDAL.DAL.UtilService.Arredonda(Total, 2), FF.GetFF_111(AnoEconomico), listaLancContas)
             ' Every month 1 to 12 gets a key even without rows, so callers' ContainsKey checks
             ' pass with a 0 total.
-            dc.Add(numMes, New List(Of DuodecimosFundosDisponiveis)({lstReq}))
+            dc.Add(numMes, New List(Of DuodecimosFundosDisponiveis)({duodecimo}))
         Next
 
         Return dc

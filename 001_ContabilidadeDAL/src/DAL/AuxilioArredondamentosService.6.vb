@@ -188,11 +188,11 @@ Partial Public Class AuxilioArredondamentosService
         Dim dctAlineasParaAlterarValoresNovoTotal As New Dictionary(Of Tuple(Of Integer, Integer, String), Decimal)
 
         ' The key is (write-off, related record, account).
-        For Each dctIDCChveLancameno As Tuple(Of Integer, Integer, String) In dctAlineasParaAlterarValores.Keys
-            Dim FK_AbateBem As Integer = dctIDCChveLancameno.Item1
-            Dim FK_Related As Integer = dctIDCChveLancameno.Item2
-            Dim ContaPOC As String = dctIDCChveLancameno.Item3
-            Dim LancamentosRegistosAnteriores As List(Of AuxilioArredondamentosService.DadosArredondamento) = dctAlineasParaAlterarValores(dctIDCChveLancameno)
+        For Each chve As Tuple(Of Integer, Integer, String) In dctAlineasParaAlterarValores.Keys
+            Dim FK_AbateBem As Integer = chve.Item1
+            Dim FK_Related As Integer = chve.Item2
+            Dim ContaPOC As String = chve.Item3
+            Dim LancamentosRegistosAnteriores As List(Of AuxilioArredondamentosService.DadosArredondamento) = dctAlineasParaAlterarValores(chve)
 
             ' For analytic "9" accounts, a target is set only when the rounded debit and credit
             ' sides are equal in absolute value. For example, 100.004 and -99.996 both round to
@@ -205,16 +205,16 @@ Partial Public Class AuxilioArredondamentosService
                 TotBens = UtilService.Arredonda(TotBens, 2)
                 TotCredBem = UtilService.Arredonda(TotCredBem, 2)
                 If Math.Abs(TotBens) = Math.Abs(TotCredBem) Then
-                    If Not dctAlineasParaAlterarValoresNovoTotal.ContainsKey(dctIDCChveLancameno) Then
-                        dctAlineasParaAlterarValoresNovoTotal.Add(dctIDCChveLancameno, TotBens)
+                    If Not dctAlineasParaAlterarValoresNovoTotal.ContainsKey(chve) Then
+                        dctAlineasParaAlterarValoresNovoTotal.Add(chve, TotBens)
                     End If
                 End If
             Else
                 ' For other accounts, the target is the rounded sum of all values.
                 Dim NovoTotalLancamento As Decimal = LancamentosRegistosAnteriores.Sum(Function(x) CDec(x.Valor))
 
-                If Not dctAlineasParaAlterarValoresNovoTotal.ContainsKey(dctIDCChveLancameno) Then
-                    dctAlineasParaAlterarValoresNovoTotal.Add(dctIDCChveLancameno, UtilService.Arredonda(NovoTotalLancamento, 2))
+                If Not dctAlineasParaAlterarValoresNovoTotal.ContainsKey(chve) Then
+                    dctAlineasParaAlterarValoresNovoTotal.Add(chve, UtilService.Arredonda(NovoTotalLancamento, 2))
                 End If
             End If
         Next

@@ -239,8 +239,8 @@ Partial Public Class RelatorioCGservice
                 Dim lstNiveis As Dictionary(Of Integer, String) = servEsc.DaNiveisEnsinoEscolaAgrupamento(esc.Pk_EscolaAgrupamento)
                 ' Only the dictionary values are written; the keys are ignored and the levels
                 ' appear in the order the dictionary enumerates them.
-                For Each dic As KeyValuePair(Of Integer, String) In lstNiveis
-                    lstText.Add(dic.Value)
+                For Each kvp As KeyValuePair(Of Integer, String) In lstNiveis
+                    lstText.Add(kvp.Value)
                 Next
             Next
             lstText.Add("")
@@ -261,8 +261,8 @@ Partial Public Class RelatorioCGservice
                 lstText.Add("")
                 lstText.Add(StringExt.FormatWith("A escola {0} com o código {1} promove as seguintes ofertas formativas:", esc.NomeEscola, esc.CodigoEscolaMISI))
                 Dim lstNiveis As Dictionary(Of Integer, String) = servEsc.DaNiveisEnsinoEscolaAgrupamento(esc.Pk_EscolaAgrupamento)
-                For Each dic As KeyValuePair(Of Integer, String) In lstNiveis
-                    lstText.Add(dic.Value)
+                For Each kvp As KeyValuePair(Of Integer, String) In lstNiveis
+                    lstText.Add(kvp.Value)
                 Next
             Next
             ' A trailing blank line separates this block from the text that follows the tag in the

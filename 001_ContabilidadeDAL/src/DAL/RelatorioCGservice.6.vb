@@ -137,14 +137,14 @@ Partial Public Class RelatorioCGservice
 
         ' The position-at-end-of-period placeholders are filled only when a Total_6 row exists.
         ' Otherwise they remain as literal tags.
-        Dim lstAux As DTODemoAlteracoesPatrimonioLiquido = lst.Find(Function(x) x.TipoIdent = DTODemoAlteracoesPatrimonioLiquido.Identificador.Total_6)
+        Dim linhaTotal As DTODemoAlteracoesPatrimonioLiquido = lst.Find(Function(x) x.TipoIdent = DTODemoAlteracoesPatrimonioLiquido.Identificador.Total_6)
 
-        If Not lstAux Is Nothing Then
+        If Not linhaTotal Is Nothing Then
 
             Dim li As UtilService = New UtilService
 
-            d.ReplaceText("<PosFimPeriodoDesc>", li.PorExtensoEuros(lstAux.TotalPatrimonioLiquido))
-            d.ReplaceText("<PosFimPeriodo>", lstAux.TotalPatrimonioLiquido.ToString("n"))
+            d.ReplaceText("<PosFimPeriodoDesc>", li.PorExtensoEuros(linhaTotal.TotalPatrimonioLiquido))
+            d.ReplaceText("<PosFimPeriodo>", linhaTotal.TotalPatrimonioLiquido.ToString("n"))
 
         End If
 

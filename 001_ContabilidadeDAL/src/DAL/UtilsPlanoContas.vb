@@ -120,9 +120,9 @@ Namespace DAL
             ' of source>", with the activity part left out for "00000".
             Dim designLengthFF As String = String.Join("", designConta, designAtividade, " - FF", Strings.Left(ff, 3))
 
-            Dim lstRet As New DTOContas(0, classifCorrect, designLengthFF, True, False, classificacao, classifAA, ff, designAtiv, contabase._VidaUtil, contabase._TipoContaReceitaDespesa, contabase._RubricaBCL1, contabase._RubricaBCL2, contabase._RubricaNegativa, classifCorrect, False)
+            Dim contaRet As New DTOContas(0, classifCorrect, designLengthFF, True, False, classificacao, classifAA, ff, designAtiv, contabase._VidaUtil, contabase._TipoContaReceitaDespesa, contabase._RubricaBCL1, contabase._RubricaBCL2, contabase._RubricaNegativa, classifCorrect, False)
 
-            Return lstRet
+            Return contaRet
 
         End Function
 
