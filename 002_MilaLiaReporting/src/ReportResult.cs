@@ -3,8 +3,8 @@ namespace MilaLia.Reporting {
         public string Status { get; set; }
         public byte[] Content { get; set; }
         /// <summary>
-        /// True when there is no content, so null or zero-length bytes count as success.
+        /// True when there is content, so null or zero-length bytes count as failure.
         /// </summary>
-        public bool Success { get { return this.Content == null || this.Content.Length == 0; } }
+        public bool Success { get { return this.Content != null && this.Content.Length > 0; } }
     }
 }
