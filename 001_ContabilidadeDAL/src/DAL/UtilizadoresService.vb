@@ -374,7 +374,7 @@ Public Class UtilizadoresService
         End If
 
         strSQL = "INSERT INTO NomesUtilizadores (FK_Utilizador, Nome, CreatedOn, CreatedBy, ModifiedOn, ModifiedBy) VALUES (" & IDUtilizador & ", @NomeUtilizador, GETDATE(), @UtilizadorLog, GETDATE(), @UtilizadorLog)"
-        SQL.X(ConnString, strSQL, SQL.Parameter("NomeUtilizador", NomeUtilizador.EscapeToSql), SQL.Parameter("UtilizadorLog", UtilizadorLog))
+        SQL.X(ConnString, strSQL, SQL.Parameter("NomeUtilizador", If(NomeUtilizador, "")), SQL.Parameter("UtilizadorLog", UtilizadorLog))
 
         For i = 0 To ListaPerfis.Count - 1
             Dim IDPerfilCybeLioilidade As Integer = GetPKPerfilCybeLioilidade(PKAplicacaoContabilidade, ListaPerfis(i))
@@ -393,7 +393,7 @@ Public Class UtilizadoresService
         Dim ConnString As String = SubSonicHelper.ConnString.SubsonicProviderHelpers.BuildConnectionUtilizadores
 
         strSQL = "UPDATE NomesUtilizadores SET Nome = @Nome WHERE (FK_Utilizador = @IDUtilizador) "
-        SQL.X(ConnString, strSQL, SQL.Parameter("Nome", Nome.EscapeToSql), SQL.Parameter("IDUtilizador", IDUtilizador))
+        SQL.X(ConnString, strSQL, SQL.Parameter("Nome", If(Nome, "")), SQL.Parameter("IDUtilizador", IDUtilizador))
     End Sub
 
     ''' <summary>
