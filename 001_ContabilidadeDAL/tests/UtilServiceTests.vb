@@ -48,4 +48,13 @@ Public Class UtilServiceTests
             Threading.Thread.CurrentThread.CurrentCulture = antes
         End Try
     End Sub
+
+    <Fact>
+    Public Sub TextoCifradoNoFrameworkDe64BitsLeSeEmQualquerRuntime()
+        ' Written by the 64-bit .NET Framework, whose "Segredo123".GetHashCode() is 107170221;
+        ' Mono's hash differs, and with it the salt, the key and the IV.
+        Const Cifrado As String = "4XZnKMXbbsr8Uxfmc1p7Jhoh/MpriNT9tQuGOByQ7GqFfzAUN7ruSGiWTVbmMh2P"
+        Assert.Equal("Escola Básica n.º 1", UtilService.DecryptString(Cifrado, "Segredo123"))
+        Assert.Equal(Cifrado, UtilService.EncryptString("Escola Básica n.º 1", "Segredo123"))
+    End Sub
 End Class

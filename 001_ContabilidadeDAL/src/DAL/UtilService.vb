@@ -2438,6 +2438,26 @@ TryAgain:
 
 #End Region
 #Region "Encripta decripta"
+    ''' <summary>
+    ''' String.GetHashCode of the 64-bit .NET Framework (without randomized hashing), worked out
+    ''' here so the salt, and so the key, is the same on every runtime and platform.
+    ''' </summary>
+    Private Shared Function StringHashCode(ByVal Text As String) As Integer
+        Dim Hash1 As Long = 5381
+        Dim Hash2 As Long = 5381
+        ' The framework takes the characters in turns and stops at the first NUL.
+        For i As Integer = 0 To Text.Length - 1
+            If Text(i) = ChrW(0) Then Exit For
+            If i Mod 2 = 0 Then
+                Hash1 = (((Hash1 << 5) + Hash1) Xor AscW(Text(i))) And &HFFFFFFFFL
+            Else
+                Hash2 = (((Hash2 << 5) + Hash2) Xor AscW(Text(i))) And &HFFFFFFFFL
+            End If
+        Next
+        Dim Hash As Long = (Hash1 + Hash2 * 1566083941L) And &HFFFFFFFFL
+        Return CInt(If(Hash > Integer.MaxValue, Hash - &H100000000L, Hash))
+    End Function
+
     Public Shared Function EncryptString(ByVal InputText As String, ByVal Password As String) As String
 
         ' Create a new instance of the RijndaelManaged class
@@ -2448,7 +2468,7 @@ TryAgain:
         ' layer of protection
         ' Get the bytes of the string
         Dim ClearBytes As Byte() = Encoding.Unicode.GetBytes(InputText)
-        Dim Salt As Byte() = Encoding.ASCII.GetBytes(Password.GetHashCode().ToString())
+        Dim Salt As Byte() = Encoding.ASCII.GetBytes(StringHashCode(Password).ToString())
         Dim SecretKey = New Rfc2898DeriveBytes(Password, Salt)
         Dim EncryptedData As Byte()
 
@@ -2484,7 +2504,7 @@ TryAgain:
         Dim RijndaelCipher = New RijndaelManaged()
         ' Get the bytes of the string
         Dim EncryptedData As Byte() = Convert.FromBase64String(InputText)
-        Dim Salt As Byte() = Encoding.ASCII.GetBytes(Password.GetHashCode().ToString())
+        Dim Salt As Byte() = Encoding.ASCII.GetBytes(StringHashCode(Password).ToString())
         ' Create a new instance of the Rfc2898DeriveBytes
         ' class to derive a 256-bit key from the encryption key. 
         ' This takes advantage of the hashing technique to provide an additional
