@@ -33,8 +33,8 @@ Public Class MapeadorClassifPessoal_ReqFundos
     ''' Group for suffix 111. The first three entries are summary codes with no account. Every
     ''' account in this file is written out literally; nothing is computed from the characters of
     ''' the code. When a classification or account changes, edit the string on each affected line in
-    ''' all four groups. Do not infer one line from its neighbour, because lines that differ only in
-    ''' the final 0 or 9 usually but not always share an account.
+    ''' all four groups. Lines that differ only in the final 0 or 9 share an account, but do not
+    ''' infer other lines from their neighbours (see the 010305 block).
     ''' </summary>
     Public Shared C0100000000_111 As New MapeadorClassifPessoal_ReqFundos("0100000000_111", "")
     Public Shared C0101000000_111 As New MapeadorClassifPessoal_ReqFundos("0101000000_111", "")
@@ -96,7 +96,7 @@ Public Class MapeadorClassifPessoal_ReqFundos
     Public Shared C010212B0A0_111 As New MapeadorClassifPessoal_ReqFundos("010212B0A0_111", "742.629.1.111")
     Public Shared C010212B0A9_111 As New MapeadorClassifPessoal_ReqFundos("010212B0A9_111", "742.629.1.111")
     Public Shared C010212B0B0_111 As New MapeadorClassifPessoal_ReqFundos("010212B0B0_111", "742.629.2.111")
-    Public Shared C010212B0B9_111 As New MapeadorClassifPessoal_ReqFundos("010212B0B9_111", "742.629.1.111")
+    Public Shared C010212B0B9_111 As New MapeadorClassifPessoal_ReqFundos("010212B0B9_111", "742.629.2.111")
     ''' <summary>
     ''' Five A entries of 010214 (A0A1, A0A9, A0A2, A000, A009) all map to 742.629.1 with the
     ''' group's suffix. The declaration order here is not sorted, but position does not affect
@@ -233,7 +233,7 @@ Public Class MapeadorClassifPessoal_ReqFundos
     Public Shared C010212B0A0_123 As New MapeadorClassifPessoal_ReqFundos("010212B0A0_123", "742.629.1.123")
     Public Shared C010212B0A9_123 As New MapeadorClassifPessoal_ReqFundos("010212B0A9_123", "742.629.1.123")
     Public Shared C010212B0B0_123 As New MapeadorClassifPessoal_ReqFundos("010212B0B0_123", "742.629.2.123")
-    Public Shared C010212B0B9_123 As New MapeadorClassifPessoal_ReqFundos("010212B0B9_123", "742.629.1.123")
+    Public Shared C010212B0B9_123 As New MapeadorClassifPessoal_ReqFundos("010212B0B9_123", "742.629.2.123")
     Public Shared C010214A0A1_123 As New MapeadorClassifPessoal_ReqFundos("010214A0A1_123", "742.629.1.123")
     Public Shared C010214A0A9_123 As New MapeadorClassifPessoal_ReqFundos("010214A0A9_123", "742.629.1.123")
     Public Shared C010214A0A2_123 As New MapeadorClassifPessoal_ReqFundos("010214A0A2_123", "742.629.1.123")
@@ -353,7 +353,7 @@ Public Class MapeadorClassifPessoal_ReqFundos
     Public Shared C010212B0A0_242 As New MapeadorClassifPessoal_ReqFundos("010212B0A0_242", "742.629.1.242")
     Public Shared C010212B0A9_242 As New MapeadorClassifPessoal_ReqFundos("010212B0A9_242", "742.629.1.242")
     Public Shared C010212B0B0_242 As New MapeadorClassifPessoal_ReqFundos("010212B0B0_242", "742.629.2.242")
-    Public Shared C010212B0B9_242 As New MapeadorClassifPessoal_ReqFundos("010212B0B9_242", "742.629.1.242")
+    Public Shared C010212B0B9_242 As New MapeadorClassifPessoal_ReqFundos("010212B0B9_242", "742.629.2.242")
     Public Shared C010214A0A1_242 As New MapeadorClassifPessoal_ReqFundos("010214A0A1_242", "742.629.1.242")
     Public Shared C010214A0A9_242 As New MapeadorClassifPessoal_ReqFundos("010214A0A9_242", "742.629.1.242")
     Public Shared C010214A0A2_242 As New MapeadorClassifPessoal_ReqFundos("010214A0A2_242", "742.629.1.242")
@@ -473,7 +473,7 @@ Public Class MapeadorClassifPessoal_ReqFundos
     Public Shared C010212B0A0_243 As New MapeadorClassifPessoal_ReqFundos("010212B0A0_243", "742.629.1.243")
     Public Shared C010212B0A9_243 As New MapeadorClassifPessoal_ReqFundos("010212B0A9_243", "742.629.1.243")
     Public Shared C010212B0B0_243 As New MapeadorClassifPessoal_ReqFundos("010212B0B0_243", "742.629.2.243")
-    Public Shared C010212B0B9_243 As New MapeadorClassifPessoal_ReqFundos("010212B0B9_243", "742.629.1.243")
+    Public Shared C010212B0B9_243 As New MapeadorClassifPessoal_ReqFundos("010212B0B9_243", "742.629.2.243")
     Public Shared C010214A0A1_243 As New MapeadorClassifPessoal_ReqFundos("010214A0A1_243", "742.629.1.243")
     Public Shared C010214A0A9_243 As New MapeadorClassifPessoal_ReqFundos("010214A0A9_243", "742.629.1.243")
     Public Shared C010214A0A2_243 As New MapeadorClassifPessoal_ReqFundos("010214A0A2_243", "742.629.1.243")

@@ -89,6 +89,15 @@ Public Class MapeadoresTests
     End Sub
 
     <Fact>
+    Public Sub PriorYearPersonnelRubricPostsToTheAccountOfItsCurrentYearRubric()
+        ' Resources/RubricasPessoal.csv pairs 010212B0B0 with its prior-year code 010212B0B9.
+        For Each ff In {"111", "123", "242", "243"}
+            Assert.Equal("742.629.2." & ff, MapeadorClassifPessoal_ReqFundos.DetailsMapeador("010212B0B9_" & ff).ContaPOC)
+            Assert.Equal("642.992#" & ff & "_000_010212B0B9", MapeadorClassifPessoal_V2.Todos.First(Function(x) x.Classif = "010212B0B9_" & ff).ContaPOC)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SubTotalOf129019CountsEachRowOnceAndTotalsItsMonths()
         ' Job: the available-funds map's SubTotal row (POCEFundosDisponiveisService.CalculaSubTotal), 2017.
         Dim linha = Function(t As TipoDeFundo, jan As Double, fev As Double)
