@@ -299,7 +299,7 @@ Public Class MapeadorDescontosPessoal
     End Function
 
     Public Shared Function GetContaPOC_Autorizacao_PagamentoGuia(TipoDesconto As Integer, FF As String) As MapeadorDescontosPessoal
-        ' Filled below for FF "111", "242" or "243". For any other FF it stays empty, and
+        ' Filled below for FF "111", "123", "242" or "243". For any other FF it stays empty, and
         ' every code then falls through to an Outros row.
         Dim ListaContasTratadas As New List(Of MapeadorDescontosPessoal)
         'C:\WORK\Dropbox\VB_Net\Programacao\DocsTecnica\Sistema Informático\Contabilidade\Plano_de_Contas\POC_Docentes
@@ -325,6 +325,25 @@ Public Class MapeadorDescontosPessoal
             ListaContasTratadas.Add(New MapeadorDescontosPessoal("6", "CPME", "Caixa de Previdência do Ministério da Educação", "252.721.10#111_000_CPME"))
             ListaContasTratadas.Add(New MapeadorDescontosPessoal("1", "SEGURO", "Seguros", "252.721.11#111_000_SEGUROS"))
             ListaContasTratadas.Add(New MapeadorDescontosPessoal("11", "REPN", "Reposições (não abatidas)", "252.72199#111_000_REPN"))
+
+        ElseIf FF = "123" Then
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("5", "IRS", "Imposto sobre o Rendimento Singular", "252.711.01#123_000_IRS"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("555", "IRSS", "Imposto sobre o Rendimento Singular (Suplementar)", "252.711.01#123_000_IRSS"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("3", "ADSE", "Assistência na Doença aos Servidores Civis do Estado", "252.721.01#123_000_ADSE"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("33", "ADSEF", "Assistência na Doença aos Servidores Civis do Estado (Facultativo)", "252.721.01#123_000_ADSEF"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("4", "CGA", "Caixa Geral de Aposentações", "252.721.02#123_000_CGA"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("12", "SS", "Segurança Social", "252.721.03#123_000_SS"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("15", "ADM", "Assistência na Doença aos Militares", "252.721.04#123_000_ADM"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("14", "SADPSP", "Serviço Assistência na Doença da PSP", "252.721.05#123_000_SADPSP"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("16", "SADGNR", "Serviço Assistência na Doença da GNR", "252.721.05#123_000_SADGNR"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("17", "SADSMJ", "Serviço Assistência na Doença dos SSMJ", "252.721.05#123_000_SADSMJ"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("2", "SINDICATO", "Sindicatos", "252.721.06#123_000_SINDICATOS"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("8", "ASSP", "Associação de Solidariedade Social dos Professores", "252.721.07#123_000_ASSP"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("9", "PENH", "Penhoras", "252.721.08#123_000_PENHORAS"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("7", "CPFAE", "Cofre de Previdência dos Funcionários e Agentes do Estado", "252.721.09#123_000_CPFAE"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("6", "CPME", "Caixa de Previdência do Ministério da Educação", "252.721.10#123_000_CPME"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("1", "SEGURO", "Seguros", "252.721.11#123_000_SEGUROS"))
+            ListaContasTratadas.Add(New MapeadorDescontosPessoal("11", "REPN", "Reposições (não abatidas)", "252.72199#123_000_REPN"))
 
         ElseIf FF = "242" Then
 
@@ -372,23 +391,26 @@ Public Class MapeadorDescontosPessoal
 
 
         ' Fallback rows for codes with no listed account. Their TipoDesconto is empty, so they
-        ' are chosen by FF alone. All three are built on every call, but only one is returned.
+        ' are chosen by FF alone. All four are built on every call, but only one is returned.
         Dim ObjectOutros As New MapeadorDescontosPessoal("", "OUT", "Outros Descontos", "252.721.12#111_000_OUTROS")
         Dim ObjectOutros242 As New MapeadorDescontosPessoal("", "OUT", "Outros Descontos", "252.721.12#242_000_OUTROS")
         Dim ObjectOutros243 As New MapeadorDescontosPessoal("", "OUT", "Outros Descontos", "252.721.12#243_000_OUTROS")
+        Dim ObjectOutros123 As New MapeadorDescontosPessoal("", "OUT", "Outros Descontos", "252.721.12#123_000_OUTROS")
         ' The Integer code is compared as text: 5 becomes "5" and matches the IRS row. A code
         ' with no row, e.g. 99, leaves ContaPOC Nothing. Each code appears once per block, so
         ' FirstOrDefault has at most one candidate.
         Dim ContaPOC As MapeadorDescontosPessoal = ListaContasTratadas.FirstOrDefault(Function(cont) cont.TipoDesconto = CStr(TipoDesconto))
         If ContaPOC Is Nothing Then
-            ' Under VB string rules, a Nothing FF compares as an empty string. So Nothing,
-            ' "123" and any FF other than "111" and "242" take the last branch. For example,
+            ' Under VB string rules, a Nothing FF compares as an empty string. So Nothing
+            ' and any FF other than "111", "242" and "123" take the last branch. For example,
             ' code 99 with FF "111" gives "252.721.12#111_000_OUTROS", and with FF "123" gives
-            ' "252.721.12#243_000_OUTROS".
+            ' "252.721.12#123_000_OUTROS".
             If FF = "111" Then
                 Return ObjectOutros
             ElseIf FF = "242" Then
                 Return ObjectOutros242
+            ElseIf FF = "123" Then
+                Return ObjectOutros123
             Else
                 Return ObjectOutros243
             End If
@@ -463,8 +485,7 @@ Public Class MapeadorDescontosPessoal
 
 
     ''' <summary>
-    ''' FF 123 block: same codes, labels and names as FF 111; only ContaPOC differs. FF 123 has
-    ''' no block in GetContaPOC_Autorizacao_PagamentoGuia.
+    ''' FF 123 block: same codes, labels and names as FF 111; only ContaPOC differs.
     ''' </summary>
     Public Shared ADSE_D_123 As New MapeadorDescontosPessoal("3", "ADSE", "Assistência na Doença aos Servidores Civis do Estado", "245.121.231#123_000_ADSE_D")
     Public Shared ADSE_ND_123 As New MapeadorDescontosPessoal("3", "ADSE", "Assistência na Doença aos Servidores Civis do Estado", "245.121.232#123_000_ADSE_ND")

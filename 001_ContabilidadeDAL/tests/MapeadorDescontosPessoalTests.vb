@@ -18,6 +18,9 @@ Public Class MapeadorDescontosPessoalTests
         Assert.Equal("252.711.01#242_000_IRS", MapeadorDescontosPessoal.GetContaPOC_Autorizacao_PagamentoGuia(5, "242").ContaPOC)
         Assert.Equal("252.721.12#111_000_OUTROS", MapeadorDescontosPessoal.GetContaPOC_Autorizacao_PagamentoGuia(99, "111").ContaPOC)
         Assert.Equal("252.721.12#242_000_OUTROS", MapeadorDescontosPessoal.GetContaPOC_Autorizacao_PagamentoGuia(99, "242").ContaPOC)
+        ' FF 123 pays its guides from its own accounts, as the other payroll sources do.
+        Assert.Equal("252.711.01#123_000_IRS", MapeadorDescontosPessoal.GetContaPOC_Autorizacao_PagamentoGuia(5, "123").ContaPOC)
+        Assert.Equal("252.721.12#123_000_OUTROS", MapeadorDescontosPessoal.GetContaPOC_Autorizacao_PagamentoGuia(99, "123").ContaPOC)
     End Sub
 
     <Fact>
