@@ -92,11 +92,11 @@ Partial Public Class MapeadorLancamentosPoc
                         Conta2 = "1326"
                         If (ePassivo) Then
                             Conta3 = "268326"
-                            Conta4 = If(UsaContaTesouro, "74161", "74261")
+                            Conta4 = If(UsaContaTesouro, "74162", "74262")
                             Conta5 = If(Ano >= 2017, ContaTrocoC, "25111151012")
                         Else
                             Conta3 = "268316"
-                            Conta4 = If(UsaContaTesouro, "74162", "74262")
+                            Conta4 = If(UsaContaTesouro, "74161", "74261")
                             Conta5 = If(Ano >= 2017, ContaTrocoR, "25111151011")
                         End If
                         Conta1 = "12111"
