@@ -271,7 +271,7 @@ Class Cont_2012169
                 Case "121"
                     rubricaDespesa111 = "1326"
                     contaPocDespesa = If(isReceita, "268326", "268316")
-                    contaPocReceita = If(UsaContaTesouro, If(isReceita, "74161", "74162"), If(isReceita, "74261", "74262"))
+                    contaPocReceita = If(UsaContaTesouro, If(isReceita, "74162", "74161"), If(isReceita, "74262", "74261"))
                     rubEletrica = If(isReceita, "25111151012", "25111151011")
                     rubEstrangeira = "12111"
                 Case "123", "123019"

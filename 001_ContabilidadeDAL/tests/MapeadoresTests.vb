@@ -98,6 +98,26 @@ Public Class MapeadoresTests
     End Sub
 
     <Fact>
+    Public Sub RebuiltBalanceTransferOfSource121CreditsCurrentOrCapitalRevenueByItsClass()
+        ' Job: the 2016 rebuild of requisition entries (update step 2012.169), one balance transfer
+        ' guide line of source 121. Step 2012.279 names 74161 "FF121 - Correntes" and 74162 "FF121 - Capital".
+        Dim contas = Function(rubrica As String, tesouro As Boolean)
+                         Dim t As New DataTable
+                         t.Columns.Add("Rubrica") : t.Columns.Add("NumFonteFinanciamento") : t.Columns.Add("Saldo", GetType(Double))
+                         t.Rows.Add(rubrica, "121", 10.0)
+                         Dim passo = GetType(IUpdateBD).Assembly.GetType("ContabilidadeDAL.Cont_2012169")
+                         Dim pacote As New List(Of DTOLancamentoContaPOC)
+                         passo.GetMethod("ParaEntradaRequisicaoMaterial_GuiasRepSaldos", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+                             Invoke(Activator.CreateInstance(passo), {1, 2, t.Select(), New Date(2016, 5, 2), tesouro, pacote})
+                         Return pacote.Select(Function(x) x._ContaPOC).Where(Function(c) c.StartsWith("74")).Distinct().ToArray()
+                     End Function
+        Assert.Equal({"74261"}, contas("06.02.03", False))
+        Assert.Equal({"74161"}, contas("06.02.03", True))
+        Assert.Equal({"74262"}, contas("11.01.01", False))
+        Assert.Equal({"74162"}, contas("11.01.01", True))
+    End Sub
+
+    <Fact>
     Public Sub SubTotalOf129019CountsEachRowOnceAndTotalsItsMonths()
         ' Job: the available-funds map's SubTotal row (POCEFundosDisponiveisService.CalculaSubTotal), 2017.
         Dim linha = Function(t As TipoDeFundo, jan As Double, fev As Double)
