@@ -374,52 +374,61 @@ Partial Public Class OperNaoOrcamentaisService
         ' header lookup, the deletion of its rows and the re-insert cannot interleave with another
         ' save here.
         SyncLock _semaforo
-            Dim IdAmortiz As Integer = DevIdAmortizacoes(Ano, Mes)
-            Dim tbAmortiz As New D_POCEAmortizacoes(IdAmortiz)
-            ' The header's existing child rows are removed before the new list is inserted, so a
-            ' save replaces the whole month rather than adding to it.
-            ApagaAmortizacoesValores(IdAmortiz)
-            tbAmortiz.Ano = Ano
-            tbAmortiz.Mes = Mes
-            tbAmortiz.FK_Escola = IdEscola
-            ' An existing header keeps its original CreatedOn and CreatedBy and gets the current
-            ' time and user as the modification. A new header is saved instead, which supplies the
-            ' key read on the next line.
-            If IdAmortiz > 0 Then
-                D_POCEAmortizacoes.Update(IdAmortiz, tbAmortiz.FK_Escola, tbAmortiz.Ano, tbAmortiz.Mes, tbAmortiz.CreatedOn, tbAmortiz.CreatedBy, Date.Now, Utilizador)
-            Else
-                tbAmortiz.Save(Utilizador)
-            End If
-            ' Every item's Fk_Amortizacoes is overwritten with this key, so whatever FK the
-            ' incoming list carried is ignored.
-            IdAmortiz = tbAmortiz.PK_POCEAmortizacoes
+            ' The deletion of the old rows, the header and every insert block run in one
+            ' transaction, so a failure part way leaves the month as it was. ReadCommitted is the
+            ' isolation each statement had on its own, and the longest timeout allowed lets a large
+            ' month finish.
+            Dim opcoes As New System.Transactions.TransactionOptions With {.IsolationLevel = System.Transactions.IsolationLevel.ReadCommitted, .Timeout = System.Transactions.TransactionManager.MaximumTimeout}
+            Using transacao As New System.Transactions.TransactionScope(System.Transactions.TransactionScopeOption.Required, opcoes)
+                Dim IdAmortiz As Integer = DevIdAmortizacoes(Ano, Mes)
+                Dim tbAmortiz As New D_POCEAmortizacoes(IdAmortiz)
+                ' The header's existing child rows are removed before the new list is inserted, so a
+                ' save replaces the whole month rather than adding to it.
+                ApagaAmortizacoesValores(IdAmortiz)
+                tbAmortiz.Ano = Ano
+                tbAmortiz.Mes = Mes
+                tbAmortiz.FK_Escola = IdEscola
+                ' An existing header keeps its original CreatedOn and CreatedBy and gets the current
+                ' time and user as the modification. A new header is saved instead, which supplies the
+                ' key read on the next line.
+                If IdAmortiz > 0 Then
+                    D_POCEAmortizacoes.Update(IdAmortiz, tbAmortiz.FK_Escola, tbAmortiz.Ano, tbAmortiz.Mes, tbAmortiz.CreatedOn, tbAmortiz.CreatedBy, Date.Now, Utilizador)
+                Else
+                    tbAmortiz.Save(Utilizador)
+                End If
+                ' Every item's Fk_Amortizacoes is overwritten with this key, so whatever FK the
+                ' incoming list carried is ignored.
+                IdAmortiz = tbAmortiz.PK_POCEAmortizacoes
 
-            Dim lstInsert As New List(Of String)
-            For Each item As DTOAmortCentroCustos In Lst
-                item.Fk_Amortizacoes = IdAmortiz
-                lstInsert.Add(item.GetInsertSQL(Utilizador))
-            Next
+                Dim lstInsert As New List(Of String)
+                For Each item As DTOAmortCentroCustos In Lst
+                    item.Fk_Amortizacoes = IdAmortiz
+                    lstInsert.Add(item.GetInsertSQL(Utilizador))
+                Next
 
-            Dim SvcUtil As New UtilService
-            ' Statements are grouped in blocks of 200. For example, 450 items give three blocks of
-            ' 200, 200 and 50, so there are three round trips.
-            Dim BulkInsertList = SvcUtil.GetSplittedList(lstInsert, 200)
+                Dim SvcUtil As New UtilService
+                ' Statements are grouped in blocks of 200. For example, 450 items give three blocks of
+                ' 200, 200 and 50, so there are three round trips.
+                Dim BulkInsertList = SvcUtil.GetSplittedList(lstInsert, 200)
 
-            ' The range is 1 to count + 1 while reports go from 1 to count. With three blocks the
-            ' range is 1..4 and the reports are 1, 2 and 3.
-            If PBar IsNot Nothing Then PBar.SetMinMaxProgressBar(1, BulkInsertList.Count + 1)
+                ' The range is 1 to count + 1 while reports go from 1 to count. With three blocks the
+                ' range is 1..4 and the reports are 1, 2 and 3.
+                If PBar IsNot Nothing Then PBar.SetMinMaxProgressBar(1, BulkInsertList.Count + 1)
 
-            Dim i As Integer = 0
-            For Each item In BulkInsertList
-                ' All statements of a block are joined with line breaks and sent as a single
-                ' command.
-                Dim sqlBloco As String = String.Join(vbCrLf, item)
-                SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sqlBloco, SQL.EmptyParam)
-                i += 1
-                If PBar IsNot Nothing Then PBar.ReportProgress(i, "", $"Registo {i} de {BulkInsertList.Count}")
-            Next
+                Dim i As Integer = 0
+                For Each item In BulkInsertList
+                    ' All statements of a block are joined with line breaks and sent as a single
+                    ' command.
+                    Dim sqlBloco As String = String.Join(vbCrLf, item)
+                    SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sqlBloco, SQL.EmptyParam)
+                    i += 1
+                    If PBar IsNot Nothing Then PBar.ReportProgress(i, "", $"Registo {i} de {BulkInsertList.Count}")
+                Next
 
-            Return tbAmortiz.PK_POCEAmortizacoes
+                transacao.Complete()
+                Return tbAmortiz.PK_POCEAmortizacoes
+
+            End Using
 
         End SyncLock
 
