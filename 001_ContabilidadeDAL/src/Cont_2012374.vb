@@ -30,16 +30,16 @@ Friend Class Cont_2012374
             Dim PK_LancamentoPOC As Integer = DrDados.Try("PK_LancamentoPOC", 0)
             Dim ValorCR As Double = DrDados.Try("ValorCredito", 0)
             Dim ValorDB As Double = DrDados.Try("ValorDebito", 0)
-            ' A negative amount moves to the opposite side as a positive value. For example, debit
-            ' 0 and credit -50 becomes debit 50 and credit 0. When both sides are negative, the
-            ' credit check runs first and its result replaces the debit. So debit -50 and credit
-            ' -30 ends as debit 30 and credit 0.
+            ' A negative amount moves to the opposite side as a positive value and is added to what
+            ' that side holds. For example, debit 100 and credit -50 becomes debit 150 and credit 0.
+            ' When both sides are negative, the credit check runs first and its result is added to
+            ' the debit. So debit -50 and credit -30 ends as debit 0 and credit 20, the same balance.
             If ValorCR < 0 Then
-                ValorDB = (-1) * ValorCR
+                ValorDB = ValorDB - ValorCR
                 ValorCR = 0
             End If
             If ValorDB < 0 Then
-                ValorCR = (-1) * ValorDB
+                ValorCR = ValorCR - ValorDB
                 ValorDB = 0
             End If
             ' Replace turns a decimal comma from the current culture into a dot, so SQL reads a
