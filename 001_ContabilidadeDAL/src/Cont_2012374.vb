@@ -28,8 +28,8 @@ Friend Class Cont_2012374
         For Each DrDados As DataRow In dt.Rows
 
             Dim PK_LancamentoPOC As Integer = DrDados.Try("PK_LancamentoPOC", 0)
-            Dim ValorCR As Double = DrDados.Try("ValorCredito", 0)
-            Dim ValorDB As Double = DrDados.Try("ValorDebito", 0)
+            Dim ValorCR As Double = DrDados.Try("ValorCredito", 0.0)
+            Dim ValorDB As Double = DrDados.Try("ValorDebito", 0.0)
             ' A negative amount moves to the opposite side as a positive value and is added to what
             ' that side holds. For example, debit 100 and credit -50 becomes debit 150 and credit 0.
             ' When both sides are negative, the credit check runs first and its result is added to
