@@ -70,15 +70,19 @@ Class Cont_2012245
         SQL = "SELECT M_LancamentoPOC.PK_LancamentoPOC, M_LancamentoPOC.ContaPOC, M_ReceitasNaoCobradas.FonteFinanciamento "
         SQL &= "FROM M_LancamentoPOC INNER JOIN "
         ' This join is on the shared FK_FolhaCofre, so one entry can come back once per matching
-        ' receipt. Each row is applied in turn, and the last one processed decides the account.
+        ' receipt. The rows come in receipt order and only an entry's first row is applied, so its
+        ' first receipt decides the account, as the posting takes the first receipt's source.
         SQL &= "M_ReceitasNaoCobradas ON M_LancamentoPOC.FK_FolhaCofre = M_ReceitasNaoCobradas.FK_FolhaCofre "
         SQL &= "WHERE (M_LancamentoPOC.CodigoTipoLancamento = 'FCRECCOL5') AND (M_LancamentoPOC.AnoEconomico = 2017) AND (M_ReceitasNaoCobradas.RegistoASE <> 0) AND "
         SQL &= "(M_ReceitasNaoCobradas.FK_TipoMovimentoFolhaCofreASE = 1) AND (NOT (M_ReceitasNaoCobradas.FonteFinanciamento IN (129, 129019))) AND "
-        SQL &= "(M_LancamentoPOC.ContaPOC = '268315')"
+        SQL &= "(M_LancamentoPOC.ContaPOC = '268315') "
+        SQL &= "ORDER BY M_ReceitasNaoCobradas.NumeroRecebimento, M_ReceitasNaoCobradas.PK_ReceitaNaoCobrada"
 
         DT = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, SQL, MilaLia.Core.SQL.EmptyParam)
+        Dim lancamentosTratados As New HashSet(Of Integer)
         For Each DR As DataRow In DT.Rows
             Dim PKLancamentoPOC As Integer = MilaLia.Core.Extensions.Data.DataRows.Try(DR, "PK_LancamentoPOC", 0)
+            If Not lancamentosTratados.Add(PKLancamentoPOC) Then Continue For
             Dim ContaPOC As String = MilaLia.Core.Extensions.Data.DataRows.Try(DR, "ContaPOC", "")
             Dim fonte As Integer = MilaLia.Core.Extensions.Data.DataRows.Try(DR, "FonteFinanciamento", 0)
             Dim contaPOCFonte As String = ""
