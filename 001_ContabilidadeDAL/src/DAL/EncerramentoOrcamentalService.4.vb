@@ -73,7 +73,7 @@ Partial Public Class EncerramentoOrcamentalService
 
                 If DcIdToValores.ContainsKey(FkIdRel) Then
                     Dim LstValores As List(Of ValoresCabimento) = DcIdToValores(FkIdRel)
-                    TotalRel = 0
+                    TotalRel = LstValores.Sum(Function(x) x.Valor)
                     ' Repeated values appear once. For example, classifications A, A, B give "A,
                     ' B".
                     RubricasRel = String.Join(", ", LstValores.Select(Function(x) x.Classificacao).Distinct)
