@@ -166,6 +166,21 @@ Public Class LancamentosLeitoresTests
     End Sub
 
     <Fact>
+    Public Sub TemplateLinesOfAnOtherLevelLeaveTheYearsClassesAndSubjectsForTheNextLines()
+        ' Job: a posting template turned into analytic lines (LancamentosTipoService), one class-and-subject set
+        ' for all its lines; a level-92 line picks class 3 and subject 5, the next level-92 line class 7 and subject 6.
+        Dim dados As New DTOTurmasDisciplinas()
+        dados.ListaTurmas.AddRange({New DTOTurmas(0, 3, 1, 5, "5A", 2), New DTOTurmas(0, 7, 1, 6, "6B", 2)})
+        dados.ListaDisciplinas.AddRange({New DTODisciplina(0, 5, 1, "Portugues"), New DTODisciplina(0, 6, 1, "Matematica")})
+        For Each ids In {({3, 5}), ({7, 6})}
+            Dim l As New DTOLancamentoTipo.Linha("", "92", "921", "9211", "92111", "921111", New List(Of Integer) From {ids(0)}, New List(Of Integer) From {ids(1)}, 4)
+            LancamentosTipoService.ConverteLinhaLancamentoTipoParaLinhaAnalitica(l, 100, New DTODadosAnalitica, New Dictionary(Of String, Integer), dados)
+        Next
+        Assert.Equal({3, 7}, dados.ListaTurmas.Select(Function(x) x.IdTurma).ToArray())
+        Assert.Equal({5, 6}, dados.ListaDisciplinas.Select(Function(x) x.IdDisciplina).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub JobsThatOnlyReadTheDatabaseReachIt()
         ' Salary-sheet registration (deductions and employer charges read from the payroll database).
         Dim folha As New InovarServices.DALDTOs.DTOFolhaVencimentos With {.PK_FolhaVencimentos = 3, .FolhaVenc_Descricao = New List(Of InovarServices.DALDTOs.DTOFolhaVencimentosDescricao)}

@@ -570,13 +570,14 @@ Namespace DAL
                 Case "99"
                     DadosTurmasDisciplinas2 = DadosTurmasDisciplinas.GetTurmasDisciplinasAlunos(lAncho.IdNivel, lAncho.TipoEnsino, True)
                 Case Else
-                    DadosTurmasDisciplinas2 = DadosTurmasDisciplinas
+                    DadosTurmasDisciplinas2 = New DTOTurmasDisciplinas With {.NumAlunos = DadosTurmasDisciplinas.NumAlunos, .ListaTurmas = DadosTurmasDisciplinas.ListaTurmas.Clone(), .ListaDisciplinas = DadosTurmasDisciplinas.ListaDisciplinas.Clone(), .Matriculas = DadosTurmasDisciplinas.Matriculas}
             End Select
 
 
             ' Keeps only the classes and subjects whose ids appear in the line's lists. For
             ' example, LidsTurmas {3,7} keeps classes 3 and 7. An empty list on the line removes
-            ' every entry.
+            ' every entry. Each case above gives this line its own lists, so DadosTurmasDisciplinas
+            ' stays whole for the next lines.
             DadosTurmasDisciplinas2.ListaTurmas.RemoveAll(Function(x) linha.LidsTurmas.Contains(x.IdTurma) = False)
             DadosTurmasDisciplinas2.ListaDisciplinas.RemoveAll(Function(x) linha.LidsDisc.Contains(x.IdDisciplina) = False)
 
