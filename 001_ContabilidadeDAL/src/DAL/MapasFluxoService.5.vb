@@ -82,8 +82,9 @@ Partial Public Class MapasFluxoService
                     If LstGuiasCr.Count > 0 Then ValorEntradas = LstGuiasCr.Sum(Function(x) x.Valor)
                     Valor = UtilService.Arredonda(ValorSaidas + ValorEntradas, 2)
                 End If
-                ' A zero total adds no line and its key is not recorded. Its refunds can then
-                ' still come out through the refunds pass below.
+                ' A zero total adds no line, but its key is still recorded: its refunds are
+                ' already netted in that total and stay out of the refunds pass below.
+                LstFFReceitasPropias.Add(ClassEc_)
                 If Not Valor = 0 Then
                     Dim Guias_Solo As DTOGuiasDescriminadas = Guias.FirstOrDefault
                     Dim x As New DadosGeraisRubrica
@@ -92,7 +93,6 @@ Partial Public Class MapasFluxoService
                     x.Rubrica = Guias_Solo.ClassEc
                     x.Valor = Valor
                     DadosGerais.Add(x)
-                    LstFFReceitasPropias.Add(ClassEc_)
                 End If
             End If
         Next
