@@ -109,8 +109,9 @@ Partial Public Class OrcamentoService
                     End If
                 End If
 
-                ' None of these filters reads the current row. Every line of every block therefore
-                ' gets the same selected lists and the same two sums from L_Orc_Lancamentos.
+                ' The filters below read only this row's entries (those of its PK_OrcamentoValor),
+                ' so each line gets its own selected lists and sums.
+                Dim L_Orc_Linha As List(Of DTOLancamentoContaPOC) = L_Orc_Lancamentos.FindAll(Function(x) x._PKOrigem = _IDLinha)
                 Dim LanctosCont_Vencimentos_Enc_Dotacao_Aprova As New List(Of DTOLancamentoContaPOC)
                 Dim LanctosCont_Vencimentos_Enc_Cativos_Aprova As New List(Of DTOLancamentoContaPOC)
                 Dim LanctosCont_Vencimentos_Enc_Antecipado As New List(Of DTOLancamentoContaPOC)
@@ -135,51 +136,51 @@ Partial Public Class OrcamentoService
                 Dim _SaldoPorContabilizar As Double = 0R
 
                 'Seleciona LANCTOS ENCARGOS Dotação Aprovada
-                LanctosCont_Vencimentos_Enc_Dotacao_Aprova = L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
+                LanctosCont_Vencimentos_Enc_Dotacao_Aprova = L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
                                                                                           x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                           x.FK_OrigemLancamento = OrigemLancamento.ORCDESPINIC.PK_OrigemLancamento).ToList
                 'Seleciona LANCTOS ENCARGOS Cativos
-                LanctosCont_Vencimentos_Enc_Cativos_Aprova = L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
+                LanctosCont_Vencimentos_Enc_Cativos_Aprova = L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
                                                                                          x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                          x.FK_OrigemLancamento = OrigemLancamento.ORCDESPCRED.PK_OrigemLancamento).ToList
                 'Seleciona LANCTOS ENCARGOS Antecipado
-                LanctosCont_Vencimentos_Enc_Antecipado = L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
+                LanctosCont_Vencimentos_Enc_Antecipado = L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
                                                                                      x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                      x.FK_OrigemLancamento = OrigemLancamento.ORCDESPDOTCAT.PK_OrigemLancamento).ToList
                 'Seleciona LANCTOS ENCARGOS Estorno (Olha para os lançamentos na conta inicial (Conta-->SGL) Único tipo que analisamos para além da origem Interna de Orçamento)
-                LanctosCont_Vencimentos_Enc_Estorno = L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
+                LanctosCont_Vencimentos_Enc_Estorno = L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
                                                                                   x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                   x.FK_OrigemLancamento = OrigemLancamento.ORCDESPANUL.PK_OrigemLancamento).ToList
                 'Seleciona LANCTOS ENCARGOS Contabilizados
-                LanctosCont_Vencimentos_Enc_Contabiliz = L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
+                LanctosCont_Vencimentos_Enc_Contabiliz = L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
                                                                                      x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                      x.FK_OrigemLancamento = OrigemLancamento.ORCDESPREF.PK_OrigemLancamento).ToList
                 'Seleciona LANCTOS ENCARGOS PagamentoS
-                LanctosCont_Vencimentos_Enc_Pagamento = L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
+                LanctosCont_Vencimentos_Enc_Pagamento = L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
                                                                                     x.FK_OrigemLancamento = OrigemLancamento.ORCDESPDOTDESCAT.PK_OrigemLancamento).ToList
 
                 'CONTAS INICIAIS
                 'Seleciona LANCTOS ENCARGOS Antecipado menos LANCTOS ENCARGOS Estorno
-                _SaldoAntecipado = UtilService.Arredonda(L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
+                _SaldoAntecipado = UtilService.Arredonda(L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
                                                                                      x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                      x.FK_OrigemLancamento = OrigemLancamento.ORCDESPDOTCAT.PK_OrigemLancamento).Sum(Function(x) x._ValorDebito) -
-                                                         L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
+                                                         L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
                                                                                      x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                      x.FK_OrigemLancamento = OrigemLancamento.ORCDESPANUL.PK_OrigemLancamento).Sum(Function(x) x._ValorDebito), 2)
 
                 'Seleciona LANCTOS ENCARGOS CONTABILIZADOS e Pagamentos para CONTAS INICIAIS
-                _SaldoOrcAprovado = UtilService.Arredonda(L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
+                _SaldoOrcAprovado = UtilService.Arredonda(L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
                                                                                       x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                       x.FK_OrigemLancamento = OrigemLancamento.ORCDESPREF.PK_OrigemLancamento).Sum(Function(x) x._ValorDebito) +
-                                                          L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
+                                                          L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
                                                                                       x.FK_OrigemLancamento = OrigemLancamento.ORCDESPDOTDESCAT.PK_OrigemLancamento).Sum(Function(x) x._ValorDebito) +
-                                                          L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
+                                                          L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
                                                                                       x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                       x.FK_OrigemLancamento = OrigemLancamento.ORCDESPINIC.PK_OrigemLancamento).Sum(Function(x) x._ValorCredito) -
-                                                          (L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
+                                                          (L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
                                                                                        x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                        x.FK_OrigemLancamento = OrigemLancamento.ORCDESPCRED.PK_OrigemLancamento).Sum(Function(x) x._ValorDebito) +
-                                                           L_Orc_Lancamentos.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
+                                                           L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
                                                                                        x.FK_OrigemLancamento = OrigemLancamento.ORCDESPDOTDESCAT.PK_OrigemLancamento).Sum(Function(x) x._ValorDebito)), 2)
                 'CONTAS INICIAIS
 
