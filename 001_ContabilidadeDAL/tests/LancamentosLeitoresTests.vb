@@ -180,6 +180,28 @@ Public Class LancamentosLeitoresTests
         Assert.Equal({5, 6}, dados.ListaDisciplinas.Select(Function(x) x.IdDisciplina).ToArray())
     End Sub
 
+    ' A 2018-map budget line (SNCOrcamentoService.2), its classification code being the key's text as the merge reads it.
+    Private Shared Function LinhaOrc(fk As Integer, valor As Double, cabimentos As Double, compromissos As Double, pagos As Double) As DTOOrcamentoLinha
+        Dim v = Function() New List(Of DTOLancamentoContaPOC)
+        Dim pago = New List(Of DTOLancamentoContaPOC) From {Linha(OrigemLancamento.FCPRDF, "0281.02.01.01", 0, pagos)}
+        Return New DTOOrcamentoLinha(fk, fk, CStr(fk), "", "", "02", "", valor, 0, 0, valor - cabimentos, v(), v(), v(), v(), v(), v(), valor, 0, cabimentos, compromissos, 0, pagos,
+                                     Nothing, v(), v(), New List(Of DTOEncargo), v(), pago)
+    End Function
+
+    <Fact>
+    Public Sub MergedPriorYearLineCarriesItsCommitmentsAndPaymentsIntoTheRemainingAmount()
+        ' Job: the 2023 budget map merges the prior-year classification's line into the current one (SNCOrcamentoService.3).
+        Dim l As New List(Of DTOOrcamentoLinha) From {LinhaOrc(20, 1000, 300, 250, 100), LinhaOrc(10, 500, 200, 150, 50)}
+        GetType(SNCOrcamentoService).GetMethod("AgrupaLinhaOrcamentoComClassifsAnosAnteriores", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(New SNCOrcamentoService(), {New Dictionary(Of Integer, Integer) From {{20, 10}}, l})
+        Dim m = l.Single()
+        Assert.Equal(1500.0, m.Valor_Orcamentado)
+        Assert.Equal(500.0, m._ValorPocCabimentos)
+        Assert.Equal(1000.0, m.Valor_PorGastar)
+        Assert.Equal(400.0, m._ValorPocCompromissos)
+        Assert.Equal(150.0, m._ValorPocPagamentos)
+        Assert.Equal(150.0, m._RegistosPOCPagamentos.Sum(Function(x) x._ValorCredito))
+    End Sub
+
     <Fact>
     Public Sub JobsThatOnlyReadTheDatabaseReachIt()
         ' Salary-sheet registration (deductions and employer charges read from the payroll database).

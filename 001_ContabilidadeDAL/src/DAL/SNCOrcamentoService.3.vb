@@ -41,6 +41,9 @@ Partial Public Class SNCOrcamentoService
 
                 LinhaRef._RegistosPOCAutorizacaoPagamento.AddRange(LinhaAAnterior._RegistosPOCAutorizacaoPagamento)
                 LinhaRef._RegistosPOCInicial.AddRange(LinhaAAnterior._RegistosPOCInicial)
+                LinhaRef._RegistosPOCCabimento.AddRange(LinhaAAnterior._RegistosPOCCabimento)
+                LinhaRef._RegistosPOCCompromissos.AddRange(LinhaAAnterior._RegistosPOCCompromissos)
+                LinhaRef._RegistosPOCPagamentos.AddRange(LinhaAAnterior._RegistosPOCPagamentos)
 
                 ' Every sum is rounded to two decimals after each addition.
                 LinhaRef.Encargos_Assumidos = UtilService.Arredonda(LinhaRef.Encargos_Assumidos + LinhaAAnterior.Encargos_Assumidos, 2)
@@ -48,6 +51,9 @@ Partial Public Class SNCOrcamentoService
                 LinhaRef.Valor_Orcamentado = UtilService.Arredonda(LinhaRef.Valor_Orcamentado + LinhaAAnterior.Valor_Orcamentado, 2)
                 LinhaRef._ValorPocOrcamentoInicial = UtilService.Arredonda(LinhaRef._ValorPocOrcamentoInicial + LinhaAAnterior._ValorPocOrcamentoInicial, 2)
                 LinhaRef._ValorPocModificacoes = UtilService.Arredonda(LinhaRef._ValorPocModificacoes + LinhaAAnterior._ValorPocModificacoes, 2)
+                LinhaRef._ValorPocCabimentos = UtilService.Arredonda(LinhaRef._ValorPocCabimentos + LinhaAAnterior._ValorPocCabimentos, 2)
+                LinhaRef._ValorPocCompromissos = UtilService.Arredonda(LinhaRef._ValorPocCompromissos + LinhaAAnterior._ValorPocCompromissos, 2)
+                LinhaRef._ValorPocPagamentos = UtilService.Arredonda(LinhaRef._ValorPocPagamentos + LinhaAAnterior._ValorPocPagamentos, 2)
 
                 ' Recomputed after every merged line from the running totals; e.g. 250 assumed
                 ' over 1000 budgeted gives 25. A zero budget gives 0 instead of dividing by zero.
