@@ -106,17 +106,17 @@ Namespace DAL
                         ''NOTA: EXISTEM LINHAS DA DA RECEITA AUTOMATICA PARA SERVICOS DA IGEFE
                         Dotacoes_Inicial += LinhaOrc._ValorOrcamentado
 
-                        ''Receitas Não Cobradas a Liquidar
-                        Dim MLNC As List(Of DALDTOs.DTOReceitaNaoCobrada) = LNC.Where(Function(x) x._ClassificacaoReceita = _ClassificOrc And x._FonteFinanciamento = _FF).ToList
-
-                        If MLNC IsNot Nothing AndAlso MLNC.Count > 0 Then
-                            Rececitas_Nao_Cobradas += MLNC.Sum(Function(x) x._Valor)
-                        End If
-
                         ''Receita Cobrada
                         REPSaldosDividaDoCorrente += LinhaOrc._ValorRecebimentos
 
                     Next
+
+                    ''Receitas Não Cobradas a Liquidar
+                    Dim MLNC As List(Of DALDTOs.DTOReceitaNaoCobrada) = LNC.Where(Function(x) x._ClassificacaoReceita = _ClassificOrc And x._FonteFinanciamento = _FF).ToList
+
+                    If MLNC IsNot Nothing AndAlso MLNC.Count > 0 Then
+                        Rececitas_Nao_Cobradas += MLNC.Sum(Function(x) x._Valor)
+                    End If
 
                     If Not ConsiderarReceitaComoRepSaldos Then
 
