@@ -385,41 +385,38 @@ Namespace DAL
                     Registo.c2002774 = 0
                     Registo.c2002775 = 0
                     Registo.c2002776 = 0
+                End If
 
+                ' A contract whose procedure type has no XML equivalent is left out of the
+                ' file entirely, because Continue For skips the Add.
+                If Not EquivalenciaTipoProcedimentoContratoXml.ContainsKey(C.Fk_TipoProcedimento) Then
+                    Continue For
+                End If
 
-                    ' A contract with payments whose procedure type has no XML equivalent is left
-                    ' out of the file entirely, because Continue For skips the Add. A contract
-                    ' without payments never reaches this check and is always included.
-                    If Not EquivalenciaTipoProcedimentoContratoXml.ContainsKey(C.Fk_TipoProcedimento) Then
-                        Continue For
-                    End If
+                Registo.c1003468 = EquivalenciaTipoProcedimentoContratoXml.Item(C.Fk_TipoProcedimento)
 
-                    Registo.c1003468 = EquivalenciaTipoProcedimentoContratoXml.Item(C.Fk_TipoProcedimento)
+                Registo.c2002777 = C.ValorContrato
+                Registo.c2002778 = C.PrecoContratual
 
-                    Registo.c2002777 = C.ValorContrato
-                    Registo.c2002778 = C.PrecoContratual
+                Registo.c3000017 = C.DataInicio
+                Registo.c3000018 = Nothing
+                Registo.c3000019 = Nothing
+                Registo.c3000020 = Nothing
+                ' Written as text in year-month-day order with two-digit month and day, unlike
+                ' c3000017, which takes the date value.
+                Registo.c3000021 = C.DataFim.ToString("yyyy-MM-dd")
+                ' Default used when the contract type has no mapping in
+                ' EquivalenciaTipoContratoXml.
+                Registo.c3000022 = Ano2021.c3000022._Outros
 
-                    Registo.c3000017 = C.DataInicio
-                    Registo.c3000018 = Nothing
-                    Registo.c3000019 = Nothing
-                    Registo.c3000020 = Nothing
-                    ' Written as text in year-month-day order with two-digit month and day, unlike
-                    ' c3000017, which takes the date value.
-                    Registo.c3000021 = C.DataFim.ToString("yyyy-MM-dd")
-                    ' Default used when the contract type has no mapping in
-                    ' EquivalenciaTipoContratoXml.
-                    Registo.c3000022 = Ano2021.c3000022._Outros
+                If EquivalenciaTipoContratoXml.ContainsKey(C.FK_TipoContrato) Then
 
-                    If EquivalenciaTipoContratoXml.ContainsKey(C.FK_TipoContrato) Then
-
-                        Registo.c3000022 = EquivalenciaTipoContratoXml.Item(C.FK_TipoContrato)
-
-                    End If
+                    Registo.c3000022 = EquivalenciaTipoContratoXml.Item(C.FK_TipoContrato)
 
                 End If
 
                 ' Runs for every contract, including those with no payment values. The same fields
-                ' set inside the block above are simply reassigned here.
+                ' set above are simply reassigned here.
                 Registo.c2002777 = C.ValorContrato
                 Registo.c2002778 = C.PrecoContratual
 

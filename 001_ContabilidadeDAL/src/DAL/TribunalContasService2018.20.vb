@@ -47,36 +47,34 @@ Namespace DAL
                 m3000012Registo.c1001229 = Contrato.Entidade
                 m3000012Registo.c1001230 = Contrato.NIFEntidade
 
-                ' Only contracts with value lines get the procedure and contract codes, amounts
-                ' and payment totals. The rest are still added below with just the header fields
-                ' set above.
+                ' A contract whose procedure type has no entry in the map is left out of the
+                ' file altogether; it is not written with blank fields.
+                If (LstTipoProcedimento.ContainsKey(Contrato.Fk_TipoProcedimento) = False) Then
+                    Continue For
+                End If
+                ' A contract type with no entry in the map leaves c3000022 at its default and
+                ' does not skip the contract.
+                If (LstTipoContrato.ContainsKey(Contrato.FK_TipoContrato)) Then
+                    m3000012Registo.c3000022 = LstTipoContrato(Contrato.FK_TipoContrato)
+                End If
+                m3000012Registo.c2002777 = Contrato.ValorContrato
+                m3000012Registo.c2002778 = Contrato.PrecoContratual
+                ' Unlike c1001129, which takes the Date itself, c3000021 gets the end date as
+                ' fixed yyyy-MM-dd text.
+                m3000012Registo.c3000021 = Contrato.DataFim.ToString("yyyy-MM-dd")
+                m3000012Registo.c3000017 = Contrato.DataInicio
+                m3000012Registo.c1003468 = LstTipoProcedimento(Contrato.Fk_TipoProcedimento)
+                ' The fields set to 0 or Nothing are written with those fixed values; no data
+                ' feeds them.
+                m3000012Registo.c3000031 = 0
+                m3000012Registo.c3000032 = 0
+                m3000012Registo.c3000033 = 0
+                m3000012Registo.c3000034 = Nothing
+                m3000012Registo.c3000035 = Nothing
+                ' Only contracts with value lines get the payment totals. The first-payment date
+                ' and the in-period and out-of-period totals come from the contract's own payment
+                ' data. All other payment columns are fixed at 0.
                 If (Contrato.LstValores.Count > 0) Then
-                    ' A contract with value lines whose procedure type has no entry in the map is
-                    ' left out of the file altogether; it is not written with blank fields.
-                    If (LstTipoProcedimento.ContainsKey(Contrato.Fk_TipoProcedimento) = False) Then
-                        Continue For
-                    End If
-                    ' A contract type with no entry in the map leaves c3000022 at its default and
-                    ' does not skip the contract.
-                    If (LstTipoContrato.ContainsKey(Contrato.FK_TipoContrato)) Then
-                        m3000012Registo.c3000022 = LstTipoContrato(Contrato.FK_TipoContrato)
-                    End If
-                    m3000012Registo.c2002777 = Contrato.ValorContrato
-                    m3000012Registo.c2002778 = Contrato.PrecoContratual
-                    ' Unlike c1001129, which takes the Date itself, c3000021 gets the end date as
-                    ' fixed yyyy-MM-dd text.
-                    m3000012Registo.c3000021 = Contrato.DataFim.ToString("yyyy-MM-dd")
-                    m3000012Registo.c3000017 = Contrato.DataInicio
-                    m3000012Registo.c1003468 = LstTipoProcedimento(Contrato.Fk_TipoProcedimento)
-                    ' The fields set to 0 or Nothing are written with those fixed values; no data
-                    ' feeds them.
-                    m3000012Registo.c3000031 = 0
-                    m3000012Registo.c3000032 = 0
-                    m3000012Registo.c3000033 = 0
-                    m3000012Registo.c3000034 = Nothing
-                    m3000012Registo.c3000035 = Nothing
-                    ' The first-payment date and the in-period and out-of-period totals come from
-                    ' the contract's own payment data. All other payment columns are fixed at 0.
                     m3000012Registo.c1001135 = Contrato.GetDataPrimeiroPagamento()
                     m3000012Registo.c2002767 = Contrato.GetTotalPagamentoPeriodo(DataInicio, DataFim)
                     m3000012Registo.c2002768 = 0
@@ -145,23 +143,23 @@ Namespace DAL
                 m3000012Registo.c1001229 = Contrato.Entidade
                 m3000012Registo.c1001230 = Contrato.NIFEntidade
 
+                If (LstTipoProcedimento.ContainsKey(Contrato.Fk_TipoProcedimento) = False) Then
+                    Continue For
+                End If
+                If (LstTipoContrato.ContainsKey(Contrato.FK_TipoContrato)) Then
+                    m3000012Registo.c3000022 = LstTipoContrato(Contrato.FK_TipoContrato)
+                End If
+                m3000012Registo.c2002777 = Contrato.ValorContrato
+                m3000012Registo.c2002778 = Contrato.PrecoContratual
+                m3000012Registo.c3000021 = Contrato.DataFim.ToString("yyyy-MM-dd")
+                m3000012Registo.c3000017 = Contrato.DataInicio
+                m3000012Registo.c1003468 = LstTipoProcedimento(Contrato.Fk_TipoProcedimento)
+                m3000012Registo.c3000031 = 0
+                m3000012Registo.c3000032 = 0
+                m3000012Registo.c3000033 = 0
+                m3000012Registo.c3000034 = Nothing
+                m3000012Registo.c3000035 = Nothing
                 If (Contrato.LstValores.Count > 0) Then
-                    If (LstTipoProcedimento.ContainsKey(Contrato.Fk_TipoProcedimento) = False) Then
-                        Continue For
-                    End If
-                    If (LstTipoContrato.ContainsKey(Contrato.FK_TipoContrato)) Then
-                        m3000012Registo.c3000022 = LstTipoContrato(Contrato.FK_TipoContrato)
-                    End If
-                    m3000012Registo.c2002777 = Contrato.ValorContrato
-                    m3000012Registo.c2002778 = Contrato.PrecoContratual
-                    m3000012Registo.c3000021 = Contrato.DataFim.ToString("yyyy-MM-dd")
-                    m3000012Registo.c3000017 = Contrato.DataInicio
-                    m3000012Registo.c1003468 = LstTipoProcedimento(Contrato.Fk_TipoProcedimento)
-                    m3000012Registo.c3000031 = 0
-                    m3000012Registo.c3000032 = 0
-                    m3000012Registo.c3000033 = 0
-                    m3000012Registo.c3000034 = Nothing
-                    m3000012Registo.c3000035 = Nothing
                     m3000012Registo.c1001135 = Contrato.GetDataPrimeiroPagamento()
                     m3000012Registo.c2002767 = Contrato.GetTotalPagamentoPeriodo(DataInicio, DataFim)
                     m3000012Registo.c2002768 = 0
@@ -224,8 +222,8 @@ Namespace DAL
         Public Function GetEquivalenciaTipoProcedimentoContratoXml2022() As Dictionary(Of Integer, Ano2022.c1003468)
 
             ' Dictionary.Add throws on a repeated key, so each local type id may appear only once.
-            ' Ids 3 and 4 have no entry, so contracts with those types and value lines are dropped
-            ' by the builders.
+            ' Ids 3 and 4 have no entry, so contracts with those types are dropped by the
+            ' builders.
             Dim LstTipoProcedimentoContrato As Dictionary(Of Integer, Ano2022.c1003468) = New Dictionary(Of Integer, Ano2022.c1003468)()
             'TP_PROC_ADJ_DIRETA_COM_CCP(1), 
             LstTipoProcedimentoContrato.Add(1, Ano2022.c1003468._220)
