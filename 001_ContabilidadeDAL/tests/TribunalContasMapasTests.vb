@@ -208,6 +208,20 @@ Public Class TribunalContasMapasTests
         Assert.Equal("mapa_3000012_sitcontratos.xsd", esquema(DetalheMapaTribunal.DaTodos(2023)))
     End Sub
 
+    ' Job: the contract-situation maps of 2021, 2022 and 2023 give each procedure type the same
+    ' Court code (11, the dynamic acquisition system, is 3000006 in every year).
+    <Fact>
+    Public Sub ContractSituationMapsGiveEachProcedureTypeTheSameCodeEveryYear()
+        Dim serv As New TribunalContasService2018()
+        Dim m2021 = serv.GetEquivalenciaTipoProcedimentoContratoXml()
+        Dim m2022 = serv.GetEquivalenciaTipoProcedimentoContratoXml2022()
+        Dim m2023 = serv.GetEquivalenciaTipoProcedimentoContratoXml2023()
+        Assert.Equal("_3000006", m2022(11).ToString())
+        Assert.Equal(m2021.Keys, m2022.Keys)
+        Assert.All(m2022.Keys, Sub(k) Assert.Equal(m2021(k).ToString(), m2022(k).ToString()))
+        Assert.All(m2022.Keys, Sub(k) Assert.Equal(m2023(k).ToString(), m2022(k).ToString()))
+    End Sub
+
     ' Job: the financial statements give each class-1 rubric the debit-minus-credit balance of its
     ' accounts in the closing trial balance.
     <Fact>

@@ -242,7 +242,7 @@ Namespace DAL
             'TP_PROC_PARCERIA_INOVACAO(10), 
             LstTipoProcedimentoContrato.Add(10, Ano2022.c1003468._3000005)
             'TP_PROC_AQUISICAO_DINAMICO(11), 
-            LstTipoProcedimentoContrato.Add(11, Ano2022.c1003468._3000005)
+            LstTipoProcedimentoContrato.Add(11, Ano2022.c1003468._3000006)
 
             Return LstTipoProcedimentoContrato
         End Function

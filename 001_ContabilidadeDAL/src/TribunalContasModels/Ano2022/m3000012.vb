@@ -30,6 +30,9 @@ Namespace Global.TribunalContasModels.Ano2022
 
         <System.Xml.Serialization.XmlEnumAttribute("3000005")>
         _3000005
+
+        <System.Xml.Serialization.XmlEnumAttribute("3000006")>
+        _3000006
     End Enum
 
     <System.SerializableAttribute(),
