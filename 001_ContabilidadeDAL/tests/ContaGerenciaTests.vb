@@ -52,4 +52,19 @@ Public Class ContaGerenciaTests
         Assert.Equal(400.0, CDbl(linha("Valor")))
         Assert.Equal(100.0, CDbl(linha("CampoExtra5")))
     End Sub
+
+    <Fact>
+    Public Sub PaymentsForOtherFinancingOperationsEnterTheFinancingTotalAndTheCashVariation()
+        ' Cash-flow statement: 100 of donations received and 30 paid for other financing operations leave 70 in (c) and in (a+b+c).
+        Dim linhas As New List(Of ContabilidadeDAL.DAL.FluxosCaixa2018Service.Dados)
+        For Each t In {(ContabilidadeDAL.DAL.FluxosCaixa2018Service.TipoItem.Financ_RecebDoacoes, 100.0), (ContabilidadeDAL.DAL.FluxosCaixa2018Service.TipoItem.Financ_pagmtoOutrasOperacoesFinanciamento, -30.0),
+                       (ContabilidadeDAL.DAL.FluxosCaixa2018Service.TipoItem.FluxosCaixaAtividadesFinanciamento_Alinea_C, 0.0), (ContabilidadeDAL.DAL.FluxosCaixa2018Service.TipoItem.VariacaoCaixaEquivalentes, 0.0)}
+            linhas.Add(New ContabilidadeDAL.DAL.FluxosCaixa2018Service.Dados(New ContabilidadeDAL.DAL.FluxosCaixa2018Service.Dados.DadosLinha("", t.Item1, ValorN:=t.Item2), New List(Of ContabilidadeDAL.DAL.FluxosCaixa2018Service.Dados.DadosLinha)))
+        Next
+        GetType(ContabilidadeDAL.DAL.FluxosCaixa2018Service).GetMethod("CalculaTotais", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(ContabilidadeDAL.DAL.FluxosCaixa2018Service)), {linhas})
+
+        Assert.Equal(70.0, linhas(2).Linha.ValorN)
+        Assert.Equal(70.0, linhas(3).Linha.ValorN)
+    End Sub
 End Class

@@ -51,7 +51,7 @@ Namespace DAL
             lstTipos = New List(Of TipoItem) From {TipoItem.Financ_RecebFinanciamentosObtidos, TipoItem.Financ_RecebRealizCapitalOutrosInstrumentosCapital, TipoItem.Financ_RecebCoberturaPrejuizos,
                                                    TipoItem.Financ_RecebDoacoes, TipoItem.Financ_RecebOutrasOperacoesFinanciamento,
                                                    TipoItem.Financ_pagmtoFinanciamentoObtidos, TipoItem.Financ_pagmtoJurosGastosSimilares, TipoItem.Financ_pagmtoDividendos,
-                                                   TipoItem.Financ_pagmtoReducoesCapitalOutosInstrumentosCapital, TipoItem.Financ_RecebOutrasOperacoesFinanciamento
+                                                   TipoItem.Financ_pagmtoReducoesCapitalOutosInstrumentosCapital, TipoItem.Financ_pagmtoOutrasOperacoesFinanciamento
                                                   }
             CalculaTotais_Linha(LstDados, lstTipos, TipoItem.FluxosCaixaAtividadesFinanciamento_Alinea_C)
 
