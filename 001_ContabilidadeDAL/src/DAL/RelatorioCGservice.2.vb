@@ -231,7 +231,7 @@ Partial Public Class RelatorioCGservice
         Dim lstText As New List(Of String)
         If lstEscolasAgrup.Count > 0 Then
             'calcular as escolas que fazem parte do agrupamento
-            lstText.Add("De seguida são apresentadas as escolas e ofertas formativas oferecidas por cada escola que não faz parte do Agrupamento.")
+            lstText.Add("De seguida são apresentadas as escolas e ofertas formativas oferecidas por cada escola que faz parte do Agrupamento.")
             For Each esc As InovarServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo In lstEscolasAgrup
                 'adiciona a oferta formativa
                 lstText.Add("")
@@ -254,7 +254,7 @@ Partial Public Class RelatorioCGservice
         ''' -----------------------------------------------
         lstText = New List(Of String)
         If lstEscolasNaoAgrup.Count > 0 Then
-            lstText.Add("De seguida são apresentadas as escolas e ofertas formativas oferecidas por cada escola que faz parte do Agrupamento.")
+            lstText.Add("De seguida são apresentadas as escolas e ofertas formativas oferecidas por cada escola que não faz parte do Agrupamento.")
             For Each esc As InovarServices.GLOBAL_.Escola.Agrupamento.DTO.ConfiguracaoAnoLectivo In lstEscolasNaoAgrup
                 ' Não é adicionado o nome e o codigo da escola.
                 'adiciona a oferta formativa
