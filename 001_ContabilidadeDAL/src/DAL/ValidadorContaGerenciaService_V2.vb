@@ -1177,15 +1177,18 @@ Public Class ValidadorContaGerenciaService_V2
 		Dim Sql As String = DALContab.DB.Select("SUM(" & DALContab.P_ExistenciasValores.TotalFinalColumn.QualifiedName & ") AS TotalFinal") _
 			.From(DALContab.P_Existencias.Schema) _
 			.InnerJoin(DALContab.P_ExistenciasValores.FK_ExistenciasColumn, DALContab.P_Existencias.PK_ExistenciasColumn) _
+			.InnerJoin(DALContab.P_Produto.PK_ProdutoColumn, DALContab.P_ExistenciasValores.FK_ProdutoColumn) _
 			.BuildSqlStatement()
 
-		' The fourth quarter holds the year-end stock value. The year is passed as a parameter.
+		' The fourth quarter holds the year-end stock value. The year and the school, whose
+		' products the stock lines name, are passed as parameters.
 		Sql += "Where " & DALContab.P_Existencias.AnoEconomicoColumn.QualifiedName & "=@AnoEconomico "
+		Sql += "AND " & DALContab.P_Produto.FK_EscolaColumn.QualifiedName & "=@IdEscola "
 		Sql += "AND " & DALContab.P_Existencias.FK_TrimestreColumn.QualifiedName & "=4"
 
 		Dim res As DataTable = MilaLia.Core.SQL.Q( _
 				ContabilidadeDAL.SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, Sql, _
-				MilaLia.Core.SQL.Parameter("AnoEconomico", AnoEconomico))
+				MilaLia.Core.SQL.Parameter("AnoEconomico", AnoEconomico), MilaLia.Core.SQL.Parameter("IdEscola", IdEscola))
 
 		If res.Rows.Count > 0 Then
 			' Try with default 0 covers a NULL SUM when no stock rows match.
