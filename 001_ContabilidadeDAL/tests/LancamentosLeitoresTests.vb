@@ -180,11 +180,11 @@ Public Class LancamentosLeitoresTests
         Assert.Equal({5, 6}, dados.ListaDisciplinas.Select(Function(x) x.IdDisciplina).ToArray())
     End Sub
 
-    ' A 2018-map budget line (SNCOrcamentoService.2), its classification code being the key's text as the merge reads it.
+    ' A 2018-map budget line (SNCOrcamentoService.2): classification key fk, code "02.01.<fk>".
     Private Shared Function LinhaOrc(fk As Integer, valor As Double, cabimentos As Double, compromissos As Double, pagos As Double) As DTOOrcamentoLinha
         Dim v = Function() New List(Of DTOLancamentoContaPOC)
         Dim pago = New List(Of DTOLancamentoContaPOC) From {Linha(OrigemLancamento.FCPRDF, "0281.02.01.01", 0, pagos)}
-        Return New DTOOrcamentoLinha(fk, fk, CStr(fk), "", "", "02", "", valor, 0, 0, valor - cabimentos, v(), v(), v(), v(), v(), v(), valor, 0, cabimentos, compromissos, 0, pagos,
+        Return New DTOOrcamentoLinha(fk, fk, "02.01." & fk, "", "", "02", "", valor, 0, 0, valor - cabimentos, v(), v(), v(), v(), v(), v(), valor, 0, cabimentos, compromissos, 0, pagos,
                                      Nothing, v(), v(), New List(Of DTOEncargo), v(), pago)
     End Function
 

@@ -10,7 +10,7 @@ Partial Public Class DTOOrcamentoLinha
 
     Public ReadOnly Property _codClassificacao As String
         Get
-            Return Classificacao_Economica
+            Return CStr(FK_ClassificacaoEconomica)
         End Get
     End Property
 
