@@ -41,20 +41,20 @@ Class Cont_2012365
             MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, msql, MilaLia.Core.SQL.EmptyParam)
 
             'Retira o valor das RO antigas
-            msql = "SELECT SUM(Valor) AS Total FROM D_RubricasOrcamentais WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado IN  " & DAL.UtilService.BuildIN(dictR, "") & ")"
-            ' This sum must be taken before the update below, which moves these budget rows to
-            ' -2018 and would leave nothing to sum.
-            Dim TotalValor As Double = 0
+            msql = "SELECT Coluna, SUM(Valor) AS Total FROM D_RubricasOrcamentais WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado IN  " & DAL.UtilService.BuildIN(dictR, "") & ") GROUP BY Coluna"
+            ' These sums must be taken before the update below, which moves these budget rows to
+            ' -2018 and would leave nothing to sum. Each column's total goes only to the .AE
+            ' budget rows of the same column.
             dt = MilaLia.Core.SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, msql, MilaLia.Core.SQL.EmptyParam)
-            If dt.Rows.Count > 0 Then
-                TotalValor = dt.Rows(0).Try("Total", 0R)
-            End If
+            For Each drTotal As DataRow In dt.Rows
+                Dim TotalValor As Double = drTotal.Try("Total", 0R)
 
-            ' Double-to-string follows the current culture, which may write a decimal comma, so it
-            ' is swapped for the point SQL expects. The tiny addend makes halves round up, e.g.
-            ' 10.005 held as 10.00499… becomes 10.01.
-            msql = "UPDATE D_RubricasOrcamentais SET Valor = ROUND(Valor + " & Replace(TotalValor, ",", ".") & " + 0.000000000001 ,2), ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado =  " & _NovaPK & ") "
-            MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, msql, MilaLia.Core.SQL.EmptyParam)
+                ' Double-to-string follows the current culture, which may write a decimal comma, so it
+                ' is swapped for the point SQL expects. The tiny addend makes halves round up, e.g.
+                ' 10.005 held as 10.00499… becomes 10.01.
+                msql = "UPDATE D_RubricasOrcamentais SET Valor = ROUND(Valor + " & Replace(TotalValor, ",", ".") & " + 0.000000000001 ,2), ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado =  " & _NovaPK & ") AND (Coluna = @Coluna) "
+                MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, msql, MilaLia.Core.SQL.Parameter("Coluna", drTotal.Try("Coluna", 0)))
+            Next
 
             msql = "UPDATE D_RubricasOrcamentais SET FK_Escola = -1, AnoEconomico = -2018, FK_ReceitaEstado = -1 * FK_ReceitaEstado , ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' WHERE (FK_ReceitaEstado IN  " & DAL.UtilService.BuildIN(dictR, "") & ") "
             MilaLia.Core.SQL.X(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, msql, MilaLia.Core.SQL.EmptyParam)
