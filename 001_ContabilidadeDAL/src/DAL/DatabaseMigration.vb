@@ -280,8 +280,10 @@ Namespace DAL
                     Else
                         ' Codes under 252 carry one more leading segment. In "252.1.7.3.2" the
                         ' folio is "7" and the alinea is "3.2", and segment "1" is not kept in the
-                        ' new code. These codes need at least four segments.
+                        ' new code. These codes need at least four segments; shorter ones are
+                        ' left unchanged.
                         If CodigoPlanoContas = "252" Then
+                            If aa.Length < 4 Then Continue For
                             CodigoFolio = aa(2)
                             AliniaSubAlinea = aa(3)
 
