@@ -20,7 +20,7 @@ Namespace DAL
 
         ''' <summary>
         ''' GetFolios must run first, because three of the updates look up folios in _ListaFolios.
-        ''' UpdateConta252 runs last, so it sees the codes UpdateContasEncargos has already written.
+        ''' UpdateConta252 runs last, so it renames only the "252.1." codes UpdateContasEncargos left.
         ''' </summary>
         Public Sub UpdateContasVersao_2012_095()
             GetFolios(2015)
@@ -339,8 +339,9 @@ Namespace DAL
 
             Query = "SELECT PK_LancamentoPOC, ContaPOC "
             Query += "FROM M_LancamentoPOC "
-            ' There is no '#' filter here. The prefix '252.1' also matches codes such as '252.10'.
-            Query += "WHERE (AnoEconomico = @Ano) AND (FK_Encargo <> 0) AND (LEN(ContaPOC) > 5) AND (LEFT(ContaPOC, 5) = '252.1') "
+            ' Only codes whose second segment is exactly "1" are taken: '252.1.' does not match
+            ' '252.10', '252.12', '252.11.' or the '252.<conta>#...' codes written by the charge step.
+            Query += "WHERE (AnoEconomico = @Ano) AND (FK_Encargo <> 0) AND (LEN(ContaPOC) > 5) AND (LEFT(ContaPOC, 6) = '252.1.') "
 
             Dim dt = SQL.Q(SubsonicProviderHelpers.Contabilidade, Query, Parameter(Of Integer)("Ano", Ano))
 
@@ -349,10 +350,9 @@ Namespace DAL
             For Each dr As DataRow In dt.Rows
                 Dim PK = dr.Try("PK_LancamentoPOC", 0)
                 Dim ContaPOC = dr.Try("ContaPOC", "")
-                ' Replace changes every occurrence of "252.1", not only the prefix. A code already
-                ' turned into "252.11" still matches the selection and would become "252.111" on a
-                ' second run.
-                Dim NovaContaPOC = Replace(ContaPOC, "252.1", "252.11")
+                ' Only the leading "252.1." is changed, so "252.1.7.3" becomes "252.11.7.3". The
+                ' result no longer starts with "252.1.", so a second run leaves it alone.
+                Dim NovaContaPOC = Replace(ContaPOC, "252.1.", "252.11.", 1, 1)
 
                 If NovaContaPOC <> "" Then
                     If Update.Count = 100 Then
