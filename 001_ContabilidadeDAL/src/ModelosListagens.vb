@@ -415,11 +415,11 @@ Friend Class Cont_2012268
         ' new code. New codes must therefore stay distinct from the source codes that follow
         ' them, and when a source code is listed twice only the first statement finds rows.
         sqlStr = "update M_LancamentoPOC set ContaPOC = '25111065014', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '2511106501') and (AnoEconomico = 2017); "
-        sqlStr &= "update M_LancamentoPOC set ContaPOC = '0121510151', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '012151011') and (AnoEconomico = 2017); "
-        sqlStr &= "update M_LancamentoPOC set ContaPOC = '0311510151', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '031151011') and (AnoEconomico = 2017); "
-        sqlStr &= "update M_LancamentoPOC set ContaPOC = '0341510151', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '034151011') and (AnoEconomico = 2017); "
-        sqlStr &= "update M_LancamentoPOC set ContaPOC = '03211510151', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '0321151011') and (AnoEconomico = 2017); "
-        sqlStr &= "update M_LancamentoPOC set ContaPOC = '03221510151', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '0322151011') and (AnoEconomico = 2017); "
+        sqlStr &= "update M_LancamentoPOC set ContaPOC = '0121510121', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '012151011') and (AnoEconomico = 2017); "
+        sqlStr &= "update M_LancamentoPOC set ContaPOC = '0311510121', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '031151011') and (AnoEconomico = 2017); "
+        sqlStr &= "update M_LancamentoPOC set ContaPOC = '0341510121', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '034151011') and (AnoEconomico = 2017); "
+        sqlStr &= "update M_LancamentoPOC set ContaPOC = '03211510121', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '0321151011') and (AnoEconomico = 2017); "
+        sqlStr &= "update M_LancamentoPOC set ContaPOC = '03221510121', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '0322151011') and (AnoEconomico = 2017); "
         sqlStr &= "update M_LancamentoPOC set ContaPOC = '012071071', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '012070107') and (AnoEconomico = 2017); "
         sqlStr &= "update M_LancamentoPOC set ContaPOC = '031071071', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '031070107') and (AnoEconomico = 2017); "
         sqlStr &= "update M_LancamentoPOC set ContaPOC = '034071071', ModifiedOn = GETDATE(), ModifiedBy = '" & _LogVersao & "' where (ContaPOC = '034070107') and (AnoEconomico = 2017); "
