@@ -171,13 +171,13 @@ Partial Public Class ActualizacoesFuncoes
         Dim SQLString As String = ""
 
         'Update da Conta 06.06.01.01.12 para 06.06.01.01.10
-        SQLString = "UPDATE D_ReceitasEstado SET Rubrica = REPLACE(Rubrica,'.12','.10'), ModifiedOn = GETDATE(), ModifiedBy = '" & Replace(ModificadoPor, "'", "''") & "' WHERE (AnoEconomico >= 2016) "
-        ' Any ".12" becomes ".10", for example "06.06.01.01.12" to "06.06.01.01.10". This applies
-        ' to 2016 and later years.
+        SQLString = "UPDATE D_ReceitasEstado SET Rubrica = LEFT(Rubrica, LEN(Rubrica) - 3) + '.10', ModifiedOn = GETDATE(), ModifiedBy = '" & Replace(ModificadoPor, "'", "''") & "' WHERE (AnoEconomico >= 2016) AND (RIGHT(Rubrica, 3) = '.12') "
+        ' Only a final ".12" becomes ".10", for example "06.06.01.01.12" to "06.06.01.01.10"; a
+        ' ".12" elsewhere in the heading stays. This applies to 2016 and later years.
         ExecuteSQL(Contabilidade, SQLString)
 
         ' Unlike the previous statement, uncollected revenue is renamed only for 2016.
-        SQLString = "UPDATE M_ReceitasNaoCobradas SET ClassificacaoReceita = REPLACE(ClassificacaoReceita,'.12','.10'), ModifiedOn = GETDATE(), ModifiedBy = '" & Replace(ModificadoPor, "'", "''") & "' WHERE (AnoEconomico = 2016) "
+        SQLString = "UPDATE M_ReceitasNaoCobradas SET ClassificacaoReceita = LEFT(ClassificacaoReceita, LEN(ClassificacaoReceita) - 3) + '.10', ModifiedOn = GETDATE(), ModifiedBy = '" & Replace(ModificadoPor, "'", "''") & "' WHERE (AnoEconomico = 2016) AND (RIGHT(ClassificacaoReceita, 3) = '.12') "
         ExecuteSQL(Contabilidade, SQLString)
 
         SQLString = "SELECT D_ReceitasEstado.PK_ReceitaEstado "
