@@ -247,15 +247,16 @@ Namespace DAL
 
                         Dim FFCod As String = ListaFFCodRubricas(i)
 
-                        ' The match is on FF joined to Codigo_Registo. An entry such as "242019"
-                        ' matches any record whose two fields join to that text. A bare "242"
-                        ' matches FF 242 only with an empty or Nothing code, because VB's & treats
-                        ' Nothing as "".
+                        ' The co-financing (06.06.03) match is on FF joined to Codigo_Registo. An
+                        ' entry such as "242019" matches any record whose two fields join to that
+                        ' text. A bare "242" matches FF 242 only with an empty or Nothing code,
+                        ' because VB's & treats Nothing as "". The refund (10.03.01) takes the
+                        ' records of that FF coded 11.02.00, as the FF 123 refund above.
                         Dim MontCO As Double = (From u In DTOContGer.OrcamDespesas_Registos
                                                 Where u.FF & u.Codigo_Registo = FFCod).Sum(Function(x) x.Valor_Debito)
 
                         Dim MontReposicao As Double = (From u In DTOContGer.OrcamDespesas_Registos
-                                                       Where u.FF & u.Codigo_Registo = FFCod).Sum(Function(x) x.Valor_Debito)
+                                                       Where u.FF = FFCod AndAlso u.Codigo_Registo = "11.02.00").Sum(Function(x) x.Valor_Debito)
 
                         If (MontCO <> 0) Then
                             DTOTCReceita.Add(New DTOTribunalContasReceita(0,
