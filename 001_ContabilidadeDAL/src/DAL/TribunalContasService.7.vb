@@ -207,8 +207,9 @@ Partial Public Class TribunalContasService
                 Next
 
             End If
-            'Contas 11-01-31-3-2 (Transferências de capital)
-            Dim Valor_11_01_27_3_OERC As Double = ContaGerencia.OrcamDespesas_Registos.Where(Function(x) (x.FF = FFService.GetFF_123(AnoEconomico.Ano) OrElse x.FF = 8) AndAlso x.Codigo_Registo.StartsWith("05.02")).Sum(Function(x) x.Valor_Debito)
+            'Contas 11-01-31-3-2 (Outras transferências)
+            ' Every FF 123 debit except the capital transfers (05.02) reported under 10.03.01 below.
+            Dim Valor_11_01_27_3_OERC As Double = ContaGerencia.OrcamDespesas_Registos.Where(Function(x) (x.FF = FFService.GetFF_123(AnoEconomico.Ano) OrElse x.FF = 8) AndAlso Not x.Codigo_Registo.StartsWith("05.02")).Sum(Function(x) x.Valor_Debito)
 
             'Contas 11-01-31-3-3 (Transferências de capital)
             Dim Valor_11_01_27_3_OERC_P As Double = ContaGerencia.OrcamDespesas_Registos.Where(Function(x) (x.FF = FFService.GetFF_123(AnoEconomico.Ano) OrElse x.FF = 8) AndAlso x.Codigo_Registo.StartsWith("05.02")).Sum(Function(x) x.Valor_Debito)
