@@ -435,10 +435,9 @@ Namespace DAL
                 Return LstPlanoContasCentral
             End If
 
-            ' The shared list is assigned before the resource is parsed. If loading throws, later
-            ' calls get this empty or partly filled list and never try again.
-            LstPlanoContasCentral = New List(Of ContaPlanoCentral)
-            AnoPlanoContasCentral = AnoEconomico
+            ' The chart is read into a new list, which is shared only once it is fully read, so a
+            ' load that throws leaves nothing cached and the next call tries again.
+            Dim Lista As New List(Of ContaPlanoCentral)
 
             Dim doc As New System.Xml.XmlDocument()
 
@@ -482,9 +481,11 @@ Namespace DAL
 
                 Dim ContaNumeros As String = valCodConta.Replace(".", "")
 
-                LstPlanoContasCentral.Add(New ContaPlanoCentral(valCodConta, valDescricao, valTipo))
+                Lista.Add(New ContaPlanoCentral(valCodConta, valDescricao, valTipo))
             Next
 
+            LstPlanoContasCentral = Lista
+            AnoPlanoContasCentral = AnoEconomico
             Return LstPlanoContasCentral
         End Function
 
