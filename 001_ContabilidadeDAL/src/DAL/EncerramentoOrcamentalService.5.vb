@@ -129,8 +129,9 @@ Partial Public Class EncerramentoOrcamentalService
         'Validar Abertura 
         Dim NumErrosExit As List(Of String) = ValSvc.CheckContasPocValidas(AnoAbertura,
                                                             LancContaPOCAbertura.Select(Function(x) x._ContaPOC).Distinct.ToList)
-        ' All three checks use the opening year's accounts and run before any save, so a rejected
-        ' receipt leaves nothing written.
+        ' The closing entries are checked against the closing year's accounts and the other two
+        ' against the opening year's. All three run before any save, so a rejected receipt leaves
+        ' nothing written.
         If NumErrosExit.Count > 0 Then
             ListaErros.Add("Contas de abertura inválidas para a liquidação nº:" & dtoReceitaAnoN._NumeroRecebimento)
             ListaErros.AddRange(NumErrosExit)
@@ -138,7 +139,7 @@ Partial Public Class EncerramentoOrcamentalService
         End If
 
         'validar encerramento
-        NumErrosExit = ValSvc.CheckContasPocValidas(AnoAbertura,
+        NumErrosExit = ValSvc.CheckContasPocValidas(AnoEncerramento,
                                                             LancContaPOCEncerramento.Select(Function(x) x._ContaPOC).Distinct.ToList)
         If NumErrosExit.Count > 0 Then
             ListaErros.Add("Contas de inválidas para encerramento da liquidação nº:" & dtoReceitaAnoN._NumeroRecebimento)
