@@ -158,15 +158,17 @@ Partial Public Class EncerramentoOrcamentalService
 
         Dim ctSvc As New ContasService
         dtoReceitaAnoN1._PKReceitaNaoCobrada = RecSvc.SaveReceitaNaoCobrada(IdEscola, AnoAbertura, dtoReceitaAnoN1, NomeParaLOG)
-        ' The opening entries were built while the new receipt still had key 0. Their foreign key
-        ' can only be filled after the save above returns the real key.
+        ' The opening and vault sheet column 5 entries were built while the new receipt still had
+        ' key 0. Their foreign key can only be filled after the save above returns the real key.
         LancContaPOCAbertura.ForEach(Sub(RR) RR._FKReceitaNaoCobrada = dtoReceitaAnoN1._PKReceitaNaoCobrada)
+        LancContaPOCFCofreColuna5N1.ForEach(Sub(RR) RR._FKReceitaNaoCobrada = dtoReceitaAnoN1._PKReceitaNaoCobrada)
 
         'Lançamentos de ENCERRAMENTO para o ano N (sem o numero de recebimento ano N + 1) para manter ligação  
         ctSvc.SaveLancamentoContasPOC(IdEscola, AnoEncerramento, LancContaPOCEncerramento, True, NomeParaLOG, Nothing, Nothing)  '20220114 #ISV1Coluna
-        ' This must run after the foreign key loop, or the opening entries are saved pointing at
-        ' key 0.
+        ' These must run after the foreign key loops, or the opening and column 5 entries are saved
+        ' pointing at key 0.
         ctSvc.SaveLancamentoContasPOC(IdEscola, AnoAbertura, LancContaPOCAbertura, True, NomeParaLOG, Nothing, Nothing)
+        ctSvc.SaveLancamentoContasPOC(IdEscola, AnoAbertura, LancContaPOCFCofreColuna5N1, True, NomeParaLOG, Nothing, Nothing)
 
         ' On success the result carries the new-year receipt with its saved key.
         Return New ResultadoOperacao(ListaErros, dtoReceitaAnoN1, Nothing, Nothing)
