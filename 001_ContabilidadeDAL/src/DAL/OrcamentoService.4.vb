@@ -125,9 +125,8 @@ Partial Public Class OrcamentoService
                 ' and DOTDESCAT use positive ones. The DOTDESCAT filter is the only one that
                 ' ignores FK_OrdemProcessamento.
                 Dim _SaldoAntecipado As Double = 0R
-                ' DOTDESCAT debits are both added and subtracted here, so they cancel out. The
-                ' result is REF debits plus INIC credits minus CRED debits, rounded to 2 places.
-                ' For example, 200 + 1000 - 50 = 1150.
+                ' The approved balance is REF debits plus INIC credits minus CRED and DOTDESCAT
+                ' debits, rounded to 2 places. For example, 200 + 1000 - (50 + 30) = 1120.
                 Dim _SaldoOrcAprovado As Double = 0R
                 Dim _SaldoCabimentado As Double = 0R
                 Dim _SaldoCabimentoEncargos As Double = 0R
@@ -172,8 +171,6 @@ Partial Public Class OrcamentoService
                 _SaldoOrcAprovado = UtilService.Arredonda(L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
                                                                                       x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                       x.FK_OrigemLancamento = OrigemLancamento.ORCDESPREF.PK_OrigemLancamento).Sum(Function(x) x._ValorDebito) +
-                                                          L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC > 0 AndAlso
-                                                                                      x.FK_OrigemLancamento = OrigemLancamento.ORCDESPDOTDESCAT.PK_OrigemLancamento).Sum(Function(x) x._ValorDebito) +
                                                           L_Orc_Linha.Where(Function(x) x.PK_LancamentoContaPOC < 0 AndAlso
                                                                                       x.FK_OrdemProcessamento Is Nothing AndAlso
                                                                                       x.FK_OrigemLancamento = OrigemLancamento.ORCDESPINIC.PK_OrigemLancamento).Sum(Function(x) x._ValorCredito) -
