@@ -608,8 +608,8 @@ Public Class FolioService
         db.Ativo = dto.Ativo
         db.FK_RubricaDaContabilidade = dto._FkRubricaContabilidade
         db.ProgrmAproximar = dto.ProgramaAproximar
-        ' This is set to False on every save, including updates of existing folios.
-        db.FolioAtribuidoParaMunicipio = False
+        ' A new folio starts unassigned; an update keeps the stored municipality assignment.
+        If db.IsNew Then db.FolioAtribuidoParaMunicipio = False
         db.Save(LogUtilizadorIP)
 
         ' The test uses dto.PK_Folio, not db.PK_Folio, because Save fills db.PK_Folio for a new
