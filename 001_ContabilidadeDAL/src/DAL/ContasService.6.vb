@@ -101,16 +101,17 @@ Partial Public Class ContasService
     ''' </summary>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    Public Function GetDataLancamento(ByVal Ano As Integer, ByVal NumLancamento As Integer) As Date
+    Public Function GetDataLancamento(ByVal IdEscola As Integer, ByVal Ano As Integer, ByVal NumLancamento As Integer) As Date
         Dim oTabMLancPOC = UtilsSNCService.GetTableNameLancamentosPOC(Ano)
         Dim sSql As String
         sSql = "SELECT " & oTabMLancPOC._NomeTabelaPCampos & "DataLancamento "
         sSql += "FROM " & oTabMLancPOC._NomeTabela & " "
-        ' Filters only by entry number and year; the school is not part of the condition.
+        ' Entry numbers repeat across schools, so the school is part of the condition.
         sSql += "WHERE " & String.Concat(oTabMLancPOC._NomeTabelaPCampos, "NumeroLancamento =@NumLancamento ")
         sSql += "AND " & String.Concat(oTabMLancPOC._NomeTabelaPCampos, "AnoEconomico =@Ano ")
+        sSql += "AND " & String.Concat(oTabMLancPOC._NomeTabelaPCampos, "FK_Escola =@IdEscola ")
         Dim dtAux As DataTable = SQL.Q(SubSonicHelper.ConnString.SubsonicProviderHelpers.Contabilidade, sSql, SQL.Parameter("NumLancamento", NumLancamento),
-                                       {SQL.Parameter("Ano", Ano)})
+                                       {SQL.Parameter("Ano", Ano), SQL.Parameter("IdEscola", IdEscola)})
 
         ' Returning Nothing from a Date function gives Date.MinValue, not a null.
         If dtAux.Rows.Count = 0 Then Return Nothing
