@@ -67,4 +67,22 @@ Public Class ContaGerenciaTests
         Assert.Equal(70.0, linhas(2).Linha.ValorN)
         Assert.Equal(70.0, linhas(3).Linha.ValorN)
     End Sub
+
+    <Fact>
+    Public Sub CashFlowOwnFundsCapitalSectionListsOnlyCapitalHeadings()
+        ' Cash-flow map, own funds FF 111: 100 on current heading 02.01.01 and 40 on capital heading 07.01.03 give 100 current and 40 capital.
+        Dim lanc = Function(conta As String, valor As Double)
+                       Dim l = CType(Runtime.Serialization.FormatterServices.GetUninitializedObject(GetType(DTOLancamentoContaPOC)), DTOLancamentoContaPOC)
+                       l._ContaPOC = conta : l._ValorDebito = valor : l.FF = "111"
+                       Return l
+                   End Function
+        Dim t = GetType(ContabilidadeDAL.DAL.MapasFluxoService), s As New ContabilidadeDAL.DAL.MapasFluxoService()
+        t.GetField("LancamentosPOC", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(s, New List(Of DTOLancamentoContaPOC) From {lanc("02.01.01#111_000_02.01.01", 100), lanc("07.01.03#111_000_07.01.03", 40)})
+        t.GetField("DcClassDescricao", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(s, New Dictionary(Of String, String))
+        Dim args As Object() = {"111", 0.0, 0.0, Activator.CreateInstance(GetType(List(Of )).MakeGenericType(t.GetNestedType("DadosGuias", Reflection.BindingFlags.NonPublic))), 2019}
+        t.GetMethod("ProcessaDespesaFundosProprios", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(s, args)
+
+        Assert.Equal(100.0, CDbl(args(1)), 2)
+        Assert.Equal(40.0, CDbl(args(2)), 2)
+    End Sub
 End Class

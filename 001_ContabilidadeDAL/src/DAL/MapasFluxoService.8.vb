@@ -156,13 +156,14 @@ Partial Public Class MapasFluxoService
         '                                       DESPESA DE CAPITAL
         ' ==========================================================================================================
         Lancamentos = LancamentosPOC.FindAll(Function(x) x.FF = FF)
-        ' A new list and a zeroed total, so headings written in the current section can be written
-        ' again here.
+        ' A new list and a zeroed total start the capital section.
         ListaFilhos = New List(Of String)
         TotalCapital = 0.0
 
         For Each Lancamento In Lancamentos.OrderBy(Function(x) GetPartesContaPOC(x.ContaPOC).Item4)
             Dim ContaPocPai = GetPartesContaPOC(Lancamento.ContaPOC).Item4
+            ' The capital section keeps only headings whose first two characters are 07 to 11.
+            If Not Lists.IsIn(Left(ContaPocPai, 2), "07", "08", "09", "10", "11") Then Continue For
 
             '_______________________________________________________________________________________________________________________
             '                                                       RUBRICAS DE DEZEMBRO
