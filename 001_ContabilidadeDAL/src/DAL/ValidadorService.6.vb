@@ -109,14 +109,15 @@ Partial Public Class ValidadorService
                 Dim SaldoDevolvidoGuia2 As Double = 0
                 If Not dup1.Contains(ref) Then
                     dup1.Add(ref)
-                    Dim R1 = lG1_lines.Find(Function(x) x.Actividade = B.ativ AndAlso x.Rubrica = B.Rubrica AndAlso x.FK_FonteFinanc = B.FK_FonteFinanc)
-                    Dim R2 = lG2_lines.Find(Function(x) x.Actividade = B.ativ AndAlso x.Rubrica = B.Rubrica AndAlso x.FK_FonteFinanc = B.FK_FonteFinanc)
+                    ' All lines with the same key are found, and their balances are added.
+                    Dim R1 = lG1_lines.FindAll(Function(x) x.Actividade = B.ativ AndAlso x.Rubrica = B.Rubrica AndAlso x.FK_FonteFinanc = B.FK_FonteFinanc)
+                    Dim R2 = lG2_lines.FindAll(Function(x) x.Actividade = B.ativ AndAlso x.Rubrica = B.Rubrica AndAlso x.FK_FonteFinanc = B.FK_FonteFinanc)
 
-                    If R1 Is Nothing AndAlso R2 Is Nothing Then
+                    If R1.Count = 0 AndAlso R2.Count = 0 Then
                         Continue For
                     Else
-                        If Not R1 Is Nothing Then SaldoDevolvidoGuia1 = R1.Saldo
-                        If Not R2 Is Nothing AndAlso dupCalc.Add(ref) Then SaldoDevolvidoGuia2 = R2.Saldo
+                        SaldoDevolvidoGuia1 = R1.Sum(Function(x) x.Saldo)
+                        If R2.Count > 0 AndAlso dupCalc.Add(ref) Then SaldoDevolvidoGuia2 = R2.Sum(Function(x) x.Saldo)
 
                     End If
                 End If
