@@ -50,21 +50,23 @@ Namespace DAL
                 '---- Colocar a soma das SASE e FD no AE
                 Dim soma As Double
                 '---- Obter o ValorTotal das rubricas
-                StrSQL = "SELECT SUM(Valor) AS Total FROM D_RubricasOrcamentais WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado IN  " & UtilService.BuildIN(PKs, "") & ") "
+                StrSQL = "SELECT Coluna, SUM(Valor) AS Total FROM D_RubricasOrcamentais WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado IN  " & UtilService.BuildIN(PKs, "") & ") GROUP BY Coluna "
                 ' The sub-codes' budget lines must be summed here, before they are retired below.
                 ' Once their year and FK_ReceitaEstado are negated, this query no longer finds
-                ' them.
+                ' them. Each column's total goes only to the AE budget lines of the same column.
                 soma = 0.0
                 Dt = SQL.Q(SubsonicProviderHelpers.Contabilidade, StrSQL, SQL.EmptyParam)
-                If Dt.Rows.Count > 0 Then soma = Dt.Rows(0).Try("Total", 0.0)
+                For Each rwTotal As DataRow In Dt.Rows
+                    soma = rwTotal.Try("Total", 0.0)
 
-                ' Mid formats the sum with the current culture, so Replace turns a decimal comma
-                ' into the dot SQL expects, e.g. 1234,5 becomes 1234.5. The 0.000000000001 added
-                ' before ROUND(...,2) lifts a total that lands just under a half cent:
-                ' 10.0049999999999 becomes 10.0050000000009 and rounds to 10.01 rather than 10.00.
-                StrSQL = "UPDATE D_RubricasOrcamentais SET Valor = ROUND(Valor + " & Replace(soma, ",", ".") & " + 0.000000000001 ,2), ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG" &
-                        " WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado =  @PKManter) "
-                SQL.X(SubsonicProviderHelpers.Contabilidade, StrSQL, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKManter", PKMantem))
+                    ' Mid formats the sum with the current culture, so Replace turns a decimal comma
+                    ' into the dot SQL expects, e.g. 1234,5 becomes 1234.5. The 0.000000000001 added
+                    ' before ROUND(...,2) lifts a total that lands just under a half cent:
+                    ' 10.0049999999999 becomes 10.0050000000009 and rounds to 10.01 rather than 10.00.
+                    StrSQL = "UPDATE D_RubricasOrcamentais SET Valor = ROUND(Valor + " & Replace(soma, ",", ".") & " + 0.000000000001 ,2), ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG" &
+                            " WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado =  @PKManter) AND (Coluna = @Coluna) "
+                    SQL.X(SubsonicProviderHelpers.Contabilidade, StrSQL, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKManter", PKMantem), SQL.Parameter("Coluna", rwTotal.Try("Coluna", 0)))
+                Next
                 '------ Eliminar as rubricas das SASE e FD
                 StrSQL = "UPDATE D_RubricasOrcamentais SET FK_Escola = -1, AnoEconomico = -2018, FK_ReceitaEstado = -1 * FK_ReceitaEstado, ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG" &
                         " WHERE (FK_ReceitaEstado IN  " & UtilService.BuildIN(PKs, "") & ") "
@@ -103,14 +105,16 @@ Namespace DAL
                 '---- Colocar a soma dos RF no RF
                 Dim soma As Double
                 '---- Obter o ValorTotal das rubricas
-                StrSQL = "SELECT SUM(Valor) AS Total FROM D_RubricasOrcamentais WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado IN  " & UtilService.BuildIN(PKs, "") & ")"
+                StrSQL = "SELECT Coluna, SUM(Valor) AS Total FROM D_RubricasOrcamentais WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado IN  " & UtilService.BuildIN(PKs, "") & ") GROUP BY Coluna"
                 soma = 0.0
                 Dt = SQL.Q(SubsonicProviderHelpers.Contabilidade, StrSQL, SQL.EmptyParam)
-                If Dt.Rows.Count > 0 Then soma = Dt.Rows(0).Try("Total", 0.0)
+                For Each rwTotal As DataRow In Dt.Rows
+                    soma = rwTotal.Try("Total", 0.0)
 
-                StrSQL = "UPDATE D_RubricasOrcamentais SET Valor = ROUND(Valor + " & Replace(soma, ",", ".") & " + 0.000000000001 ,2), ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG" &
-                        " WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado =  @PKManter) "
-                SQL.X(SubsonicProviderHelpers.Contabilidade, StrSQL, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKManter", PKMantem))
+                    StrSQL = "UPDATE D_RubricasOrcamentais SET Valor = ROUND(Valor + " & Replace(soma, ",", ".") & " + 0.000000000001 ,2), ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG" &
+                            " WHERE (AnoEconomico = 2018) AND (FK_ReceitaEstado =  @PKManter) AND (Coluna = @Coluna) "
+                    SQL.X(SubsonicProviderHelpers.Contabilidade, StrSQL, SQL.Parameter("UtilizadorLOG", UtilizadorLOG), SQL.Parameter("PKManter", PKMantem), SQL.Parameter("Coluna", rwTotal.Try("Coluna", 0)))
+                Next
                 '------ Eliminar as rubricas dos RF
                 StrSQL = "UPDATE D_RubricasOrcamentais SET FK_Escola = -1, AnoEconomico = -2018, FK_ReceitaEstado = -1 * FK_ReceitaEstado , ModifiedOn = GETDATE(), ModifiedBy = @UtilizadorLOG" &
                         " WHERE (FK_ReceitaEstado IN  " & UtilService.BuildIN(PKs, "") & ") "
