@@ -576,8 +576,8 @@ Public Class MapeadorClassifPessoal_V2
 
     Public Shared C010113A0A0_243 As New MapeadorClassifPessoal_V2("010113A0A0_243", "642.241#243_000_010113A0A0")
     Public Shared C010113A0A9_243 As New MapeadorClassifPessoal_V2("010113A0A9_243", "642.241#243_000_010113A0A9")
-    Public Shared C010113A0B0_243 As New MapeadorClassifPessoal_V2("010113A0B0_243", "642.243#243_000_010113A0B0")
-    Public Shared C010113A0B9_243 As New MapeadorClassifPessoal_V2("010113A0B9_243", "642.243#243_000_010113A0B9")
+    Public Shared C010113A0B0_243 As New MapeadorClassifPessoal_V2("010113A0B0_243", "642.242#243_000_010113A0B0")
+    Public Shared C010113A0B9_243 As New MapeadorClassifPessoal_V2("010113A0B9_243", "642.242#243_000_010113A0B9")
 
     Public Shared C010114SFA0_243 As New MapeadorClassifPessoal_V2("010114SFA0_243", "642.411#243_000_010114SFA0")
     Public Shared C010114SFA9_243 As New MapeadorClassifPessoal_V2("010114SFA9_243", "642.411#243_000_010114SFA9")

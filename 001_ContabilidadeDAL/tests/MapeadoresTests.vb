@@ -98,6 +98,16 @@ Public Class MapeadoresTests
     End Sub
 
     <Fact>
+    Public Sub EventualRemunerationRubricOfClassBPostsTo642_242InEverySource()
+        ' Job: a salary sheet before 2017 (ContasPessoalService), rubric 01.01.13 class B, both year codes.
+        For Each ff In {"111", "123", "242", "243"}
+            For Each cl In {"010113A0B0", "010113A0B9"}
+                Assert.Equal("642.242#" & ff & "_000_" & cl, MapeadorClassifPessoal_V2.Todos.First(Function(x) x.Classif = cl & "_" & ff).ContaPOC)
+            Next
+        Next
+    End Sub
+
+    <Fact>
     Public Sub RebuiltBalanceTransferOfSource121CreditsCurrentOrCapitalRevenueByItsClass()
         ' Job: the 2016 rebuild of requisition entries (update step 2012.169), one balance transfer
         ' guide line of source 121. Step 2012.279 names 74161 "FF121 - Correntes" and 74162 "FF121 - Capital".
