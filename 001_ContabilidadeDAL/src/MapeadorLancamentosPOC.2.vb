@@ -298,6 +298,7 @@ Partial Public Class MapeadorLancamentosPoc
         m(ContabilidadeDAL.DAL.FFService.GetFF_243(Ano, "019")) = "1323"
 
         m("280") = "1324"
+        m("280019") = "1324"
         m(ContabilidadeDAL.DAL.FFService.GetFF_121(Ano, "")) = "1326"
         m(ContabilidadeDAL.DAL.FFService.GetFF_121(Ano, "019")) = "1326"
         m(ContabilidadeDAL.DAL.FFService.GetFF_119(Ano, "")) = "1327"

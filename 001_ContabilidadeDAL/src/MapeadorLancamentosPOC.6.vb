@@ -297,7 +297,7 @@ Partial Public Class MapeadorLancamentosPoc
                             Conta1 = "268313"
                         End If
 
-                    Case "280", FFService.GetFF_282(AnoEconomico, ""), FFService.GetFF_288(AnoEconomico, "019"), FFService.GetFF_288(AnoEconomico, ""), FFService.GetFF_288(AnoEconomico, "019")
+                    Case "280", FFService.GetFF_282(AnoEconomico, ""), "280019", FFService.GetFF_288(AnoEconomico, ""), FFService.GetFF_288(AnoEconomico, "019")
 
                         If (ePassivo) Then
                             Conta1 = "268324"

@@ -81,6 +81,13 @@ Public Class MapeadoresTests
         Assert.Equal(conta, UtilsPlanoContas.CheckContaZero(2099, "0", conta))
     End Sub
     <Fact>
+    Public Sub RevenueGuideOfSource280WithMeasure019TakesTheAccountOf280()
+        ' Job: a requisition's revenue guides (MapeadorLancamentosPoc.ParaEntradaRequisicaoMaterial_GuiasReceita), 2016.
+        Dim m = MapeadorLancamentosPoc.BuildMapaFontesFinanciamentoReceitaContas_2016(2016)
+        Assert.Equal({"1324", "1324"}, {m("280"), If(m.ContainsKey("280019"), m("280019"), "")})
+    End Sub
+
+    <Fact>
     Public Sub RequisitionLinesOfOneRubricSourceAndActivityPostOneCredit()
         ' Job: a material requisition before 2016 (MapeadorLancamentosPoc.ParaEntradaRequisicaoMaterial).
         Dim linha = Function(v As Double) New DTORequisicaoFundosRubrica(0, 0, "06.02.03", "", "", 0, "111", 0, "A1", v, 0, 0, 0, 0, 0, "", Nothing, 0, 0, 0)
