@@ -366,6 +366,7 @@ Partial Public Class MapeadorLancamentosPoc
                     m("17.03.01.01") = New String() {"74161"}
                     m("02.02.01.01") = New String() {"74121"}
                     m("02.02.05.01") = New String() {"74121"}
+                    If FF = ContabilidadeDAL.DAL.FFService.GetFF_123(Ano, "019") Then m("15.01.01.02") = New String() {"74121"}
                 Case ContabilidadeDAL.DAL.FFService.GetFF_129(Ano, "")
                     m("15.01.01.02") = New String() {"74151"}
                 Case ContabilidadeDAL.DAL.FFService.GetFF_123(Ano, "019")
@@ -392,6 +393,7 @@ Partial Public Class MapeadorLancamentosPoc
                     m("17.03.01.01") = New String() {"74261"}
                     m("02.02.01.01") = New String() {"74221"}
                     m("02.02.05.01") = New String() {"74221"}
+                    If FF = ContabilidadeDAL.DAL.FFService.GetFF_123(Ano, "019") Then m("15.01.01.02") = New String() {"74221"}
                 Case ContabilidadeDAL.DAL.FFService.GetFF_129(Ano, "")
                     m("15.01.01.02") = New String() {"74251"}
                 Case ContabilidadeDAL.DAL.FFService.GetFF_123(Ano, "019")

@@ -133,6 +133,7 @@ Partial Public Class MapeadorLancamentosPoc
                     mapaRubricasReceita("08.01.99.99") = New String() {"7412119"}
                     mapaRubricasReceita("06.03.07.01") = New String() {"7412115"}
                     mapaRubricasReceita("06.03.07.99") = New String() {"7412119"}
+                    If FF = FFService.GetFF_123(Ano, "019") Then mapaRubricasReceita("15.01.01.02") = New String() {"74121"}
                 Case FFService.GetFF_129(Ano, "")
                     mapaRubricasReceita("15.01.01.02") = New String() {"74151"}
                 Case FFService.GetFF_123(Ano, "019")
@@ -172,6 +173,7 @@ Partial Public Class MapeadorLancamentosPoc
                     mapaRubricasReceita("08.01.99.99") = New String() {"7422119"}
                     mapaRubricasReceita("06.03.07.01") = New String() {"7422115"}
                     mapaRubricasReceita("06.03.07.99") = New String() {"7422119"}
+                    If FF = FFService.GetFF_123(Ano, "019") Then mapaRubricasReceita("15.01.01.02") = New String() {"74221"}
                 Case FFService.GetFF_129(Ano, "")
                     mapaRubricasReceita("15.01.01.02") = New String() {"74251"}
                 Case FFService.GetFF_123(Ano, "019")
